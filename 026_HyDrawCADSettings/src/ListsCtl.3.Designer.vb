@@ -1,0 +1,59 @@
+Partial Class ListsCtl
+    Inherits System.Windows.Forms.UserControl
+
+    Friend WithEvents GroupLine24 As HyDrawControls.GroupLine
+    Friend WithEvents PortListTextSize As System.Windows.Forms.NumericUpDown
+    Public WithEvents Label11 As System.Windows.Forms.Label
+    Public WithEvents LblUnit4 As System.Windows.Forms.Label
+    Friend WithEvents GroupLine25 As HyDrawControls.GroupLine
+    Friend WithEvents PortListDataGridView As System.Windows.Forms.DataGridView
+    Friend WithEvents Panel4 As System.Windows.Forms.Panel
+    Friend WithEvents PortListMoveUpBtn As System.Windows.Forms.Button
+    Friend WithEvents PortListMoveDownBtn As System.Windows.Forms.Button
+    Friend WithEvents PortListAddNewBtn As System.Windows.Forms.Button
+    Friend WithEvents PortListDeleteColumnBtn As System.Windows.Forms.Button
+    Friend WithEvents PartListGroup As System.Windows.Forms.GroupBox
+    Friend WithEvents PartListChkUpperCase As System.Windows.Forms.CheckBox
+    Friend WithEvents GroupLine15 As HyDrawControls.GroupLine
+    Friend WithEvents PartListTextSize As System.Windows.Forms.NumericUpDown
+    Public WithEvents LblMiscListItems As System.Windows.Forms.Label
+    Public WithEvents LblUnit1 As System.Windows.Forms.Label
+    Friend WithEvents GroupLine13 As HyDrawControls.GroupLine
+    Friend WithEvents PartListStartColTxt As System.Windows.Forms.TextBox
+    Friend WithEvents PartListStartRowTxt As System.Windows.Forms.TextBox
+    Friend WithEvents PartListExcelPathTxt As System.Windows.Forms.TextBox
+    Friend WithEvents GroupLine11 As HyDrawControls.GroupLine
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents PartListBrowseBtn As System.Windows.Forms.Button
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents PartListMoveUpBtn As System.Windows.Forms.Button
+    Friend WithEvents PartListMoveDownBtn As System.Windows.Forms.Button
+    Friend WithEvents PartListAddNewBtn As System.Windows.Forms.Button
+    Friend WithEvents PartListDeleteColumnBtn As System.Windows.Forms.Button
+    Friend WithEvents NetListGroup As System.Windows.Forms.GroupBox
+    Friend WithEvents rBtnNetListAscending As System.Windows.Forms.RadioButton
+    Friend WithEvents rBtnNetListDescending As System.Windows.Forms.RadioButton
+    Friend WithEvents GroupLine32 As HyDrawControls.GroupLine
+    Friend WithEvents GroupLine33 As HyDrawControls.GroupLine
+    Friend WithEvents NetListChkUpperCase As System.Windows.Forms.CheckBox
+    Friend WithEvents GroupLine34 As HyDrawControls.GroupLine
+    Friend WithEvents NetListTextSize As System.Windows.Forms.NumericUpDown
+    Public WithEvents Label3 As System.Windows.Forms.Label
+    Public WithEvents LblUnit6 As System.Windows.Forms.Label
+    Friend WithEvents NetListDataGridView As System.Windows.Forms.DataGridView
+    Friend WithEvents Panel6 As System.Windows.Forms.Panel
+    Friend WithEvents NetListMoveUpBtn As System.Windows.Forms.Button
+    Friend WithEvents NetListMoveDownBtn As System.Windows.Forms.Button
+    Friend WithEvents GroupLine16 As HyDrawControls.GroupLine
+    Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents PartListDataGridColumnView As System.Windows.Forms.DataGridView
+    Friend WithEvents rBtnPartListPropertyUnit As System.Windows.Forms.RadioButton
+    Friend WithEvents rBtnPartListHeaderUnit As System.Windows.Forms.RadioButton
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents GroupLine18 As HyDrawControls.GroupLine
+    Friend WithEvents Panel8 As System.Windows.Forms.Panel
+    Friend WithEvents GroupLine1 As HyDrawControls.GroupLine
+    Friend WithEvents rBtnPortListPropertyUnit As System.Windows.Forms.RadioButton
+
+End Class
