@@ -92,19 +92,19 @@ Public Class CUtility
 
     Public ReadOnly Property DispSettingsFile() As String
         Get
-            Return LocalSettingsPath & " \DisplaySettings.xml"
+            Return LocalSettingsPath & "\DisplaySettings.xml"
         End Get
     End Property
 
     Public ReadOnly Property SearchSettingsFile() As String
         Get
-            Return LocalSettingsPath & " \SearchSettings.xml"
+            Return LocalSettingsPath & "\SearchSettings.xml"
         End Get
     End Property
 
     Public ReadOnly Property SearchCriteriaSettingsFile() As String
         Get
-            Return LocalSettingsPath & " \SearchCriteriaSettings.xml"
+            Return LocalSettingsPath & "\SearchCriteriaSettings.xml"
         End Get
     End Property
 
@@ -319,13 +319,13 @@ Public Class CUtility
 
     Public ReadOnly Property ListsSettingsFile() As String
         Get
-            Return LocalSettingsPath & " \ListsSettings.xml"
+            Return LocalSettingsPath & "\ListsSettings.xml"
         End Get
     End Property
 
     Public ReadOnly Property PortsLsitSettingsFile() As String
         Get
-            Return LocalSettingsPath & " \PortListSettings.xml"
+            Return LocalSettingsPath & "\PortListSettings.xml"
         End Get
     End Property
 
@@ -337,7 +337,7 @@ Public Class CUtility
 
     Public ReadOnly Property SettingsFile() As String
         Get
-            Return LocalSettingsPath & " \Settings.xml"
+            Return LocalSettingsPath & "\Settings.xml"
         End Get
     End Property
     Private PathConfiguration As PathConfig

@@ -376,7 +376,7 @@ Public Class LayerSettings
                 ' in the fixed list.
                 Connections = conConfig.ConnectionLines
                 If Connections IsNot Nothing Then
-                    For Each Cn As ConnectionConfig.ConnectionConfigurationConnection In Connections.ConnectionTypes
+                    For Each Cn As ConnectionConfig.ConnectionType In Connections.ConnectionTypes
 
                         If NonColorLayers.Contains(Cn.Layer) Then
                             NonColorLayers.Remove(Cn.Layer)
@@ -443,7 +443,7 @@ Public Class LayerSettings
                 NonColorLayers.Remove("PORT_SYM")
                 Connections = conConfig.ConnectionLines
                 If Connections IsNot Nothing Then
-                    For Each Cn As ConnectionConfig.ConnectionConfigurationConnection In Connections.ConnectionTypes
+                    For Each Cn As ConnectionConfig.ConnectionType In Connections.ConnectionTypes
 
                         If NonColorLayers.Contains(Cn.Layer) Then
                             NonColorLayers.Remove(Cn.Layer)
@@ -513,7 +513,7 @@ Public Class LayerSettings
                 NonColorLayers.Remove("PORT_SYM")
                 Connections = conConfig.ConnectionLines
                 If Connections IsNot Nothing Then
-                    For Each Cn As ConnectionConfig.ConnectionConfigurationConnection In Connections.ConnectionTypes
+                    For Each Cn As ConnectionConfig.ConnectionType In Connections.ConnectionTypes
 
                         If NonColorLayers.Contains(Cn.Layer) Then
                             NonColorLayers.Remove(Cn.Layer)

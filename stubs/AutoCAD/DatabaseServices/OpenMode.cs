@@ -1,0 +1,5 @@
+// Stand-in for AutoCAD's Autodesk.AutoCAD.DatabaseServices.OpenMode.
+namespace Autodesk.AutoCAD.DatabaseServices
+{
+    public enum OpenMode { ForRead = 0, ForWrite = 1, ForNotify = 2 }
+}

@@ -1,0 +1,201 @@
+// Part of the AutoCAD stand-in: what AutoCAD itself does for a plug-in. It opens drawings, NETLOADs plug-in
+// assemblies (calling each IExtensionApplication.Initialize and registering every CommandMethod), and runs
+// command lines: a line names a command (case-insensitive, a leading "_" or "." ignored) and the command's
+// prompts read the next lines. Built-in commands: LIST, SAVE file, QUIT.
+using System;
+using System.Collections.Generic;
+using System.Globalization;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using Autodesk.AutoCAD.ApplicationServices;
+using Autodesk.AutoCAD.DatabaseServices;
+using Autodesk.AutoCAD.Geometry;
+using Autodesk.AutoCAD.Runtime;
+using App = Autodesk.AutoCAD.ApplicationServices.Core.Application;
+namespace Autodesk.AutoCAD.StandIn
+{
+    public static partial class Host
+    {
+        private static readonly Dictionary<string, MethodInfo> commands = new Dictionary<string, MethodInfo>(StringComparer.OrdinalIgnoreCase);
+        private static readonly Dictionary<(Document, Type), object> instances = new Dictionary<(Document, Type), object>();
+        private static readonly List<Assembly> loaded = new List<Assembly>();
+        private static readonly List<string> queued = new List<string>();
+        private static readonly List<string> folders = new List<string>();
+        public static IEnumerable<string> CommandNames => commands.Keys.OrderBy(k => k);
+        public static bool HasCommand(string name) => commands.ContainsKey(Clean(name));
+
+        static Host()
+        {
+            AppDomain.CurrentDomain.AssemblyResolve += (s, e) =>
+            {
+                var name = new AssemblyName(e.Name).Name;
+                foreach (var a in AppDomain.CurrentDomain.GetAssemblies()) if (a.GetName().Name == name) return a;
+                foreach (var f in folders)
+                    foreach (var ext in new[] { ".dll", ".exe" })
+                        if (File.Exists(Path.Combine(f, name + ext))) return Assembly.LoadFrom(Path.Combine(f, name + ext));
+                return null;
+            };
+        }
+
+        /// <summary>A new drawing (or the given file) becomes the active document.</summary>
+        public static Document Open(string drawing = null) =>
+            string.IsNullOrEmpty(drawing) ? App.DocumentManager.Add("") : App.DocumentManager.Open(drawing, false);
+
+        /// <summary>NETLOAD: loads the assembly, starts its IExtensionApplication classes, registers its commands.</summary>
+        public static void Load(string path)
+        {
+            path = Path.GetFullPath(path);
+            var folder = Path.GetDirectoryName(path);
+            if (!folders.Contains(folder)) folders.Add(folder);
+            var asm = Assembly.LoadFrom(path);
+            if (loaded.Contains(asm)) return;
+            loaded.Add(asm);
+            Type[] types;
+            try { types = asm.GetTypes(); }
+            catch (ReflectionTypeLoadException e) { types = e.Types.Where(t => t != null).ToArray(); }
+            foreach (var t in types)
+                foreach (var m in t.GetMethods(BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.Instance | BindingFlags.Static | BindingFlags.DeclaredOnly))
+                    foreach (CommandMethodAttribute a in m.GetCustomAttributes(typeof(CommandMethodAttribute), false))
+                        commands[Clean(a.GlobalName)] = m;
+            foreach (var t in types.Where(t => typeof(IExtensionApplication).IsAssignableFrom(t) && !t.IsAbstract && !t.IsInterface))
+            {
+                try { ((IExtensionApplication)Activator.CreateInstance(t, true)).Initialize(); }
+                catch (System.Exception e) { HostIO.WriteLine("Initialize of " + t.FullName + " failed: " + (e.InnerException ?? e).Message); }
+            }
+        }
+
+        private static string Clean(string name) => name.Trim().TrimStart('_', '.').TrimStart('_', '.');
+
+        internal static void Queue(string text)
+        {
+            foreach (var l in text.Replace("\r", "").Split('\n'))
+                foreach (var t in l.Split(' ')) queued.Add(t);
+            if (queued.Count > 0 && queued[queued.Count - 1] == "") queued.RemoveAt(queued.Count - 1);
+        }
+
+        /// <summary>Runs one command line; false for an unknown command. Queued input runs after it.</summary>
+        public static bool Run(string line)
+        {
+            var ok = RunOne(line);
+            while (queued.Count > 0)
+            {
+                var q = queued.ToList(); queued.Clear();
+                HostIO.Prepend(q.Skip(1));
+                if (q[0] != "") RunOne(q[0]);
+            }
+            App.RaiseIdle();
+            return ok;
+        }
+
+        private static bool RunOne(string line)
+        {
+            var parts = line.Trim().Split(new[] { ' ' }, 2);
+            var name = Clean(parts[0]);
+            var arg = parts.Length > 1 ? parts[1].Trim() : "";
+            var doc = App.DocumentManager.MdiActiveDocument;
+            if (name == "") return true;
+            switch (name.ToUpperInvariant())
+            {
+                case "LIST": List(doc); return true;
+                case "SAVE": case "SAVEAS": case "QSAVE":
+                    var file = arg;
+                    if (file == "" && doc.IsNamedDrawing) file = doc.Name;
+                    if (file == "") { HostIO.Write("\nFile name: "); file = HostIO.ReadLine(); }
+                    doc.Database.Save(file); doc.Name = Path.GetFullPath(file); doc.IsNamedDrawing = true;
+                    HostIO.WriteLine("Saved " + doc.Name); return true;
+                case "REGEN": case "REDRAW": case "ZOOM": case "QUIT": return true;
+            }
+            if (!commands.TryGetValue(name, out var m))
+            {
+                doc?.RaiseUnknown(name);
+                HostIO.WriteLine("Unknown command \"" + name.ToUpperInvariant() + "\".  Press F1 for help.");
+                return false;
+            }
+            var global = ((CommandMethodAttribute)m.GetCustomAttributes(typeof(CommandMethodAttribute), false)[0]).GlobalName.ToUpperInvariant();
+            doc?.RaiseWillStart(global);
+            try
+            {
+                object target = null;
+                if (!m.IsStatic)
+                {
+                    var key = (doc, m.DeclaringType);
+                    if (!instances.TryGetValue(key, out target)) instances[key] = target = Activator.CreateInstance(m.DeclaringType, true);
+                }
+                m.Invoke(target, null);
+                doc?.RaiseEnded(global);
+            }
+            catch (TargetInvocationException e)
+            {
+                HostIO.WriteLine("\n; error: " + e.InnerException?.GetType().Name + ": " + e.InnerException?.Message);
+                doc?.RaiseFailed(global);
+            }
+            return true;
+        }
+
+        /// <summary>Editor.Command: the first value names the command, the others answer its prompts.</summary>
+        internal static void RunScripted(object[] values)
+        {
+            if (values == null || values.Length == 0) return;
+            HostIO.Prepend(values.Skip(1).Select(Answer));
+            RunOne(Convert.ToString(values[0], CultureInfo.InvariantCulture));
+        }
+        private static string Answer(object v)
+        {
+            switch (v)
+            {
+                case Point3d p: return p.X.ToString("R", CultureInfo.InvariantCulture) + "," + p.Y.ToString("R", CultureInfo.InvariantCulture) + "," + p.Z.ToString("R", CultureInfo.InvariantCulture);
+                case ObjectId id: return id.Handle.ToString();
+                case IFormattable f: return f.ToString(null, CultureInfo.InvariantCulture);
+                default: return Convert.ToString(v);
+            }
+        }
+
+        /// <summary>Runs command lines from the host's input until QUIT or its end.</summary>
+        public static void Loop()
+        {
+            while (true)
+            {
+                HostIO.Write("\nCommand: ");
+                var line = HostIO.ReadLine();
+                if (line == null || line.Trim().Equals("QUIT", StringComparison.OrdinalIgnoreCase)) break;
+                Run(line);
+            }
+            App.RaiseQuit();
+        }
+
+        /// <summary>LIST: every entity of model space with its layer, position, block, attributes and XData.</summary>
+        public static void List(Document doc)
+        {
+            var ms = (BlockTableRecord)doc.Database.CurrentSpaceId.Target;
+            int n = 0;
+            foreach (ObjectId id in ms)
+            {
+                var e = (Entity)id.Target; n++;
+                var s = e.GetRXClass().DxfName + " handle " + e.Handle + " layer \"" + e.Layer + "\"";
+                switch (e)
+                {
+                    case BlockReference b: s += " block \"" + b.Name + "\" at " + b.Position + " rotation " + Deg(b.Rotation) + " scale " + b.ScaleFactors; break;
+                    case Line l: s += " from " + l.StartPoint + " to " + l.EndPoint; break;
+                    case Polyline p: s += " vertices " + string.Join(" ", Enumerable.Range(0, p.NumberOfVertices).Select(i => p.GetPoint2dAt(i).ToString())) + (p.Closed ? " closed" : ""); break;
+                    case Circle c: s += " center " + c.Center + " radius " + c.Radius.ToString(CultureInfo.InvariantCulture); break;
+                    case Arc a: s += " center " + a.Center + " radius " + a.Radius.ToString(CultureInfo.InvariantCulture); break;
+                    case DBText t: s += " \"" + t.TextString + "\" at " + t.Position; break;
+                    case MText t: s += " \"" + t.Contents + "\" at " + t.Location; break;
+                    case DBPoint p: s += " at " + p.Position; break;
+                }
+                HostIO.WriteLine(s);
+                if (e is BlockReference br)
+                    foreach (ObjectId aid in br.AttributeCollection)
+                    {
+                        var a = (AttributeReference)aid.Target;
+                        HostIO.WriteLine("    attribute " + a.Tag + " = \"" + a.TextString + "\"" + (a.Invisible ? " (invisible)" : ""));
+                    }
+                var x = e.XData;
+                if (x != null) HostIO.WriteLine("    xdata " + string.Join(" ", x.AsArray().Select(v => v.TypeCode + "=" + Convert.ToString(v.Value, CultureInfo.InvariantCulture))));
+            }
+            HostIO.WriteLine(n + " entities in model space");
+        }
+        private static string Deg(double r) => (r * 180 / Math.PI).ToString("0.##", CultureInfo.InvariantCulture);
+    }
+}
