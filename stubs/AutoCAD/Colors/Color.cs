@@ -42,8 +42,11 @@ namespace Autodesk.AutoCAD.Colors
             }
         }
         public string ColorNameForDisplay => IsByLayer ? "ByLayer" : IsByBlock ? "ByBlock" : IsByColor ? $"{Red},{Green},{Blue}" : ColorIndex.ToString();
+        /// <summary>Any method but by layer or by block gives an index (ACI) colour, as in AutoCAD.</summary>
         public static Color FromColorIndex(ColorMethod method, short index) =>
-            new Color(method, method == ColorMethod.ByLayer ? (short)256 : method == ColorMethod.ByBlock ? (short)0 : index, 0, 0, 0);
+            method == ColorMethod.ByLayer || method == ColorMethod.ByBlock
+                ? new Color(method, method == ColorMethod.ByLayer ? (short)256 : (short)0, 0, 0, 0)
+                : new Color(ColorMethod.ByAci, index, 0, 0, 0);
         public static Color FromRgb(byte r, byte g, byte b) => new Color(ColorMethod.ByColor, 0, r, g, b);
         public static Color FromColor(System.Drawing.Color c) => FromRgb(c.R, c.G, c.B);
         public override bool Equals(object o) => o is Color c && c.ColorMethod == ColorMethod && c.ColorIndex == ColorIndex && c.Red == Red && c.Green == Green && c.Blue == Blue;

@@ -8,7 +8,8 @@ namespace Autodesk.AutoCAD.DatabaseServices
         internal readonly List<TypedValue> Values = new List<TypedValue>();
         public ResultBuffer() { }
         public ResultBuffer(params TypedValue[] values) { Values.AddRange(values); }
-        public void Add(TypedValue value) => Values.Add(value);
+        /// <summary>Binary data is copied in, as AutoCAD copies each value into its own buffer.</summary>
+        public void Add(TypedValue value) => Values.Add(value.Value is byte[] b ? new TypedValue(value.TypeCode, b.Clone()) : value);
         public void Add(object value) => Values.Add((TypedValue)value);
         public TypedValue[] AsArray() => Values.ToArray();
         public ResultBufferEnumerator GetEnumerator() => new ResultBufferEnumerator(Values);
