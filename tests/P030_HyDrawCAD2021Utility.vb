@@ -1,4 +1,5 @@
 Imports HyDrawCAD2021_Utility
+Imports OpenMode = Autodesk.AutoCAD.DatabaseServices.OpenMode
 
 Public Class P030_HyDrawCAD2021Utility
 
@@ -24,5 +25,118 @@ Public Class P030_HyDrawCAD2021Utility
         Assert.Equal("AB", CUtility.GetNewItemID("AA"))
         Assert.Equal("BA", CUtility.GetNewItemID("AZ"))
     End Sub
+
+    <Fact>
+    Public Sub ConnectionLinePropertiesReadWithTheirColourAndLinetype()
+        Dim doc As Document = NewDrawing()
+        Dim lines As ConnectionConfig.Connections = New ConnectionConfig().ConnectionLines
+        Assert.Equal({"Pressure", "Tank", "Pilot", "Drain", "Suction", "Working"}, New ConnectionConfig().ConnectionLinesLst)
+        ' Reading a pattern loads it into the drawing; the colour is an OLE number, red in the low byte.
+        Assert.Equal("DASHED", lines.ConnectionType("Pilot").LinePattern)
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Assert.True(CType(tr.GetObject(doc.Database.LinetypeTableId, OpenMode.ForRead), LinetypeTable).Has("DASHED"))
+        End Using
+        Assert.Equal(1, lines.ConnectionType("Pressure").LineColor)
+        Assert.Equal(5, lines.ConnectionType("Tank").LineColor)
+        Assert.Equal("Pressure", lines.GetConnectionType("WORKING"))
+        ' A blank internal name comes from the display name, English or Italian; only the built-in
+        ' types keep the ISO flag.
+        Dim reservoir As New ConnectionConfig.ConnectionType With {.ConnectionTypeName = "Serbatoio"}
+        Dim custom As New ConnectionConfig.ConnectionType With {.ConnectionTypeName = "Lube", .IsISOChecked = True}
+        Assert.Equal("Tank", reservoir.InternalName)
+        Assert.True(reservoir.IsISOChecked)
+        Assert.False(custom.IsISOChecked)
+    End Sub
+
+    <Fact>
+    Public Sub ConnectionLinesSavedAreReadBackAndABadFileFallsBackToTheDefaults()
+        NewDrawing()
+        Dim file As String = New CUtility().LocalSettingsPath & "\ConnectionLineProperty.xml"
+        Try
+            Dim config As New ConnectionConfig
+            Dim lines As ConnectionConfig.Connections = config.ConnectionLines
+            lines.ConnectionType("Drain").Layer = "ISO_LIN_CON"
+            config.ConnectionLines = lines
+            Assert.Equal("ISO_LIN_CON", New ConnectionConfig().ConnectionLines.ConnectionType("Drain").Layer)
+            IO.File.WriteAllText(file, "<Connections><ConnectionTypes>")
+            Assert.Equal("HYD_DRAIN", New ConnectionConfig().ConnectionLines.ConnectionType("Drain").Layer)
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LayerDataIsGeneratedForTheDrawingAndKeepsTheLayerColour()
+        Dim doc As Document = NewDrawing()
+        AddLayer(doc, "HYD_PRESSURE", New ConnectionConfig().ConnectionLines.ConnectionType("Pressure").LineColor)
+        Dim layers As New LayerSettings
+        Assert.False(layers.CheckIfLayerSettingsXDataExist(doc))
+        layers.GenerateLayerXData(doc)
+        Assert.True(layers.CheckIfLayerSettingsXDataExist(doc))
+        Using tr As OpenCloseTransaction = doc.TransactionManager.StartOpenCloseTransaction()
+            Assert.Equal("1", layers.ReadLayerColorFromLayerXData(doc, tr, "HYD_PRESSURE"))
+            Assert.Equal("", layers.ReadLayerColorFromLayerXData(doc, tr, "NOSUCHLAYER"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SymbolLayersTurnBlackAndBackWhileConnectionLayersKeepTheirColour()
+        Dim doc As Document = NewDrawing()
+        Dim file As String = New CUtility().LocalSettingsPath & "\ConnectionLineProperty.xml"
+        Try
+            Dim config As New ConnectionConfig
+            Dim lines As ConnectionConfig.Connections = config.ConnectionLines
+            lines.ConnectionType("Pressure").Layer = "ISO_LIN_CON"
+            config.ConnectionLines = lines
+            AddLayer(doc, "ISO_LIN_FLU", 70)
+            AddLayer(doc, "ISO_LIN_CON", 1)
+            Dim layers As New LayerSettings
+            layers.ChangeSymbolToNonColor(doc)
+            Assert.Equal({7S, 1S}, {LayerColour(doc, "ISO_LIN_FLU"), LayerColour(doc, "ISO_LIN_CON")})
+            layers.ChangeSymbolTOColor(doc)
+            Assert.Equal({70S, 1S}, {LayerColour(doc, "ISO_LIN_FLU"), LayerColour(doc, "ISO_LIN_CON")})
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub UnitCategoriesSavedToTheDrawingAreReadBack()
+        Dim first As Document = NewDrawing()
+        Dim file As String = New CUtility().LocalSettingsPath & "\HyDrawUnits.xml"
+        Try
+            ' A drawing without units takes the user's; each drawing then keeps its own copy.
+            Assert.Equal("bar", New HyDrawUnits(first).Categories.UnitByInternalName("Pressure").PrimaryUnitMetric)
+            Dim second As Document = NewDrawing()
+            Dim units As New HyDrawUnits(second)
+            Dim categories As HyDrawUnits.Units = units.Categories
+            categories.UnitByInternalName("Pressure").PrimaryUnitMetric = "kilopascal"
+            units.Categories = categories
+            Assert.Equal("kilopascal", New HyDrawUnits(second).Categories.UnitCategory(2).PrimaryUnitMetric)
+            Dim fromFirst As HyDrawUnits.Units = New HyDrawUnits(first).Categories
+            Assert.Equal("bar", fromFirst.UnitCategory(2).PrimaryUnitMetric)
+            ' The drawing's copy reads back as ASCII, and the degree sign is restored.
+            Assert.Equal("°C", fromFirst.UnitByInternalName("Temperature").UnitByInternalName("degreecelsius").DisplayName)
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+    Private Sub AddLayer(ByVal doc As Document, ByVal name As String, ByVal colour As Short)
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim table As LayerTable = tr.GetObject(doc.Database.LayerTableId, OpenMode.ForWrite)
+            Dim layer As New LayerTableRecord With {.Name = name, .Color = Autodesk.AutoCAD.Colors.Color.FromColorIndex(Autodesk.AutoCAD.Colors.ColorMethod.ByAci, colour)}
+            table.Add(layer)
+            tr.AddNewlyCreatedDBObject(layer, True)
+            tr.Commit()
+        End Using
+    End Sub
+
+    Private Function LayerColour(ByVal doc As Document, ByVal name As String) As Short
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim table As LayerTable = tr.GetObject(doc.Database.LayerTableId, OpenMode.ForRead)
+            Return CType(tr.GetObject(table(name), OpenMode.ForRead), LayerTableRecord).Color.ColorIndex
+        End Using
+    End Function
 
 End Class
