@@ -1,0 +1,76 @@
+''' <summary>
+''' One property of a component, port, connection, envelope or accessory, as a property grid
+''' shows it: the internal name it is stored and looked up under, the name shown to the user, its
+''' value and how it may be edited.
+''' </summary>
+Public Class PropertySpec
+
+    ''' <summary>
+    ''' The PropertyDataType IDs of the data base tables.
+    ''' </summary>
+    Public Enum EnumDataType
+        Text = 1
+        Numerical = 2
+        IntegerNumerical = 3
+        YesNo = 4
+    End Enum
+
+    Private mvarValue As String = String.Empty
+
+    ''' <summary>
+    ''' The set or symbol that this spec was last put in; it is told of value changes.
+    ''' </summary>
+    Friend Owner As ISpecOwner
+
+    Public Sub New()
+    End Sub
+
+    Public Sub New(ByVal InternalName As String, ByVal Name As String)
+        Me.InternalName = InternalName
+        Me.Name = Name
+    End Sub
+
+    Public Sub New(ByVal InternalName As String, ByVal Name As String, ByVal Value As String)
+        Me.New(InternalName, Name)
+        mvarValue = Value
+    End Sub
+
+    Public Property InternalName As String = String.Empty
+    Public Property Name As String = String.Empty
+    Public Property Datatype As EnumDataType = EnumDataType.Text
+    Public Property UnitCategory As Integer
+    Public Property SortKey As Integer
+    Public Property Displayable As Boolean
+    Public Property Visible As Boolean
+    Public Property DesignProperty As Boolean
+    Public Property InitalValue As String = String.Empty
+    Public Property ShowList As Boolean
+    Public Property SelectionList As String()
+    Public Property ValueFromMasterList As Boolean
+    Public Property IsReadonly As Boolean
+
+    ''' <summary>
+    ''' Setting a different value tells the owning set, which passes the change on to the object
+    ''' and its system as an event. Setting the same value again raises nothing.
+    ''' </summary>
+    Public Property Value As String
+        Get
+            Return mvarValue
+        End Get
+        Set(ByVal value As String)
+            Dim OldValue As String = mvarValue
+            mvarValue = value
+            If OldValue <> value AndAlso Owner IsNot Nothing Then
+                Owner.OnSpecValueChanged(Me, OldValue)
+            End If
+        End Set
+    End Property
+
+End Class
+
+''' <summary>
+''' What holds a PropertySpec and hears of its value changes.
+''' </summary>
+Friend Interface ISpecOwner
+    Sub OnSpecValueChanged(ByVal Prop As PropertySpec, ByVal OldValue As String)
+End Interface
