@@ -12,9 +12,14 @@ Public Class Accessories
     Friend OwnerObject As ComponentBase
     Friend OwnerSystem As HyDSystem
 
-    Public Sub Add(ByVal Item As Accessory)
+    ''' <summary>
+    ''' Appends the accessory. With RenameID it is given the NameID of its position, such as
+    ''' "AccessoryID2" for the third; otherwise it keeps its own.
+    ''' </summary>
+    Public Sub Add(ByVal Item As Accessory, Optional ByVal RenameID As Boolean = False)
         mvarList.Add(Item)
         Item.Parent = Me
+        If RenameID Then Item.NameID = "AccessoryID" & (mvarList.Count - 1)
     End Sub
 
     Public Sub RemoveItem(ByVal Item As Accessory)
@@ -48,10 +53,16 @@ Public Class Accessories
 
     ''' <summary>
     ''' Orders the accessories by item ID, text order, so the list follows the IDs shown in the
-    ''' drawing; equal IDs keep their order.
+    ''' drawing; equal IDs keep their order. With RenameID the NameIDs are given anew in the new
+    ''' order; otherwise each keeps its own.
     ''' </summary>
-    Public Sub Sort()
-        mvarList = mvarList.OrderBy(Function(a) If(a.ItemID Is Nothing, "", CStr(a.ItemID.Value)), StringComparer.Ordinal).ToList()
+    Public Sub Sort(Optional ByVal RenameID As Boolean = False)
+        mvarList = mvarList.OrderBy(Function(a) If(a.ItemID Is Nothing, "", a.ItemID.Value), StringComparer.Ordinal).ToList()
+        If RenameID Then
+            For i As Integer = 0 To mvarList.Count - 1
+                mvarList(i).NameID = "AccessoryID" & i
+            Next
+        End If
     End Sub
 
     Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator

@@ -20,7 +20,7 @@ Public Class Accessory
     Public Property ComponentType As String = String.Empty
     Public Property ComponentCode As String = String.Empty
     Public Property Application As String = String.Empty
-    Public Property Quantity As Integer = 1
+    Public Property Quantity As New PropertySpec("Quantity", "Quantity", "1")
     Public Property ShowItemID As Boolean = True
     Public Property LinkedData As LinkedData
 
