@@ -238,11 +238,11 @@ Public Class ClsDesignNote
                             ' A reference counts as a design note only if its block name contains
                             ' the text and it carries xdata under that application name. A name
                             ' match without xdata is left alone.
-                            If BlkEnt.Name.Contains("JalnoVikDesignNotes") Then
+                            If BlkEnt.Name.Contains("HyDrawDesignNotes") Then
 
                                 ' This xdata application name is not ConXdataAppName, which has an
                                 ' extra suffix.
-                                Dim xd As ResultBuffer = BlkEnt.GetXDataForApplication("JalnoVikDesignNotes")
+                                Dim xd As ResultBuffer = BlkEnt.GetXDataForApplication("HyDrawDesignNotes")
                                 If Not xd Is Nothing Then
                                     BlkEnt.Visible = False
                                 End If
@@ -272,8 +272,8 @@ Public Class ClsDesignNote
                         Dim Entity As Entity = TrAx.GetObject(ObjID, OpenMode.ForWrite)
                         If TypeOf Entity Is BlockReference Then
                             Dim BlkEnt As BlockReference = DirectCast(Entity, BlockReference)
-                            If BlkEnt.Name.Contains("JalnoVikDesignNotes") Then
-                                Dim xd As ResultBuffer = BlkEnt.GetXDataForApplication("JalnoVikDesignNotes")
+                            If BlkEnt.Name.Contains("HyDrawDesignNotes") Then
+                                Dim xd As ResultBuffer = BlkEnt.GetXDataForApplication("HyDrawDesignNotes")
                                 If Not xd Is Nothing Then
                                     BlkEnt.Visible = True
                                 End If
@@ -286,8 +286,8 @@ Public Class ClsDesignNote
                                     Dim tEntity As Entity = TrAx.GetObject(tObjId, OpenMode.ForWrite)
                                     If TypeOf tEntity Is BlockReference Then
                                         Dim tBlkEnt As BlockReference = DirectCast(tEntity, BlockReference)
-                                        If tBlkEnt.Name.Contains("JalnoVikDesignNotes") Then
-                                            Dim xd As ResultBuffer = tBlkEnt.GetXDataForApplication("JalnoVikDesignNotes")
+                                        If tBlkEnt.Name.Contains("HyDrawDesignNotes") Then
+                                            Dim xd As ResultBuffer = tBlkEnt.GetXDataForApplication("HyDrawDesignNotes")
                                             If Not xd Is Nothing Then
                                                 tBlkEnt.Visible = True
                                             End If

@@ -1,7 +1,6 @@
 Imports System.Drawing
 Imports System.Text
 Imports Autodesk.AutoCAD.ApplicationServices
-Imports Autodesk.AutoCAD.ApplicationServices.Core
 Imports Autodesk.AutoCAD.Customization
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.EditorInput
@@ -22,7 +21,27 @@ Public Class DesignNote
 
     <CommandMethod("HyDrawDesignNotes")>
     Public Sub CreateDesignNote()
-
+        oDocument = Application.DocumentManager.MdiActiveDocument
+        Dim res As PromptSelectionResult = oDocument.Editor.GetSelection()
+        If res.Status <> PromptStatus.OK Then Exit Sub
+        Dim SymbolIDColl As New ObjectIdCollection(res.Value.GetObjectIds)
+        Dim mySvc As New SymbolProperty(oDocument)
+        ' The note of the first symbol is offered for editing and saved to every selected symbol.
+        Dim DesignNote As String = mySvc.ReadDesignNote(GetEntityFromHandle(SymbolIDColl(0)))
+        Dim NotePoint As New Point(System.Windows.Forms.Control.MousePosition.X, System.Windows.Forms.Control.MousePosition.Y + 5)
+        Dim Note As New EditDesignNote
+        Note.EditNote(DesignNote, oDocument, NotePoint)
+        If DesignNote Is Nothing OrElse DesignNote.Trim = String.Empty Then Exit Sub
+        For Each SymbolID As ObjectId In SymbolIDColl
+            mySvc.SaveDesignNote(SymbolID, DesignNote)
+        Next
+        Using acTrans As Transaction = oDocument.Database.TransactionManager.StartTransaction()
+            For Each SymbolID As ObjectId In SymbolIDColl
+                HelperClass.DrawDesignNote(acTrans, acTrans.GetObject(SymbolID, OpenMode.ForWrite))
+            Next
+            acTrans.Commit()
+        End Using
+        CreateDesignNote(SymbolIDColl)
     End Sub
 
     Public Sub CreateDesignNote(ByVal SymbolIDColl As ObjectIdCollection)

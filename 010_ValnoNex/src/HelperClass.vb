@@ -1,5 +1,4 @@
 Imports Autodesk.AutoCAD.ApplicationServices
-Imports Autodesk.AutoCAD.ApplicationServices.Core
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.AutoCAD.EditorInput
@@ -85,8 +84,8 @@ Partial Public Class HelperClass
 
             ReDim filterList(0)
             ' Group code 1001 filters on the xdata application name, so every entity carrying
-            ' JalnoVikDesignNotes xdata is selected regardless of layer or type.
-            filterList(0) = New TypedValue(1001, "JalnoVikDesignNotes")
+            ' HyDrawDesignNotes xdata is selected regardless of layer or type.
+            filterList(0) = New TypedValue(1001, "HyDrawDesignNotes")
             sfDesignNote = New SelectionFilter(filterList)
 
             selresDesignNote = doc.Editor.SelectAll(sfDesignNote)
@@ -103,7 +102,7 @@ Partial Public Class HelperClass
                     For Each mobjectId In mObjIDs
 
                         mDesignNote = acTrans.GetObject(mobjectId, OpenMode.ForRead)
-                        designNoteRsb = mDesignNote.GetXDataForApplication("JalnoVikDesignNotes")
+                        designNoteRsb = mDesignNote.GetXDataForApplication("HyDrawDesignNotes")
                         SymbolHandle = String.Empty
                         If isDesignNoteBelongsToSymbol(oEntity.Handle, designNoteRsb, SymbolHandle) Then
                             Return mDesignNote
@@ -299,8 +298,8 @@ Partial Public Class HelperClass
         Dim ptItemTag As Point3d
         Dim scaleDesignNote As Double
         Dim ptCollections As New Point3dCollection
-        If oSetting.DrawingUnit = Settings.EnumUnitType.Meter Then
-            ' 1/25.4 rounded to 6 places is 0.03937. The metric offset of 0.152 and the other
+        If oSetting.DrawingUnit = Settings.EnumUnitType.kImperial Then
+            ' 1/25.4 rounded to 6 places is 0.03937. The imperial offset of 0.152 and the metric
             ' offset of 3.4 place the icon above the item point.
             scaleDesignNote = Math.Round(1 / 25.4, 6)
             ptItemTag = New Point3d(center.X, center.Y + 0.152, center.Z)
@@ -346,7 +345,7 @@ Partial Public Class HelperClass
                         blkTableRecord = acTrans.GetObject(objID, OpenMode.ForWrite)
                         ' The ObjectId suffix keeps the names of these repeated definitions
                         ' distinct.
-                        blkTableRecord.Name = "JalnoVikDesignNotes " & blkTableRecord.ObjectId.ToString
+                        blkTableRecord.Name = "HyDrawDesignNotes " & blkTableRecord.ObjectId.ToString
 
                         ' Both branches do the same work. The entity must be a Polyline or a
                         ' BlockReference; any other type fails the cast and the transaction is
@@ -532,7 +531,7 @@ Partial Public Class HelperClass
 
             offset = 0
             oSettings = ZalviNex2021_Utility.CUtility.ReadData(acDoc)
-            If oSettings.DrawingUnit = Settings.EnumUnitType.Meter Then
+            If oSettings.DrawingUnit = Settings.EnumUnitType.kImperial Then
                 offset = 0.152
             Else
                 offset = 3.4
@@ -588,10 +587,10 @@ Partial Public Class HelperClass
             Dim acRegAppTbl As RegAppTable
             acRegAppTbl = acTrans.GetObject(acDoc.Database.RegAppTableId, OpenMode.ForWrite)
 
-            If acRegAppTbl.Has("JalnoVikDesignNoteIcons") = False Then
+            If acRegAppTbl.Has("HyDrawDesignNotes") = False Then
                 Dim acRegAppTblRec As RegAppTableRecord
                 acRegAppTblRec = New RegAppTableRecord
-                acRegAppTblRec.Name = "JalnoVikDesignNoteIcons"
+                acRegAppTblRec.Name = "HyDrawDesignNotes"
                 acRegAppTbl.Add(acRegAppTblRec)
                 acTrans.AddNewlyCreatedDBObject(acRegAppTblRec, True)
             End If
@@ -618,7 +617,7 @@ Partial Public Class HelperClass
 
 
             Dim resbuf As ResultBuffer = New ResultBuffer()
-            resbuf.Add(New TypedValue(1001, "JalnoVikDesignNotes"))
+            resbuf.Add(New TypedValue(1001, "HyDrawDesignNotes"))
 
             Dim encoding As UTF8Encoding = New UTF8Encoding()
             resbuf.Add(New TypedValue(1004, encoding.GetBytes(xmlString)))

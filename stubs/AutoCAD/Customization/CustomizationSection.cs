@@ -10,7 +10,7 @@ namespace Autodesk.AutoCAD.Customization
     {
         private const string Default = "<CustomizationSection><MenuGroup Name=\"ACAD\"><MacroGroup Name=\"ACAD\">" +
             "<MenuMacro Name=\"Block Editor\" ElementID=\"ID_Bedit\" Command=\"^C^C_bedit\" /></MacroGroup>" +
-            "<DoubleClickAction Name=\"Block\" ElementID=\"EID_DblClkBlock\" DxfName=\"INSERT\" MacroID=\"ID_Bedit\" /></MenuGroup></CustomizationSection>";
+            "<DoubleClickAction Name=\"Block\" ElementID=\"EID_DblClkBlock\" DxfName=\"BLOCKREF\" MacroID=\"ID_Bedit\" /></MenuGroup></CustomizationSection>";
         private string saved;
 
         public CustomizationSection(string fileName)

@@ -105,6 +105,7 @@ namespace Autodesk.AutoCAD.StandIn
                     doc.Database.Save(file); doc.Name = Path.GetFullPath(file); doc.IsNamedDrawing = true;
                     HostIO.WriteLine("Saved " + doc.Name); return true;
                 case "REGEN": case "REDRAW": case "ZOOM": case "QUIT": return true;
+                case "DBLCLICK": DoubleClick(doc, arg); return true;
             }
             if (!commands.TryGetValue(name, out var m))
             {
@@ -172,7 +173,7 @@ namespace Autodesk.AutoCAD.StandIn
             foreach (ObjectId id in ms)
             {
                 var e = (Entity)id.Target; n++;
-                var s = e.GetRXClass().DxfName + " handle " + e.Handle + " layer \"" + e.Layer + "\"";
+                var s = e.GetRXClass().DxfName + " handle " + e.Handle + " layer \"" + e.Layer + "\"" + (e.Visible ? "" : " hidden");
                 switch (e)
                 {
                     case BlockReference b: s += " block \"" + b.Name + "\" at " + b.Position + " rotation " + Deg(b.Rotation) + " scale " + b.ScaleFactors; break;

@@ -1,0 +1,31 @@
+// Part of the AutoCAD stand-in: DBLCLICK handle, a double-click on an entity as AutoCAD does it. The entity
+// becomes the implied selection, the editor enters its quiescent state, and the macro of the menu
+// customization's last double-click action for the entity's kind (BLOCKREF for a block reference) runs.
+using System;
+using System.Linq;
+using Autodesk.AutoCAD.ApplicationServices;
+using Autodesk.AutoCAD.Customization;
+using Autodesk.AutoCAD.DatabaseServices;
+using App = Autodesk.AutoCAD.ApplicationServices.Core.Application;
+namespace Autodesk.AutoCAD.StandIn
+{
+    public static partial class Host
+    {
+        private static void DoubleClick(Document doc, string handle)
+        {
+            if (!doc.Database.TryGetObjectId(new Handle(Convert.ToInt64(handle.Split('@')[0], 16)), out var id) || id.IsErased)
+            {
+                HostIO.WriteLine("No entity " + handle + ".");
+                return;
+            }
+            doc.Editor.SetImpliedSelection(new[] { id });
+            doc.Editor.RaiseEnteringQuiescentState();
+            var kind = id.Target is BlockReference ? "BLOCKREF" : id.Target.GetRXClass().DxfName;
+            var cui = new CustomizationSection(App.GetSystemVariable("MENUNAME") + ".cuix");
+            var action = cui.MenuGroup.DoubleClickActions.LastOrDefault(a => a.DxfName.Equals(kind, StringComparison.OrdinalIgnoreCase));
+            var macro = action?.DoubleClickCmd?.MenuMacroReference.Macro?.Command;
+            if (macro == null) HostIO.WriteLine("No double-click action for " + kind + ".");
+            else Queue(macro.Replace("^C", ""));
+        }
+    }
+}
