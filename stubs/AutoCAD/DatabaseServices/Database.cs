@@ -163,7 +163,8 @@ namespace Autodesk.AutoCAD.DatabaseServices
         }
 
         // ---- cloning between and within databases ----
-        /// <summary>Defines (or redefines) a block named blockName from the model space of another drawing.</summary>
+        /// <summary>Defines (or redefines) a block named blockName from the model space of another drawing; an
+        /// empty name makes a new anonymous block each time.</summary>
         public ObjectId Insert(string blockName, Database dataBase, bool preserveSourceDatabase)
         {
             var bt = (SymbolTable)BlockTableId.Target;
@@ -173,7 +174,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
                 btr = (BlockTableRecord)bt[blockName].Target;
                 foreach (ObjectId id in btr) id.Target.Erase();
             }
-            else { btr = new BlockTableRecord { Name = blockName }; bt.Add(btr); }
+            else { btr = new BlockTableRecord { Name = blockName == "" ? "*U" + NextHandle.ToString("X") : blockName }; bt.Add(btr); }
             btr.Origin = dataBase.Insbase;
             var map = new IdMapping { OriginalDatabase = dataBase, DestinationDatabase = this };
             foreach (ObjectId id in (BlockTableRecord)dataBase.CurrentSpaceId.Target)

@@ -13,7 +13,8 @@ namespace Autodesk.AutoCAD.StandIn
     {
         private static void DoubleClick(Document doc, string handle)
         {
-            if (!doc.Database.TryGetObjectId(new Handle(Convert.ToInt64(handle.Split('@')[0], 16)), out var id) || id.IsErased)
+            if (!long.TryParse(handle.Split('@')[0], System.Globalization.NumberStyles.HexNumber, null, out var h)
+                || !doc.Database.TryGetObjectId(new Handle(h), out var id) || id.IsErased)
             {
                 HostIO.WriteLine("No entity " + handle + ".");
                 return;
