@@ -33,7 +33,7 @@ Partial Public Class ListsCtl
 
         If ListSettings Is Nothing Then
             Dim dSerializer As New XmlSerializer(GetType(ListSettings))
-            Dim Path As String = HyDrawCAD2021_Utility.oUtility.ListsSettingsFile
+            Dim Path As String = CommonFunc.oUtility.ListsSettingsFile
             Dim SettingsReader As StreamReader = Nothing
             Try
                 SettingsReader = New StreamReader(Path)

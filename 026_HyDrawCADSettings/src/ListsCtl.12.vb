@@ -9,13 +9,13 @@ Partial Public Class ListsCtl
         If Pipe_TubeDataGridColumnView.SelectedRows.Count = 0 Then Pipe_TubeDataGridColumnView.CurrentRow.Selected = True
         Dim FormatIndex As Integer = Pipe_TubeDataGridColumnView.Tag
         Dim rowIndex As Integer = Pipe_TubeDataGridColumnView.SelectedRows.Item(0).Index
-        Dim oColData() As HyDrawCAD2021_Utility.Settings.Columns = Me.ListSettings.Lists("PipeAndTubeList").Format(FormatIndex).Columns
+        Dim oColData() As HyDrawCAD2021_Utility.Columns = Me.ListSettings.Lists("PipeAndTubeList").Format(FormatIndex).Columns
         ' Shifts every later column up one slot over the removed one, and the ReDim then drops the
         ' duplicated last slot. For example, deleting row 1 of 4 moves entries 2 and 3 to 1 and 2,
         ' leaving 3 entries.
         If rowIndex < oColData.Length - 1 Then
             'move the Item to New position and Shift other item down
-            Dim oCol As HyDrawCAD2021_Utility.Settings.Columns = oColData(rowIndex)
+            Dim oCol As HyDrawCAD2021_Utility.Columns = oColData(rowIndex)
             For i As Integer = rowIndex + 1 To oColData.Length - 1
                 oColData(i - 1) = oColData(i)
             Next
@@ -44,8 +44,8 @@ Partial Public Class ListsCtl
         Dim rowIndex As Integer = Pipe_TubeDataGridColumnView.SelectedRows.Item(0).Index
         If rowIndex > 0 Then
             Dim FormatIndex As Integer = Pipe_TubeDataGridColumnView.Tag
-            Dim oColData() As HyDrawCAD2021_Utility.Settings.Columns = Me.ListSettings.Lists("PipeAndTubeList").Format(FormatIndex).Columns
-            Dim oCol As HyDrawCAD2021_Utility.Settings.Columns = oColData(rowIndex - 1)
+            Dim oColData() As HyDrawCAD2021_Utility.Columns = Me.ListSettings.Lists("PipeAndTubeList").Format(FormatIndex).Columns
+            Dim oCol As HyDrawCAD2021_Utility.Columns = oColData(rowIndex - 1)
             oColData(rowIndex - 1) = oColData(rowIndex)
             oColData(rowIndex) = oCol
             Me.ListSettings.Lists("PipeAndTubeList").Format(FormatIndex).Columns = oColData
@@ -63,8 +63,8 @@ Partial Public Class ListsCtl
         ' The bound comes from the grid's row count, not the array length, which relies on the
         ' same one-to-one mapping.
         If rowIndex < (Pipe_TubeDataGridColumnView.Rows.Count - 1) Then
-            Dim oColData() As HyDrawCAD2021_Utility.Settings.Columns = Me.ListSettings.Lists("PipeAndTubeList").Format(FormatIndex).Columns
-            Dim oCol As HyDrawCAD2021_Utility.Settings.Columns = oColData(rowIndex + 1)
+            Dim oColData() As HyDrawCAD2021_Utility.Columns = Me.ListSettings.Lists("PipeAndTubeList").Format(FormatIndex).Columns
+            Dim oCol As HyDrawCAD2021_Utility.Columns = oColData(rowIndex + 1)
             oColData(rowIndex + 1) = oColData(rowIndex)
             oColData(rowIndex) = oCol
             Me.ListSettings.Lists("PipeAndTubeList").Format(FormatIndex).Columns = oColData
@@ -227,7 +227,7 @@ Partial Public Class ListsCtl
         HoseConnectorDataGridColumnView.Enabled = True
         Dim sCheckedHoseConnectorList As String
         sCheckedHoseConnectorList = Me.ListSettings.Lists("HoseConnectorList").DefaultFormat
-        Dim oMHoseConnectorList() As HyDrawCAD2021_Utility.Settings.Formats = Me.ListSettings.Lists("HoseConnectorList").Format
+        Dim oMHoseConnectorList() As HyDrawCAD2021_Utility.Formats = Me.ListSettings.Lists("HoseConnectorList").Format
         For i = 0 To oMHoseConnectorList.Length - 1
             ' Node keys are format names with spaces removed. Nodes are added in Format array
             ' order, so node position i matches format index i.
@@ -374,20 +374,20 @@ Partial Public Class ListsCtl
             oUnitType = HyDrawCAD2021_Utility.Settings.EnumUnitType.Millimeters
             cDefaultWidth = 63.5
         End If
-        Dim oColumns() As HyDrawCAD2021_Utility.Settings.Columns
+        Dim oColumns() As HyDrawCAD2021_Utility.Columns
         Dim iFormatIndex As Integer = 0
         iFormatIndex = HoseConnectorDataGridColumnView.Tag
         oColumns = Me.ListSettings.Lists("HoseConnectorList").Format(iFormatIndex).Columns
         Dim SelectColumnsForm As DSelectPortColumns = New DSelectPortColumns(oColumns, "HoseConnectorList")
         SelectColumnsForm.Text = resManager.GetString("SelectHoseConnectorListColumns")
-        Dim newColumns(0) As HyDrawCAD2021_Utility.Settings.Columns
+        Dim newColumns(0) As HyDrawCAD2021_Utility.Columns
         If SelectColumnsForm.ShowDialog(Me) = DialogResult.OK Then
             Dim checkedItems As CheckedListBox.CheckedItemCollection = SelectColumnsForm.CheckedListBox1.CheckedItems
             ReDim Preserve newColumns(0 To 1)
-            Dim newCol As HyDrawCAD2021_Utility.Settings.Columns = Nothing
+            Dim newCol As HyDrawCAD2021_Utility.Columns = Nothing
             Dim newColsIndex As Integer = 0
             For index As Integer = 0 To oColumns.Length - 1
-                newCol = New HyDrawCAD2021_Utility.Settings.Columns
+                newCol = New HyDrawCAD2021_Utility.Columns
                 newCol = oColumns(index)
                 If oColumns(index).InternalName = "LineID" Then
                     newColumns(0) = newCol
@@ -398,7 +398,7 @@ Partial Public Class ListsCtl
                 ' The array grows one slot per added column, so its length stays newColsIndex + 1
                 ' while it is being filled.
                 ReDim Preserve newColumns(0 To newColsIndex)
-                newCol = New HyDrawCAD2021_Utility.Settings.Columns
+                newCol = New HyDrawCAD2021_Utility.Columns
                 ' Each checked item carries the internal name at position 1 and the display name
                 ' at position 2.
                 newCol.Name = item.item(2).ToString
@@ -428,7 +428,7 @@ Partial Public Class ListsCtl
             checkedItems = SelectColumnsForm.chkListDesignProps.CheckedItems
             For Each item In checkedItems
                 ReDim Preserve newColumns(0 To newColsIndex)
-                newCol = New HyDrawCAD2021_Utility.Settings.Columns
+                newCol = New HyDrawCAD2021_Utility.Columns
                 newCol.Name = item.item(2).ToString
                 newCol.InternalName = item.item(1).ToString
                 newCol.ColAlignment = resManager.GetString("Left")
@@ -453,7 +453,7 @@ Partial Public Class ListsCtl
             Next
             For index As Integer = 0 To oColumns.Length - 1
                 ReDim Preserve newColumns(0 To newColsIndex)
-                newCol = New HyDrawCAD2021_Utility.Settings.Columns
+                newCol = New HyDrawCAD2021_Utility.Columns
                 newCol = oColumns(index)
                 If oColumns(index).InternalName = "From" Then
                     newColumns(newColsIndex) = newCol
@@ -474,11 +474,11 @@ Partial Public Class ListsCtl
         If HoseConnectorDataGridColumnView.SelectedRows.Count = 0 Then HoseConnectorDataGridColumnView.CurrentRow.Selected = True
         Dim iFormatIndex As Integer = HoseConnectorDataGridColumnView.Tag
         Dim rowIndex As Integer = HoseConnectorDataGridColumnView.SelectedRows.Item(0).Index
-        Dim oColData() As HyDrawCAD2021_Utility.Settings.Columns = Me.ListSettings.Lists("HoseConnectorList").Format(iFormatIndex).Columns
+        Dim oColData() As HyDrawCAD2021_Utility.Columns = Me.ListSettings.Lists("HoseConnectorList").Format(iFormatIndex).Columns
         ' Same shift-and-shrink as the pipe and tube delete, for example removing row 1 of 4
         ' leaves 3 entries.
         If rowIndex < oColData.Length - 1 Then
-            Dim oCol As HyDrawCAD2021_Utility.Settings.Columns = oColData(rowIndex)
+            Dim oCol As HyDrawCAD2021_Utility.Columns = oColData(rowIndex)
             For i As Integer = rowIndex + 1 To oColData.Length - 1
                 oColData(i - 1) = oColData(i)
             Next

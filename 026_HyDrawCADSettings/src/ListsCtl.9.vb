@@ -22,9 +22,9 @@ Partial Public Class ListsCtl
         ' 0, so the first format would be changed.
         Dim lIndex As Integer = CInt(DesignListDataGridView.Tag)
         If DesignNoteChkUpperCase.Checked = True Then
-            ListSettings.Lists.Item("DesignNote").Format.Item(lIndex).UpperCase = True
+            ListSettings.Lists.Item("DesignNote").Format(lIndex).UpperCase = True
         Else
-            ListSettings.Lists.Item("DesignNote").Format.Item(lIndex).UpperCase = False
+            ListSettings.Lists.Item("DesignNote").Format(lIndex).UpperCase = False
         End If
 
 
@@ -39,9 +39,9 @@ Partial Public Class ListsCtl
             ' Only the size for the current unit system is overwritten. The size stored for the
             ' other system keeps its value.
             If oMetric = False Then
-                ListSettings.Lists.Item("DesignNote").Format.Item(lIndex).TextSizeInch = CDbl(DesignNoteTextSize.Value)
+                ListSettings.Lists.Item("DesignNote").Format(lIndex).TextSizeInch = CDbl(DesignNoteTextSize.Value)
             Else
-                ListSettings.Lists.Item("DesignNote").Format.Item(lIndex).TextSizeMM = CDbl(DesignNoteTextSize.Value)
+                ListSettings.Lists.Item("DesignNote").Format(lIndex).TextSizeMM = CDbl(DesignNoteTextSize.Value)
             End If
         End If
     End Sub
@@ -50,9 +50,9 @@ Partial Public Class ListsCtl
 
         Dim lIndex As Integer = CInt(DesignListDataGridView.Tag)
         If rBtnDesignNoteAscending.Checked = True Then
-            ListSettings.Lists.Item("DesignNote").Format.Item(lIndex).Ascending = True
+            ListSettings.Lists.Item("DesignNote").Format(lIndex).Ascending = True
         Else
-            ListSettings.Lists.Item("DesignNote").Format.Item(lIndex).Ascending = False
+            ListSettings.Lists.Item("DesignNote").Format(lIndex).Ascending = False
         End If
 
     End Sub

@@ -55,7 +55,7 @@ Public Partial Class ListsCtl
 
     'Variables 
     Dim oUtility As HyDrawCAD2021_Utility.CUtility
-    Dim ListSettings As HyDrawCAD_Settings.ListSettings
+    Dim ListSettings As HyDrawCAD2021_Utility.ListSettings
     Dim oMetric As Boolean
     Dim msgCaption As String
 

@@ -70,7 +70,7 @@ Public Class Lists
             End Set
         End Property
 #Region "Procedures"
-        Friend Sub AddFormats(ByVal Format As ListFormats)
+        Public Sub AddFormats(ByVal Format As ListFormats)
 
             If (itemsLists Is Nothing) Then
                 ' ReDim Preserve arr(arr.Length) grows the array by one, because VB gives the
@@ -129,7 +129,7 @@ Public Class ListFormats
     End Property
 
 #Region "Procedures"
-    Friend Sub AddFormat(ByVal Format As Formats)
+    Public Sub AddFormat(ByVal Format As Formats)
 
         ' The first format ever added becomes DefaultFormat. Later additions leave it unchanged.
         If (formatField Is Nothing) Then
