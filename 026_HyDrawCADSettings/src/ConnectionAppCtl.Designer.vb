@@ -158,7 +158,7 @@ Partial Class ConnectionAppCtl
         Me.DataGridViewTextBoxColumn2.MinimumWidth = 60
         Me.DataGridViewTextBoxColumn2.Name = "DataGridViewTextBoxColumn2"
         Me.DataGridViewTextBoxColumn2.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable
-        Me.DataGridViewTextBoxColumn2.Width = 40
+        Me.DataGridViewTextBoxColumn2.Width = 60
         '
         'DataGridViewTextBoxColumn3
         '
