@@ -405,7 +405,7 @@ Public Class ComponentData
                 Dim UnitName As String
                 If UnitCategoryID > 0 Then
                     If oUnitCategory.UnitCategoryExistByID(UnitCategoryID) Then
-                        If UnitType = HyDrawSystem.Utilities.EnumUnitType.ImperialUnit Then
+                        If UnitType = HyDrawSystem.Utilities.EnumUnitType.Imperial Then
                             UnitName = oUnitCategory.UnitCategory(UnitCategoryID).PrimaryUnitImperial
                         Else
                             UnitName = oUnitCategory.UnitCategory(UnitCategoryID).PrimaryUnitMetric
@@ -877,7 +877,7 @@ Public Class ComponentData
         Dim oUnitCategory As HyDrawCAD2021_Utility.HyDrawUnits.UnitCategory = oHyDrawUnits.Categories.UnitCategory(CategoryID)
         If Not oUnitCategory Is Nothing Then
             Dim UnitName As String
-            If UnitType = HyDrawSystem.Utilities.EnumUnitType.ImperialUnit Then
+            If UnitType = HyDrawSystem.Utilities.EnumUnitType.Imperial Then
                 UnitName = oUnitCategory.PrimaryUnitImperial
             Else
                 UnitName = oUnitCategory.PrimaryUnitMetric
@@ -1159,7 +1159,7 @@ Public Class ComponentData
             If o.Datatype = HyDrawSystem.PropertySpec.EnumDataType.Numerical Then
                 If o.UnitCategory > 0 Then
                     If oHyDrawData.IsUnitCategoryExist(o.UnitCategory) Then
-                        If UnitType = HyDrawSystem.Utilities.EnumUnitType.ImperialUnit Then
+                        If UnitType = HyDrawSystem.Utilities.EnumUnitType.Imperial Then
                             UnitName = oUnitCategory.UnitCategory(o.UnitCategory).PrimaryUnitImperial
                         Else
                             UnitName = oUnitCategory.UnitCategory(o.UnitCategory).PrimaryUnitMetric
@@ -1619,7 +1619,7 @@ Public Class ComponentData
                         ' The value is taken to be in the primary unit of the chosen system.
                         ' ImperialUnit uses PrimaryUnitImperial; any other UnitType uses
                         ' PrimaryUnitMetric.
-                        If UnitType = HyDrawSystem.Utilities.EnumUnitType.ImperialUnit Then
+                        If UnitType = HyDrawSystem.Utilities.EnumUnitType.Imperial Then
                             UnitName = oUnitCategory.UnitCategory(o.UnitCategory).PrimaryUnitImperial
                         Else
                             UnitName = oUnitCategory.UnitCategory(o.UnitCategory).PrimaryUnitMetric

@@ -747,7 +747,7 @@ Public Class ConnectionLineData
     ''' Pipe or tube catalog rows for one line type and material, converted to UnitType units. A
     ''' Nothing or empty table is returned as is.
     ''' </summary>
-    Public Function SelectPipeOrTube(ByVal LineType As String, ByVal Material As String, ByVal UnitType As EnumUnitType) As DataTable
+    Public Overloads Function SelectPipeOrTube(ByVal LineType As String, ByVal Material As String, ByVal UnitType As EnumUnitType) As DataTable
 
         Dim oDataTable As New DataTable
         oDataTable = oLineData.GetPipesOrTubes(LineType, Material)

@@ -372,7 +372,7 @@ Public Class ExternalPortData
                ' A value is converted only when all three hold: it is a real, its UnitCategory is
                ' above zero, and that category exists. Every other value is stored exactly as
                ' entered.
-               If oPSpec.Datatype = HyDrawSystem.PropertySpec.EnumDataType.CTypeReal Then
+               If oPSpec.Datatype = HyDrawSystem.PropertySpec.EnumDataType.Numerical Then
                    If oPSpec.UnitCategory > 0 Then
                        If oHyDrawGenData.IsUnitCategoryExist(oPSpec.UnitCategory) Then
 

@@ -46,6 +46,8 @@ Friend Module MDataInterface
         Return oHyDrawData
     End Function
     Public Sub ChangeTableValuesToCurrentUnitForPipeNTube(ByRef oTempTable As DataTable, ByVal UnitType As Utilities.EnumUnitType)
+        ' The data service returns its tables already in UnitType's units.
+        If UseWCFService() Then Exit Sub
         Dim oDoc As Document = Core.Application.DocumentManager.MdiActiveDocument
         ' Target units come from the active drawing, so the result depends on which document is
         ' active when this is called.
@@ -97,7 +99,7 @@ Friend Module MDataInterface
         End If
         For ICount As Integer = 0 To oUnitsDetails.Rows.Count - 1
             Dim oUnitCategoryID As Integer = oUnitsDetails.Rows(ICount).Item(0)
-            If oHydrawUnitCategory.get_UnitCategoryExistByID(oUnitCategoryID) Then
+            If oHydrawUnitCategory.UnitCategoryExistByID(oUnitCategoryID) Then
                 ' Several columns can share one unit category, so every column mapped to this
                 ' category is converted with the same units.
                 Dim Rows() As DataRow = oUnitCategory.Select("UnitCategory ='" & oUnitCategoryID.ToString() & "'")
@@ -109,9 +111,9 @@ Friend Module MDataInterface
                         oUnitId = oUnitsDetails.Rows(ICount).Item("UnitIDMetric")
                     End If
                     If UnitType = Utilities.EnumUnitType.Imperial Then
-                        oPrimaryUnit = oHydrawUnitCategory.get_UnitCategory(oUnitCategoryID).PrimaryUnitImperial
+                        oPrimaryUnit = oHydrawUnitCategory.UnitCategory(oUnitCategoryID).PrimaryUnitImperial
                     Else
-                        oPrimaryUnit = oHydrawUnitCategory.get_UnitCategory(oUnitCategoryID).PrimaryUnitMetric
+                        oPrimaryUnit = oHydrawUnitCategory.UnitCategory(oUnitCategoryID).PrimaryUnitMetric
                     End If
                     Dim oUnitRow() As DataRow = oUnits.Select("InternalName ='" & oPrimaryUnit & "'")
                     Dim CurrentUnitId1 As Integer = oUnitRow(0).Item(0)
@@ -221,7 +223,7 @@ Friend Module MDataInterface
             Dim oUnitCategoryID As Integer = oUnitsDetails.Rows(ICount).Item(0)
             Dim oPropertyName As String = oUnitsDetails.Rows(ICount).Item("InternalName")
 
-            If oHydrawUnitCategory.get_UnitCategoryExistByID(oUnitCategoryID) Then
+            If oHydrawUnitCategory.UnitCategoryExistByID(oUnitCategoryID) Then
                 Dim Rows() As DataRow = oUnitCategory.Select("UnitCategory ='" & oUnitCategoryID.ToString() & "'")
                 For Each RowA As DataRow In Rows
                     Dim PropertyName As String = RowA(0).ToString()
@@ -238,9 +240,9 @@ Friend Module MDataInterface
                         End If
 
                         If UnitType = Utilities.EnumUnitType.Imperial Then
-                            oPrimaryUnit = oHydrawUnitCategory.get_UnitCategory(oUnitCategoryID).PrimaryUnitImperial
+                            oPrimaryUnit = oHydrawUnitCategory.UnitCategory(oUnitCategoryID).PrimaryUnitImperial
                         Else
-                            oPrimaryUnit = oHydrawUnitCategory.get_UnitCategory(oUnitCategoryID).PrimaryUnitMetric
+                            oPrimaryUnit = oHydrawUnitCategory.UnitCategory(oUnitCategoryID).PrimaryUnitMetric
                         End If
 
                         Dim oUnitRow() As DataRow = oUnits.Select("InternalName ='" & oPrimaryUnit & "'")
@@ -281,6 +283,8 @@ Friend Module MDataInterface
         Next
     End Sub
     Public Sub ChangeTableValuesToCurrentUnit(ByRef oTempTable As DataTable, ByVal UnitType As Utilities.EnumUnitType)
+        ' The data service returns its tables already in UnitType's units.
+        If UseWCFService() Then Exit Sub
         Dim oUnitID As Integer, oCount As Integer, oPrimaryUnit As String
         Dim CurrentUnitType As HyDrawSystem.Utilities.EnumUnitType
         oHyDrawData = GetHyDrawGentData()
@@ -325,7 +329,7 @@ Friend Module MDataInterface
         Dim CurrentUnitId1 As Integer
         For ICount As Integer = 0 To oUnitsDetails.Rows.Count - 1
             Dim oUnitCategoryID As Integer = oUnitsDetails.Rows(ICount).Item(0)
-            If oHydrawUnitCategory.get_UnitCategoryExistByID(oUnitCategoryID) Then
+            If oHydrawUnitCategory.UnitCategoryExistByID(oUnitCategoryID) Then
                 Dim Rows() As DataRow = oUnitCategory.Select("UnitCategory ='" & oUnitCategoryID.ToString() & "'")
                 For Each RowA As DataRow In Rows
                     Dim PropertyName As String = RowA(0).ToString()
@@ -335,9 +339,9 @@ Friend Module MDataInterface
                         oUnitID = oUnitsDetails.Rows(ICount).Item("UnitIDMetric")
                     End If
                     If UnitType = Utilities.EnumUnitType.Imperial Then
-                        oPrimaryUnit = oHydrawUnitCategory.get_UnitCategory(oUnitCategoryID).PrimaryUnitImperial
+                        oPrimaryUnit = oHydrawUnitCategory.UnitCategory(oUnitCategoryID).PrimaryUnitImperial
                     Else
-                        oPrimaryUnit = oHydrawUnitCategory.get_UnitCategory(oUnitCategoryID).PrimaryUnitMetric
+                        oPrimaryUnit = oHydrawUnitCategory.UnitCategory(oUnitCategoryID).PrimaryUnitMetric
                     End If
                     Dim oUnitRow() As DataRow = oUnits.Select("InternalName ='" & oPrimaryUnit & "'")
                     CurrentUnitId1 = oUnitRow(0).Item(0)
@@ -376,6 +380,8 @@ Friend Module MDataInterface
         Next
     End Sub
     Public Sub ChangeTableValuesToCurrentUnitForPort(ByRef oTempTable As DataTable, ByVal UnitType As Utilities.EnumUnitType)
+        ' The data service returns its tables already in UnitType's units.
+        If UseWCFService() Then Exit Sub
         Dim oUnitID As Integer, oCount As Integer, oPrimaryUnit As String
         Dim CurrentUnitType As HyDrawSystem.Utilities.EnumUnitType
         oHyDrawData = GetHyDrawGentData()
@@ -420,7 +426,7 @@ Friend Module MDataInterface
         Dim CurrentUnitId1 As Integer
         For ICount As Integer = 0 To oUnitsDetails.Rows.Count - 1
             Dim oUnitCategoryID As Integer = oUnitsDetails.Rows(ICount).Item(0)
-            If oHydrawUnitCategory.get_UnitCategoryExistByID(oUnitCategoryID) Then
+            If oHydrawUnitCategory.UnitCategoryExistByID(oUnitCategoryID) Then
                 Dim Rows() As DataRow = oUnitCategory.Select("UnitCategory ='" & oUnitCategoryID.ToString() & "'")
                 For Each RowA As DataRow In Rows
                     Dim PropertyName As String = RowA(0).ToString()
@@ -430,9 +436,9 @@ Friend Module MDataInterface
                         oUnitID = oUnitsDetails.Rows(ICount).Item("UnitIDMetric")
                     End If
                     If UnitType = Utilities.EnumUnitType.Imperial Then
-                        oPrimaryUnit = oHydrawUnitCategory.get_UnitCategory(oUnitCategoryID).PrimaryUnitImperial
+                        oPrimaryUnit = oHydrawUnitCategory.UnitCategory(oUnitCategoryID).PrimaryUnitImperial
                     Else
-                        oPrimaryUnit = oHydrawUnitCategory.get_UnitCategory(oUnitCategoryID).PrimaryUnitMetric
+                        oPrimaryUnit = oHydrawUnitCategory.UnitCategory(oUnitCategoryID).PrimaryUnitMetric
                     End If
                     Dim oUnitRow() As DataRow = oUnits.Select("InternalName ='" & oPrimaryUnit & "'")
                     CurrentUnitId1 = oUnitRow(0).Item(0)
@@ -472,7 +478,7 @@ Friend Module MDataInterface
         Dim oHydrawUnitCategory As HyDrawCAD2021_Utility.HyDrawUnits.Units = oHyDrawunits.Categories
         oHyDrawData = GetHyDrawGentData()
         For Each oprop1 As HyDrawSystem.PropertySpec In oProp
-            If oprop1.Datatype = HyDrawSystem.PropertySpec.EnumDataType.Numeric Then
+            If oprop1.Datatype = HyDrawSystem.PropertySpec.EnumDataType.Numerical Then
 
                 ' Only numeric properties with a unit category are converted. Text and
                 ' uncategorised values pass through unchanged.
@@ -481,14 +487,14 @@ Friend Module MDataInterface
                     Dim CurrentUnitId1 As Integer
                     ' Categories missing from the active drawing's unit settings keep their stored
                     ' value and are counted toward the warning below.
-                    If oHydrawUnitCategory.get_UnitCategoryExistByID(oprop1.UnitCategory) Then
+                    If oHydrawUnitCategory.UnitCategoryExistByID(oprop1.UnitCategory) Then
                         If UnitType = Utilities.EnumUnitType.Imperial Then
-                            oprimaryunit1 = oHydrawUnitCategory.get_UnitCategory(oprop1.UnitCategory).PrimaryUnitImperial
+                            oprimaryunit1 = oHydrawUnitCategory.UnitCategory(oprop1.UnitCategory).PrimaryUnitImperial
                         Else
-                            oprimaryunit1 = oHydrawUnitCategory.get_UnitCategory(oprop1.UnitCategory).PrimaryUnitMetric
+                            oprimaryunit1 = oHydrawUnitCategory.UnitCategory(oprop1.UnitCategory).PrimaryUnitMetric
                         End If
                         Try
-                            Dim UnitName1 As String = oHydrawUnitCategory.get_UnitCategory(oprop1.UnitCategory).get_UnitByInternalName(oprimaryunit1).DisplayName
+                            Dim UnitName1 As String = oHydrawUnitCategory.UnitCategory(oprop1.UnitCategory).UnitByInternalName(oprimaryunit1).DisplayName
                             If UnitName1.Trim <> String.Empty Then
                                 ' The unit is appended to the display name on every call, so a
                                 ' list that passes through here twice carries two suffixes. If the
@@ -497,7 +503,7 @@ Friend Module MDataInterface
                             End If
                         Catch
                         End Try
-                        CurrentUnitId1 = oHydrawUnitCategory.get_UnitCategory(oprop1.UnitCategory).ID
+                        CurrentUnitId1 = oHydrawUnitCategory.UnitCategory(oprop1.UnitCategory).ID
                         If oprop1.Value.Trim <> "" Then
                             oprop1.Value = oHyDrawData.GetConvertedValueFromDBUnit(oprop1.Value, oprimaryunit1, CurrentUnitId1)
                         End If

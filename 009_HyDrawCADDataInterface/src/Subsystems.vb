@@ -1016,7 +1016,7 @@ Public Class Subsystems
         ' a Name of "Bore" with primary unit display name "mm" becomes "Bore {mm}". InternalName
         ' is not touched, so callers should match properties by InternalName rather than by Name.
         For Each prop As HyDrawSystem.PropertySpec In GetSubSystemProperties
-            If prop.Datatype = HyDrawSystem.PropertySpec.EnumDataType.NumericText Then
+            If prop.Datatype = HyDrawSystem.PropertySpec.EnumDataType.Numerical Then
                 If prop.UnitCategory > 0 Then
                     If oData.IsUnitCategoryExist(prop.UnitCategory) Then
                         If unitType = HyDrawSystem.Utilities.EnumUnitType.Imperial Then
@@ -1134,7 +1134,7 @@ Public Class Subsystems
         Dim oData As New HyDrawGenData
         ' Same unit relabelling and value conversion as in GetSubSystemProperties.
         For Each prop As HyDrawSystem.PropertySpec In GetHyDrawSubSystemProperties
-            If prop.Datatype = HyDrawSystem.PropertySpec.EnumDataType.NumericText Then
+            If prop.Datatype = HyDrawSystem.PropertySpec.EnumDataType.Numerical Then
                 If prop.UnitCategory > 0 Then
                     If oData.IsUnitCategoryExist(prop.UnitCategory) Then
                         If unitType = HyDrawSystem.Utilities.EnumUnitType.Imperial Then
@@ -1399,7 +1399,7 @@ Public Class Subsystems
             Dim categoryID As Integer
             ' Only NumericText properties with a unit category known to HyDrawGenData are
             ' converted. All other properties pass through with their values unchanged.
-            If prop.Datatype = HyDrawSystem.PropertySpec.EnumDataType.NumericText Then
+            If prop.Datatype = HyDrawSystem.PropertySpec.EnumDataType.Numerical Then
                 If prop.UnitCategory > 0 Then
                     If oData.IsUnitCategoryExist(prop.UnitCategory) Then
                         If UnitType = HyDrawSystem.Utilities.EnumUnitType.Imperial Then

@@ -13,6 +13,10 @@ Public Class PropertySpec
         Numerical = 2
         IntegerNumerical = 3
         YesNo = 4
+        ''' <summary>A value picked from a list of values.</summary>
+        List = 5
+        ''' <summary>A value picked from the pipe and tube data.</summary>
+        PTPipeDataExt = 6
     End Enum
 
     Private mvarValue As String = String.Empty
