@@ -1,0 +1,67 @@
+Imports System.Data.OleDb
+
+''' <summary>
+''' The queries that the data managers run on their open connection. A failed query, or one with
+''' no connection, gives an empty table, Nothing or False; a failed write is rolled back.
+''' </summary>
+Friend Module DataAccess
+
+    ''' <summary>
+    ''' Opens a connection to the data library; Nothing when it cannot be opened (a missing file or
+    ''' server, or a runtime without OLE DB).
+    ''' </summary>
+    Friend Function OpenConnection(ByVal DataPath As String, ByVal oUtility As HyDrawCAD2021_Utility.CUtility) As OleDbConnection
+        Try
+            MiscFunctions.UseSQLLibrary = oUtility.UseSQLLibrary
+            Dim oConn As New OleDbConnection(GetConnectionString(DataPath, oUtility.LibraryName))
+            oConn.Open()
+            Return oConn
+        Catch ex As Exception
+            Return Nothing
+        End Try
+    End Function
+
+    Friend Function FillDataTable(ByVal oConn As OleDbConnection, ByVal sSql As String, ByVal TableName As String) As DataTable
+        Dim oTable As New DataTable(TableName)
+        If oConn Is Nothing Then Return oTable
+        Try
+            Using oAdapter As New OleDbDataAdapter(sSql, oConn)
+                oAdapter.Fill(oTable)
+            End Using
+        Catch ex As Exception
+        End Try
+        Return oTable
+    End Function
+
+    Friend Function ExecuteScalar(ByVal oConn As OleDbConnection, ByVal sSql As String) As Object
+        If oConn Is Nothing Then Return Nothing
+        Try
+            Using oCmd As New OleDbCommand(sSql, oConn)
+                Return oCmd.ExecuteScalar()
+            End Using
+        Catch ex As Exception
+            Return Nothing
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Runs the statement in a transaction of its own: committed when it succeeds, rolled back
+    ''' when it fails.
+    ''' </summary>
+    Friend Function ExecuteNonQuery(ByVal oConn As OleDbConnection, ByVal sSql As String) As Boolean
+        Dim oTrans As OleDbTransaction = Nothing
+        If oConn Is Nothing Then Return False
+        Try
+            oTrans = oConn.BeginTransaction()
+            Using oCmd As New OleDbCommand(sSql, oConn, oTrans)
+                oCmd.ExecuteNonQuery()
+            End Using
+            oTrans.Commit()
+            Return True
+        Catch ex As Exception
+            If oTrans IsNot Nothing Then oTrans.Rollback()
+            Return False
+        End Try
+    End Function
+
+End Module
