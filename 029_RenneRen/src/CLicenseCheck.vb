@@ -221,6 +221,7 @@ Public Class CLicenseCheck
     Private Function LicenseCheckOut(ByRef strMsg As String) As Boolean
         SetJobHandle()
         Dim ClassIsStandAlone As Boolean = (Not (oUtility.LockIsStandAlone))
+        Try
         If ClassIsStandAlone = True Then
             Dim strFullFillId As String = String.Empty
             Dim strReturnDate As String = String.Empty
@@ -252,7 +253,6 @@ Public Class CLicenseCheck
         Else
             FlexNet.Feature.SetAttrForLicenseType(JobHandle, False, True, ActivationUtilityInst)
         End If
-        Try
             ' For APIs where we must provide a resource handle, we can pass a
             ' pointer-sized piece of storage where the subsequent versions of this
             ' function can use to put resource-specific data.  The memory that backs
@@ -312,7 +312,7 @@ Public Class CLicenseCheck
             '     use the handle for anything, so we'll just ignore it.
             If ClassIsStandAlone = True Then
                 Dim resourceHandle As IntPtr = IntPtr.Zero
-                Dim hasLicense As Boolean = (FlexNet.Feature.CheckOut(mvarJobHandle, My.Resources.ProductID, My.Resources.ProductLicenseVersion, LicenseQuantity, resourceHandle) <> FlexNet.Feature.ReturnValues.failure)
+                Dim hasLicense As Boolean = (FlexNet.Feature.CheckOut(mvarJobHandle, My.Resources.ProductID, My.Resources.ProductLicenseVersion, LicenseQuantity, resourceHandle) <> FlexNet.Feature.ReturnValues.failed)
                 ' If CheckOut left resourceHandle at zero, PtrToStringAnsi gives Nothing, and VB's
                 ' = treats Nothing like "", so an empty serial is returned.
                 Dim SN As String = Runtime.InteropServices.Marshal.PtrToStringAnsi(resourceHandle)
@@ -356,7 +356,7 @@ Public Class CLicenseCheck
         Try
             Dim resourceHandle As IntPtr = IntPtr.Zero
             Dim hasLicense As Boolean = (FlexNet.Feature.CheckOut(mvarJobHandle, My.Resources.ProductID, _
-            My.Resources.ProductLicenseVersion, LicenseQuantity, resourceHandle) <> FlexNet.Feature.ReturnValues.failure)
+            My.Resources.ProductLicenseVersion, LicenseQuantity, resourceHandle) <> FlexNet.Feature.ReturnValues.failed)
             FlexNet.Feature.CheckIn(mvarJobHandle, My.Resources.ProductID)
             Dim SN As String = Runtime.InteropServices.Marshal.PtrToStringAnsi(resourceHandle)
             If Not SN = "" Then

@@ -379,7 +379,10 @@ Public Class FLicenseSettings
         TextBoxServerIPAddress.Tag = TextBoxServerIPAddress.Text
 
         ' Set license server in license attribute.
-        FlexNet.Feature.SetAttribute(oLicenseCheck.JobHandle, ActivationUtilityInst.ActivationServer)
+        Try
+            FlexNet.Feature.SetAttribute(oLicenseCheck.JobHandle, ActivationUtilityInst.ActivationServer)
+        Catch ex As Exception
+        End Try
 
         PopulateAvailableGrid()
         PopulateBorrowedProduct()

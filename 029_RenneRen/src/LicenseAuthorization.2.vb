@@ -325,6 +325,7 @@ Partial Public Class LicenseAuthorization
     Private Sub BtnNextFrameServer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnNextFrameServer.Click
         If RunHyDraw.Checked Then
             oUtility.LockIsStandAlone = True
+            IsCLose = False
             Me.DialogResult = DialogResult.OK
         Else
             CommandBackSubmitAuthorize.Visible = True

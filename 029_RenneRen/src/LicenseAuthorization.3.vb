@@ -518,11 +518,11 @@ Partial Public Class LicenseAuthorization
                 ActivationUtilityInst.CommunicationType = CommunicationTypes.licenseServer
                 ' The job and the activation utility are both pointed at the same "port@host"
                 ' string before checkout.
+                Try
                 Feature.SetAttribute(oLicenseCheck.JobHandle, TextBoxServerPort.Text.Trim() & "@" & TextBoxServerIPAddress.Text.Trim())
                 ActivationUtilityInst.ActivationServer = TextBoxServerPort.Text.Trim() & "@" & TextBoxServerIPAddress.Text.Trim()
                 strMessage = String.Empty
                 hFeature = IntPtr.Zero
-                Try
                     eReturn = Feature.CheckOut(oLicenseCheck.JobHandle, My.Resources.ProductID, My.Resources.ProductLicenseVersion, 1, hFeature)
                 Catch ex As Exception
                     ' A thrown exception is treated like a failed checkout, so the same error path
@@ -546,6 +546,7 @@ Partial Public Class LicenseAuthorization
                     MsgBox(strMessage, MsgBoxStyle.OkOnly, Me.Text)
                 Else
                     IsApply = True
+                    IsCLose = False
                     BtnApply.Enabled = False
                     BtnBorrow.Enabled = True
                     DateTimePickerBorrow.Enabled = True

@@ -75,7 +75,8 @@ Partial Public Class LicenseAuthorization
     Private oLicenseCheck As CLicenseCheck
     Public LicenseKey As String
     Private IsApply As Boolean
-    Private IsCLose As Boolean
+    ' Closing reports Cancel unless the trial is run or a server licence was applied.
+    Private IsCLose As Boolean = True
     Public LicenseTransferred As Boolean
 
 End Class

@@ -45,6 +45,7 @@ Public Module MLicenseCheck
         Repair
         RReturn
         Renew
+        Upgrade
     End Enum
 
     Public Function GetBufferstringFromFile(ByVal FilePath As String) As String

@@ -298,6 +298,7 @@ Public Class ActivationUtility
         Return sb.ToString
     End Function
     Public Function GetLicensDetails(ByRef FULID As String) As String
+        Try
         Dim spec As LicenseSpecification = GetLicenseSpecifications(False)
         Dim count As UInteger = spec.GetNumberProducts()
         Dim sb As New StringBuilder
@@ -341,6 +342,10 @@ Public Class ActivationUtility
         Next
         spec.Dispose()
         Return sb.ToString
+        Catch ex As Exception
+            ' No trusted storage can be read (no licensing library): no details.
+            Return String.Empty
+        End Try
     End Function
 
     ''' <summary>
@@ -594,6 +599,7 @@ Public Class ActivationUtility
     ''' instead of throwing when nothing matches.
     ''' </summary>
     Public Function GetProductLicenseSpecification(ByVal validOnly As Boolean) As ProductLicenseSpecification
+        Try
         Dim spec As LicenseSpecification = GetLicenseSpecifications(validOnly)
         Dim count As UInteger = spec.GetNumberProducts()
         For i As Integer = 0 To count - 1
@@ -606,6 +612,9 @@ Public Class ActivationUtility
             End If
         Next
         Return Nothing
+        Catch ex As Exception
+            Return Nothing
+        End Try
     End Function
 
     ''' <summary>
@@ -1131,6 +1140,7 @@ Public Class ActivationUtility
     ''' valid-only population.
     ''' </summary>
     Public Function IsNewerVersionSALicense() As Boolean
+        Try
         Dim spec As New LicenseSpecification(Me.appLibrary)
 
         spec = GetLicenseSpecifications(True)
@@ -1156,6 +1166,9 @@ Public Class ActivationUtility
         Return bReturn
 
 
+        Catch ex As Exception
+            Return False
+        End Try
     End Function
     Public Sub Dispose() Implements IDisposable.Dispose
         ' Do not change this code.  Put cleanup code in Dispose() above.

@@ -155,7 +155,7 @@ Namespace FlexNet
                 ' Filled by GetBorrowedProduct but not used by this method.
                 Dim CustomerNumber As String = String.Empty
                 Dim SerialNumber As String = String.Empty
-                Dim ChkBorrowLic As Boolean = ActivationUtilityInst.GetBorrowedProduct(CustomerNumber, SerialNumber)
+                Dim ChkBorrowLic As Boolean = ActivationUtilityInst.GetBorrowedProduct(CustomerNumber, SerialNumber, String.Empty)
                 ' Plain And evaluates both operands. GetBorrowedProduct has already run at this
                 ' point in any case.
                 If ChkBorrowLic And UseBorrowedLicense Then
@@ -163,7 +163,11 @@ Namespace FlexNet
                 End If
             End If
 
-            returnValue = SetAttrForLicenseSearch(ojob, IsNetwork)
+            ' A missing licensing library is ignored like a failed call: the checkout then fails.
+            Try
+                returnValue = SetAttrForLicenseSearch(ojob, IsNetwork)
+            Catch ex As DllNotFoundException
+            End Try
             Return True
         End Function
 
