@@ -8,8 +8,6 @@ Imports HyDrawSystem
 Partial Public Class HyDrawObjectsManager
     Implements Autodesk.AutoCAD.Runtime.IExtensionApplication
 
-    Private Const CommandstoHandle As String = "COPY|PASTECLIP|GRIP_STRETCH|OFFSET|MIRROR|UNDO|REDO|INSERTSYMBOL|FINDNINSERTSYMBOL|" &
-                                               "HYDRAWINSERTORIFICEDISC|ENVELOPE|INSERTGAUGEPORT|INSERTSUBSYS|INSERTEXTPORT|INSERTFROMPARTSLIST|CONVERTTOHYDRAW|EXPLODE"
 
     Public Delegate Sub ActiveHyDrawSystemUpdatedEventHandler(sender As Object, eDocument As Document)
     Public Delegate Sub BlockEditingCommandEndedEventHandler(sender As Object, e As Autodesk.AutoCAD.ApplicationServices.CommandEventArgs)

@@ -16,8 +16,6 @@ Partial Public Class HyDrawObjectsManager
 
 #Region "Declare Module Level Variables"
 
-    Private Shared Property ActiveDWGDocument As Document
-    Public Shared Property ActiveHydrawSystem As HyDSystem
 
 #End Region
 

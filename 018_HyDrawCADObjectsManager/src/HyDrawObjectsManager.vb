@@ -1,7 +1,6 @@
 #Region "Imports"
 Imports Autodesk.AutoCAD.Runtime
 Imports Autodesk.AutoCAD.ApplicationServices
-Imports Autodesk.AutoCAD.ApplicationServices.Core
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.AutoCAD.EditorInput
@@ -12,7 +11,6 @@ Imports System.IO
 
 Imports System.Runtime.InteropServices
 Imports System
-Imports System.ComponentModel
 
 Imports HyDrawSystem
 Imports Autodesk.AutoCAD

@@ -35,7 +35,7 @@ Friend Class ItemIDUtility
                              isEnvelope As Boolean, UpdateEquivalentCompItemID As Boolean,
                              ByRef CompCodeISOPrefix As String,
                              drgSetting As HyDrawCAD2021_Utility.Settings,
-                             SymbolID As ObjectId, ByRef CompItemIDSeqNum As Integer) As String
+                             SymbolID As ObjectId, Optional ByRef CompItemIDSeqNum As Integer = 0) As String
         Dim Result As String = String.Empty
         If drgSetting.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.VestJSCL Then
             Result = HyDrawCAD2021_Utility.CUtility.GetNewItemID(acDocument)
