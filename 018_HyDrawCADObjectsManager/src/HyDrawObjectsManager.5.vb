@@ -398,7 +398,7 @@ Partial Public Class HyDrawObjectsManager
 
                     ElseIf SymbolProp.IsHyDrawConnector(oEntity) Then
 
-                        Dim oConn As New Connection()
+                        Dim oConn As New HyDrawSystem.Connection()
                         ConnectionProp.ReadData(CType(oEntity, Polyline), oConn)
                         Dim CompInModel As Integer
 
@@ -468,7 +468,7 @@ Partial Public Class HyDrawObjectsManager
 
                 If SymbolProp.IsHyDrawConnector(oEntity) Then
 
-                    Dim oConn As New Connection()
+                    Dim oConn As New HyDrawSystem.Connection()
                     ConnectionProp.ReadData(CType(oEntity, Polyline), oConn)
                     Dim CompInModel As Integer
 

@@ -289,7 +289,7 @@ Partial Public Class HyDrawObjectsManager
     ''' here before it is added.
     ''' </summary>
     Private Shared Sub AddConnection(ByRef HydrawSystem As HyDrawSystem.HyDSystem, oEntity As Entity, ConnectionPorp As ConnectionProperties)
-        Dim oConnection As New Connection
+        Dim oConnection As New HyDrawSystem.Connection
 
         ConnectionPorp.ReadData(oEntity, oConnection)
         If oConnection IsNot Nothing Then

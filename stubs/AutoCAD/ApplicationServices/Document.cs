@@ -20,7 +20,8 @@ namespace Autodesk.AutoCAD.ApplicationServices
         public bool IsActive => Core.Application.DocumentManager.MdiActiveDocument == this;
         public Hashtable UserData { get; } = new Hashtable();
         public TransactionManager TransactionManager => Database.TransactionManager;
-        public Windows.Window Window { get; } = new Windows.Window();
+        public Windows.Window Window { get; } = new Windows.Window { Handle = new IntPtr(++windows) };
+        private static int windows;
         public DocumentLockMode LockMode(bool includeMyLocks = false) => DocumentLockMode.NotLocked;
         public DocumentLock LockDocument() => new DocumentLock();
         public DocumentLock LockDocument(DocumentLockMode lockMode, string globalCommandName, string localCommandName, bool promptIfFails) => new DocumentLock();

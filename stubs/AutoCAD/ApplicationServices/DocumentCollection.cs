@@ -49,8 +49,8 @@ namespace Autodesk.AutoCAD.ApplicationServices
         {
             DocumentCreateStarted?.Invoke(this, new DocumentCollectionEventArgs(d));
             docs.Add(d);
-            DocumentCreated?.Invoke(this, new DocumentCollectionEventArgs(d));
             MdiActiveDocument = d;
+            DocumentCreated?.Invoke(this, new DocumentCollectionEventArgs(d));
             return d;
         }
         internal void Close(Document d)

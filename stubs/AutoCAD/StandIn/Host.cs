@@ -1,7 +1,7 @@
 // Part of the AutoCAD stand-in: what AutoCAD itself does for a plug-in. It opens drawings, NETLOADs plug-in
 // assemblies (calling each IExtensionApplication.Initialize and registering every CommandMethod), and runs
 // command lines: a line names a command (case-insensitive, a leading "_" or "." ignored) and the command's
-// prompts read the next lines. Built-in commands: LIST, SAVE file, QUIT.
+// prompts read the next lines. Built-in commands: LIST, SAVE file, ERASE, QUIT.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -104,6 +104,7 @@ namespace Autodesk.AutoCAD.StandIn
                     if (file == "") { HostIO.Write("\nFile name: "); file = HostIO.ReadLine(); }
                     doc.Database.Save(file); doc.Name = Path.GetFullPath(file); doc.IsNamedDrawing = true;
                     HostIO.WriteLine("Saved " + doc.Name); return true;
+                case "ERASE": Erase(doc); return true;
                 case "REGEN": case "REDRAW": case "ZOOM": case "QUIT": return true;
             }
             if (!commands.TryGetValue(name, out var m))
@@ -191,6 +192,7 @@ namespace Autodesk.AutoCAD.StandIn
                         var a = (AttributeReference)aid.Target;
                         HostIO.WriteLine("    attribute " + a.Tag + " = \"" + a.TextString + "\"" + (a.Invisible ? " (invisible)" : ""));
                     }
+                if (e is Table tb) ListTable(tb);
                 var x = e.XData;
                 if (x != null) HostIO.WriteLine("    xdata " + string.Join(" ", x.AsArray().Select(v => v.TypeCode + "=" + Convert.ToString(v.Value, CultureInfo.InvariantCulture))));
             }

@@ -1,0 +1,226 @@
+Imports System.IO
+Imports Autodesk.AutoCAD.StandIn
+Imports HyDrawCAD2021_Utility
+Imports HyDrawCAD_InsertSymbol
+Imports HyDrawCAD_ObjectsManager
+Imports OpenMode = Autodesk.AutoCAD.DatabaseServices.OpenMode
+Imports AcColor = Autodesk.AutoCAD.Colors.Color
+
+Public Class P018_HyDrawCADObjectsManager
+
+    ''' <summary>
+    ''' The plug-in as the host loads it (once a run): its Initialize hooks the drawings' events.
+    ''' </summary>
+    Private Shared Sub LoadPlugIn()
+        Host.Load(GetType(HyDrawObjectsManager).Assembly.Location)
+    End Sub
+
+    ''' <summary>
+    ''' Inserts a symbol the way the insert command writes one: a block reference with the full
+    ''' component XML in its Xrecord, the short XML in its "VESTHyDraw" XData and an ITEM# attribute.
+    ''' </summary>
+    Private Shared Function AddSymbol(ByVal doc As Document, ByVal ComponentType As String, ByVal ModelCode As String,
+                                      ByVal ItemID As String, ByVal X As Double, Optional ByVal Group As String = "Valves") As ObjectId
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim bt As BlockTable = tr.GetObject(doc.Database.BlockTableId, OpenMode.ForWrite)
+            Dim def As BlockTableRecord
+            If bt.Has(ComponentType) Then
+                def = tr.GetObject(bt(ComponentType), OpenMode.ForRead)
+            Else
+                def = New BlockTableRecord With {.Name = ComponentType}
+                bt.Add(def)
+                tr.AddNewlyCreatedDBObject(def, True)
+                Dim c As New Circle(Point3d.Origin, Vector3d.ZAxis, 5)
+                def.AppendEntity(c)
+                tr.AddNewlyCreatedDBObject(c, True)
+            End If
+            Dim ms As BlockTableRecord = tr.GetObject(bt(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
+            Dim br As New BlockReference(New Point3d(X, 0, 0), def.ObjectId)
+            ms.AppendEntity(br)
+            tr.AddNewlyCreatedDBObject(br, True)
+            Dim internal As String = Prop("ComponentType", ComponentType) & Prop("ComponentGroup", Group) & Prop("ComponentCode", "CV") & Prop("IsSubSystem", "False")
+            If ComponentType <> "PORT" Then internal &= Prop("AssemblyID", "") & Prop("IncludedinPartsList", "True") & Prop("IncludedAccessoriesinPartsList", "True")
+            Dim xml As String = "<Component><InternalProperties>" & internal & "</InternalProperties><ModelData>" & Prop("ModelCode", ModelCode) &
+                                Prop("Weight", "2.5", 2) & "</ModelData><DesignData></DesignData></Component>"
+            Dim rb As ResultBuffer = SymbolProperty.GetBufferFromString(xml, "VESTHyDraw")
+            SymbolProperty.AddXRecordData(tr, br, rb)
+            Dim summary As String = "<SymbolProperties>" & Prop("ComponentType", ComponentType) & Prop("ComponentTypeGroup", Group) & Prop("IsSubSystem", "False") & Prop("SymbolType", "Hydraulics") & "</SymbolProperties>"
+            SymbolProperty.AddXDataToEntity(doc, tr, br, SymbolProperty.GetBufferFromString(summary, "VESTHyDraw"), "VESTHyDraw")
+            If ItemID IsNot Nothing Then
+                Dim att As New AttributeReference(New Point3d(X + 5.5, 0.5, 0), ItemID, "ITEM#", doc.Database.Textstyle)
+                br.AttributeCollection.AppendAttribute(att)
+                tr.AddNewlyCreatedDBObject(att, True)
+            End If
+            tr.Commit()
+            Return br.ObjectId
+        End Using
+    End Function
+
+    Private Shared Function Prop(ByVal Name As String, ByVal Value As String, Optional ByVal DataType As Integer = 1) As String
+        Return String.Format("<Property InternalName = ""{0}"" DisplayName = ""{0}"" Value = ""{1}"" SortKey = """" DataType = ""{2}""></Property>", Name, Value, DataType)
+    End Function
+
+    ''' <summary>
+    ''' A parts-list table as the parts-list command writes one: a header row, then one row per item
+    ''' whose "Handle" custom data keys it to its symbols ("KEY" & handle & "_COMP", joined by ";"),
+    ''' columns named by their "ColumnName" data, and the table tagged with "VESTHyDrawPartsList".
+    ''' </summary>
+    Private Shared Function AddPartsList(ByVal doc As Document, ParamArray rows()() As String) As ObjectId
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim ms As BlockTableRecord = tr.GetObject(doc.Database.CurrentSpaceId, OpenMode.ForWrite)
+            Dim t As New Table()
+            Dim names As String() = {"ItemID", "Quantity", "Weight"}
+            For i As Integer = 0 To names.Length - 1
+                If i > 0 Then t.InsertColumns(i, 1, 1)
+                t.Cells(0, i).TextString = names(i)
+                CType(t.Columns(i), CellRange).SetCustomData("ColumnName", names(i))
+            Next
+            For r As Integer = 1 To rows.Length
+                t.InsertRows(r, 0.25, 1)
+                For k As Integer = 0 To names.Length - 1
+                    t.Cells(r, k).TextString = rows(r - 1)(k + 1)
+                    CType(t.Cells(r, k), CellRange).SetCustomData("CellColor", CType(t.Cells(r, k), CellRange).ContentColor.ColorIndex)
+                Next
+                CType(t.Rows(r), CellRange).SetCustomData("Handle", rows(r - 1)(0))
+                CType(t.Rows(r), CellRange).SetCustomData("IsChanged", "False")
+            Next
+            ms.AppendEntity(t)
+            tr.AddNewlyCreatedDBObject(t, True)
+            Dim rat As RegAppTable = tr.GetObject(doc.Database.RegAppTableId, OpenMode.ForWrite)
+            If Not rat.Has("VESTHyDrawPartsList") Then
+                Dim app As New RegAppTableRecord With {.Name = "VESTHyDrawPartsList"}
+                rat.Add(app)
+                tr.AddNewlyCreatedDBObject(app, True)
+            End If
+            t.XData = New ResultBuffer(New TypedValue(1001, "VESTHyDrawPartsList"), New TypedValue(1040, True))
+            tr.Commit()
+            Return t.ObjectId
+        End Using
+    End Function
+
+    Private Shared Function KeyOf(ByVal id As ObjectId) As String
+        Return "KEY" & id.Handle.Value & "_COMP"
+    End Function
+
+    ''' <summary>
+    ''' A drawing holding symbols, saved and opened again as a user opens a drawing.
+    ''' </summary>
+    Private Shared Function OpenDrawing(ByVal build As Action(Of Document)) As Document
+        LoadPlugIn()
+        Dim doc As Document = NewDrawing()
+        build(doc)
+        Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".dwg")
+        doc.Database.SaveAs(file, DwgVersion.Current)
+        Return Host.Open(file)
+    End Function
+
+    <Fact>
+    Public Sub OpeningADrawingListsItsComponentsAndPorts()
+        Dim ids As New List(Of ObjectId)
+        Dim doc As Document = OpenDrawing(Sub(d)
+                                              ids.Add(AddSymbol(d, "CheckValve", "CV-10", "1", 0))
+                                              ids.Add(AddSymbol(d, "ReliefValve", "RV-20", "2", 20))
+                                              ids.Add(AddSymbol(d, "PORT", "P", Nothing, 40, "Ports"))
+                                          End Sub)
+        Dim sys As HyDrawSystem.HyDSystem = HyDrawObjectsManager.ActiveHydrawSystem
+        Assert.Same(sys, HyDrawObjectsManager.GetUpdatedHyDrwSystemFromObjectsManager(doc))
+        Assert.Equal(2, sys.Components.Count)
+        Assert.Equal(1, sys.Ports.Count)
+        Dim relief As HyDrawSystem.Component = sys.GetItembyID(ids(1).Handle.Value.ToString)
+        Assert.Equal("ReliefValve", relief.ComponentType)
+        Assert.Equal("RV-20", relief.ModelData("ModelCode").Value)
+        Assert.Equal("2", relief.Symbol.ItemID.Value)
+    End Sub
+
+    <Fact>
+    Public Sub NewItemIDsFollowTheNamingSettings()
+        Dim doc As Document = OpenDrawing(Sub(d)
+                                              AddSymbol(d, "CheckValve", "CV-10", "1", 0)
+                                              AddSymbol(d, "ReliefValve", "RV-20", "2", 20)
+                                          End Sub)
+        Dim settings As Settings = CUtility.ReadData(doc)
+        settings.CompGroupIdenticalItems = False
+        CUtility.SaveData(settings, doc)
+        ' A new symbol takes the next free number, shown as its ITEM# attribute and kept in the system.
+        Dim fresh As ObjectId = AddSymbol(doc, "FlowValve", "FV-30", "", 40)
+        HyDrawObjectsManager.UpdateActiveHyDrawSystem(fresh)
+        HyDrawObjectsManager.AssignItemID(fresh)
+        Assert.Equal("3", New SymbolProperty(doc).GetItemID(fresh))
+        ' The ISO style puts the drawing's prefix and a dot before the number.
+        settings.NamingStyle = Settings.EnumNamingStyle.ISO
+        CUtility.SaveData(settings, doc)
+        CUtility.SaveISOPrefix("P", doc)
+        Dim iso As ObjectId = AddSymbol(doc, "Filter", "F-1", "", 60)
+        HyDrawObjectsManager.UpdateActiveHyDrawSystem(iso)
+        HyDrawObjectsManager.AssignItemID(iso)
+        Assert.Equal("P.1", New SymbolProperty(doc).GetItemID(iso))
+    End Sub
+
+    <Fact>
+    Public Sub IdenticalItemsAreCountedWithTheSeparatorAndCountStyle()
+        Dim first As ObjectId
+        Dim doc As Document = OpenDrawing(Sub(d) first = AddSymbol(d, "CheckValve", "CV-10", "1", 0))
+        Dim settings As Settings = CUtility.ReadData(doc)
+        settings.CompGroupIdenticalItems = True
+        settings.ComponentItemIDSeparator = Settings.EnumItemIDSeparator.Dot
+        settings.NamingStyle = Settings.EnumNamingStyle.NUMvarnished
+        CUtility.SaveData(settings, doc)
+        ' A second symbol of the same model gets the first one's number with a count; the first is
+        ' renumbered to count 1.
+        Dim twin As ObjectId = AddSymbol(doc, "CheckValve", "CV-10", "", 20)
+        HyDrawObjectsManager.UpdateActiveHyDrawSystem(twin)
+        HyDrawObjectsManager.AssignItemID(twin)
+        Dim sp As New SymbolProperty(doc)
+        Assert.Equal("1.2", sp.GetItemID(twin))
+        Assert.Equal("1.1", sp.GetItemID(doc.Database.GetObjectId(False, first.Handle, 0)))
+    End Sub
+
+    <Fact>
+    Public Sub ErasingASymbolMarksItsPartsListRow()
+        Dim ids As New List(Of ObjectId)
+        Dim doc As Document = OpenDrawing(Sub(d)
+                                              ids.Add(AddSymbol(d, "CheckValve", "CV-10", "1", 0))
+                                              ids.Add(AddSymbol(d, "CheckValve", "CV-10", "1", 20))
+                                              ids.Add(AddSymbol(d, "ReliefValve", "RV-20", "2", 40))
+                                          End Sub)
+        Dim tableId As ObjectId = AddPartsList(doc, {KeyOf(ids(0)) & ";" & KeyOf(ids(1)), "1", "2", "5"}, {KeyOf(ids(2)), "2", "1", "2.5"})
+        Assert.True(HyDrawObjectsManager.IspartListTableAvailable())
+        ' The user erases one of the two check valves, then the relief valve.
+        Dim out As String = Run("ERASE", ids(1).Handle.ToString())
+        Assert.Contains("1 erased", out)
+        Assert.Null(HyDrawObjectsManager.ActiveHydrawSystem.GetItembyID(ids(1).Handle.Value.ToString))
+        Run("ERASE", ids(2).Handle.ToString())
+        Dim red As AcColor = AcColor.FromColor(System.Drawing.Color.Red)
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim t As Table = tr.GetObject(tableId, OpenMode.ForRead)
+            ' Only part of row 1 is gone: its quantity cell turns red. All of row 2 is gone.
+            Assert.Equal("True", t.Rows(1).GetCustomData("IsErased"))
+            Assert.Equal(red, t.Cells(1, 1).ContentColor)
+            Assert.NotEqual(red, t.Cells(1, 0).ContentColor)
+            Assert.Equal(red, t.Cells(2, 0).ContentColor)
+            Assert.Equal(red, t.Cells(2, 2).ContentColor)
+            Assert.NotEqual(red, t.Cells(0, 0).ContentColor)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AChangedPropertyUpdatesItsPartsListCell()
+        Dim ids As New List(Of ObjectId)
+        Dim doc As Document = OpenDrawing(Sub(d) ids.Add(AddSymbol(d, "ReliefValve", "RV-20", "2", 0)))
+        Dim tableId As ObjectId = AddPartsList(doc, {KeyOf(ids(0)), "2", "2", "5"})
+        ' Weight is a decimal: the cell shows it times the quantity, so 5 matches 2.5 and stays.
+        HyDrawObjectsManager.UpdatePartListTableforActiveSystem(New ObjectIdCollection({ids(0)}), False)
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Assert.Equal("5", CType(tr.GetObject(tableId, OpenMode.ForRead), Table).Cells(1, 2).Value)
+        End Using
+        Dim relief As HyDrawSystem.Component = HyDrawObjectsManager.ActiveHydrawSystem.GetItembyID(ids(0).Handle.Value.ToString)
+        relief.ModelData("Weight").Value = "3"
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim t As Table = tr.GetObject(tableId, OpenMode.ForRead)
+            Assert.Equal("3", t.Cells(1, 2).GetCustomData("WEIGHT"))
+            Assert.Equal(AcColor.FromColor(System.Drawing.Color.Red), t.Cells(1, 2).ContentColor)
+            Assert.Equal("True", t.Rows(1).GetCustomData("IsChanged"))
+        End Using
+    End Sub
+
+End Class
