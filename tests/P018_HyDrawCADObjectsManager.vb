@@ -147,7 +147,7 @@ Public Class P018_HyDrawCADObjectsManager
         HyDrawObjectsManager.AssignItemID(fresh)
         Assert.Equal("3", New SymbolProperty(doc).GetItemID(fresh))
         ' The ISO style puts the drawing's prefix and a dot before the number.
-        settings.NamingStyle = Settings.EnumNamingStyle.ISO
+        settings.NamingStyle = Settings.EnumNamingStyle.kISOStyle
         CUtility.SaveData(settings, doc)
         CUtility.SaveISOPrefix("P", doc)
         Dim iso As ObjectId = AddSymbol(doc, "Filter", "F-1", "", 60)
@@ -162,8 +162,8 @@ Public Class P018_HyDrawCADObjectsManager
         Dim doc As Document = OpenDrawing(Sub(d) first = AddSymbol(d, "CheckValve", "CV-10", "1", 0))
         Dim settings As Settings = CUtility.ReadData(doc)
         settings.CompGroupIdenticalItems = True
-        settings.ComponentItemIDSeparator = Settings.EnumItemIDSeparator.Dot
-        settings.NamingStyle = Settings.EnumNamingStyle.NUMvarnished
+        settings.ComponentItemIDSeparator = Settings.EnumItemIDSeparator.kDot
+        settings.NamingStyle = Settings.EnumNamingStyle.kOption2
         CUtility.SaveData(settings, doc)
         ' A second symbol of the same model gets the first one's number with a count; the first is
         ' renumbered to count 1.

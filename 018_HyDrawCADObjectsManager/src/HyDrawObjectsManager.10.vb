@@ -279,7 +279,7 @@ Partial Public Class HyDrawObjectsManager
                                                             oTable.Cells(j, n).Value = ""
                                                         End If
                                                         PropValue = prop.Value
-                                                        If prop.Datatype = HyDrawSystem.PropertySpec.EnumDataType.DOUBLE Then
+                                                        If prop.Datatype = HyDrawSystem.PropertySpec.EnumDataType.Numerical Then
                                                             If prop.Value.Trim <> "" Then
                                                                 ' DOUBLE values are compared after scaling by Qty
                                                                 ' (2.5 with Qty 4 gives "10"), but SetCustomData

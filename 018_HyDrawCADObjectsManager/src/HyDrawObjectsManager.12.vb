@@ -52,7 +52,7 @@ Partial Public Class HyDrawObjectsManager
 
         ' The ISO prefix is used only for the ISO naming style. Otherwise the prefix stays empty
         ' unless GroupByComponentCode replaces it below.
-        If DRGSetting.NamingStyle = Settings.EnumNamingStyle.ISO Then
+        If DRGSetting.NamingStyle = Settings.EnumNamingStyle.kISOStyle Then
 
             strISO = CUtility.GetISOPrefix(ActiveDWGDocument)
 
@@ -238,7 +238,7 @@ Partial Public Class HyDrawObjectsManager
             ' Settings are read only on the new-number path.
             Dim DRGSetting As Settings = CUtility.ReadData(ActiveDWGDocument)
             Dim strISO As String = String.Empty
-            If DRGSetting.NamingStyle = Settings.EnumNamingStyle.ISO Then
+            If DRGSetting.NamingStyle = Settings.EnumNamingStyle.kISOStyle Then
                 strISO = CUtility.GetISOPrefix(ActiveDWGDocument)
             End If
 
@@ -309,7 +309,7 @@ Partial Public Class HyDrawObjectsManager
 
 
             Dim strISO As String = String.Empty
-            If DRGSetting.NamingStyle = Settings.EnumNamingStyle.ISO Then
+            If DRGSetting.NamingStyle = Settings.EnumNamingStyle.kISOStyle Then
                 strISO = CUtility.GetISOPrefix(ActiveDWGDocument)
             End If
             ' Exceptions from numbering are swallowed. No transaction is opened on this path.
@@ -382,19 +382,19 @@ Partial Public Class HyDrawObjectsManager
         ' gives "5.1", and no separator gives "5A".
         If DRGSetting.DisplayItemIDAsNo1 And HydrwComp.Accessories.Count > 0 Then
 
-            If DRGSetting.AccessoryItemIDCount = Settings.EnumItemIDCount.One Then
+            If DRGSetting.AccessoryItemIDCount = Settings.EnumItemIDCount.kAlphabetic Then
 
-                If DRGSetting.ItemIDSeparator = Settings.EnumItemIDSeparator.Dash Then
+                If DRGSetting.ItemIDSeparator = Settings.EnumItemIDSeparator.kDash Then
                     itemid = itemid + "-" + "A"
-                ElseIf DRGSetting.ItemIDSeparator = Settings.EnumItemIDSeparator.Dot Then
+                ElseIf DRGSetting.ItemIDSeparator = Settings.EnumItemIDSeparator.kDot Then
                     itemid = itemid + "." + "A"
                 Else
                     itemid = itemid + "A"
                 End If
             Else
-                If DRGSetting.ItemIDSeparator = Settings.EnumItemIDSeparator.Dash Then
+                If DRGSetting.ItemIDSeparator = Settings.EnumItemIDSeparator.kDash Then
                     itemid = itemid + "-" + "1"
-                ElseIf DRGSetting.ItemIDSeparator = Settings.EnumItemIDSeparator.Dot Then
+                ElseIf DRGSetting.ItemIDSeparator = Settings.EnumItemIDSeparator.kDot Then
                     itemid = itemid + "." + "1"
                 Else
                     itemid = itemid + "1"
@@ -447,7 +447,7 @@ Partial Public Class HyDrawObjectsManager
 
         Dim DRGSetting As Settings = CUtility.ReadData(ActiveDWGDocument)
         Dim strISO As String = String.Empty
-        If DRGSetting.NamingStyle = Settings.EnumNamingStyle.ISO Then
+        If DRGSetting.NamingStyle = Settings.EnumNamingStyle.kISOStyle Then
             strISO = CUtility.GetISOPrefix(ActiveDWGDocument)
         End If
         Dim objTran As Transaction = ActiveDWGDocument.Database.TransactionManager.StartTransaction()

@@ -33,7 +33,7 @@ Partial Public Class HyDrawObjectsManager
         Dim ISOPrefix As String = String.Empty
         ' The ISO prefix is looked up only for the ISO naming style. Otherwise it stays empty
         ' unless component-code grouping sets it.
-        If Setting.NamingStyle = Settings.EnumNamingStyle.ISOStandard Then
+        If Setting.NamingStyle = Settings.EnumNamingStyle.kISOStyle Then
             ISOPrefix = CUtility.GetISOPrefix(ActiveDWGDocument)
         End If
         Dim SProp As New SymbolProperty(ActiveDWGDocument)
@@ -366,7 +366,7 @@ Partial Public Class HyDrawObjectsManager
                 Dim CountList As New Collection
                 Dim LineNoList As New Collection
                 Dim ISOPrefix As String = String.Empty
-                If Setting1.NamingStyle = Settings.EnumNamingStyle.ISOStandard Then
+                If Setting1.NamingStyle = Settings.EnumNamingStyle.kISOStyle Then
                     ISOPrefix = CUtility.GetISOPrefix(ActiveDWGDocument)
                 End If
                 Dim SProp As New SymbolProperty(ActiveDWGDocument)

@@ -84,7 +84,7 @@ Partial Public Class HyDrawObjectsManager
                     oPtInCol = New Collection
                     oSysCol = New Collection
                     Dim oIsoPrefix As String = String.Empty
-                    If olystData.NamingStyle = Settings.EnumNamingStyle.ISO Then
+                    If olystData.NamingStyle = Settings.EnumNamingStyle.kISOStyle Then
                         oIsoPrefix = CUtility.GetISOPrefix(ActiveDWGDocument)
                     End If
                     For Each eOBjectID In NewSymbols

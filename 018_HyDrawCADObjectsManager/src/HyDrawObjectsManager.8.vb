@@ -125,7 +125,7 @@ Partial Public Class HyDrawObjectsManager
                                                             End If
                                                             Dim valueOfAttr As String
                                                             valueOfAttr = oProp.Value
-                                                            If oProp.Datatype = PropertySpec.EnumDataType.DOUBLE Then
+                                                            If oProp.Datatype = PropertySpec.EnumDataType.Numerical Then
                                                                 If oProp.Value.Trim <> "" Then
                                                                     ' Double values are multiplied by the row quantity,
                                                                     ' so "2.5" with QTY 4 gives "10". A blank value is
@@ -193,7 +193,7 @@ Partial Public Class HyDrawObjectsManager
                                                                     ' Item ids use "." unless the drawing settings
                                                                     ' choose DASH.
                                                                     Dim pSeparator As String = "."
-                                                                    If drgSettings.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.DASH Then
+                                                                    If drgSettings.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash Then
                                                                         pSeparator = "-"
                                                                     End If
 
@@ -341,7 +341,7 @@ Partial Public Class HyDrawObjectsManager
                                                                     End If
                                                                     Dim valueOfAttr As String
                                                                     valueOfAttr = oProp.Value
-                                                                    If oProp.Datatype = PropertySpec.EnumDataType.DOUBLE Then
+                                                                    If oProp.Datatype = PropertySpec.EnumDataType.Numerical Then
                                                                         If oProp.Value.Trim <> "" Then
                                                                             valueOfAttr = CDbl(oProp.Value) * ItemQty
                                                                         End If

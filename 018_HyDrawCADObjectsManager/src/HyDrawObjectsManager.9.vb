@@ -127,7 +127,7 @@ Partial Public Class HyDrawObjectsManager
                                                         aTable.Cells(row, col).Value = ""
                                                     End If
                                                     Dim valstr As String = prp.Value
-                                                    If prp.Datatype = PropertySpec.EnumDataType.Double Then
+                                                    If prp.Datatype = PropertySpec.EnumDataType.Numerical Then
                                                         If Not prp.Value.Trim = "" Then
                                                             ' Scales the value by the row quantity, for example
                                                             ' "2.5" with quantity 4 gives "10".

@@ -37,10 +37,10 @@ Friend Class ItemIDUtility
                              drgSetting As HyDrawCAD2021_Utility.Settings,
                              SymbolID As ObjectId, Optional ByRef CompItemIDSeqNum As Integer = 0) As String
         Dim Result As String = String.Empty
-        If drgSetting.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.VestJSCL Then
+        If drgSetting.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kCustomStyle Then
             Result = HyDrawCAD2021_Utility.CUtility.GetNewItemID(acDocument)
         Else
-            If drgSetting.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.ISO Then
+            If drgSetting.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kISOStyle Then
                 ' CompCodeISOPrefix is ByRef, so the dot added here stays in the caller's prefix
                 ' and a second call adds no second dot. The prefix must not be Nothing: And
                 ' evaluates both sides, so EndsWith runs before the empty check.
@@ -103,12 +103,12 @@ Friend Class ItemIDUtility
                          ByRef SystemAccessories As HyDrawSystem.Accessories)
         Dim newSymbolProp As New HyDrawCAD_InsertSymbol.SymbolProperty(acDocument)
         Dim NewItemID As String = String.Empty
-        If drgSetting.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.VestJSCL Then
+        If drgSetting.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kCustomStyle Then
             NewItemID = HyDrawCAD2021_Utility.CUtility.GetNewItemID(acDocument)
             SysAcc.ItemID.Value = NewItemID
             HyDrawCAD2021_Utility.CUtility.SaveLastItemIDUsed(NewItemID, acDocument)
         Else
-            If drgSetting.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.ISO Then
+            If drgSetting.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kISOStyle Then
                 ' As in GetNewItemIDForComponent, the dot stays in the caller's prefix.
                 If Not CompCodeISOPrefix.EndsWith(".") And CompCodeISOPrefix <> String.Empty Then CompCodeISOPrefix += "."
             End If
@@ -159,7 +159,7 @@ Friend Class ItemIDUtility
         Dim newSymbolProp As New HyDrawCAD_InsertSymbol.SymbolProperty(acDocument)
         Dim CompID As String = String.Empty
 
-        If drgSetting.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.VestJSCL Then
+        If drgSetting.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kCustomStyle Then
             CompID = HyDrawCAD2021_Utility.CUtility.GetNewItemID(acDocument)
             If isEnvelope Then
                 newSymbolProp.UpdateEnvelopeDisplayText(SymbolID, "ItemID", CompID)
@@ -169,7 +169,7 @@ Friend Class ItemIDUtility
             CompBase.Symbol.ItemID.Value = CompID
             HyDrawCAD2021_Utility.CUtility.SaveLastItemIDUsed(CompID, acDocument)
         Else
-            If drgSetting.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.ISO Then
+            If drgSetting.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kISOStyle Then
                 ' As in GetNewItemIDForComponent, the dot stays in the caller's prefix.
                 If Not CompCodeISOPrefix.EndsWith(".") And CompCodeISOPrefix <> String.Empty Then CompCodeISOPrefix += "."
             End If
@@ -186,18 +186,18 @@ Friend Class ItemIDUtility
                 ' A component with accessories gets a 1 or A suffix, for example "12-A", "12.1" or
                 ' "12A". GetCompIDforAccessoryFromCompITemID removes it again when accessories are
                 ' numbered under the component.
-                If drgSetting.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.Alphabet Then 'Alphabetic count
-                    If drgSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dash Then 'Separator
+                If drgSetting.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kAlphabetic Then 'Alphabetic count
+                    If drgSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash Then 'Separator
                         CompID += "-A"
-                    ElseIf drgSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.DotSeparator Then 'Separator
+                    ElseIf drgSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then 'Separator
                         CompID += ".A"
                     Else 'Separator
                         CompID += "A"
                     End If
                 Else 'Numeric Count
-                    If drgSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dash Then 'Separator
+                    If drgSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash Then 'Separator
                         CompID += "-1"
-                    ElseIf drgSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.DotSeparator Then 'Separator
+                    ElseIf drgSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then 'Separator
                         CompID += ".1"
                     Else 'Separator
                         CompID += "1"
@@ -219,7 +219,7 @@ Friend Class ItemIDUtility
             ' ID. It is joined with "-" when the item separator is a dot and with "." otherwise,
             ' so the join never equals the separator: "A3" and "12.1" give "A3-12.1".
             If drgSetting.DisplayAssemblyID And AssemblyID <> String.Empty Then
-                If drgSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.DotSeparator Then
+                If drgSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                     CompItemIDText = AssemblyID + "-" + CompID
                 Else
                     CompItemIDText = AssemblyID + "." + CompID
@@ -258,7 +258,7 @@ Friend Class ItemIDUtility
                     newSymbolProp.UpadateItemID(itemIDObj.ObjectID, itemIDObj.ItemID)
                 End If
                 If drgSetting.DisplayAssemblyID And AssemblyID <> String.Empty Then
-                    If drgSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.DotSeparator Then
+                    If drgSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                         CompItemIDText = AssemblyID + "-" + itemIDObj.ItemID
                     Else
                         CompItemIDText = AssemblyID + "." + itemIDObj.ItemID
@@ -330,14 +330,14 @@ Friend Class ItemIDUtility
         Dim delimiter As String = "."
         If DRGSetting.DisplayAssemblyID Then
             CompID = newSymbolProp.GetAssemblyID(SymbolID)
-            If DRGSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.DotSeparator Then
+            If DRGSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                 delimiter = "-"
             End If
         End If
         Dim IsChild As Boolean = newSymbolProp.IsChildEntity(SymbolID)
         Dim DisplayAccryID As Boolean = DRGSetting.DisplayAccessoryItemID
 
-        If DRGSetting.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.VestJSCL Or (Not DRGSetting.AutomaticNumbering And HyDrawObjectsManager.FetchFromAccessory) Then
+        If DRGSetting.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kCustomStyle Or (Not DRGSetting.AutomaticNumbering And HyDrawObjectsManager.FetchFromAccessory) Then
             If Not DRGSetting.DisplayAccessoryItemIDAsPerComponent Then
                 For I As Integer = 0 To HydAccessories.Count - 1
                     Dim accessory = HydAccessories(I)
@@ -391,22 +391,22 @@ Friend Class ItemIDUtility
                 ' ItemWithQMarkOnly is.
                 For i As Integer = 0 To HydAccessories.Count - 1
                     Dim AccryID As String = String.Empty
-                    If DRGSetting.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.Numeric Then
-                        If DRGSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dash Then
+                    If DRGSetting.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kNumeric Then
+                        If DRGSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash Then
                             AccryID = ParentItemID + "-" + CInt(i + 1).ToString
-                        ElseIf DRGSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.DotSeparator Then
+                        ElseIf DRGSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                             AccryID = ParentItemID + "." + CInt(i + 1).ToString
                         End If
                     Else
-                        If DRGSetting.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.Alphabet Then
-                            If DRGSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dash Then
+                        If DRGSetting.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kAlphabetic Then
+                            If DRGSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash Then
                                 AccryID = ParentItemID + "-" + GetSuffixChar(i + 1)
-                            ElseIf DRGSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.DotSeparator Then
+                            ElseIf DRGSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                                 AccryID = ParentItemID + "." + GetSuffixChar(i + 1)
                             Else
                                 AccryID = ParentItemID + GetSuffixChar(i + 1)
                             End If
-                        ElseIf DRGSetting.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.Same Then
+                        ElseIf DRGSetting.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kNone Then
                             AccryID = ParentItemID
                         End If
                     End If
@@ -418,7 +418,7 @@ Friend Class ItemIDUtility
                 Next
             End If
         Else
-            If DRGSetting.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.ISO Then
+            If DRGSetting.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kISOStyle Then
                 ' As in GetNewItemIDForComponent, the dot stays in the caller's prefix.
                 If Not CompCodeISOPrefix.EndsWith(".") And CompCodeISOPrefix <> String.Empty Then CompCodeISOPrefix += "."
             End If
@@ -592,12 +592,12 @@ Friend Class ItemIDUtility
                                     ' "4-3".
                                     If ItemIDCountList.Count > 0 Then
                                         'Map the identical item count
-                                        If DRGSetting.CompGroupIdenticalItems And DRGSetting.ComponentItemIDCount <> HyDrawCAD2021_Utility.Settings.EnumItemIDCount.Same Then
+                                        If DRGSetting.CompGroupIdenticalItems And DRGSetting.ComponentItemIDCount <> HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kNone Then
                                             AddToCountList(ItemIDCountList, identicalItemCount)
                                             identicalItemCount = GetCountFromItemCountList(ItemIDCountList, DRGSetting, False)
                                         End If
                                         Dim SeqNum As String = AccItemIDSeqNum
-                                        If DRGSetting.DisplayAccessoryItemIDAsPerComponent And DRGSetting.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.Alphabet Then
+                                        If DRGSetting.DisplayAccessoryItemIDAsPerComponent And DRGSetting.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kAlphabetic Then
                                             ' Accessories lettered per component use the sequence
                                             ' as a letter, so 3 gives "C".
                                             SeqNum = Chr(SeqNum + 64)
@@ -644,15 +644,15 @@ Friend Class ItemIDUtility
                                         ' styles add no count.
                                         Dim StartWith1 As String
                                         StartWith1 = String.Empty
-                                        If DRGSetting.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.JIGvarnished Then
+                                        If DRGSetting.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kOption1 Then
                                             StartWith1 = "A"
                                             identicalItemCount = "B"
-                                        ElseIf DRGSetting.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.NUMvarnished Or DRGSetting.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.NUMcontinueVarnish Then
+                                        ElseIf DRGSetting.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kOption2 Or DRGSetting.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kOption3 Then
                                             StartWith1 = "1"
                                             identicalItemCount = "2"
                                         End If
                                         Dim SeqNum As String = AccItemIDSeqNum
-                                        If DRGSetting.DisplayAccessoryItemIDAsPerComponent And DRGSetting.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.Alphabet Then
+                                        If DRGSetting.DisplayAccessoryItemIDAsPerComponent And DRGSetting.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kAlphabetic Then
                                             SeqNum = Chr(SeqNum + 64)
                                         End If
                                         CompItemIDText = GetItemIDValue(CompCodeISOPrefix, SeqNum, StartWith1, DRGSetting.ComponentItemIDSeparator, DRGSetting.CompGroupIdenticalItems)
@@ -758,9 +758,9 @@ Friend Class ItemIDUtility
                       CompItemID As String, AccryItemID As String) As String
         If CompItemID <> String.Empty Then
             Dim CompItemIDwithoutCount As String = RemoveCountFromCompItemID(CompItemID, DRGSetting)
-            If DRGSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dash Then
+            If DRGSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash Then
                 AccryItemID = CompItemIDwithoutCount & "-" & AccryItemID
-            ElseIf DRGSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.DotSeparator Then
+            ElseIf DRGSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                 AccryItemID = CompItemIDwithoutCount & "." & AccryItemID
             Else
                 AccryItemID = CompItemIDwithoutCount & AccryItemID
@@ -804,20 +804,20 @@ Friend Class ItemIDUtility
             If DRGSetting.DisplayItemIDAsNo1 Then
                 Dim fstIndex As Integer
                 Dim seconIndex As Integer
-                If DRGSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.NoSeparator Then
+                If DRGSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kNone Then
                     If Not IsNumeric(CompItemID.Last) Then
                         Return CompItemID.Substring(0, CompItemID.Length - 1)
                     Else
                         Return CompItemID
                     End If
-                ElseIf DRGSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.DotSeparator Then
+                ElseIf DRGSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                     If CompItemID.Contains(".") Then
                         fstIndex = CompItemID.LastIndexOf(".")
                         Return CompItemID.Substring(0, fstIndex)
                     Else
                         Return CompItemID
                     End If
-                ElseIf DRGSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dash Then
+                ElseIf DRGSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash Then
                     If CompItemID.Contains("-") Then
                         seconIndex = CompItemID.LastIndexOf("-")
                         Return CompItemID.Substring(0, seconIndex)
@@ -909,11 +909,11 @@ Friend Class ItemIDUtility
     ''' </summary>
     Private Shared Function GetSequenceNoFromHoseItemID(DRGSettings As HyDrawCAD2021_Utility.Settings, itemID As String, ByRef count As Integer) As Integer
         Dim itemIDtocheck As String = itemID
-        If DRGSettings.HoseItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.Alphabet Then
+        If DRGSettings.HoseItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kAlphabetic Then
             'Converting Alphabetic Count in decimal order
             itemIDtocheck = GetIDandCountForAlphabeticCountOption(itemID, count)
-        ElseIf DRGSettings.HoseItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.Numeric Then
-            If DRGSettings.HoseItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.DotSeparator Then
+        ElseIf DRGSettings.HoseItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kNumeric Then
+            If DRGSettings.HoseItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                 Dim PrevSeqIndex As Integer = itemID.LastIndexOf(".")
                 If PrevSeqIndex > 0 Then
                     count = itemID.Substring(PrevSeqIndex + 1, itemID.Length - (PrevSeqIndex + 1))
@@ -921,7 +921,7 @@ Friend Class ItemIDUtility
                 Else
                     count = 0
                 End If
-            ElseIf DRGSettings.HoseItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dash Then
+            ElseIf DRGSettings.HoseItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash Then
                 Dim PrevSeqIndex As Integer = itemID.LastIndexOf("-")
                 If PrevSeqIndex > 0 Then
                     count = itemID.Substring(PrevSeqIndex + 1, itemID.Length - (PrevSeqIndex + 1))
@@ -955,10 +955,10 @@ Friend Class ItemIDUtility
         Try
             Dim itemIDtocheck As String = itemID
             Select Case DRGSetting.NamingStyle
-                Case HyDrawCAD2021_Utility.Settings.EnumNamingStyle.JIGvarnished
+                Case HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kOption1
                     'Converting Alphabetic Count in decimal order
                     itemIDtocheck = GetIDandCountForAlphabeticCountOption(itemID, count)
-                Case HyDrawCAD2021_Utility.Settings.EnumNamingStyle.NUMvarnished
+                Case HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kOption2
                     Dim PrevSeqIndex As Integer = itemID.LastIndexOf(".")
                     If PrevSeqIndex > 0 Then
                         count = itemID.Substring(PrevSeqIndex + 1, itemID.Length - (PrevSeqIndex + 1))
@@ -966,7 +966,7 @@ Friend Class ItemIDUtility
                     Else
                         count = 0
                     End If
-                Case HyDrawCAD2021_Utility.Settings.EnumNamingStyle.NUMcontinueVarnish
+                Case HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kOption3
                     Dim PrevSeqIndex As Integer = itemID.LastIndexOf("-")
                     If PrevSeqIndex > 0 Then
                         count = itemID.Substring(PrevSeqIndex + 1, itemID.Length - (PrevSeqIndex + 1))
@@ -974,7 +974,7 @@ Friend Class ItemIDUtility
                     Else
                         count = 0
                     End If
-                Case HyDrawCAD2021_Utility.Settings.EnumNamingStyle.ISO
+                Case HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kISOStyle
                     count = 0
                     Dim PrevSeqIndex As Integer = itemID.LastIndexOf(".")
                     ' ISO keeps only the part after the last dot, and that part must be numeric.
@@ -989,17 +989,17 @@ Friend Class ItemIDUtility
                             itemIDtocheck = String.Empty
                         End If
                     End If
-                Case HyDrawCAD2021_Utility.Settings.EnumNamingStyle.Standard
+                Case HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kOptionSequential
                     ' When accessories are numbered under a component that carries the No1 suffix,
                     ' only the leading number counts: "3-2" and "3A" both give 3.
                     If DRGSetting.DisplayAccessoryItemIDAsPerComponent And DRGSetting.DisplayItemIDAsNo1 Then
                         Dim separator As String = String.Empty
-                        If DRGSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dash Then
+                        If DRGSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash Then
                             separator = "-"
-                        ElseIf DRGSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.DotSeparator Then
+                        ElseIf DRGSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                             separator = "."
                         End If
-                        If DRGSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.NoSeparator Then
+                        If DRGSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kNone Then
                             ' The scan starts at the second character, so a single leading
                             ' character is never taken as the end of the number.
                             For I As Integer = 1 To itemIDtocheck.Length - 1
@@ -1100,9 +1100,9 @@ Friend Class ItemIDUtility
         Dim CompItemIDSegNum As String = String.Empty
         Dim IdenticalItemCount As String = String.Empty 'Identical Component Count in Numeric, Char or alphanumeric
         Dim Separator As String = String.Empty
-        If DrgSettings.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dash Then
+        If DrgSettings.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash Then
             Separator = "-"
-        ElseIf DrgSettings.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.DotSeparator Then
+        ElseIf DrgSettings.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then
             Separator = "."
         End If
         Dim CompItemIDSeqList As New SortedList
@@ -1110,7 +1110,7 @@ Friend Class ItemIDUtility
         If IdenticalItemCount <> String.Empty And DrgSettings.CompGroupIdenticalItems Then
             Return CompCodeOrISOPrefix + CompItemIDSegNum + Separator + IdenticalItemCount
         Else
-            If CompCodeOrISOPrefix <> String.Empty And DrgSettings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.ISO Then
+            If CompCodeOrISOPrefix <> String.Empty And DrgSettings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kISOStyle Then
                 Return CompCodeOrISOPrefix + "." + CompItemIDSegNum 'No Tag No, Only Item ID for the component
             Else
                 Return CompCodeOrISOPrefix + CompItemIDSegNum
@@ -1159,15 +1159,15 @@ Friend Class ItemIDUtility
             ' then holds {1, 2}, so further counts start at 3.
             If IdenticalItemDetails.ObjectID <> ObjectId.Null And ItemCountList.Count = 0 Then
                 Dim separator As String = String.Empty
-                If DRGSettings.HoseItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dash Then
+                If DRGSettings.HoseItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash Then
                     separator = "-"
-                ElseIf DRGSettings.HoseItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.DotSeparator Then
+                ElseIf DRGSettings.HoseItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                     separator = "."
                 End If
-                If DRGSettings.HoseItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.Alphabet Then
+                If DRGSettings.HoseItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kAlphabetic Then
                     ItemIDCount = "B"
                     IdenticalItemDetails.ItemID = HoseIDPrefix + ItemIDSeqNum + "A"
-                ElseIf DRGSettings.HoseItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.Numeric Then
+                ElseIf DRGSettings.HoseItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kNumeric Then
                     ItemIDCount = "2"
                     IdenticalItemDetails.ItemID = HoseIDPrefix + ItemIDSeqNum + separator + "1"
                 End If
@@ -1218,18 +1218,18 @@ Friend Class ItemIDUtility
             If Not IdenticalItemDetails.Handle = Nothing Then
                 If Not IdenticalItemDetails.Handle = String.Empty And ItemCountList.Count = 0 Then
                     Dim separator As String = String.Empty
-                    If DRGSettings.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dash Then
+                    If DRGSettings.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash Then
                         separator = "-"
-                    ElseIf DRGSettings.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.DotSeparator Then
+                    ElseIf DRGSettings.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                         separator = "."
                     End If
                     ' JIGvarnished renames "P5" to "P5A" and gives the new item count "B". The NUM
                     ' styles use "1" and "2" with the separator, giving "P5-1" and "P5-2". Other
                     ' styles set no new ID here.
-                    If DRGSettings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.JIGvarnished Then
+                    If DRGSettings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kOption1 Then
                         ItemIDCount = "B"
                         IdenticalItemDetails.ItemID = CompCodeOrISOPrefix + ItemIDSeqNum + "A"
-                    ElseIf DRGSettings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.NUMvarnished Or DRGSettings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.NUMcontinueVarnish Then
+                    ElseIf DRGSettings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kOption2 Or DRGSettings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kOption3 Then
                         ItemIDCount = "2"
                         IdenticalItemDetails.ItemID = CompCodeOrISOPrefix + ItemIDSeqNum + separator + "1"
                     End If
@@ -1413,15 +1413,15 @@ Friend Class ItemIDUtility
             ' later counts start at 3. This runs only while the count list is empty.
             If IdenticalItemDetails.ObjectID <> ObjectId.Null And ItemCountList.Count = 0 Then
                 Dim separator As String = String.Empty
-                If DRGSettings.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dash Then
+                If DRGSettings.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash Then
                     separator = "-"
-                ElseIf DRGSettings.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.DotSeparator Then
+                ElseIf DRGSettings.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                     separator = "."
                 End If
-                If DRGSettings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.JIGvarnished Then
+                If DRGSettings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kOption1 Then
                     ItemIDCount = "B"
                     IdenticalItemDetails.ItemID = CompCodeOrISOPrefix + ItemIDSeqNum + "A"
-                ElseIf DRGSettings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.NUMvarnished Or DRGSettings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.NUMcontinueVarnish Then
+                ElseIf DRGSettings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kOption2 Or DRGSettings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kOption3 Then
                     ItemIDCount = "2"
                     IdenticalItemDetails.ItemID = CompCodeOrISOPrefix + ItemIDSeqNum + separator + "1"
                 End If
@@ -1482,7 +1482,7 @@ Friend Class ItemIDUtility
                                     CompItemID = RemoveCompIDFromAccessoryItemID(CompItemID, CompItemIDwithoutCount, DRGSettings)
                                     ' With letter counts, accessory IDs that still start with a
                                     ' digit are not counted.
-                                    If DRGSettings.AccessoryItemIDCount <> HyDrawCAD2021_Utility.Settings.EnumItemIDCount.Alphabet Or Not IsNumeric(CompItemID.Substring(0, 1)) Then
+                                    If DRGSettings.AccessoryItemIDCount <> HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kAlphabetic Or Not IsNumeric(CompItemID.Substring(0, 1)) Then
                                         If Not DRGSettings.GroupByComponentCode Then
                                             GetItemIDDetailsOfAccessory(CompItemID, acce, oComp.Symbol.ShapeID, CompCodeOrISOPrefix,
                                                                        ForAccessory, ItemSeqNumberSortedList,
@@ -1513,7 +1513,7 @@ Friend Class ItemIDUtility
                                 CompItemID = acce.ItemID.Value.ToString
                                 If CompItemID <> String.Empty Then
                                     CompItemID = RemoveCompIDFromAccessoryItemID(CompItemID, CompItemIDwithoutCount, DRGSettings)
-                                    If DRGSettings.AccessoryItemIDCount <> HyDrawCAD2021_Utility.Settings.EnumItemIDCount.Alphabet Or Not IsNumeric(CompItemID.Substring(0, 1)) Then
+                                    If DRGSettings.AccessoryItemIDCount <> HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kAlphabetic Or Not IsNumeric(CompItemID.Substring(0, 1)) Then
                                         If Not DRGSettings.GroupByComponentCode Then
                                             GetItemIDDetailsOfAccessory(CompItemID, acce, oEnv.Symbol.ShapeID, CompCodeOrISOPrefix,
                                                                        ForAccessory, ItemSeqNumberSortedList,
@@ -1540,17 +1540,17 @@ Friend Class ItemIDUtility
                 ItemIDCount = GetCountFromItemCountList(ItemCountList, DRGSettings, False)
                 If IdenticalItemDetails.ObjectID <> ObjectId.Null And ItemCountList.Count = 0 Then
                     Dim separator As String = String.Empty
-                    If DRGSettings.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dash Then
+                    If DRGSettings.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash Then
                         separator = "-"
-                    ElseIf DRGSettings.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.DotSeparator Then
+                    ElseIf DRGSettings.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                         separator = "."
                     End If
-                    If DRGSettings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.JIGvarnished Then
+                    If DRGSettings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kOption1 Then
                         ItemIDCount = "B"
                         IdenticalItemDetails.ItemID = CompCodeOrISOPrefix + ItemIDSeqNum + "A"
-                    ElseIf Not DRGSettings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.Standard Then
+                    ElseIf Not DRGSettings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kOptionSequential Then
                         ItemIDCount = "2"
-                        If DRGSettings.DisplayAccessoryItemIDAsPerComponent And DRGSettings.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.Alphabet Then
+                        If DRGSettings.DisplayAccessoryItemIDAsPerComponent And DRGSettings.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kAlphabetic Then
                             IdenticalItemDetails.ItemID = CompCodeOrISOPrefix + Chr(ItemIDSeqNum + 64) + separator + "1"
                         Else
                             IdenticalItemDetails.ItemID = CompCodeOrISOPrefix + ItemIDSeqNum + separator + "1"
@@ -1559,13 +1559,13 @@ Friend Class ItemIDUtility
                     ' The renamed ID gets the parent ID in front, joined with the item separator
                     ' as in GetItemIDForNewCompSubItemAccessory: "12" and "C-1" give "12-C-1".
                     If DRGSettings.DisplayAccessoryItemIDAsPerComponent Then
-                        If DRGSettings.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dash Then
+                        If DRGSettings.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash Then
                             If CompIDForAccry <> String.Empty Then
                                 IdenticalItemDetails.ItemID = CompIDForAccry & "-" & IdenticalItemDetails.ItemID
                             Else
                                 IdenticalItemDetails.ItemID = IdenticalItemDetails.ItemID
                             End If
-                        ElseIf DRGSettings.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.DotSeparator Then
+                        ElseIf DRGSettings.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                             If CompIDForAccry <> String.Empty Then
                                 IdenticalItemDetails.ItemID = CompIDForAccry & "." & IdenticalItemDetails.ItemID
                             Else
@@ -1613,11 +1613,11 @@ Friend Class ItemIDUtility
             If DrgSetting.DisplayAccessoryItemIDAsPerComponent Then ' If Accessory ItemID contains one based sequence value ( Typical ItemID 1A, 1B, 1C)
                 'ItemID separator
                 Dim itemSeparator As String = String.Empty
-                If DrgSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dash Then
+                If DrgSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash Then
                     itemSeparator = "-"
-                ElseIf DrgSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.DotSeparator Then
+                ElseIf DrgSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                     itemSeparator = "."
-                ElseIf DrgSetting.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.Alphabet Then
+                ElseIf DrgSetting.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kAlphabetic Then
                     If AccessoryItemID.StartsWith(CompID) Then
                         Return AccessoryItemID.Remove(0, CompID.Length)
                     Else
@@ -1657,9 +1657,9 @@ Friend Class ItemIDUtility
             Dim CompItemSeparator As String = String.Empty
             Dim Cnt As Integer = 0
             Dim CompID_WithoutGrpID As String = String.Empty
-            If DrgSetting.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dash Then
+            If DrgSetting.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash Then
                 CompItemSeparator = "-"
-            ElseIf DrgSetting.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.DotSeparator Then
+            ElseIf DrgSetting.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                 CompItemSeparator = "."
             Else
                 CompID_WithoutGrpID = GetIDandCountForAlphabeticCountOption(CompID, 0)
@@ -1708,9 +1708,9 @@ Friend Class ItemIDUtility
         If DrgSetting.CompGroupIdenticalItems Then
             'ItemID separator
             Dim itemSeparator As String = String.Empty
-            If DrgSetting.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dash Then
+            If DrgSetting.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash Then
                 itemSeparator = "-"
-            ElseIf DrgSetting.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.DotSeparator Then
+            ElseIf DrgSetting.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                 itemSeparator = "."
             End If
             If itemSeparator <> String.Empty Then
@@ -1720,7 +1720,7 @@ Friend Class ItemIDUtility
                 Else
                     Return ItemID
                 End If
-            ElseIf DrgSetting.ComponentItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.Alphabet Then
+            ElseIf DrgSetting.ComponentItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kAlphabetic Then
                 Dim LastDigitFromRight As Integer = ItemID.Length()
                 For Pos As Integer = LastDigitFromRight To 1 Step -1
                     If IsNumeric(ItemID.Substring(Pos - 1, 1)) Then
@@ -1830,11 +1830,11 @@ Friend Class ItemIDUtility
         If CompCodeOrISOPrefix = String.Empty Or ItemID.StartsWith(CompCodeOrISOPrefix) Then
             Dim itemIDForSorting As String = String.Empty
             If CompCodeOrISOPrefix <> String.Empty Then ItemID = ItemID.Replace(CompCodeOrISOPrefix, "")
-            If oSettings.DisplayAccessoryItemIDAsPerComponent And oSettings.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.Alphabet Then
+            If oSettings.DisplayAccessoryItemIDAsPerComponent And oSettings.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kAlphabetic Then
                 Dim CompItemSeparator As String = String.Empty
-                If oSettings.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dash Then
+                If oSettings.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash Then
                     CompItemSeparator = "-"
-                ElseIf oSettings.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.DotSeparator Then
+                ElseIf oSettings.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                     CompItemSeparator = "."
                 End If
                 ItemID = ConvertAccessoryIDToNumeric(ItemID, CompItemSeparator)
@@ -1920,7 +1920,7 @@ Friend Class ItemIDUtility
                 ' Components and accessories use letter counts according to the naming style, but
                 ' hoses use the hose count setting. The conversion is the same as in
                 ' ConvertSeqNumberToIDText: 3 gives "C", 27 gives "AA" and 28 gives "AB".
-                If oSettings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.JIGvarnished Then
+                If oSettings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kOption1 Then
                     If identicalItemCount > 26 Then
                         Dim quotient As Integer = Convert.ToInt32(identicalItemCount)
                         Do While quotient > 26
@@ -1944,7 +1944,7 @@ Friend Class ItemIDUtility
                         identicalItemCount = count.ToString
                     End If
                 End If
-            ElseIf oSettings.HoseItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.Alphabet Then
+            ElseIf oSettings.HoseItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kAlphabetic Then
                 If identicalItemCount > 26 Then
                     Dim quotient As Integer = Convert.ToInt32(identicalItemCount)
                     Do While quotient > 26
@@ -2261,19 +2261,19 @@ Friend Class ItemIDUtility
                                    ItemCountList, SeqNumToExclude, Comp, ComponentModelCode, ForAccessory, isComponentAccessory)
         Dim SeqNum As String = ItemIDSeqNum
 
-        If DrgSettings.DisplayAccessoryItemIDAsPerComponent And DrgSettings.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.Alphabet Then
+        If DrgSettings.DisplayAccessoryItemIDAsPerComponent And DrgSettings.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kAlphabetic Then
             ' Chr(seq + 64) turns 3 into "C". It yields one character, which covers sequences 1 to
             ' 26.
             SeqNum = Chr(SeqNum + 64)
         End If
         Dim CompItemID As String = SeqNum
-        If Not DrgSettings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.ISO Then
+        If Not DrgSettings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kISOStyle Then
             CompItemID = GetItemIDValue(CompCodeOrISOPrefix, SeqNum, ItemIDCount, DrgSettings.ComponentItemIDSeparator, DrgSettings.CompGroupIdenticalItems)
         End If
         If CompIDForAccry <> String.Empty Then
-            If DrgSettings.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dash Then
+            If DrgSettings.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash Then
                 CompItemID = CompIDForAccry & "-" & CompItemID
-            ElseIf DrgSettings.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.DotSeparator Then
+            ElseIf DrgSettings.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                 CompItemID = CompIDForAccry & "." & CompItemID
             Else 'Separator
                 CompItemID = CompIDForAccry & CompItemID
@@ -2291,9 +2291,9 @@ Friend Class ItemIDUtility
                                     ItemIDCount As String, ItemIDSeparator As HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator,
                                     GroupIdenticalItems As Boolean) As String
         Dim separator As String = String.Empty
-        If ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dash Then
+        If ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash Then
             separator = "-"
-        ElseIf ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.DotSeparator Then
+        ElseIf ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then
             separator = "."
         End If
         If ItemIDCount <> String.Empty And GroupIdenticalItems Then

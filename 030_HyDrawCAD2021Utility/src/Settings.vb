@@ -66,11 +66,6 @@ Public Class Settings
         kAlphabetic
         kNumeric
         kNone
-        ' The names the item-ID code reads the same counts by.
-        Alphabet = kAlphabetic
-        One = kAlphabetic
-        Numeric = kNumeric
-        Same = kNone
     End Enum
     ''' <summary>
     ''' kNone is 0, so a zero-initialized separator means no separator. The separator fields below
@@ -80,11 +75,6 @@ Public Class Settings
         kNone
         kDot
         kDash
-        ' The names the item-ID code reads the same separators by.
-        NoSeparator = kNone
-        Dot = kDot
-        DotSeparator = kDot
-        Dash = kDash
     End Enum
     Private mvarApplication As String = "Hydraulic"
     Private mvarBalloonType As EnumBalloonType = EnumBalloonType.kCircle
@@ -208,15 +198,6 @@ Public Class Settings
         kOption2
         kOption3
         kCustomStyle
-        ' The names the item-ID code reads the styles by: ISO "P.12", sequential "12", the identical-item counts
-        ' "12B" (letters), "12.3" (dot) and "12-3" (dash), and the custom style numbered from the drawing's last ID.
-        Standard = kOptionSequential
-        ISO = kISOStyle
-        ISOStandard = kISOStyle
-        JIGvarnished = kOption1
-        NUMvarnished = kOption2
-        NUMcontinueVarnish = kOption3
-        VestJSCL = kCustomStyle
     End Enum
     Public Enum EnumSolenoidNamingStyle
         kus

@@ -13,8 +13,6 @@ Public Class PropertySpec
         Numerical = 2
         IntegerNumerical = 3
         YesNo = 4
-        ' The name the parts-list code reads decimal values by.
-        [Double] = Numerical
     End Enum
 
     Private mvarValue As String = String.Empty
