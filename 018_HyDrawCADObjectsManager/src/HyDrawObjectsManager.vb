@@ -1,7 +1,6 @@
 #Region "Imports"
 Imports Autodesk.AutoCAD.Runtime
 Imports Autodesk.AutoCAD.ApplicationServices
-Imports Autodesk.AutoCAD.ApplicationServices.Core
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.AutoCAD.EditorInput
@@ -12,7 +11,6 @@ Imports System.IO
 
 Imports System.Runtime.InteropServices
 Imports System
-Imports System.ComponentModel
 
 Imports HyDrawSystem
 Imports Autodesk.AutoCAD
@@ -291,7 +289,7 @@ Partial Public Class HyDrawObjectsManager
     ''' here before it is added.
     ''' </summary>
     Private Shared Sub AddConnection(ByRef HydrawSystem As HyDrawSystem.HyDSystem, oEntity As Entity, ConnectionPorp As ConnectionProperties)
-        Dim oConnection As New Connection
+        Dim oConnection As New HyDrawSystem.Connection
 
         ConnectionPorp.ReadData(oEntity, oConnection)
         If oConnection IsNot Nothing Then
