@@ -22,7 +22,7 @@ Partial Public Class HyDrawObjectsManager
         Dim oPropertiesConnection As New ConnectionProperties(ActiveDWGDocument)
         Dim m_Trans As Transaction = ActiveDWGDocument.TransactionManager.StartTransaction()
         ' MIRRTEXT is read once and the same value is applied to every mirrored entity.
-        Dim MirrorText As Boolean = GetSystemVariable("MIRRTEXT")
+        Dim MirrorText As Boolean = Core.Application.GetSystemVariable("MIRRTEXT")
         Try
             For Each oBjID As ObjectId In oCollecion
                 If Not oBjID.IsErased Then

@@ -1,6 +1,7 @@
 #Region "Imports"
 Imports Autodesk.AutoCAD.Runtime
 Imports Autodesk.AutoCAD.ApplicationServices
+Imports Autodesk.AutoCAD.ApplicationServices.Core
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.AutoCAD.EditorInput
@@ -11,6 +12,7 @@ Imports System.IO
 
 Imports System.Runtime.InteropServices
 Imports System
+Imports System.ComponentModel
 
 Imports HyDrawSystem
 Imports Autodesk.AutoCAD
@@ -324,7 +326,7 @@ Partial Public Class HyDrawObjectsManager
     End Sub
 
     Private Shared Sub AddComponent(ByRef HydrawSystem As HyDrawSystem.HyDSystem, oEntity As Entity, SymbolProp As SymbolProperty)
-        Dim oComponent As New Component
+        Dim oComponent As New HyDrawSystem.Component
         SymbolProp.ReadData(oEntity, oComponent)
 
         If oComponent IsNot Nothing Then
