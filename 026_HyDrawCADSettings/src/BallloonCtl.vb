@@ -39,22 +39,22 @@ Partial Public Class BallloonCtl
             ' RoundedRectangle, 5 Hexagon and 6 None, the same for all four tabs.
             ' SaveBalloonTabSettings reads the matching Rbtn back. Reordering one side without the
             ' other swaps shapes on a load and save round trip.
-            If bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.CircleType Then
+            If bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kCircle Then
                 Me.CompBalloonCtrl.StateChanged(1)
 
-            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.OvalType Then
+            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kOval Then
                 Me.CompBalloonCtrl.StateChanged(2)
 
-            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.RectangleType Then
+            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kRectangle Then
                 Me.CompBalloonCtrl.StateChanged(3)
 
-            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.RoundedRectangleType Then
+            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kRoundedRectangle Then
                 Me.CompBalloonCtrl.StateChanged(4)
 
-            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.HexagonType Then
+            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kHexagon Then
                 Me.CompBalloonCtrl.StateChanged(5)
 
-            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.NoneType Then
+            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kNone Then
                 Me.CompBalloonCtrl.StateChanged(6)
 
             Else
@@ -69,22 +69,22 @@ Partial Public Class BallloonCtl
 
             '[Load 2nd Tab (Accessory) Balloon Type ]
             bstate = CommonFunc.oConfig.AccessoryBalloonType
-            If bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.CircleType Then
+            If bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kCircle Then
                 Me.AccessoryBalloonCtrl.StateChanged(1)
 
-            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.OvalType Then
+            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kOval Then
                 Me.AccessoryBalloonCtrl.StateChanged(2)
 
-            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.RectangleType Then
+            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kRectangle Then
                 Me.AccessoryBalloonCtrl.StateChanged(3)
 
-            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.RoundedRectangleType Then
+            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kRoundedRectangle Then
                 Me.AccessoryBalloonCtrl.StateChanged(4)
 
-            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.HexagonType Then
+            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kHexagon Then
                 Me.AccessoryBalloonCtrl.StateChanged(5)
 
-            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.NoneType Then
+            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kNone Then
                 Me.AccessoryBalloonCtrl.StateChanged(6)
 
             Else
@@ -99,22 +99,22 @@ Partial Public Class BallloonCtl
             '[Load 3rd Tab (Subsystem) Balloon Type]
             bstate = CommonFunc.oConfig.SubSystemBalloonType
 
-            If bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.CircleType Then
+            If bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kCircle Then
                 Me.SubSystemBalloonCtrl.StateChanged(1)
 
-            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.OvalType Then
+            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kOval Then
                 Me.SubSystemBalloonCtrl.StateChanged(2)
 
-            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.RectangleType Then
+            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kRectangle Then
                 Me.SubSystemBalloonCtrl.StateChanged(3)
 
-            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.RoundedRectangleType Then
+            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kRoundedRectangle Then
                 Me.SubSystemBalloonCtrl.StateChanged(4)
 
-            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.HexagonType Then
+            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kHexagon Then
                 Me.SubSystemBalloonCtrl.StateChanged(5)
 
-            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.NoneType Then
+            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kNone Then
                 Me.SubSystemBalloonCtrl.StateChanged(6)
 
             Else
@@ -128,22 +128,22 @@ Partial Public Class BallloonCtl
             '[Load 4th Tab(Hoses) Balloon Type]
             bstate = CommonFunc.oConfig.HoseBalloonType
 
-            If bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.CircleType Then
+            If bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kCircle Then
                 Me.HoseBalloonCtrl.StateChanged(1)
 
-            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.OvalType Then
+            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kOval Then
                 Me.HoseBalloonCtrl.StateChanged(2)
 
-            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.RectangleType Then
+            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kRectangle Then
                 Me.HoseBalloonCtrl.StateChanged(3)
 
-            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.RoundedRectangleType Then
+            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kRoundedRectangle Then
                 Me.HoseBalloonCtrl.StateChanged(4)
 
-            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.HexagonType Then
+            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kHexagon Then
                 Me.HoseBalloonCtrl.StateChanged(5)
 
-            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.NoneType Then
+            ElseIf bstate = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kNone Then
                 Me.HoseBalloonCtrl.StateChanged(6)
 
             Else
@@ -182,63 +182,63 @@ Partial Public Class BallloonCtl
 
         'save ballon type to config variable
         If Me.CompBalloonCtrl.RbtnCircle.Checked Then
-            CommonFunc.oConfig.BalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.CircleType
+            CommonFunc.oConfig.BalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kCircle
         ElseIf Me.CompBalloonCtrl.RbtnOval.Checked Then
-            CommonFunc.oConfig.BalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.OvalType
+            CommonFunc.oConfig.BalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kOval
         ElseIf Me.CompBalloonCtrl.RbtnRectangle.Checked Then
-            CommonFunc.oConfig.BalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.RectangleType
+            CommonFunc.oConfig.BalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kRectangle
         ElseIf Me.CompBalloonCtrl.RbtnRoundedRectangle.Checked Then
-            CommonFunc.oConfig.BalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.RoundedRectangleType
+            CommonFunc.oConfig.BalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kRoundedRectangle
         ElseIf Me.CompBalloonCtrl.RbtnHexagon.Checked Then
-            CommonFunc.oConfig.BalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.HexagonType
+            CommonFunc.oConfig.BalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kHexagon
         ElseIf Me.CompBalloonCtrl.RbtnNone.Checked Then
-            CommonFunc.oConfig.BalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.NoneType
+            CommonFunc.oConfig.BalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kNone
         End If
 
         'Save the 3rd Tab (Subsystem) Balloon Setting
         If Me.SubSystemBalloonCtrl.RbtnCircle.Checked Then
-            CommonFunc.oConfig.SubSystemBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.CircleType
+            CommonFunc.oConfig.SubSystemBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kCircle
         ElseIf Me.SubSystemBalloonCtrl.RbtnOval.Checked Then
-            CommonFunc.oConfig.SubSystemBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.OvalType
+            CommonFunc.oConfig.SubSystemBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kOval
         ElseIf Me.SubSystemBalloonCtrl.RbtnRectangle.Checked Then
-            CommonFunc.oConfig.SubSystemBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.RectangleType
+            CommonFunc.oConfig.SubSystemBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kRectangle
         ElseIf Me.SubSystemBalloonCtrl.RbtnRoundedRectangle.Checked Then
-            CommonFunc.oConfig.SubSystemBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.RoundedRectangleType
+            CommonFunc.oConfig.SubSystemBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kRoundedRectangle
         ElseIf Me.SubSystemBalloonCtrl.RbtnHexagon.Checked Then
-            CommonFunc.oConfig.SubSystemBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.HexagonType
+            CommonFunc.oConfig.SubSystemBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kHexagon
         ElseIf Me.SubSystemBalloonCtrl.RbtnNone.Checked Then
-            CommonFunc.oConfig.SubSystemBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.NoneType
+            CommonFunc.oConfig.SubSystemBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kNone
         End If
 
         'Save the 2nd Tab (Accessory) Balloon Setting
         If Me.AccessoryBalloonCtrl.RbtnCircle.Checked Then
-            CommonFunc.oConfig.AccessoryBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.CircleType
+            CommonFunc.oConfig.AccessoryBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kCircle
         ElseIf Me.AccessoryBalloonCtrl.RbtnOval.Checked Then
-            CommonFunc.oConfig.AccessoryBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.OvalType
+            CommonFunc.oConfig.AccessoryBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kOval
         ElseIf Me.AccessoryBalloonCtrl.RbtnRectangle.Checked Then
-            CommonFunc.oConfig.AccessoryBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.RectangleType
+            CommonFunc.oConfig.AccessoryBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kRectangle
         ElseIf Me.AccessoryBalloonCtrl.RbtnRoundedRectangle.Checked Then
-            CommonFunc.oConfig.AccessoryBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.RoundedRectangleType
+            CommonFunc.oConfig.AccessoryBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kRoundedRectangle
         ElseIf Me.AccessoryBalloonCtrl.RbtnHexagon.Checked Then
-            CommonFunc.oConfig.AccessoryBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.HexagonType
+            CommonFunc.oConfig.AccessoryBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kHexagon
         ElseIf Me.AccessoryBalloonCtrl.RbtnNone.Checked Then
-            CommonFunc.oConfig.AccessoryBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.NoneType
+            CommonFunc.oConfig.AccessoryBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kNone
         End If
 
         '4th tab
 
         If Me.HoseBalloonCtrl.RbtnCircle.Checked Then
-            CommonFunc.oConfig.HoseBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.CircleType
+            CommonFunc.oConfig.HoseBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kCircle
         ElseIf Me.HoseBalloonCtrl.RbtnOval.Checked Then
-            CommonFunc.oConfig.HoseBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.OvalType
+            CommonFunc.oConfig.HoseBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kOval
         ElseIf Me.HoseBalloonCtrl.RbtnRectangle.Checked Then
-            CommonFunc.oConfig.HoseBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.RectangleType
+            CommonFunc.oConfig.HoseBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kRectangle
         ElseIf Me.HoseBalloonCtrl.RbtnRoundedRectangle.Checked Then
-            CommonFunc.oConfig.HoseBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.RoundedRectangleType
+            CommonFunc.oConfig.HoseBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kRoundedRectangle
         ElseIf Me.HoseBalloonCtrl.RbtnHexagon.Checked Then
-            CommonFunc.oConfig.HoseBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.HexagonType
+            CommonFunc.oConfig.HoseBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kHexagon
         ElseIf Me.HoseBalloonCtrl.RbtnNone.Checked Then
-            CommonFunc.oConfig.HoseBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.NoneType
+            CommonFunc.oConfig.HoseBalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kNone
         End If
 
         'Save ports

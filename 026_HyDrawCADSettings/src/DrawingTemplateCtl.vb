@@ -97,7 +97,7 @@ Public Class DrawingTemplateCtl
             DGVTitleSize.Rows.Add()
             DGVTitleSize.Rows.Add()
         End If
-        If CommonFunc.oConfig.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.Metric Then
+        If CommonFunc.oConfig.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kMetric Then
             DGVTitleSize.Rows(0).Cells(0).Value = "A0"
             DGVTitleSize.Rows(1).Cells(0).Value = "A1"
             DGVTitleSize.Rows(2).Cells(0).Value = "A2"
@@ -131,7 +131,7 @@ Public Class DrawingTemplateCtl
 
             ' Both unit branches blank the same cells, so no row keeps a file name from a previous
             ' folder's list.
-            If CommonFunc.oConfig.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.Metric Then
+            If CommonFunc.oConfig.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kMetric Then
                 DGVTitleSize.Rows(0).Cells(1).Value = ""
                 DGVTitleSize.Rows(1).Cells(1).Value = ""
                 DGVTitleSize.Rows(2).Cells(1).Value = ""
@@ -152,7 +152,7 @@ Public Class DrawingTemplateCtl
         PopulateDataGrid()
         ' English units read TitleInchSize, every other unit TitleMMSize. PopulateDataGrid runs
         ' first so the size labels and the file list exist before matching.
-        If CommonFunc.oConfig.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.English Then
+        If CommonFunc.oConfig.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kImperial Then
             GetValueFromString(CommonFunc.oConfig.TitleInchSize)
         Else
             GetValueFromString(CommonFunc.oConfig.TitleMMSize)

@@ -373,7 +373,7 @@ Public Class GaugePortCtl
             ClosePortUserControl.SelectedValue = CommonFunc.oConfig.GaugeClosePortShapeName
             PopulateGaugePortImage(CheckedPorts)
             ' Only Inch uses the IN values; every other unit uses the MM values and shows "mm".
-            If CommonFunc.oConfig.DrawingUnit = Settings.EnumUnitType.Inch Then
+            If CommonFunc.oConfig.DrawingUnit = Settings.EnumUnitType.kImperial Then
                 TxtDstfrmPort.Text = CommonFunc.oConfig.PortDistanceIN
                 TxtConnDist.Text = CommonFunc.oConfig.ConnectionDistanceIN
                 LblUnitDstFrmPort.Text = "inch"

@@ -141,19 +141,19 @@ Public Class ItemIDCtl
     End Sub
     Private Sub ShowSelectedItemIDSeparator()
         Try
-            If oUtil.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dash Then
+            If oUtil.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash Then
                 If CmbItemIDSeparator.Items.Contains(resManager.GetString("Dash")) Then
                     CmbItemIDSeparator.SelectedItem = resManager.GetString("Dash")
                 Else
                     CmbItemIDSeparator.SelectedIndex = 0
                 End If
-            ElseIf oUtil.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dot Then
+            ElseIf oUtil.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                 If CmbItemIDSeparator.Items.Contains(resManager.GetString("Dot")) Then
                     CmbItemIDSeparator.SelectedItem = resManager.GetString("Dot")
                 Else
                     CmbItemIDSeparator.SelectedIndex = 0
                 End If
-            ElseIf oUtil.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.None Then
+            ElseIf oUtil.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kNone Then
                 CmbItemIDSeparator.SelectedItem = resManager.GetString("None")
             Else
                 CmbItemIDSeparator.SelectedIndex = 0
@@ -209,9 +209,9 @@ Public Class ItemIDCtl
             ' The stored accessory count is restored only when the user has a choice; forced lists
             ' keep their single entry.
             If cmbAccessoryID.Enabled Then
-                If oUtil.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.Alphabetic Then
+                If oUtil.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kAlphabetic Then
                     cmbAccessoryID.SelectedItem = resManager.GetString("Alphabetic")
-                ElseIf oUtil.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.Numeric Then
+                ElseIf oUtil.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kNumeric Then
                     cmbAccessoryID.SelectedItem = resManager.GetString("Numeric")
                 Else
                     cmbAccessoryID.SelectedIndex = 0
@@ -631,7 +631,7 @@ Public Class ItemIDCtl
             FillSeparatorComboBox(CommonFunc.oConfig)
             'Load Component Tab settings
             Dim NamingStyle As HyDrawCAD2021_Utility.Settings.EnumNamingStyle = CommonFunc.oConfig.NamingStyle
-            If NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.ISO1219 Then
+            If NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kISOStyle Then
                 ' ISO is set first because its handler clears code grouping and identical
                 ' grouping.
                 OptionNameStyleISO.Checked = True
@@ -641,24 +641,24 @@ Public Class ItemIDCtl
                 CmbComponentCount.Enabled = False
                 Try
 
-                    If CommonFunc.oConfig.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dash Then
+                    If CommonFunc.oConfig.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash Then
                         CmbComponentSeparator.SelectedItem = resManager.GetString("Dash")
-                    ElseIf CommonFunc.oConfig.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dot Then
+                    ElseIf CommonFunc.oConfig.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                         CmbComponentSeparator.SelectedItem = resManager.GetString("Dot")
                     Else
                         CmbComponentSeparator.SelectedItem = resManager.GetString("None")
                     End If
 
-                    If CommonFunc.oConfig.ComponentItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.Alphabetic Then
+                    If CommonFunc.oConfig.ComponentItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kAlphabetic Then
                         CmbComponentCount.SelectedItem = resManager.GetString("Alphabetic")
-                    ElseIf CommonFunc.oConfig.ComponentItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.Numeric Then
+                    ElseIf CommonFunc.oConfig.ComponentItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kNumeric Then
                         CmbComponentCount.SelectedItem = resManager.GetString("Numeric")
                     Else
                         CmbComponentCount.SelectedItem = resManager.GetString("None")
                     End If
                 Catch
                 End Try
-            ElseIf NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.SequentialNoGroup Then
+            ElseIf NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kOption0 Then
                 ChkComponentCode.Checked = CommonFunc.oConfig.GroupByComponentCode
                 chkCompIdenticalGrouping.Checked = True
                 CmbComponentSeparator.Enabled = True
@@ -671,7 +671,7 @@ Public Class ItemIDCtl
                 CmbComponentSeparator.SelectedItem = resManager.GetString("None")
                 CmbComponentCount.SelectedItem = resManager.GetString("None")
 
-            ElseIf NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.SequentialAlphaGroup Then
+            ElseIf NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kOption1 Then
                 ChkComponentCode.Checked = CommonFunc.oConfig.GroupByComponentCode
                 chkCompIdenticalGrouping.Checked = True
                 CmbComponentSeparator.Enabled = True
@@ -680,7 +680,7 @@ Public Class ItemIDCtl
                 CmbComponentSeparator.SelectedItem = resManager.GetString("None")
                 CmbComponentCount.SelectedItem = resManager.GetString("Alphabetic")
 
-            ElseIf NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.SequentialDotNumeric Then
+            ElseIf NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kOption2 Then
                 ChkComponentCode.Checked = CommonFunc.oConfig.GroupByComponentCode
                 chkCompIdenticalGrouping.Checked = True
                 CmbComponentSeparator.Enabled = True
@@ -689,7 +689,7 @@ Public Class ItemIDCtl
                 CmbComponentSeparator.SelectedItem = resManager.GetString("Dot")
                 CmbComponentCount.SelectedItem = resManager.GetString("Numeric")
 
-            ElseIf NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.SequentialDashNumeric Then
+            ElseIf NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kOption3 Then
                 ChkComponentCode.Checked = CommonFunc.oConfig.GroupByComponentCode
                 chkCompIdenticalGrouping.Checked = True
                 CmbComponentSeparator.Enabled = True
@@ -698,23 +698,23 @@ Public Class ItemIDCtl
                 CmbComponentSeparator.SelectedItem = resManager.GetString("Dash")
                 CmbComponentCount.SelectedItem = resManager.GetString("Numeric")
 
-            ElseIf NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.SequentialnoCount Then
+            ElseIf NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kOptionSequential Then
                 OptionNameStyleSequential.Checked = True
                 chkCompIdenticalGrouping.Checked = False
                 chkCompIdenticalGrouping.Enabled = True
                 CmbComponentSeparator.Enabled = False
                 CmbComponentCount.Enabled = False
-                If CommonFunc.oConfig.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dash Then
+                If CommonFunc.oConfig.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash Then
                     CmbComponentSeparator.SelectedItem = resManager.GetString("Dash")
-                ElseIf CommonFunc.oConfig.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dot Then
+                ElseIf CommonFunc.oConfig.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                     CmbComponentSeparator.SelectedItem = resManager.GetString("Dot")
                 Else
                     CmbComponentSeparator.SelectedItem = resManager.GetString("None")
                 End If
 
-                If CommonFunc.oConfig.ComponentItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.Alphabetic Then
+                If CommonFunc.oConfig.ComponentItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kAlphabetic Then
                     CmbComponentCount.SelectedItem = resManager.GetString("Alphabetic")
-                ElseIf CommonFunc.oConfig.ComponentItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.Numeric Then
+                ElseIf CommonFunc.oConfig.ComponentItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kNumeric Then
                     CmbComponentCount.SelectedItem = resManager.GetString("Numeric")
                 Else
                     CmbComponentCount.SelectedItem = resManager.GetString("None")
@@ -755,16 +755,16 @@ Public Class ItemIDCtl
             End If
             'Load Hose Tab settings
             TxtHoseID.Text = CommonFunc.oConfig.HoseItemIDStartWith
-            If CommonFunc.oConfig.HoseItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dash Then
+            If CommonFunc.oConfig.HoseItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash Then
                 CmbHoseSeparator.SelectedItem = resManager.GetString("Dash")
-            ElseIf CommonFunc.oConfig.HoseItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dot Then
+            ElseIf CommonFunc.oConfig.HoseItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                 CmbHoseSeparator.SelectedItem = resManager.GetString("Dot")
             Else
                 CmbHoseSeparator.SelectedItem = resManager.GetString("None")
             End If
-            If CommonFunc.oConfig.HoseItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.Alphabetic Then
+            If CommonFunc.oConfig.HoseItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kAlphabetic Then
                 cmbHoseCount.SelectedItem = resManager.GetString("Alphabetic")
-            ElseIf CommonFunc.oConfig.HoseItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.Numeric Then
+            ElseIf CommonFunc.oConfig.HoseItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kNumeric Then
                 cmbHoseCount.SelectedItem = resManager.GetString("Numeric")
             Else
                 cmbHoseCount.SelectedItem = resManager.GetString("None")
@@ -795,21 +795,21 @@ Public Class ItemIDCtl
             End If
             ' This selection raises ShowSelectedAccessoryID, which rebuilds the accessory list, so
             ' the stored accessory count must be applied after it.
-            If CommonFunc.oConfig.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dash Then
+            If CommonFunc.oConfig.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash Then
                 CmbItemIDSeparator.SelectedItem = resManager.GetString("Dash")
-            ElseIf CommonFunc.oConfig.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dot Then
+            ElseIf CommonFunc.oConfig.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                 CmbItemIDSeparator.SelectedItem = resManager.GetString("Dot")
             Else
                 CmbItemIDSeparator.SelectedItem = resManager.GetString("None")
             End If
-            If CommonFunc.oConfig.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.Alphabetic Then
+            If CommonFunc.oConfig.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kAlphabetic Then
                 cmbAccessoryID.SelectedItem = resManager.GetString("Alphabetic")
-            ElseIf CommonFunc.oConfig.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.Numeric Then
+            ElseIf CommonFunc.oConfig.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kNumeric Then
                 cmbAccessoryID.SelectedItem = resManager.GetString("Numeric")
             Else
                 cmbAccessoryID.SelectedItem = resManager.GetString("None")
             End If
-            If CommonFunc.oConfig.AutoStackAccID = HyDrawCAD2021_Utility.Settings.EnumAutoStackAccessoryID.Horizontal Then
+            If CommonFunc.oConfig.AutoStackAccID = HyDrawCAD2021_Utility.Settings.EnumAutoStackAccessoryID.kHorizontal Then
                 RadAccIDH.Checked = True
             Else
                 RadAccIDV.Checked = True

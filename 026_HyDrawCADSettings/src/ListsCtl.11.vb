@@ -124,9 +124,9 @@ Partial Public Class ListsCtl
     Private Sub PopulatePipe_TubeListSettingsValues(oNodeIndex As Integer)
         Dim eType As EnumUnitType
         If oMetric = False Then
-            eType = EnumUnitType.ENG
+            eType = EnumUnitType.kImperial
         Else
-            eType = EnumUnitType.MET
+            eType = EnumUnitType.kMetric
         End If
 
         Dim oCurrentFormat As Formats = ListSettings.Lists("PipeAndTubeList").Format(oNodeIndex)
@@ -195,7 +195,7 @@ Partial Public Class ListsCtl
             End If
             ' When oMetric is False the inch size is shown; otherwise the millimetre size is
             ' shown.
-            If eType = EnumUnitType.ENG Then
+            If eType = EnumUnitType.kImperial Then
                 Pipe_TubeTextSize.Value = CType(oCurrentFormat.TextSizeInch, Decimal)
             Else
                 Pipe_TubeTextSize.Value = CType(oCurrentFormat.TextSizeMM, Decimal)
@@ -269,9 +269,9 @@ Partial Public Class ListsCtl
             End If
             If (Pipe_TubeDataGridColumnView.CurrentCell.Tag <> Pipe_TubeDataGridColumnView.CurrentCell.Value) Then
                 If oMetric = False Then
-                    oType = EnumUnitType.ENG
+                    oType = EnumUnitType.kImperial
                 Else
-                    oType = EnumUnitType.MET
+                    oType = EnumUnitType.kMetric
                 End If
                 If e.ColumnIndex = 1 Then
                     ' A blank name is never written to settings; the cell is reopened for editing
@@ -372,10 +372,10 @@ Partial Public Class ListsCtl
         Dim oType As EnumUnitType
         Dim oWidth As Double
         If oMetric = False Then
-            oType = EnumUnitType.ENG
+            oType = EnumUnitType.kImperial
             oWidth = 2.5 'units are inches
         Else
-            oType = EnumUnitType.MET
+            oType = EnumUnitType.kMetric
             oWidth = 63.5 'mm
         End If
         Dim ColIndex As Integer = 0

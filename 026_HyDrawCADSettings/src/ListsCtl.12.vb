@@ -125,9 +125,9 @@ Partial Public Class ListsCtl
     Private Sub PopulateHoseConnectorListSettingsValues(ByVal oNodeIndex As Integer)
         Dim oUnitType As HyDrawCAD2021_Utility.Settings.EnumUnitType
         If Not oMetric Then
-            oUnitType = HyDrawCAD2021_Utility.Settings.EnumUnitType.Inches
+            oUnitType = HyDrawCAD2021_Utility.Settings.EnumUnitType.kImperial
         Else
-            oUnitType = HyDrawCAD2021_Utility.Settings.EnumUnitType.Millimeters
+            oUnitType = HyDrawCAD2021_Utility.Settings.EnumUnitType.kMetric
         End If
         Dim oList As Formats = Me.ListSettings.Lists("HoseConnectorList").Format(oNodeIndex)
         If Not oList Is Nothing Then
@@ -197,7 +197,7 @@ Partial Public Class ListsCtl
                 HoseConnectorChkUpperCase.Checked = False
             End If
             ' The spinner shows the text size stored for the current unit system.
-            If oUnitType = HyDrawCAD2021_Utility.Settings.EnumUnitType.Inches Then
+            If oUnitType = HyDrawCAD2021_Utility.Settings.EnumUnitType.kImperial Then
                 HoseConnectorTextSize.Value = oList.TextSizeInch
             Else
                 HoseConnectorTextSize.Value = oList.TextSizeMM
@@ -265,9 +265,9 @@ Partial Public Class ListsCtl
             If HoseConnectorDataGridColumnView.CurrentCell.Tag <> HoseConnectorDataGridColumnView.CurrentCell.Value Then
                 Dim oUnitType As HyDrawCAD2021_Utility.Settings.EnumUnitType
                 If Not oMetric Then
-                    oUnitType = HyDrawCAD2021_Utility.Settings.EnumUnitType.Inches
+                    oUnitType = HyDrawCAD2021_Utility.Settings.EnumUnitType.kImperial
                 Else
-                    oUnitType = HyDrawCAD2021_Utility.Settings.EnumUnitType.Millimeters
+                    oUnitType = HyDrawCAD2021_Utility.Settings.EnumUnitType.kMetric
                 End If
 
                 If e.ColumnIndex = 1 Then
@@ -368,10 +368,10 @@ Partial Public Class ListsCtl
         Dim cDefaultWidth As Double
         Dim oUnitType As HyDrawCAD2021_Utility.Settings.EnumUnitType
         If Not oMetric Then
-            oUnitType = HyDrawCAD2021_Utility.Settings.EnumUnitType.Inches
+            oUnitType = HyDrawCAD2021_Utility.Settings.EnumUnitType.kImperial
             cDefaultWidth = 2.5
         Else
-            oUnitType = HyDrawCAD2021_Utility.Settings.EnumUnitType.Millimeters
+            oUnitType = HyDrawCAD2021_Utility.Settings.EnumUnitType.kMetric
             cDefaultWidth = 63.5
         End If
         Dim oColumns() As HyDrawCAD2021_Utility.Columns

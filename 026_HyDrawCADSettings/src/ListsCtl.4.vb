@@ -579,9 +579,9 @@ Partial Public Class ListsCtl
         ' oMetric picks which stored width and text size are shown. Inch is used unless oMetric is
         ' True.
         If Not oMetric Then
-            unit = Settings.EnumUnitType.Inch
+            unit = Settings.EnumUnitType.kImperial
         Else
-            unit = Settings.EnumUnitType.MM
+            unit = Settings.EnumUnitType.kMetric
         End If
         ' A missing format at this index leaves the panel unchanged, because everything below runs
         ' only when oFormat is not Nothing.
@@ -670,7 +670,7 @@ Partial Public Class ListsCtl
             Else
                 PartListChkUpperCase.Checked = False
             End If
-            If unit = Settings.EnumUnitType.Inch Then
+            If unit = Settings.EnumUnitType.kImperial Then
                 ' Assigning a NumericUpDown Value outside its Minimum to Maximum range throws
                 ' ArgumentOutOfRangeException. Stored text sizes must therefore fit the control's
                 ' range in both units.

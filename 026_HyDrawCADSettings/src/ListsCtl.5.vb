@@ -42,9 +42,9 @@ Partial Public Class ListsCtl
                 ' Widths are typed and shown in the unit system in use: inch when oMetric is
                 ' False, millimetres otherwise.
                 If oMetric = False Then
-                    UnitEnum = Settings.EnumUnitType.Inch
+                    UnitEnum = Settings.EnumUnitType.kImperial
                 Else
-                    UnitEnum = Settings.EnumUnitType.MM
+                    UnitEnum = Settings.EnumUnitType.kMetric
                 End If
 
                 If e.ColumnIndex = 1 Then ' Display Name Changed
@@ -157,11 +157,11 @@ Partial Public Class ListsCtl
         Dim MaxPixSize As Double
 
         If oMetric = False Then
-            UnitEnum = Settings.EnumUnitType.Inch
+            UnitEnum = Settings.EnumUnitType.kImperial
             ' 2.5 inch and 63.5 mm are the same cap, since 2.5 × 25.4 = 63.5.
             MaxPixSize = 2.5 'inch
         Else
-            UnitEnum = Settings.EnumUnitType.MM
+            UnitEnum = Settings.EnumUnitType.kMetric
             MaxPixSize = 63.5 'mm
         End If
 
@@ -514,9 +514,9 @@ Partial Public Class ListsCtl
 
         Dim oUnitSys As Settings.EnumUnitType
         If oMetric = False Then
-            oUnitSys = Settings.EnumUnitType.Inch
+            oUnitSys = Settings.EnumUnitType.kImperial
         Else
-            oUnitSys = Settings.EnumUnitType.MM
+            oUnitSys = Settings.EnumUnitType.kMetric
         End If
 
         Dim oSetting As Formats = ListSettings.Lists("PortsList").Format(oNodeIndex)
@@ -594,7 +594,7 @@ Partial Public Class ListsCtl
                 PortListChkUpperCase.Checked = False
             End If
 
-            If oUnitSys = Settings.EnumUnitType.Inch Then
+            If oUnitSys = Settings.EnumUnitType.kImperial Then
                 PortListTextSize.Value = oSetting.TextSizeInch
             Else
                 PortListTextSize.Value = oSetting.TextSizeMM

@@ -41,9 +41,9 @@ Partial Public Class ListsCtl
             If PortListDataGridView.CurrentCell.Tag <> PortListDataGridView.CurrentCell.Value Then
                 Dim enUnit As HyDrawCAD2021_Utility.Settings.EnumUnitType
                 If Not oMetric Then
-                    enUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.Inch
+                    enUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kImperial
                 Else
-                    enUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.MM
+                    enUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kMetric
                 End If
 
                 If e.ColumnIndex = 1 Then
@@ -130,12 +130,12 @@ Partial Public Class ListsCtl
         Dim enUnit As HyDrawCAD2021_Utility.Settings.EnumUnitType
         Dim unitsSubset As Double
         If Not oMetric Then
-            enUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.Inch
+            enUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kImperial
             ' This is the cap on an estimated column width. 63.5 mm is 2.5 in × 25.4, so both
             ' units give the same limit.
             unitsSubset = 2.5
         Else
-            enUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.MM
+            enUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kMetric
             unitsSubset = 63.5
         End If
 
@@ -407,9 +407,9 @@ Partial Public Class ListsCtl
         Dim enUnit As HyDrawCAD2021_Utility.Settings.EnumUnitType
 
         If Not oMetric Then
-            enUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.Inch
+            enUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kImperial
         Else
-            enUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.MM
+            enUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kMetric
         End If
 
         Dim Format As Formats = ListSettings.Lists("HoseAssemblyList").Format(oNodeIndex)
@@ -490,7 +490,7 @@ Partial Public Class ListsCtl
 
             ' The text size shown is the one for the current unit. NumericUpDown.Value throws if
             ' the stored size lies outside the control's Minimum and Maximum.
-            If enUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.Inch Then
+            If enUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kImperial Then
                 HoseAssemblyListTextSize.Value = CDec(Format.TextSizeInch)
             Else
                 HoseAssemblyListTextSize.Value = CDec(Format.TextSizeMM)
@@ -577,9 +577,9 @@ Partial Public Class ListsCtl
             If HoseAssemblyListDataGridView.CurrentCell.Tag <> HoseAssemblyListDataGridView.CurrentCell.Value Then
                 Dim enUnit As HyDrawCAD2021_Utility.Settings.EnumUnitType
                 If Not oMetric Then
-                    enUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.Inch
+                    enUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kImperial
                 Else
-                    enUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.MM
+                    enUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kMetric
                 End If
 
                 If e.ColumnIndex = 1 Then

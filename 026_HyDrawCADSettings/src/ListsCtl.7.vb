@@ -69,10 +69,10 @@ Partial Public Class ListsCtl
         Dim dWidth As Double
         ' The cap is the same length in both units, since 2.5 in times 25.4 gives 63.5 mm.
         If oMetric = False Then
-            eUnit = EnumUnitType.Inches
+            eUnit = EnumUnitType.kImperial
             dWidth = 2.5
         Else
-            eUnit = EnumUnitType.Millimeters
+            eUnit = EnumUnitType.kMetric
             dWidth = 63.5
         End If
 
@@ -371,9 +371,9 @@ Partial Public Class ListsCtl
         Dim eUnit As EnumUnitType
 
         If oMetric = False Then
-            eUnit = EnumUnitType.Inches
+            eUnit = EnumUnitType.kImperial
         Else
-            eUnit = EnumUnitType.Millimeters
+            eUnit = EnumUnitType.kMetric
         End If
 
         Dim oFormat As Formats = Me.ListSettings.Lists("NetsList").Format(oNodeIndex)
@@ -450,7 +450,7 @@ Partial Public Class ListsCtl
 
             ' The stored size must lie within the control's Minimum and Maximum, or the assignment
             ' throws.
-            If eUnit = EnumUnitType.Inches Then
+            If eUnit = EnumUnitType.kImperial Then
                 Me.NetListTextSize.Value = System.Convert.ToDecimal(oFormat.TextSizeInch)
             Else
                 Me.NetListTextSize.Value = System.Convert.ToDecimal(oFormat.TextSizeMM)
@@ -526,9 +526,9 @@ Partial Public Class ListsCtl
             If Me.NetListDataGridView.CurrentCell.Tag <> Me.NetListDataGridView.CurrentCell.Value Then
 
                 If oMetric = False Then
-                    eUnit = EnumUnitType.Inches
+                    eUnit = EnumUnitType.kImperial
                 Else
-                    eUnit = EnumUnitType.Millimeters
+                    eUnit = EnumUnitType.kMetric
                 End If
 
                 If e.ColumnIndex = 1 Then   'user wants to change the Name and not the InternalName.

@@ -51,9 +51,9 @@ Partial Public Class ListsCtl
         'fill list data
         Dim oDispUnits As Settings.EnumUnitType
         If Me.oMetric = False Then
-            oDispUnits = Settings.EnumUnitType.Inches
+            oDispUnits = Settings.EnumUnitType.kImperial
         Else
-            oDispUnits = Settings.EnumUnitType.Metric
+            oDispUnits = Settings.EnumUnitType.kMetric
         End If
         Dim oListFormat As Formats = Me.ListSettings.Lists("ActuationList").Format(oNodeIndex)
         If Not oListFormat Is Nothing Then
@@ -122,7 +122,7 @@ Partial Public Class ListsCtl
                 ActuationListChkUpperCase.Checked = False
             End If
 
-            If oDispUnits = Settings.EnumUnitType.Inches Then
+            If oDispUnits = Settings.EnumUnitType.kImperial Then
                 ' NumericUpDown.Value throws ArgumentOutOfRangeException if the stored size lies
                 ' outside the control's Minimum to Maximum range.
                 ActuationListTextSize.Value = oListFormat.TextSizeInch
@@ -206,9 +206,9 @@ Partial Public Class ListsCtl
             If ActuationDataGridView.CurrentCell.Tag <> ActuationDataGridView.CurrentCell.Value Then
                 Dim oDispUnits As Settings.EnumUnitType
                 If Me.oMetric = False Then
-                    oDispUnits = Settings.EnumUnitType.Inches
+                    oDispUnits = Settings.EnumUnitType.kImperial
                 Else
-                    oDispUnits = Settings.EnumUnitType.Metric
+                    oDispUnits = Settings.EnumUnitType.kMetric
                 End If
 
                 If e.ColumnIndex = 1 Then
@@ -386,9 +386,9 @@ Partial Public Class ListsCtl
         'fill list data
         Dim oDispUnits As Settings.EnumUnitType
         If Me.oMetric = False Then
-            oDispUnits = Settings.EnumUnitType.Inches
+            oDispUnits = Settings.EnumUnitType.kImperial
         Else
-            oDispUnits = Settings.EnumUnitType.Metric
+            oDispUnits = Settings.EnumUnitType.kMetric
         End If
         Dim oListFormat As Formats = Me.ListSettings.Lists("DesignNote").Format(oNodeIndex)
         If Not oListFormat Is Nothing Then
@@ -451,7 +451,7 @@ Partial Public Class ListsCtl
                 DesignNoteChkUpperCase.Checked = False
             End If
 
-            If oDispUnits = Settings.EnumUnitType.Inches Then
+            If oDispUnits = Settings.EnumUnitType.kImperial Then
                 DesignNoteTextSize.Value = oListFormat.TextSizeInch
             Else
                 DesignNoteTextSize.Value = oListFormat.TextSizeMM
@@ -523,9 +523,9 @@ Partial Public Class ListsCtl
             If DesignListDataGridView.CurrentCell.Tag <> DesignListDataGridView.CurrentCell.Value Then
                 Dim oDispUnits As Settings.EnumUnitType
                 If Me.oMetric = False Then
-                    oDispUnits = Settings.EnumUnitType.Inches
+                    oDispUnits = Settings.EnumUnitType.kImperial
                 Else
-                    oDispUnits = Settings.EnumUnitType.Metric
+                    oDispUnits = Settings.EnumUnitType.kMetric
                 End If
 
                 If e.ColumnIndex = 1 Then

@@ -177,9 +177,9 @@ Partial Public Class ListsCtl
 		' The unit type decides which default width is passed to SetWidthInCurrentUnit for each
 		' column.
 		If (Me.oMetric = False) Then
-			EnumUnitType = Settings.EnumUnitType.English
+			EnumUnitType = Settings.EnumUnitType.kImperial
 		Else
-			EnumUnitType = Settings.EnumUnitType.Metric
+			EnumUnitType = Settings.EnumUnitType.kMetric
 		End If
 
 		Dim itemFormat As New Formats()
@@ -197,7 +197,7 @@ Partial Public Class ListsCtl
 
 			' The default width is 1 in English units and 25 in metric. If those are inches and
 			' millimetres, the widths nearly match, since 1 in is 25.4 mm.
-			If EnumUnitType = EnumUnitType.English Then
+			If EnumUnitType = EnumUnitType.kImperial Then
 				Col.SetWidthInCurrentUnit(EnumUnitType, 1)
 			Else
 				Col.SetWidthInCurrentUnit(EnumUnitType, 25)
@@ -211,7 +211,7 @@ Partial Public Class ListsCtl
 			Col.Name = resManager.GetString("Quantity")
 			Col.ColAlignment = resManager.GetString("Left")
 
-			If EnumUnitType = EnumUnitType.English Then
+			If EnumUnitType = EnumUnitType.kImperial Then
 				Col.SetWidthInCurrentUnit(EnumUnitType, 1)
 			Else
 				Col.SetWidthInCurrentUnit(EnumUnitType, 25)
@@ -232,7 +232,7 @@ Partial Public Class ListsCtl
 			Col.Name = resManager.GetString("ItemID")
 			Col.ColAlignment = resManager.GetString("Left")
 
-			If EnumUnitType = EnumUnitType.English Then
+			If EnumUnitType = EnumUnitType.kImperial Then
 				Col.SetWidthInCurrentUnit(EnumUnitType, 1)
 			Else
 				Col.SetWidthInCurrentUnit(EnumUnitType, 25)
@@ -246,7 +246,7 @@ Partial Public Class ListsCtl
 			Col.Name = resManager.GetString("PortType")
 			Col.ColAlignment = resManager.GetString("Left")
 
-			If EnumUnitType = EnumUnitType.English Then
+			If EnumUnitType = EnumUnitType.kImperial Then
 				Col.SetWidthInCurrentUnit(EnumUnitType, 1)
 			Else
 				Col.SetWidthInCurrentUnit(EnumUnitType, 25)
@@ -267,7 +267,7 @@ Partial Public Class ListsCtl
 			Col.Name = resManager.GetString("HoseID")
 			Col.ColAlignment = resManager.GetString("Left")
 
-			If EnumUnitType = EnumUnitType.English Then
+			If EnumUnitType = EnumUnitType.kImperial Then
 				Col.SetWidthInCurrentUnit(EnumUnitType, 1)
 			Else
 				Col.SetWidthInCurrentUnit(EnumUnitType, 25)
@@ -280,7 +280,7 @@ Partial Public Class ListsCtl
 			Col.Name = resManager.GetString("Quantity")
 			Col.ColAlignment = resManager.GetString("Left")
 
-			If EnumUnitType = EnumUnitType.English Then
+			If EnumUnitType = EnumUnitType.kImperial Then
 				Col.SetWidthInCurrentUnit(EnumUnitType, 1)
 			Else
 				Col.SetWidthInCurrentUnit(EnumUnitType, 25)
@@ -301,7 +301,7 @@ Partial Public Class ListsCtl
 			Col.Name = resManager.GetString("NetName")
 			Col.ColAlignment = resManager.GetString("Left")
 
-			If EnumUnitType = EnumUnitType.English Then
+			If EnumUnitType = EnumUnitType.kImperial Then
 				Col.SetWidthInCurrentUnit(EnumUnitType, 1)
 			Else
 				Col.SetWidthInCurrentUnit(EnumUnitType, 25)
@@ -314,7 +314,7 @@ Partial Public Class ListsCtl
 			Col.Name = resManager.GetString("NetList")
 			Col.ColAlignment = resManager.GetString("Left")
 
-			If EnumUnitType = EnumUnitType.English Then
+			If EnumUnitType = EnumUnitType.kImperial Then
 				Col.SetWidthInCurrentUnit(EnumUnitType, 1)
 			Else
 				Col.SetWidthInCurrentUnit(EnumUnitType, 25)
@@ -327,7 +327,7 @@ Partial Public Class ListsCtl
 			Col.Name = resManager.GetString("NetPressure")
 			Col.ColAlignment = resManager.GetString("Left")
 
-			If EnumUnitType = EnumUnitType.English Then
+			If EnumUnitType = EnumUnitType.kImperial Then
 				Col.SetWidthInCurrentUnit(EnumUnitType, 1)
 			Else
 				Col.SetWidthInCurrentUnit(EnumUnitType, 25)
@@ -348,7 +348,7 @@ Partial Public Class ListsCtl
 			Col.Name = resManager.GetString("ItemID")
 			Col.ColAlignment = resManager.GetString("Left")
 
-			If EnumUnitType = EnumUnitType.English Then
+			If EnumUnitType = EnumUnitType.kImperial Then
 				Col.SetWidthInCurrentUnit(EnumUnitType, 1)
 			Else
 				Col.SetWidthInCurrentUnit(EnumUnitType, 25)
@@ -362,7 +362,7 @@ Partial Public Class ListsCtl
 			Col.Name = resManager.GetString("DesignNote")
 			Col.ColAlignment = resManager.GetString("Left")
 
-			If EnumUnitType = EnumUnitType.English Then
+			If EnumUnitType = EnumUnitType.kImperial Then
 				Col.SetWidthInCurrentUnit(EnumUnitType, 1)
 			Else
 				Col.SetWidthInCurrentUnit(EnumUnitType, 25)
@@ -381,7 +381,7 @@ Partial Public Class ListsCtl
 			Col.Name = resManager.GetString("SolenoidID")
 			Col.ColAlignment = resManager.GetString("Left")
 
-			If EnumUnitType = EnumUnitType.English Then
+			If EnumUnitType = EnumUnitType.kImperial Then
 				Col.SetWidthInCurrentUnit(EnumUnitType, 1)
 			Else
 				Col.SetWidthInCurrentUnit(EnumUnitType, 25)
@@ -395,7 +395,7 @@ Partial Public Class ListsCtl
 			Col.Name = resManager.GetString("Function")
 			Col.ColAlignment = resManager.GetString("Left")
 
-			If EnumUnitType = EnumUnitType.English Then
+			If EnumUnitType = EnumUnitType.kImperial Then
 				Col.SetWidthInCurrentUnit(EnumUnitType, 1)
 			Else
 				Col.SetWidthInCurrentUnit(EnumUnitType, 25)
@@ -416,7 +416,7 @@ Partial Public Class ListsCtl
 			Col.Name = resManager.GetString("Lineid")
 			Col.ColAlignment = resManager.GetString("Left")
 
-			If EnumUnitType = EnumUnitType.English Then
+			If EnumUnitType = EnumUnitType.kImperial Then
 				Col.SetWidthInCurrentUnit(EnumUnitType, 1)
 			Else
 				Col.SetWidthInCurrentUnit(EnumUnitType, 25)
@@ -430,7 +430,7 @@ Partial Public Class ListsCtl
 			Col.Name = resManager.GetString("NominalSize")
 			Col.ColAlignment = resManager.GetString("Left")
 
-			If EnumUnitType = EnumUnitType.English Then
+			If EnumUnitType = EnumUnitType.kImperial Then
 				Col.SetWidthInCurrentUnit(EnumUnitType, 1)
 			Else
 				Col.SetWidthInCurrentUnit(EnumUnitType, 25)
@@ -444,7 +444,7 @@ Partial Public Class ListsCtl
 			Col.Name = resManager.GetString("FromInOptions")
 			Col.ColAlignment = resManager.GetString("Left")
 
-			If EnumUnitType = EnumUnitType.English Then
+			If EnumUnitType = EnumUnitType.kImperial Then
 				Col.SetWidthInCurrentUnit(EnumUnitType, 1)
 			Else
 				Col.SetWidthInCurrentUnit(EnumUnitType, 25)
@@ -457,7 +457,7 @@ Partial Public Class ListsCtl
 			Col.Name = resManager.GetString("ToInOptions")
 			Col.ColAlignment = resManager.GetString("Left")
 
-			If EnumUnitType = EnumUnitType.English Then
+			If EnumUnitType = EnumUnitType.kImperial Then
 				Col.SetWidthInCurrentUnit(EnumUnitType, 1)
 			Else
 				Col.SetWidthInCurrentUnit(EnumUnitType, 25)
@@ -478,7 +478,7 @@ Partial Public Class ListsCtl
 			Col.Name = resManager.GetString("Lineid")
 			Col.ColAlignment = resManager.GetString("Left")
 
-			If EnumUnitType = EnumUnitType.English Then
+			If EnumUnitType = EnumUnitType.kImperial Then
 				Col.SetWidthInCurrentUnit(EnumUnitType, 1)
 			Else
 				Col.SetWidthInCurrentUnit(EnumUnitType, 25)
@@ -492,7 +492,7 @@ Partial Public Class ListsCtl
 			Col.Name = resManager.GetString("CutLength")
 			Col.ColAlignment = resManager.GetString("Left")
 
-			If EnumUnitType = EnumUnitType.English Then
+			If EnumUnitType = EnumUnitType.kImperial Then
 				Col.SetWidthInCurrentUnit(EnumUnitType, 1)
 			Else
 				Col.SetWidthInCurrentUnit(EnumUnitType, 25)
@@ -506,7 +506,7 @@ Partial Public Class ListsCtl
 			Col.Name = resManager.GetString("FromInOptions")
 			Col.ColAlignment = resManager.GetString("Left")
 
-			If EnumUnitType = EnumUnitType.English Then
+			If EnumUnitType = EnumUnitType.kImperial Then
 				Col.SetWidthInCurrentUnit(EnumUnitType, 1)
 			Else
 				Col.SetWidthInCurrentUnit(EnumUnitType, 25)
@@ -519,7 +519,7 @@ Partial Public Class ListsCtl
 			Col.Name = resManager.GetString("ToInOptions")
 			Col.ColAlignment = resManager.GetString("Left")
 
-			If EnumUnitType = EnumUnitType.English Then
+			If EnumUnitType = EnumUnitType.kImperial Then
 				Col.SetWidthInCurrentUnit(EnumUnitType, 1)
 			Else
 				Col.SetWidthInCurrentUnit(EnumUnitType, 25)

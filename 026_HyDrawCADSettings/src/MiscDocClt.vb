@@ -132,7 +132,7 @@ Public Class MiscDocClt
 
             ' Inch and millimetre sizes are stored separately. Only the set for the drawing unit
             ' is shown, and the unit captions follow it.
-            If oConfig.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.INCH Then
+            If oConfig.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kImperial Then
                 ' Value throws if the stored size is outside 0 to 10. The outer Catch then shows
                 ' the message, and the naming style below is left unset.
                 NumericItemID.Value = oConfig.ItemNoTextSizeIN
@@ -155,7 +155,7 @@ Public Class MiscDocClt
                 LblEnvelopeUnit.Text = "mm"
             End If
 
-            If oConfig.SolinoidNamingStyle = HyDrawCAD2021_Utility.Settings.EnumSolenoidNamingStyle.US Then
+            If oConfig.SolinoidNamingStyle = HyDrawCAD2021_Utility.Settings.EnumSolenoidNamingStyle.kus Then
                 RadUs.Checked = True
             Else
                 RadEurope.Checked = True

@@ -63,7 +63,7 @@ Partial Public Class NewfSettings
             ErpSettingsCtl1.LoadERPSettings()
             PopulateLayerAndLineType()
             ' ImperialUnit follows the document's unit, not AppUnitType.
-            If (CommonFunc.oConfig.DrawingUnit = Settings.EnumUnitType.Imperial) Then
+            If (CommonFunc.oConfig.DrawingUnit = Settings.EnumUnitType.kImperial) Then
                 ConnectionAppCtl1.ImperialUnit = True
             Else
                 ConnectionAppCtl1.ImperialUnit = False
@@ -137,7 +137,7 @@ Partial Public Class NewfSettings
             Else
                 ApplicationCtl1.RadHydraulic.Checked = True
             End If
-            If CommonFunc.oConfig.DrawingUnit = Settings.EnumUnitType.Imperial Then
+            If CommonFunc.oConfig.DrawingUnit = Settings.EnumUnitType.kImperial Then
                 UnitsCtl1.RadImperial.Checked = True
             Else
                 UnitsCtl1.RadMetric.Checked = True
@@ -178,10 +178,10 @@ Partial Public Class NewfSettings
 
             'Check whether IU or SI units are selected
             If (UnitsCtl1.RadImperial.Checked = True) Then
-                CommonFunc.oConfig.DrawingUnit = Settings.EnumUnitType.Imperial
+                CommonFunc.oConfig.DrawingUnit = Settings.EnumUnitType.kImperial
 
             Else
-                CommonFunc.oConfig.DrawingUnit = Settings.EnumUnitType.Metric
+                CommonFunc.oConfig.DrawingUnit = Settings.EnumUnitType.kMetric
 
             End If
 

@@ -32,7 +32,7 @@ Partial Public Class NewfSettings
             If UnitsCtl1.ChkAdvancedUnit.Checked = True Then
                 UnitsCtl1.DisplayUnits()
             End If
-            Me.ConnectionDocCtl1.lblVelocityUnit1.Text = CUtility.GetVelocityUnit(EnumUnitType.Imperial)
+            Me.ConnectionDocCtl1.lblVelocityUnit1.Text = CUtility.GetVelocityUnit(EnumUnitType.kImperial)
             Me.ConnectionDocCtl1.lblVelocityUnit2.Text = Me.ConnectionDocCtl1.lblVelocityUnit1.Text
             ' NumericUpDown throws if Value is outside Minimum..Maximum, so the ceiling (2 inch
             ' here, 25 mm for metric) is set before the stored sizes are assigned.
@@ -105,7 +105,7 @@ Partial Public Class NewfSettings
             If UnitsCtl1.ChkAdvancedUnit.Checked = True Then
                 UnitsCtl1.DisplayUnits()
             End If
-            Me.ConnectionDocCtl1.lblVelocityUnit1.Text = CUtility.GetVelocityUnit(EnumUnitType.Metric)
+            Me.ConnectionDocCtl1.lblVelocityUnit1.Text = CUtility.GetVelocityUnit(EnumUnitType.kMetric)
             Me.ConnectionDocCtl1.lblVelocityUnit2.Text = Me.ConnectionDocCtl1.lblVelocityUnit1.Text
             MiscDocClt1.NumericItemID.Maximum = 25
             MiscDocClt1.NumericDisplayProp.Maximum = 25

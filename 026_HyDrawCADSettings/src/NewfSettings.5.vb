@@ -254,59 +254,59 @@ Partial Public Class NewfSettings
             ' In each balloon group, if no radio is checked, the stored type keeps its earlier
             ' value.
             If BallloonCtl1.CompBalloonCtrl.RbtnCircle.Checked Then
-                oConfig.BalloonType = EnumBalloonType.CIRCLE
+                oConfig.BalloonType = EnumBalloonType.kCircle
             ElseIf BallloonCtl1.CompBalloonCtrl.RbtnOval.Checked Then
-                oConfig.BalloonType = EnumBalloonType.OVAL
+                oConfig.BalloonType = EnumBalloonType.kOval
             ElseIf BallloonCtl1.CompBalloonCtrl.RbtnRectangle.Checked Then
-                oConfig.BalloonType = EnumBalloonType.RECTANGLE
+                oConfig.BalloonType = EnumBalloonType.kRectangle
             ElseIf BallloonCtl1.CompBalloonCtrl.RbtnRoundedRectangle.Checked Then
-                oConfig.BalloonType = EnumBalloonType.ROUNDEDRECTANGLE
+                oConfig.BalloonType = EnumBalloonType.kRoundedRectangle
             ElseIf BallloonCtl1.CompBalloonCtrl.RbtnHexagon.Checked Then
-                oConfig.BalloonType = EnumBalloonType.HEXAGON
+                oConfig.BalloonType = EnumBalloonType.kHexagon
             ElseIf BallloonCtl1.CompBalloonCtrl.RbtnNone.Checked Then
-                oConfig.BalloonType = EnumBalloonType.BALLOON_NONE
+                oConfig.BalloonType = EnumBalloonType.kNone
             End If
 
             If BallloonCtl1.SubSystemBalloonCtrl.RbtnCircle.Checked Then
-                oConfig.SubSystemBalloonType = EnumBalloonType.CIRCLE
+                oConfig.SubSystemBalloonType = EnumBalloonType.kCircle
             ElseIf BallloonCtl1.SubSystemBalloonCtrl.RbtnOval.Checked Then
-                oConfig.SubSystemBalloonType = EnumBalloonType.OVAL
+                oConfig.SubSystemBalloonType = EnumBalloonType.kOval
             ElseIf BallloonCtl1.SubSystemBalloonCtrl.RbtnRectangle.Checked Then
-                oConfig.SubSystemBalloonType = EnumBalloonType.RECTANGLE
+                oConfig.SubSystemBalloonType = EnumBalloonType.kRectangle
             ElseIf BallloonCtl1.SubSystemBalloonCtrl.RbtnRoundedRectangle.Checked Then
-                oConfig.SubSystemBalloonType = EnumBalloonType.ROUNDEDRECTANGLE
+                oConfig.SubSystemBalloonType = EnumBalloonType.kRoundedRectangle
             ElseIf BallloonCtl1.SubSystemBalloonCtrl.RbtnHexagon.Checked Then
-                oConfig.SubSystemBalloonType = EnumBalloonType.HEXAGON
+                oConfig.SubSystemBalloonType = EnumBalloonType.kHexagon
             ElseIf BallloonCtl1.SubSystemBalloonCtrl.RbtnNone.Checked Then
-                oConfig.SubSystemBalloonType = EnumBalloonType.BALLOON_NONE
+                oConfig.SubSystemBalloonType = EnumBalloonType.kNone
             End If
 
             If BallloonCtl1.AccessoryBalloonCtrl.RbtnCircle.Checked Then
-                oConfig.AccessoryBalloonType = EnumBalloonType.CIRCLE
+                oConfig.AccessoryBalloonType = EnumBalloonType.kCircle
             ElseIf BallloonCtl1.AccessoryBalloonCtrl.RbtnOval.Checked Then
-                oConfig.AccessoryBalloonType = EnumBalloonType.OVAL
+                oConfig.AccessoryBalloonType = EnumBalloonType.kOval
             ElseIf BallloonCtl1.AccessoryBalloonCtrl.RbtnRectangle.Checked Then
-                oConfig.AccessoryBalloonType = EnumBalloonType.RECTANGLE
+                oConfig.AccessoryBalloonType = EnumBalloonType.kRectangle
             ElseIf BallloonCtl1.AccessoryBalloonCtrl.RbtnRoundedRectangle.Checked Then
-                oConfig.AccessoryBalloonType = EnumBalloonType.ROUNDEDRECTANGLE
+                oConfig.AccessoryBalloonType = EnumBalloonType.kRoundedRectangle
             ElseIf BallloonCtl1.AccessoryBalloonCtrl.RbtnHexagon.Checked Then
-                oConfig.AccessoryBalloonType = EnumBalloonType.HEXAGON
+                oConfig.AccessoryBalloonType = EnumBalloonType.kHexagon
             ElseIf BallloonCtl1.AccessoryBalloonCtrl.RbtnNone.Checked Then
-                oConfig.AccessoryBalloonType = EnumBalloonType.BALLOON_NONE
+                oConfig.AccessoryBalloonType = EnumBalloonType.kNone
             End If
 
             If BallloonCtl1.HoseBalloonCtrl.RbtnCircle.Checked Then
-                oConfig.HoseBalloonType = EnumBalloonType.CIRCLE
+                oConfig.HoseBalloonType = EnumBalloonType.kCircle
             ElseIf BallloonCtl1.HoseBalloonCtrl.RbtnOval.Checked Then
-                oConfig.HoseBalloonType = EnumBalloonType.OVAL
+                oConfig.HoseBalloonType = EnumBalloonType.kOval
             ElseIf BallloonCtl1.HoseBalloonCtrl.RbtnRectangle.Checked Then
-                oConfig.HoseBalloonType = EnumBalloonType.RECTANGLE
+                oConfig.HoseBalloonType = EnumBalloonType.kRectangle
             ElseIf BallloonCtl1.HoseBalloonCtrl.RbtnRoundedRectangle.Checked Then
-                oConfig.HoseBalloonType = EnumBalloonType.ROUNDEDRECTANGLE
+                oConfig.HoseBalloonType = EnumBalloonType.kRoundedRectangle
             ElseIf BallloonCtl1.HoseBalloonCtrl.RbtnHexagon.Checked Then
-                oConfig.HoseBalloonType = EnumBalloonType.HEXAGON
+                oConfig.HoseBalloonType = EnumBalloonType.kHexagon
             ElseIf BallloonCtl1.HoseBalloonCtrl.RbtnNone.Checked Then
-                oConfig.HoseBalloonType = EnumBalloonType.BALLOON_NONE
+                oConfig.HoseBalloonType = EnumBalloonType.kNone
             End If
             If BallloonCtl1.ChkPortBalloons.Checked Then
                 ' Portballoon is stored inverted: a checked ChkPortBalloons saves False.
@@ -374,7 +374,7 @@ Partial Public Class NewfSettings
 
             ' This tests the unit stored in oConfig, not the Units tab radio. SaveSettings calls
             ' SaveTitleBlock before SaveUnits, so anything SaveUnits changes is not seen here.
-            If oConfig.DrawingUnit = EnumUnitType.INCH Then
+            If oConfig.DrawingUnit = EnumUnitType.kImperial Then
 
                 oConfig.TitleInchSize = DrawingTemplateCtl1.GetSttringFromDatagrid
             Else

@@ -14,24 +14,24 @@ Partial Public Class NewfSettings
         ' remaining ItemID settings unchanged.
         Try
             ' This is always Automatic, whatever options are chosen on the page.
-            oConfig.NamingPreference = Settings.EnumNamingPreference.Automatic
+            oConfig.NamingPreference = Settings.EnumNamingPreference.kLeftToRight
             If ItemIDCtl1.OptionNameStyleISO.Checked = True Then
-                oConfig.NamingStyle = Settings.EnumNamingStyle.ISO_Standard
+                oConfig.NamingStyle = Settings.EnumNamingStyle.kISOStyle
                 oConfig.CompGroupIdenticalItems = False
                 oConfig.GroupByComponentCode = False
             ElseIf ItemIDCtl1.OptionNameStyleSequential.Checked = True Then
                 ' The Tag picks the sequential variant. A Tag matching none of these leaves
                 ' NamingStyle at its previous value.
                 If ItemIDCtl1.OptionNameStyleSequential.Tag = "kOption0" Then '17-0923 for tag SequetialEach Component Type
-                    oConfig.NamingStyle = Settings.EnumNamingStyle.Sequential_Individual
+                    oConfig.NamingStyle = Settings.EnumNamingStyle.kOption0
                 ElseIf ItemIDCtl1.OptionNameStyleSequential.Tag = "kOption1" Then '17-0923 for tag SequetialCommonforAllComponent
-                    oConfig.NamingStyle = Settings.EnumNamingStyle.Sequential_Common
+                    oConfig.NamingStyle = Settings.EnumNamingStyle.kOption1
                 ElseIf ItemIDCtl1.OptionNameStyleSequential.Tag = "kOption2" Then 'aded for tag SequetialComponentGroup
-                    oConfig.NamingStyle = Settings.EnumNamingStyle.Sequential_Class
+                    oConfig.NamingStyle = Settings.EnumNamingStyle.kOption2
                 ElseIf ItemIDCtl1.OptionNameStyleSequential.Tag = "kOption3" Then 'aded for tag SequetialCustomGroup
-                    oConfig.NamingStyle = Settings.EnumNamingStyle.Sequential_CustomGroup
+                    oConfig.NamingStyle = Settings.EnumNamingStyle.kOption3
                 ElseIf ItemIDCtl1.OptionNameStyleSequential.Tag = "kOptionSequential" Then 'aded for tag Sequetial
-                    oConfig.NamingStyle = Settings.EnumNamingStyle.Sequential
+                    oConfig.NamingStyle = Settings.EnumNamingStyle.kOptionSequential
                 End If
             End If
             ' These are written for every naming style, after the branch above.
@@ -39,43 +39,43 @@ Partial Public Class NewfSettings
             oConfig.GroupByComponentCode = ItemIDCtl1.ChkComponentCode.Checked
             oConfig.CompItemIDStartWith = ItemIDCtl1.TxtCompItemID.Text
             If ItemIDCtl1.RadAccIDH.Checked = True Then
-                oConfig.AutoStackAccID = Settings.EnumAutoStackAccessoryID.Horizontal
+                oConfig.AutoStackAccID = Settings.EnumAutoStackAccessoryID.kHorizontal
             Else
-                oConfig.AutoStackAccID = Settings.EnumAutoStackAccessoryID.Vertical
+                oConfig.AutoStackAccID = Settings.EnumAutoStackAccessoryID.kVertical
             End If
             ' Matching is against the localized resource text. Anything other than Dash or Dot is
             ' stored as Empty, and the count boxes below likewise fall back to AlphaNumeric.
             If ItemIDCtl1.CmbComponentSeparator.Text = resManager.GetString("Dash") Then
-                oConfig.ComponentItemIDSeparator = Settings.EnumItemIDSeparator.Dash
+                oConfig.ComponentItemIDSeparator = Settings.EnumItemIDSeparator.kDash
             ElseIf ItemIDCtl1.CmbComponentSeparator.Text = resManager.GetString("Dot") Then
-                oConfig.ComponentItemIDSeparator = Settings.EnumItemIDSeparator.Dot
+                oConfig.ComponentItemIDSeparator = Settings.EnumItemIDSeparator.kDot
             Else
-                oConfig.ComponentItemIDSeparator = Settings.EnumItemIDSeparator.Empty
+                oConfig.ComponentItemIDSeparator = Settings.EnumItemIDSeparator.kNone
             End If
             If ItemIDCtl1.CmbComponentCount.Text = resManager.GetString("Alphabetic") Then
-                oConfig.ComponentItemIDCount = Settings.EnumItemIDCount.Letters
+                oConfig.ComponentItemIDCount = Settings.EnumItemIDCount.kAlphabetic
             ElseIf ItemIDCtl1.CmbComponentCount.Text = resManager.GetString("Numeric") Then
-                oConfig.ComponentItemIDCount = Settings.EnumItemIDCount.Numbers
+                oConfig.ComponentItemIDCount = Settings.EnumItemIDCount.kNumeric
             Else
-                oConfig.ComponentItemIDCount = Settings.EnumItemIDCount.AlphaNumeric
+                oConfig.ComponentItemIDCount = Settings.EnumItemIDCount.kNone
             End If
             oConfig.DisplayAssemblyID = ItemIDCtl1.ChkDispAssemblyID.Checked
             oConfig.HoseItemIDSameAsComponent = ItemIDCtl1.ChkHoseIDSameAsComp.Checked
             oConfig.HoseItemIDStartWith = ItemIDCtl1.TxtHoseID.Text
             oConfig.HoseGroupIdenticalItems = ItemIDCtl1.chkHoseIdenticalGrouping.Checked
             If ItemIDCtl1.CmbHoseSeparator.Text = resManager.GetString("Dash") Then
-                oConfig.HoseItemIDSeparator = Settings.EnumItemIDSeparator.Dash
+                oConfig.HoseItemIDSeparator = Settings.EnumItemIDSeparator.kDash
             ElseIf ItemIDCtl1.CmbHoseSeparator.Text = resManager.GetString("Dot") Then
-                oConfig.HoseItemIDSeparator = Settings.EnumItemIDSeparator.Dot
+                oConfig.HoseItemIDSeparator = Settings.EnumItemIDSeparator.kDot
             Else
-                oConfig.HoseItemIDSeparator = Settings.EnumItemIDSeparator.Empty
+                oConfig.HoseItemIDSeparator = Settings.EnumItemIDSeparator.kNone
             End If
             If ItemIDCtl1.cmbHoseCount.Text = resManager.GetString("Alphabetic") Then
-                oConfig.HoseItemIDCount = Settings.EnumItemIDCount.Letters
+                oConfig.HoseItemIDCount = Settings.EnumItemIDCount.kAlphabetic
             ElseIf ItemIDCtl1.cmbHoseCount.Text = resManager.GetString("Numeric") Then
-                oConfig.HoseItemIDCount = Settings.EnumItemIDCount.Numbers
+                oConfig.HoseItemIDCount = Settings.EnumItemIDCount.kNumeric
             Else
-                oConfig.HoseItemIDCount = Settings.EnumItemIDCount.AlphaNumeric
+                oConfig.HoseItemIDCount = Settings.EnumItemIDCount.kNone
             End If
             If ItemIDCtl1.chkDiaplyAccryID.Checked = False Then
                 oConfig.DisplayAccessoryItemID = False
@@ -93,18 +93,18 @@ Partial Public Class NewfSettings
                 oConfig.DisplayItemIDAsNo1 = False
             End If
             If ItemIDCtl1.cmbAccessoryID.Text = resManager.GetString("Alphabetic") Then
-                oConfig.AccessoryItemIDCount = Settings.EnumItemIDCount.Letters
+                oConfig.AccessoryItemIDCount = Settings.EnumItemIDCount.kAlphabetic
             ElseIf ItemIDCtl1.cmbAccessoryID.Text = resManager.GetString("Numeric") Then
-                oConfig.AccessoryItemIDCount = Settings.EnumItemIDCount.Numbers
+                oConfig.AccessoryItemIDCount = Settings.EnumItemIDCount.kNumeric
             Else
-                oConfig.AccessoryItemIDCount = Settings.EnumItemIDCount.AlphaNumeric
+                oConfig.AccessoryItemIDCount = Settings.EnumItemIDCount.kNone
             End If
             If ItemIDCtl1.CmbItemIDSeparator.Text = resManager.GetString("Dash") Then
-                oConfig.ItemIDSeparator = Settings.EnumItemIDSeparator.Dash
+                oConfig.ItemIDSeparator = Settings.EnumItemIDSeparator.kDash
             ElseIf ItemIDCtl1.CmbItemIDSeparator.Text = resManager.GetString("Dot") Then
-                oConfig.ItemIDSeparator = Settings.EnumItemIDSeparator.Dot
+                oConfig.ItemIDSeparator = Settings.EnumItemIDSeparator.kDot
             Else
-                oConfig.ItemIDSeparator = Settings.EnumItemIDSeparator.Empty
+                oConfig.ItemIDSeparator = Settings.EnumItemIDSeparator.kNone
             End If
             If ItemIDCtl1.ChkAutoNumbering.Checked = True Then
                 oConfig.AutomaticNumbering = True

@@ -175,7 +175,7 @@ Public Class UnitsCtl
                     Dim oCurrentUnitCat As String
                     If RadImperial.Checked = True Then
                         ' The default is looked up by the category's shown name, not by its ID.
-                        oPrimaryunit = GetHyDrawGenData().GetDefaultUnit(DataGridViewUnit.Rows(oRow).Cells(0).Value, EnumUnitType.English)
+                        oPrimaryunit = GetHyDrawGenData().GetDefaultUnit(DataGridViewUnit.Rows(oRow).Cells(0).Value, EnumUnitType.Imperial)
                         oCurrentUnitCat = ""
                     Else
                         oPrimaryunit = GetHyDrawGenData().GetDefaultUnit(DataGridViewUnit.Rows(oRow).Cells(0).Value, EnumUnitType.Metric)

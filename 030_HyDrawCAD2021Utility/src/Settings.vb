@@ -66,12 +66,6 @@ Public Class Settings
         kAlphabetic
         kNumeric
         kNone
-        ' The names the settings dialog (026) gives the same values.
-        Alphabetic = kAlphabetic
-        Letters = kAlphabetic
-        Numeric = kNumeric
-        Numbers = kNumeric
-        AlphaNumeric = kNone
     End Enum
     ''' <summary>
     ''' kNone is 0, so a zero-initialized separator means no separator. The separator fields below
@@ -81,11 +75,6 @@ Public Class Settings
         kNone
         kDot
         kDash
-        ' The names the settings dialog (026) gives the same values.
-        None = kNone
-        Empty = kNone
-        Dot = kDot
-        Dash = kDash
     End Enum
     Private mvarApplication As String = "Hydraulic"
     Private mvarBalloonType As EnumBalloonType = EnumBalloonType.kCircle
@@ -191,16 +180,6 @@ Public Class Settings
     Public Enum EnumUnitType
         kMetric
         kImperial
-        ' The names the settings dialog (026) gives the same values.
-        Metric = kMetric
-        MM = kMetric
-        Millimeters = kMetric
-        MET = kMetric
-        Imperial = kImperial
-        Inch = kImperial
-        Inches = kImperial
-        English = kImperial
-        ENG = kImperial
     End Enum
     ''' <summary>
     ''' Values start at 1, so 0 is not a named member.
@@ -210,8 +189,6 @@ Public Class Settings
         kRightToLeft = 2
         kTopToBottom = 3
         kBottomToTop = 4
-        ' The names the settings dialog (026) gives the same values.
-        Automatic = kLeftToRight
     End Enum
     Public Enum EnumNamingStyle
         kOptionSequential
@@ -221,25 +198,10 @@ Public Class Settings
         kOption2
         kOption3
         kCustomStyle
-        ' The names the settings dialog (026) gives the same values.
-        Sequential = kOptionSequential
-        SequentialnoCount = kOptionSequential
-        ISO_Standard = kISOStyle
-        ISO1219 = kISOStyle
-        Sequential_Individual = kOption0
-        SequentialNoGroup = kOption0
-        Sequential_Common = kOption1
-        SequentialAlphaGroup = kOption1
-        Sequential_Class = kOption2
-        SequentialDotNumeric = kOption2
-        Sequential_CustomGroup = kOption3
-        SequentialDashNumeric = kOption3
     End Enum
     Public Enum EnumSolenoidNamingStyle
         kus
         kEurope
-        ' The names the settings dialog (026) gives the same values.
-        US = kus
     End Enum
     ''' <summary>
     ''' Values start at 1, so a zero-initialized EnumBalloonType is not a named member. kNone (6) is
@@ -252,26 +214,10 @@ Public Class Settings
         kRoundedRectangle = 4
         kHexagon = 5
         kNone = 6
-        ' The names the settings dialog (026) gives the same values.
-        Circle = kCircle
-        CircleType = kCircle
-        Oval = kOval
-        OvalType = kOval
-        Rectangle = kRectangle
-        RectangleType = kRectangle
-        RoundedRectangle = kRoundedRectangle
-        RoundedRectangleType = kRoundedRectangle
-        Hexagon = kHexagon
-        HexagonType = kHexagon
-        BALLOON_NONE = kNone
-        NoneType = kNone
     End Enum
     Public Enum EnumAutoStackAccessoryID
         kVertical
         kHorizontal
-        ' The names the settings dialog (026) gives the same values.
-        Vertical = kVertical
-        Horizontal = kHorizontal
     End Enum
     Public Enum CompType
         kPressureControl = 1

@@ -386,7 +386,7 @@ Public Class Columns
     ''' that width is not positive. For example, 50.8 mm gives 2.00 in, and 1.5 in gives 38.1 mm.
     ''' </summary>
     Public Function GetWidthinCurrentUnit(ByVal CurrentUnit As Settings.EnumUnitType) As Double
-        If CurrentUnit = Settings.EnumUnitType.Inch Then
+        If CurrentUnit = Settings.EnumUnitType.kImperial Then
             If mvrcolWidthIN > 0 Then
                 Return mvrcolWidthIN
             ElseIf mvrcolWidthMM > 0 Then
@@ -413,7 +413,7 @@ Public Class Columns
     ''' GetWidthinCurrentUnit reads the stored value for that unit first.
     ''' </summary>
     Public Function SetWidthInCurrentUnit(ByVal CurrentUnit As Settings.EnumUnitType, ByVal Value As Double) As Double
-        If CurrentUnit = Settings.EnumUnitType.Inch Then
+        If CurrentUnit = Settings.EnumUnitType.kImperial Then
             mvrcolWidthIN = Value
         Else
             Try

@@ -11,8 +11,6 @@ Public Class Utilities
     Public Enum EnumUnitType
         Metric = 0
         Imperial = 1
-        ' The name the units page of the settings dialog (026) gives it.
-        English = Imperial
     End Enum
 
 End Class
