@@ -37,7 +37,7 @@ System.Xml.Serialization.XmlRoot([Namespace]:="", IsNullable:=False)>
         End Set
     End Property
 
-    Friend Sub AddProperty(ByVal Oprop As oPropertyy)
+    Public Sub AddProperty(ByVal Oprop As oPropertyy)
         If formatField Is Nothing Then
             ReDim Preserve formatField(0)
             formatField(0) = Oprop
