@@ -521,8 +521,16 @@ namespace HyDrawDataServiceStandIn
             for (int i = 0; i < group.Client.Endpoints.Count; i++)
             {
                 ChannelEndpointElement endpoint = group.Client.Endpoints[i];
-                var binding = new WSHttpBinding();
-                group.Bindings.WSHttpBinding.Bindings[endpoint.BindingConfiguration].ApplyConfiguration(binding);
+                // Mono's configuration elements cannot apply themselves to a binding: the values are copied.
+                WSHttpBindingElement element = group.Bindings.WSHttpBinding.Bindings[endpoint.BindingConfiguration];
+                var binding = new WSHttpBinding(element.Security.Mode, element.ReliableSession.Enabled)
+                {
+                    MaxReceivedMessageSize = element.MaxReceivedMessageSize,
+                    ReceiveTimeout = element.ReceiveTimeout,
+                    SendTimeout = element.SendTimeout
+                };
+                binding.ReaderQuotas.MaxStringContentLength = element.ReaderQuotas.MaxStringContentLength;
+                binding.ReaderQuotas.MaxArrayLength = element.ReaderQuotas.MaxArrayLength;
                 if (i == 1) components.AddServiceEndpoint(typeof(IHyDrawCAD80032BitDataService), binding, endpoint.Address);
                 else online.AddServiceEndpoint(typeof(IHyDrawDataService), binding, endpoint.Address);
             }
