@@ -1,0 +1,185 @@
+Imports System.IO
+Imports System.Reflection
+Imports HyDrawCAD_Settings
+Imports HyDrawCAD2021_Utility
+
+''' <summary>
+''' The Options dialog (026) as CSettings.showOptions opens it once the licence check has passed (here that
+''' check always refuses, so the tests begin behind it): its pages are driven as a user would, through a
+''' WinForms timer, and what OK saves is read back from the drawing and the settings files.
+''' </summary>
+Public Class P026_HyDrawCADSettings
+    Implements IClassFixture(Of DataServiceFixture)
+
+    Private ReadOnly doc As Document
+    Private ReadOnly messages As New List(Of String)
+
+    Public Sub New(ByVal fixture As DataServiceFixture)
+        doc = NewDrawing()
+        ' A library folder that the data path page accepts.
+        Dim library As String = Path.Combine(Path.GetTempPath(), "HyDrawLibrary" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Path.Combine(library, "Miscellaneous Symbols"))
+        Directory.CreateDirectory(Path.Combine(library, "MenuData"))
+        File.WriteAllText(Path.Combine(library, "HyDrawData.mdb"), "")
+        File.WriteAllText(Path.Combine(library, "MenuData", "SubsystemData.mdb"), "")
+        Dim util As New CUtility()
+        util.IsLocalData = True
+        util.LocalDataPath = library
+        util.LocalSymbolLibraryPath = library
+        util.LocalSubSystemDataPath = library
+    End Sub
+
+    Private Shared Function Member(ByVal owner As Object, ByVal name As String) As Object
+        Return owner.GetType().GetProperty(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(owner)
+    End Function
+
+    Private Shared Function Find(Of T As Control)(ByVal form As Control, ByVal name As String) As T
+        Return CType(form.Controls.Find(name, True)(0), T)
+    End Function
+
+    ''' <summary>
+    ''' Opens the dialog on a page and runs each step on the form it names when that form is showing (the
+    ''' dialog, or one that it opens). A message box is noted and closed. Returns the dialog's result.
+    ''' </summary>
+    Private Function Options(ByVal tab As Integer, ByVal page As String, ParamArray steps() As KeyValuePair(Of String, Action(Of Form))) As DialogResult
+        Dim nextStep As Integer = 0
+        Dim busy As Boolean = False
+        Dim tm As New Timer() With {.Interval = 200}
+        AddHandler tm.Tick, Sub()
+                                For Each f As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form).ToList()
+                                    If f.Visible AndAlso f.GetType().Name = "MessageBoxForm" Then
+                                        messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)))
+                                        f.Close()
+                                        Return
+                                    End If
+                                Next
+                                If busy OrElse nextStep >= steps.Length Then Return
+                                ' The step's form must be the one on top: the last visible form opened.
+                                Dim top As Form = System.Windows.Forms.Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Visible)
+                                If top IsNot Nothing AndAlso top.Name = steps(nextStep).Key Then
+                                    Dim run As Action(Of Form) = steps(nextStep).Value
+                                    nextStep += 1
+                                    busy = True
+                                    top.BeginInvoke(New Action(Sub()
+                                                                   busy = False
+                                                                   run(top)
+                                                               End Sub))
+                                End If
+                            End Sub
+        tm.Start()
+        NewfSettings.SetResourceManager(New RenneRo.ResManager)
+        Dim dlg As New NewfSettings(tab, page)
+        dlg.ShowInTaskbar = False
+        Dim result As DialogResult = Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(dlg)
+        tm.Stop()
+        Return result
+    End Function
+
+    Private Shared Function Stepping(ByVal formName As String, ByVal action As Action(Of Form)) As KeyValuePair(Of String, Action(Of Form))
+        Return New KeyValuePair(Of String, Action(Of Form))(formName, action)
+    End Function
+
+    Private Shared Sub Click(ByVal form As Form, ByVal button As String)
+        Find(Of Button)(form, button).PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub TheOpCommandIsRefusedByTheLicenceCheck()
+        Autodesk.AutoCAD.StandIn.Host.Load(GetType(CSettings).Assembly.Location)
+        Run("op")
+        Assert.Equal(DialogResult.Cancel, New CSettings().showOptions(0, "Balloon"))
+    End Sub
+
+    <Fact>
+    Public Sub ABalloonShapeChosenAndSavedWithOKReadsBackFromTheDrawing()
+        Dim result As DialogResult = Options(0, "Balloon",
+            Stepping("NewfSettings", Sub(f)
+                                         Dim shapes As Control = Find(Of Control)(f, "CompBalloonCtrl")
+                                         CType(Member(shapes, "RbtnHexagon"), RadioButton).Checked = True
+                                         Click(f, "BtnOK")
+                                     End Sub))
+        Assert.Equal(DialogResult.OK, result)
+        Assert.Empty(messages)
+        Assert.Equal(Settings.EnumBalloonType.kHexagon, CUtility.ReadData(doc).BalloonType)
+    End Sub
+
+    <Fact>
+    Public Sub CancelKeepsTheDrawingsSettings()
+        Dim before As Settings.EnumBalloonType = CUtility.ReadData(doc).BalloonType
+        Dim result As DialogResult = Options(0, "Balloon",
+            Stepping("NewfSettings", Sub(f)
+                                         Dim shapes As Control = Find(Of Control)(f, "CompBalloonCtrl")
+                                         CType(Member(shapes, "RbtnOval"), RadioButton).Checked = True
+                                         Click(f, "BtnCancel")
+                                     End Sub))
+        Assert.Equal(DialogResult.Cancel, result)
+        Assert.Equal(before, CUtility.ReadData(doc).BalloonType)
+    End Sub
+
+    <Fact>
+    Public Sub SwitchingToImperialShowsTheInchValuesAndOKSavesTheUnit()
+        Dim shown As Decimal
+        Dim unit As String = Nothing
+        Dim result As DialogResult = Options(0, "Units",
+            Stepping("NewfSettings", Sub(f)
+                                         Find(Of RadioButton)(f, "RadMetric").Checked = True
+                                         Find(Of RadioButton)(f, "RadImperial").Checked = True
+                                         shown = Find(Of NumericUpDown)(f, "NumericItemID").Value
+                                         unit = Find(Of Label)(f, "LblUnitCaption1").Text
+                                         Click(f, "BtnOK")
+                                     End Sub))
+        Assert.Equal(DialogResult.OK, result)
+        Dim saved As Settings = CUtility.ReadData(doc)
+        Assert.Equal(Settings.EnumUnitType.kImperial, saved.DrawingUnit)
+        Assert.Equal(CDec(saved.ItemNoTextSizeIN), shown)
+        Assert.Equal("inch", unit)
+    End Sub
+
+    <Fact>
+    Public Sub AListFormatIsAddedRenamedAndGivenItsColumns()
+        Dim lists As Object = Nothing
+        Dim result As DialogResult = Options(1, "ListsANDCharts",
+            Stepping("NewfSettings", Sub(f)
+                                         lists = Find(Of Control)(f, "ListsCtl1")
+                                         Dim tree As TreeView = Find(Of TreeView)(f, "TreeViewListsNode")
+                                         tree.SelectedNode = tree.Nodes("PartsList")
+                                         CType(Member(lists, "tsmAddNewFolder"), ToolStripMenuItem).PerformClick()
+                                     End Sub),
+            Stepping("FAddNewListFormat", Sub(f)
+                                              Find(Of TextBox)(f, "TextBoxNodeName").Text = "Pumps"
+                                              Click(f, "ButtonOK")
+                                          End Sub),
+            Stepping("NewfSettings", Sub(f)
+                                         Dim tree As TreeView = Find(Of TreeView)(f, "TreeViewListsNode")
+                                         tree.SelectedNode = tree.Nodes("PartsList").Nodes("Pumps")
+                                         CType(Member(lists, "tsmRenameFolder"), ToolStripMenuItem).PerformClick()
+                                     End Sub),
+            Stepping("FEditListFormatName", Sub(f)
+                                                Find(Of TextBox)(f, "TextBoxName").Text = "Pump List"
+                                                Click(f, "ButtonOK")
+                                            End Sub),
+            Stepping("NewfSettings", Sub(f)
+                                         Dim tree As TreeView = Find(Of TreeView)(f, "TreeViewListsNode")
+                                         tree.SelectedNode = tree.Nodes("PartsList").Nodes("PumpList")
+                                         Click(f, "PartListAddNewBtn")
+                                     End Sub),
+            Stepping("DSelectPartColumns", Sub(f)
+                                               Dim props As CheckedListBox = Find(Of CheckedListBox)(f, "CheckedListBox1")
+                                               For i As Integer = 0 To props.Items.Count - 1
+                                                   props.SetItemChecked(i, CStr(CType(props.Items(i), DataRowView)("InternalName")) = "Pressure")
+                                               Next
+                                               Click(f, "OK_Button")
+                                           End Sub),
+            Stepping("NewfSettings", Sub(f) Click(f, "BtnOK")))
+        Assert.Equal(DialogResult.OK, result)
+        Assert.Empty(messages)
+        Dim saved As ListSettings
+        Using reader As New StreamReader(New CUtility().ListsSettingsFile)
+            saved = CType(New Xml.Serialization.XmlSerializer(GetType(ListSettings)).Deserialize(reader), ListSettings)
+        End Using
+        Dim pumps As Formats = saved.Lists("PartsList").Format.Single(Function(x) x.Name = "Pump List")
+        Assert.Contains("Pressure", pumps.Columns.Select(Function(c) c.InternalName))
+        Assert.DoesNotContain("Pressure", saved.Lists("PartsList").Format(0).Columns.Select(Function(c) c.InternalName))
+    End Sub
+
+End Class
