@@ -45,7 +45,7 @@ Partial Public Class CCommand
         ' the contents below then changes only this insertion and not other references to the old
         ' definition.
         If acBlkTblRec.GetBlockReferenceIds(True, False).Count > 0 Then
-            Dim idmap As IdMapping = acDoc.Database.Wblock(acBlkTblRec.ObjectId)
+            Dim idmap As Database = acDoc.Database.Wblock(acBlkTblRec.ObjectId)
             Dim objId As ObjectId = acDoc.Database.Insert(String.Empty, idmap, True)
             Parentblkref.BlockTableRecord = objId
             acBlkTblRec = acTrans.GetObject(objId, OpenMode.ForWrite)
@@ -186,7 +186,7 @@ Partial Public Class CCommand
         Dim ParentInsertionPoint As New Point3d(MinPoint.X + ((MaxPoint.X - MinPoint.X) / 2), MinPoint.Y + ((MaxPoint.Y - MinPoint.Y) / 2), 0)
 
         If acBlkTblRec.GetBlockReferenceIds(True, False).Count > 0 Then
-            Dim idmap As IdMapping = acDoc.Database.Wblock(acBlkTblRec.ObjectId)
+            Dim idmap As Database = acDoc.Database.Wblock(acBlkTblRec.ObjectId)
             Dim objId As ObjectId = acDoc.Database.Insert(String.Empty, idmap, True)
             blkRef.BlockTableRecord = objId
             acBlkTblRec = acTrans.GetObject(objId, OpenMode.ForWrite)

@@ -343,7 +343,7 @@ Partial Public Class CCommand
                     Dim newPPnt As Point3d
                     ' The offset above the ITEM# note point depends on the drawing unit: 0.152 for
                     ' metric, 3.4 otherwise.
-                    If getings.DrawingUnit = Settings.EnumUnitType.METRIC Then
+                    If getings.DrawingUnit = Settings.EnumUnitType.kMetric Then
                         newPPnt = New Point3d(points.X, points.Y + 0.152, points.Z)
                     Else
                         newPPnt = New Point3d(points.X, points.Y + 3.4, points.Z)

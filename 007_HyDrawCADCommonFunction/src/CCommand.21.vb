@@ -1,4 +1,3 @@
-Imports Microsoft.VisualBasic
 Imports System
 Imports System.Text
 Imports Autodesk.AutoCAD.Runtime

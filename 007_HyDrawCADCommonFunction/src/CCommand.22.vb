@@ -1,4 +1,3 @@
-Imports Microsoft.VisualBasic
 Imports Autodesk.AutoCAD.Runtime
 Imports Autodesk.AutoCAD.ApplicationServices
 Imports Autodesk.AutoCAD.EditorInput

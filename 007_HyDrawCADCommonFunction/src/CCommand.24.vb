@@ -101,7 +101,7 @@ Partial Public Class CCommand
             ' The settings are read again from the document before the text sizes, naming style
             ' and balloon type are used.
             oUtility = HyDrawCAD2021_Utility.CUtility.ReadData(acDoc)
-            If oUtility.DrawingUnit = Settings.EnumUnitType.IMPERIAL Then
+            If oUtility.DrawingUnit = Settings.EnumUnitType.kImperial Then
                 dUnitSize = oUtility.DisplayTextSizeIN
             Else
                 dUnitSize = oUtility.DisplayTextSizeMM
@@ -467,7 +467,7 @@ Partial Public Class CCommand
                 stPrimaryUnit = String.Empty
                 stAlternateUnit = String.Empty
 
-                If oSettings.DrawingUnit = Settings.EnumUnitType.IMPERIAL Then
+                If oSettings.DrawingUnit = Settings.EnumUnitType.kImperial Then
                     stPrimaryUnitIName = oUnitCategory.PrimaryUnitImperial
                     stAlternateUnitIName = oUnitCategory.AlternateUnitImperial
                 Else
@@ -523,7 +523,7 @@ Partial Public Class CCommand
             stPrimaryUnit = String.Empty
             stAlternateUnit = String.Empty
 
-            If oSettings.DrawingUnit = Settings.EnumUnitType.IMPERIAL Then
+            If oSettings.DrawingUnit = Settings.EnumUnitType.kImperial Then
                 stPrimaryUnitIName = oUnitCategory.PrimaryUnitImperial
                 stAlternateUnitIName = oUnitCategory.AlternateUnitImperial
             Else

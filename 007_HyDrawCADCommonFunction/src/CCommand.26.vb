@@ -135,14 +135,14 @@ Partial Public Class CCommand
             Dim PortDist As Double = 0.025 * 100
             Dim oSetting As Settings = CUtility.ReadData(acDoc)
 
-            If oSetting.DrawingUnit = Settings.EnumUnitType.dmm Then PortDist = 0.2 * 100
+            If oSetting.DrawingUnit = Settings.EnumUnitType.kMetric Then PortDist = 0.2 * 100
 
             Dim PortName As String = String.Concat(oSetting.DefaultPortShapeName, ".dwg")
             Dim oProps As Properties
             Dim ReturnValue As Boolean = False
             Dim bIsSkey As Boolean = False
-            Dim oCInsertSymbol As CInsertSymbol
-            oCInsertSymbol = New CInsertSymbol
+            Dim oCInsertSymbol As Object
+            oCInsertSymbol = Activator.CreateInstance(Type.GetType("HyDrawCAD_InsertSymbol.CInsertSymbol, HyDrawCADInsertSymbol", True))
             Dim Msg As String = String.Empty
             ' For example, shape name "Round" resolves to SymbolLibraryPath\Miscellaneous
             ' Symbols\dwg\Round.dwg.

@@ -188,9 +188,9 @@ Partial Public Class CCommand
                     ' Handle.Value is a Long, so this stores the decimal form of the handle, not
                     ' the hexadecimal text that Handle.ToString gives.
                     NewLineHandle = JumpedConnLine.Handle.Value.ToString()
-                    Dim oConns As New Connections(acDoc)
+                    Dim oConns As New HyDrawCAD_Connections.Connections(acDoc)
                     oConns.ReadConnections()
-                    Dim JumpedConnProp As Connection = oConns.Item(JumpedConnLine.ObjectId)
+                    Dim JumpedConnProp As HyDrawCAD_Connections.Connection = oConns.Item(JumpedConnLine.ObjectId)
                     ' Only one end is updated. When the end is attached to a symbol, the start is
                     ' not checked.
                     If JumpedConnProp.isEndContsToSymbol Then

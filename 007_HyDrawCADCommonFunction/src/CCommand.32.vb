@@ -327,7 +327,7 @@ Partial Public Class CCommand
         Dim DisplayTextHeight As Double = 0.0
 
         Dim drawingSettings As Settings = CUtility.ReadData(acDoc)
-        If drawingSettings.DrawingUnit = Settings.EnumUnitType.Mm Then
+        If drawingSettings.DrawingUnit = Settings.EnumUnitType.kMetric Then
             divDistance = 0.0788
             NearestDistance = 0.1
         End If

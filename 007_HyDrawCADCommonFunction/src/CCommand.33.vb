@@ -6,7 +6,6 @@ Imports Autodesk.AutoCAD.Colors
 Imports Autodesk.AutoCAD.PlottingServices
 Imports Autodesk.AutoCAD.Publishing
 Imports Autodesk.AutoCAD.Geometry
-Imports Microsoft.VisualBasic
 Imports acadApp = Autodesk.AutoCAD.ApplicationServices.Application
 
 Imports HyDrawCAD_Connections

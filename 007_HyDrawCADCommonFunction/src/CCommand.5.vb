@@ -382,7 +382,7 @@ Partial Public Class CCommand
             SymbolblkRef = New BlockReference(InputPos, PortId)
 
             Dim scale As Double = 1
-            If UnitType = EnumUnitType.SI Then
+            If UnitType = EnumUnitType.Metric Then
                 ' This factor is 1/25.4, so in SI drawings a symbol drawn 25.4 units wide is
                 ' inserted 1 unit wide.
                 scale = 0.03937007874015748

@@ -142,7 +142,7 @@ Partial Public Class CCommand
                 Dim AttribExtent As Extents3d = Attrib.GeometricExtents
                 Dim Offset As Double = 0.75
                 Dim SetData As Settings = CUtility.ReadData(acDoc)
-                If SetData.DrawingUnit = Settings.EnumUnitType.Metric Then
+                If SetData.DrawingUnit = Settings.EnumUnitType.kMetric Then
                     Offset = 0.0295
                 End If
                 ' Outside in-place editing, the port point is taken into the block's own
@@ -348,7 +348,7 @@ Partial Public Class CCommand
     Public Function SelectPolygonCrossing(ByVal PortInsPoint As Point3d) As ObjectIdCollection
         Dim Offset As Double = 2
         Dim SetData As Settings = CUtility.ReadData(acDoc)
-        If SetData.DrawingUnit = Settings.EnumUnitType.Metric Then
+        If SetData.DrawingUnit = Settings.EnumUnitType.kMetric Then
             Offset = 0.0788
         End If
 
@@ -393,7 +393,7 @@ Partial Public Class CCommand
 
             Dim Offset As Double = 2
             Dim SetData As Settings = CUtility.ReadData(acDoc)
-            If SetData.DrawingUnit = Settings.EnumUnitType.Metric Then
+            If SetData.DrawingUnit = Settings.EnumUnitType.kMetric Then
                 Offset = 0.0788
             End If
 

@@ -294,7 +294,7 @@ Partial Public Class CCommand
                     TerminatorBlkRef = New BlockReference(ArwPoint3D, ArwObjID)
                     Dim oUtil As Settings = CUtility.ReadData(acDoc)
                     Dim DefaultScale As Double = 1.0
-                    If oUtil.DrawingUnit = Settings.EnumUnitType.Millimeter Then
+                    If oUtil.DrawingUnit = Settings.EnumUnitType.kMetric Then
                         ' This factor is about 1 / 25.4. For example, a terminator 10 units wide
                         ' is drawn about 0.39 units wide.
                         DefaultScale = 0.03937

@@ -11,7 +11,7 @@ Partial Public Class DesignNote
     <CommandMethod("OpenDesignnote")>
     Public Sub OpenDesignnote()
         If ImpliedSelection.ImpliedSelectedObjIDs.IsNull Then Exit Sub
-        oDocument = Application.DocumentManager.MdiActiveDocument
+        oDocument = Core.Application.DocumentManager.MdiActiveDocument
         Dim ent As BlockReference = TryCast(GetEntityFromHandle(ImpliedSelection.ImpliedSelectedObjIDs), BlockReference)
         If ent IsNot Nothing Then OpenAndEditDesignNote(ent)
     End Sub

@@ -198,6 +198,8 @@ Public Class Settings
         kOption2
         kOption3
         kCustomStyle
+        GUIDBased
+        HyDrawDesignNotes
     End Enum
     Public Enum EnumSolenoidNamingStyle
         kus

@@ -5,7 +5,7 @@ Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
 
-Namespace Global.PrisaRel
+Namespace Global.HyDrawCAD_CommonFunction
 Partial Public Class CCommand
 
     Private Class CEnvelopeJig

@@ -3,7 +3,7 @@ Imports Autodesk.AutoCAD.ApplicationServices
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
 
-Namespace Global.PrisaRel
+Namespace Global.HyDrawCAD_CommonFunction
 Module CommonFunction
 
     '参数存储控件中事项关联标识
