@@ -1,0 +1,199 @@
+Imports Autodesk.AutoCAD.StandIn
+Imports HyDrawCAD_CommonFunction
+Imports HyDrawCAD_InsertSymbol
+Imports OpenMode = Autodesk.AutoCAD.DatabaseServices.OpenMode
+
+''' <summary>
+''' The common commands (007) through the host: symbols moved, rotated, flipped, deleted and given
+''' terminators; the selection that every command starts with.
+''' </summary>
+Public Class P007_HyDrawCADCommonFunction
+
+    Private Shared Sub LoadPlugIn()
+        Host.Load(GetType(CCommand).Assembly.Location)
+    End Sub
+
+    ''' <summary>
+    ''' A symbol as the insert writes one: a block (an outline 10 x 10 and two PORT blocks, "A" at
+    ''' (0,5) and "B" at (10,5)) placed at X,Y, with its short XML in "VESTHyDraw" XData, its
+    ''' component XML in its Xrecord and an ITEM# attribute. Its texts are hidden, so that its
+    ''' extents, about whose centre it turns and flips, are the outline's.
+    ''' </summary>
+    Private Shared Function AddSymbol(ByVal doc As Document, ByVal X As Double, ByVal Y As Double, Optional ByVal ComponentType As String = "Valve") As ObjectId
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim bt As BlockTable = tr.GetObject(doc.Database.BlockTableId, OpenMode.ForWrite)
+            If Not bt.Has("PORT") Then
+                Dim port As New BlockTableRecord With {.Name = "PORT"}
+                bt.Add(port)
+                tr.AddNewlyCreatedDBObject(port, True)
+                For Each e As Entity In New Entity() {New Circle(Point3d.Origin, Vector3d.ZAxis, 0.5), New AttributeDefinition With {.Tag = "PORT_NAME"}}
+                    port.AppendEntity(e)
+                    tr.AddNewlyCreatedDBObject(e, True)
+                Next
+            End If
+            Dim def As New BlockTableRecord With {.Name = "SYM" & bt.Cast(Of ObjectId).Count()}
+            bt.Add(def)
+            tr.AddNewlyCreatedDBObject(def, True)
+            Dim outline As New Polyline
+            For Each p As Point2d In {New Point2d(0, 0), New Point2d(10, 0), New Point2d(10, 10), New Point2d(0, 10)}
+                outline.AddVertexAt(outline.NumberOfVertices, p, 0, 0, 0)
+            Next
+            outline.Closed = True
+            def.AppendEntity(outline)
+            tr.AddNewlyCreatedDBObject(outline, True)
+            For Each port As KeyValuePair(Of String, Point3d) In {New KeyValuePair(Of String, Point3d)("A", New Point3d(0, 5, 0)), New KeyValuePair(Of String, Point3d)("B", New Point3d(10, 5, 0))}
+                Dim pr As New BlockReference(port.Value, bt("PORT"))
+                def.AppendEntity(pr)
+                tr.AddNewlyCreatedDBObject(pr, True)
+                Dim name As New AttributeReference(port.Value, port.Key, "PORT_NAME", doc.Database.Textstyle) With {.Invisible = True}
+                pr.AttributeCollection.AppendAttribute(name)
+                tr.AddNewlyCreatedDBObject(name, True)
+            Next
+            Dim ms As BlockTableRecord = tr.GetObject(bt(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
+            Dim br As New BlockReference(New Point3d(X, Y, 0), def.ObjectId)
+            ms.AppendEntity(br)
+            tr.AddNewlyCreatedDBObject(br, True)
+            Dim xml As String = "<Component><InternalProperties>" & Prop("ComponentType", ComponentType) & Prop("ComponentGroup", "Valves") &
+                                "</InternalProperties><ModelData></ModelData><DesignData></DesignData></Component>"
+            SymbolProperty.AddXRecordData(tr, br, SymbolProperty.GetBufferFromString(xml, "VESTHyDraw"))
+            Dim summary As String = "<SymbolProperties>" & Prop("ComponentType", ComponentType) & Prop("ComponentTypeGroup", "Valves") & Prop("IsSubSystem", "False") & "</SymbolProperties>"
+            SymbolProperty.AddXDataToEntity(doc, tr, br, SymbolProperty.GetBufferFromString(summary, "VESTHyDraw"), "VESTHyDraw")
+            Dim att As New AttributeReference(New Point3d(X + 11, Y + 11, 0), "V1", "ITEM#", doc.Database.Textstyle) With {.Invisible = True}
+            br.AttributeCollection.AppendAttribute(att)
+            tr.AddNewlyCreatedDBObject(att, True)
+            tr.Commit()
+            Return br.ObjectId
+        End Using
+    End Function
+
+    Private Shared Function Prop(ByVal Name As String, ByVal Value As String) As String
+        Return String.Format("<Property InternalName=""{0}"" DisplayName=""{0}"" Value=""{1}""></Property>", Name, Value)
+    End Function
+
+    ''' <summary>
+    ''' Where the symbol's port with this name now lies in the drawing.
+    ''' </summary>
+    Private Shared Function PortPosition(ByVal SymbolID As ObjectId, ByVal Name As String) As Point3d
+        Using tr As Transaction = SymbolID.Database.TransactionManager.StartTransaction()
+            Dim br As BlockReference = tr.GetObject(SymbolID, OpenMode.ForRead)
+            For Each id As ObjectId In CType(tr.GetObject(br.BlockTableRecord, OpenMode.ForRead), BlockTableRecord)
+                Dim port As BlockReference = TryCast(tr.GetObject(id, OpenMode.ForRead), BlockReference)
+                If port Is Nothing Then Continue For
+                For Each aid As ObjectId In port.AttributeCollection
+                    If CType(tr.GetObject(aid, OpenMode.ForRead), AttributeReference).TextString = Name Then Return port.Position.TransformBy(br.BlockTransform)
+                Next
+            Next
+        End Using
+        Throw New InvalidOperationException("no port " & Name)
+    End Function
+
+    ''' <summary>
+    ''' The pick of a symbol's port as a user makes it: the symbol, then the port's name in it.
+    ''' </summary>
+    Private Shared Function PortPick(ByVal SymbolID As ObjectId, ByVal Name As String) As String
+        Using tr As Transaction = SymbolID.Database.TransactionManager.StartTransaction()
+            Dim br As BlockReference = tr.GetObject(SymbolID, OpenMode.ForRead)
+            For Each id As ObjectId In CType(tr.GetObject(br.BlockTableRecord, OpenMode.ForRead), BlockTableRecord)
+                Dim port As BlockReference = TryCast(tr.GetObject(id, OpenMode.ForRead), BlockReference)
+                If port Is Nothing Then Continue For
+                For Each aid As ObjectId In port.AttributeCollection
+                    If CType(tr.GetObject(aid, OpenMode.ForRead), AttributeReference).TextString = Name Then Return SymbolID.Handle.ToString() & "/" & aid.Handle.ToString()
+                Next
+            Next
+        End Using
+        Return ""
+    End Function
+
+    Private Shared Sub AssertNear(ByVal Expected As Point3d, ByVal Actual As Point3d)
+        Assert.True(Expected.DistanceTo(Actual) < 0.000001, "expected " & Expected.ToString() & ", got " & Actual.ToString())
+    End Sub
+
+    ''' <summary>
+    ''' The terminator library drawing where the settings' symbol library path points.
+    ''' </summary>
+    Private Shared Sub UseSymbolLibrary()
+        Dim oUtility As New HyDrawCAD2021_Utility.CUtility
+        oUtility.SymbolLibraryPath = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(CCommand).Assembly.Location), "..", "015_HyDrawCADInsertSymbol", "src", "Symbol Library")
+    End Sub
+
+    <Fact>
+    Public Sub MoveTakesTheSymbolFromTheBasePointToTheSecondPoint()
+        LoadPlugIn()
+        Dim doc As Document = NewDrawing()
+        Dim sym As ObjectId = AddSymbol(doc, 0, 0)
+        Run("HyDrawMove", sym.Handle.ToString(), "2,2", "7,5")
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            AssertNear(New Point3d(5, 3, 0), CType(tr.GetObject(sym, OpenMode.ForRead), BlockReference).Position)
+        End Using
+        AssertNear(New Point3d(5, 8, 0), PortPosition(sym, "A"))
+    End Sub
+
+    <Fact>
+    Public Sub RotateLeftTurnsThePortsAQuarterCounterclockwiseAboutTheSymbolsCentre()
+        LoadPlugIn()
+        Dim doc As Document = NewDrawing()
+        Dim sym As ObjectId = AddSymbol(doc, 0, 0)
+        Run("RotateLeft", sym.Handle.ToString())
+        AssertNear(New Point3d(5, 0, 0), PortPosition(sym, "A"))
+        AssertNear(New Point3d(5, 10, 0), PortPosition(sym, "B"))
+    End Sub
+
+    <Fact>
+    Public Sub FlipHorizontalSwapsLeftAndRightAndVerticalSwapsTopAndBottom()
+        LoadPlugIn()
+        Dim doc As Document = NewDrawing()
+        Dim sym As ObjectId = AddSymbol(doc, 0, 0)
+        Dim cmd As New CCommand(doc)
+        cmd.MirrorSymbols(New ObjectIdCollection({sym}), True)
+        AssertNear(New Point3d(10, 5, 0), PortPosition(sym, "A"))
+        Run("RotateLeft", sym.Handle.ToString())
+        cmd.MirrorSymbols(New ObjectIdCollection({sym}), False)
+        AssertNear(New Point3d(5, 0, 0), PortPosition(sym, "A"))
+    End Sub
+
+    <Fact>
+    Public Sub DeleteSymbolErasesTheSymbolAndItsTerminator()
+        LoadPlugIn()
+        Dim doc As Document = NewDrawing()
+        UseSymbolLibrary()
+        Dim sym As ObjectId = AddSymbol(doc, 0, 0)
+        Run("Ter", PortPick(sym, "B"), "*Cancel*")
+        Run("DeleteSymbol", sym.Handle.ToString())
+        Assert.True(sym.IsErased)
+        Assert.DoesNotContain("PortTerminator", Run("LIST"))
+    End Sub
+
+    <Fact>
+    Public Sub TerPutsATerminatorOnThePortThatFollowsTheSymbol()
+        LoadPlugIn()
+        Dim doc As Document = NewDrawing()
+        UseSymbolLibrary()
+        Dim sym As ObjectId = AddSymbol(doc, 0, 0)
+        Run("Ter", PortPick(sym, "B"), "*Cancel*")
+        Dim list As String = Run("LIST")
+        Assert.Contains("PortTerminator", list)
+        Assert.Contains("HyDrawTerminator", list)
+        Run("HyDrawMove", sym.Handle.ToString(), "0,0", "0,20")
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim ms As BlockTableRecord = tr.GetObject(CType(tr.GetObject(doc.Database.BlockTableId, OpenMode.ForRead), BlockTable)(BlockTableRecord.ModelSpace), OpenMode.ForRead)
+            Dim ter As BlockReference = ms.Cast(Of ObjectId).Select(Function(id) tr.GetObject(id, OpenMode.ForRead)).OfType(Of BlockReference).Single(Function(b) b.Name = "PortTerminator")
+            AssertNear(New Point3d(10, 25, 0), ter.Position)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SelectionUsesTheActiveSelectionFirstAndACancelledPromptGivesNothing()
+        LoadPlugIn()
+        Dim doc As Document = NewDrawing()
+        Dim sym As ObjectId = AddSymbol(doc, 0, 0)
+        Dim other As ObjectId = AddSymbol(doc, 30, 0)
+        doc.Editor.SetImpliedSelection({other})
+        HostIO.In = New IO.StringReader(sym.Handle.ToString() & vbLf)
+        Dim ids As ObjectIdCollection = CCommand.SelectSymbolsPortConnectionLinesWithActiveSelection(doc, True)
+        Assert.Equal({other}, ids.Cast(Of ObjectId).ToArray())
+        doc.Editor.SetImpliedSelection(New ObjectId() {})
+        HostIO.In = New IO.StringReader("*Cancel*" & vbLf)
+        Assert.Null(CCommand.SelectSymbolsPortConnectionLinesWithActiveSelection(doc, True))
+    End Sub
+
+End Class
