@@ -182,6 +182,32 @@ Public Class P007_HyDrawCADCommonFunction
     End Sub
 
     <Fact>
+    Public Sub FluidLineDrawsALineOnTheFluidLayerFromPortToPort()
+        LoadPlugIn()
+        Dim doc As Document = NewDrawing()
+        Dim pump As ObjectId = AddSymbol(doc, 0, 0)
+        Dim valve As ObjectId = AddSymbol(doc, 30, 0)
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim lt As LayerTable = tr.GetObject(doc.Database.LayerTableId, OpenMode.ForWrite)
+            Dim layer As New LayerTableRecord With {.Name = "ISO_LIN_FLU"}
+            lt.Add(layer)
+            tr.AddNewlyCreatedDBObject(layer, True)
+            tr.Commit()
+        End Using
+        Dim from As Point3d = PortPosition(pump, "B"), [to] As Point3d = PortPosition(valve, "A")
+        HostIO.In = New IO.StringReader(String.Join(vbLf, "10,5", "30,5", "") & vbLf)
+        CCommand.DrawFluidLine(False)
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim ms As BlockTableRecord = tr.GetObject(CType(tr.GetObject(doc.Database.BlockTableId, OpenMode.ForRead), BlockTable)(BlockTableRecord.ModelSpace), OpenMode.ForRead)
+            Dim line As Line = ms.Cast(Of ObjectId).Select(Function(id) tr.GetObject(id, OpenMode.ForRead)).OfType(Of Line).Single()
+            Assert.Equal("ISO_LIN_FLU", line.Layer)
+            AssertNear(from, line.StartPoint)
+            AssertNear([to], line.EndPoint)
+            Assert.Equal("0", CType(tr.GetObject(doc.Database.Clayer, OpenMode.ForRead), LayerTableRecord).Name)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SelectionUsesTheActiveSelectionFirstAndACancelledPromptGivesNothing()
         LoadPlugIn()
         Dim doc As Document = NewDrawing()

@@ -105,6 +105,7 @@ namespace Autodesk.AutoCAD.StandIn
                     doc.Database.Save(file); doc.Name = Path.GetFullPath(file); doc.IsNamedDrawing = true;
                     HostIO.WriteLine("Saved " + doc.Name); return true;
                 case "ERASE": Erase(doc); return true;
+                case "LINE": Line(doc); return true;
                 case "REGEN": case "REDRAW": case "ZOOM": case "QUIT": return true;
                 case "DBLCLICK": DoubleClick(doc, arg); return true;
             }
