@@ -184,7 +184,7 @@ Partial Public Class CInsertSymbol
 
             ' Metric drawings get 1/25.4 rounded to 6 places, which is 0.03937. A symbol 254 units
             ' wide then previews about 10 units wide.
-            If oSettings.DrawingUnit = Settings.EnumUnitType.Metric Then
+            If oSettings.DrawingUnit = Settings.EnumUnitType.kMetric Then
                 '25.4 MM = 1 Inch
                 ScaleFactor = Math.Round(1 / 25.4, 6)
             Else
@@ -309,7 +309,7 @@ Partial Public Class CInsertSymbol
 
             oSettings = CUtility.ReadData(oDocument)
 
-            If oSettings.DrawingUnit = Settings.EnumUnitType.Metric Then
+            If oSettings.DrawingUnit = Settings.EnumUnitType.kMetric Then
                 '25.4 MM = 1 Inch
                 ScaleFactor = Math.Round(1 / 25.4, 6)
             Else

@@ -50,7 +50,7 @@ Partial Public Class CInsertSymbol
         End If
         Dim oSettings As HyDrawCAD2021_Utility.Settings
         oSettings = HyDrawCAD2021_Utility.CUtility.ReadData(oDocument)
-        If oSettings.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.Metric Then
+        If oSettings.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kMetric Then
             ' 0.03937007874015748 is 1/25.4; rounded to six places it becomes 0.03937, so a symbol
             ' 100 units wide comes in 3.937 units wide. Any other unit setting inserts at full
             ' size.
@@ -335,21 +335,21 @@ Partial Public Class CInsertSymbol
                         ' "V12-1" or "V12.1", ItemIDCount_2 gives "V12-A", "V12.A" or "V12A", and
                         ' FREE_STYLE repeats "V12". ItemIDCount_1 with any other separator leaves
                         ' the ID empty.
-                        If drgSetting.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.ItemIDCount_1 Then
-                            If drgSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.ItemIDSeparator_MINUS Then
+                        If drgSetting.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kNumeric Then
+                            If drgSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash Then
                                 acceItemID = symbolItemID & "-" & (i + 1)
-                            ElseIf drgSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.ItemIDSeparator_DOT Then
+                            ElseIf drgSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                                 acceItemID = symbolItemID & "." & (i + 1)
                             End If
-                        ElseIf drgSetting.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.ItemIDCount_2 Then
-                            If drgSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.ItemIDSeparator_MINUS Then
+                        ElseIf drgSetting.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kAlphabetic Then
+                            If drgSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash Then
                                 acceItemID = symbolItemID & "-" & GetSuffixChar(i + 1)
-                            ElseIf drgSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.ItemIDSeparator_DOT Then
+                            ElseIf drgSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                                 acceItemID = symbolItemID & "." & GetSuffixChar(i + 1)
                             Else
                                 acceItemID = symbolItemID & GetSuffixChar(i + 1)
                             End If
-                        ElseIf drgSetting.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.ItemIDCount_FREE_STYLE Then
+                        ElseIf drgSetting.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kNone Then
                             acceItemID = symbolItemID
                         End If
                         mAccessories(i).ItemID.Value = acceItemID.Trim()

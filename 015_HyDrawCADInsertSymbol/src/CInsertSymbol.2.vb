@@ -223,7 +223,7 @@ Partial Public Class CInsertSymbol
 
         oSetting = HyDrawCAD2021_Utility.CUtility.ReadData(oDocument)
 
-        If oSetting.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.Metric Then
+        If oSetting.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kMetric Then
             ' Metric drawings scale the symbol by 1/25.4 rounded to six places, so ScaleFactor is
             ' 0.03937; imperial drawings keep 1.0.
             ScaleFactor = System.Math.Round(1 / 25.4, 6)
@@ -398,7 +398,7 @@ Partial Public Class CInsertSymbol
                     End If
 
                     Dim dblTextDistance As Double = 5
-                    If oSetting.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.Metric Then
+                    If oSetting.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kMetric Then
                         ' The text offset is 5 units in imperial drawings and 5/25.4, about
                         ' 0.19685, in metric drawings.
                         dblTextDistance = (1 / 25.4) * 5
@@ -430,7 +430,7 @@ Partial Public Class CInsertSymbol
 
                     ' Exactly one of the EU and US solenoid text layers is switched on, depending
                     ' on the naming style.
-                    If oSetting.SolinoidNamingStyle = HyDrawCAD2021_Utility.Settings.EnumSolenoidNamingStyle.IsEuropeanStyle Then
+                    If oSetting.SolinoidNamingStyle = HyDrawCAD2021_Utility.Settings.EnumSolenoidNamingStyle.kEurope Then
 
                         ChangeSolinoidLayer("ISO_TEX_DES_EU", True)
                         ChangeSolinoidLayer("ISO_TEX_DES_US", False)

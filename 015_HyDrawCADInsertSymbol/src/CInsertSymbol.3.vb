@@ -58,14 +58,14 @@ Partial Public Class CInsertSymbol
                 If Me.IsSubSystem = False Then
                     'Kiem tra current Unit cua Drawing ma ta insert symbol/subsystem vao
                     'Neu current Unit la Inch, ta tim Scale factor de convert milimetters --> Inch
-                    If oSettings.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.enumInch Then
+                    If oSettings.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kImperial Then
                         ' Rounded to 6 places: 1/25.4 = 0.03937007... becomes 0.03937.
                         ScaleFactor = Math.Round((1 / 25.4), 6)
                     End If
                 End If
 
 
-                eScal_Unit = HyDrawCAD2021_Utility.Settings.EnumUnitType.enumMilimetters
+                eScal_Unit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kMetric
                 Dim oCurrentDB As Database = MInsertSymbol.oDocument.Database
                 bIsExisted = False
 
@@ -101,13 +101,13 @@ Partial Public Class CInsertSymbol
                         'Neu Current Drawing thi unit la Inch ma subsystem la unit la milimetters thi scalefactor can thay doi -->1/25.4
 
                         'Neu Current Drawing thi unit la milimetters ma subsystem la unit la Inch thi scalefactor can thay doi -->25.4/1
-                        If oSettings.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.enumInch Then
-                            If eScal_Unit = HyDrawCAD2021_Utility.Settings.EnumUnitType.enumMilimetters Then
+                        If oSettings.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kImperial Then
+                            If eScal_Unit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kMetric Then
                                 'if inserted subsystem file have Unit is milimetters, thi scale factor must be changed to 1/25.4
                                 ScaleFactor = Math.Round((1 / 25.4), 6)
                             End If
                         Else
-                            If eScal_Unit = HyDrawCAD2021_Utility.Settings.EnumUnitType.enumInch Then
+                            If eScal_Unit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kImperial Then
                                 'if inserted subsystem file have Unit is Inch, thi scale factor must be changed to 25.4/1
                                 ScaleFactor = 25.4
                             End If
@@ -115,8 +115,8 @@ Partial Public Class CInsertSymbol
                     End If
 
                     Using oTrans As Transaction = oNewDb.TransactionManager.StartTransaction()
-                        Dim oBlkTbl As BlockTable = oTrans.GetObject(oNewDb.BlockTableId, OpenMode.ForRead)
-                        Dim acSymBlkTblRec As BlockTableRecord = oTrans.GetObject(oBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForRead)
+                        Dim oBlkTbl As BlockTable = oTrans.GetObject(oNewDb.BlockTableId, DatabaseServices.OpenMode.ForRead)
+                        Dim acSymBlkTblRec As BlockTableRecord = oTrans.GetObject(oBlkTbl(BlockTableRecord.ModelSpace), DatabaseServices.OpenMode.ForRead)
                         Dim ent_id As BlockTableRecordEnumerator = acSymBlkTblRec.GetEnumerator
                         Dim entobj As Entity = Nothing
                         'tim den cai attribute la attribute co TAG la 'ITEM#"
@@ -127,7 +127,7 @@ Partial Public Class CInsertSymbol
                         Do While ent_id.MoveNext
                             'Begin 20-12-2021
                             Dim DontAddItem As Boolean = False
-                            entobj = oTrans.GetObject(ent_id.Current, OpenMode.ForRead)
+                            entobj = oTrans.GetObject(ent_id.Current, DatabaseServices.OpenMode.ForRead)
                             If TypeOf (entobj) Is AttributeDefinition Then
                                 Dim oAttDef As AttributeDefinition = entobj
                                 If oAttDef.Tag.ToUpperInvariant = ItemIDTag Then
@@ -171,10 +171,10 @@ Partial Public Class CInsertSymbol
                         Using doclock As DocumentLock = MInsertSymbol.oDocument.LockDocument(DocumentLockMode.ProtectedAutoWrite, Nothing, Nothing, False)
                             'Updates the ObjectID of each cloned object in the drawing, replacing it with the ObjectID from the module drawing.
                             Using newTrans As Autodesk.AutoCAD.DatabaseServices.Transaction = MInsertSymbol.oDocument.Database.TransactionManager.StartTransaction
-                                Dim acBlkTbl As BlockTable = newTrans.GetObject(MInsertSymbol.oDocument.Database.BlockTableId, OpenMode.ForRead)
-                                Dim acBlkTblRec As BlockTableRecord = newTrans.GetObject(acBlkTbl(Autodesk.AutoCAD.DatabaseServices.BlockTableRecord.ModelSpace), OpenMode.ForWrite)
+                                Dim acBlkTbl As BlockTable = newTrans.GetObject(MInsertSymbol.oDocument.Database.BlockTableId, DatabaseServices.OpenMode.ForRead)
+                                Dim acBlkTblRec As BlockTableRecord = newTrans.GetObject(acBlkTbl(Autodesk.AutoCAD.DatabaseServices.BlockTableRecord.ModelSpace), DatabaseServices.OpenMode.ForWrite)
 
-                                Dim insertedBlockref As BlockTableRecord = newTrans.GetObject(ScalOb, OpenMode.ForWrite)
+                                Dim insertedBlockref As BlockTableRecord = newTrans.GetObject(ScalOb, DatabaseServices.OpenMode.ForWrite)
                                 ' Erased whether or not the user cancelled, so a cancelled
                                 ' insert leaves no block definition behind.
                                 insertedBlockref.Erase()
@@ -240,7 +240,7 @@ Partial Public Class CInsertSymbol
             Dim SolColl As New ObjectIdCollection   'chua cac dbtext ma xdata la "SOLENOID Name", chu khong phai la "Solenoid function"
             Dim SolFuncColl As New ObjectIdCollection   'chua cac dbtext ma xdata la "SOLENOID function"
             For Each objID As ObjectId In ObjidCol
-                Dim acEnt As Entity = acTran.GetObject(objID, OpenMode.ForRead)
+                Dim acEnt As Entity = acTran.GetObject(objID, DatabaseServices.OpenMode.ForRead)
                 If TypeOf (acEnt) Is DBText Then
                     Dim dbTx As DBText = acEnt
                     Try
@@ -265,7 +265,7 @@ Partial Public Class CInsertSymbol
             Next
 
             For Each objID As ObjectId In SolColl
-                Dim acDBText As DBText = acTran.GetObject(objID, OpenMode.ForRead)
+                Dim acDBText As DBText = acTran.GetObject(objID, DatabaseServices.OpenMode.ForRead)
                 Dim acResBuff As ResultBuffer = acDBText.XData
                 Dim strSolNameValue As String = acResBuff.AsArray(0).Value.ToString
                 Dim acDBTextPos As Autodesk.AutoCAD.Geometry.Point3d = acDBText.Position
@@ -292,7 +292,7 @@ Partial Public Class CInsertSymbol
                 ' name has no digits, strSolName is empty and the first function text always
                 ' matches.
                 For Each FuncObjID As ObjectId In SolFuncColl
-                    Dim acFuncDBText As DBText = acTran.GetObject(FuncObjID, OpenMode.ForRead)
+                    Dim acFuncDBText As DBText = acTran.GetObject(FuncObjID, DatabaseServices.OpenMode.ForRead)
                     If acFuncDBText.TextString.Contains(strSolName) = True Then
                         acFuncDBText.UpgradeOpen()
                         acFuncDBText.Position = New Geometry.Point3d(acDBTextPos.X, acFuncDBText.Position.Y, 0)
@@ -323,7 +323,7 @@ Partial Public Class CInsertSymbol
             Dim acBlkTblRecEnum As BlockTableRecordEnumerator = BlkTblRec.GetEnumerator
             While (acBlkTblRecEnum.MoveNext())
                 If Not NewEntities.Contains(acBlkTblRecEnum.Current) Then
-                    Dim acEnt As Entity = acTrans.GetObject(acBlkTblRecEnum.Current, OpenMode.ForRead)
+                    Dim acEnt As Entity = acTrans.GetObject(acBlkTblRecEnum.Current, DatabaseServices.OpenMode.ForRead)
                     If TypeOf (acEnt) Is DBText Then
                         Dim acDBTx As DBText = acEnt
                         'look for SOLENOID NAME in the XData
@@ -346,7 +346,7 @@ Partial Public Class CInsertSymbol
 ReadyToUpdate:
             'update the text height for all new solenoid names
             For Each acObjID As ObjectId In NewEntities
-                Dim acEnt As Entity = acTrans.GetObject(acObjID, OpenMode.ForRead)
+                Dim acEnt As Entity = acTrans.GetObject(acObjID, DatabaseServices.OpenMode.ForRead)
                 If TypeOf (acEnt) Is DBText Then
                     Dim acDBTx As DBText = acEnt
                     'look for SOLENOID NAME in the XData
@@ -384,7 +384,7 @@ ReadyToUpdate:
     Public Sub TempXDataToExplodedComp(ByVal oEnt As Entity, ByVal acTrans As Transaction, ByVal onewDB As Database)
 
         Try
-            Dim acRegAppTbl As RegAppTable = acTrans.GetObject(onewDB.RegAppTableId, OpenMode.ForWrite)
+            Dim acRegAppTbl As RegAppTable = acTrans.GetObject(onewDB.RegAppTableId, DatabaseServices.OpenMode.ForWrite)
             Dim ObjHanOldDwg As Handle
             ' XData can only be attached under a registered application name, so the name is
             ' added to onewDB first.

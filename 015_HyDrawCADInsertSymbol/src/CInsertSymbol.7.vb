@@ -306,7 +306,7 @@ Partial Public Class CInsertSymbol
                                 Else
                                     oTexWidth = 5.0
                                 End If
-                                If oSetting.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.Millimeter Then
+                                If oSetting.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kMetric Then
                                     ' In millimetre drawings the width is multiplied by 1/25.4.
                                     ' For example, 6.75 becomes about 0.2657 and 5.0 becomes about
                                     ' 0.1969.

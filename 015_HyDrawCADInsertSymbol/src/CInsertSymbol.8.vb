@@ -39,7 +39,7 @@ Partial Public Class CInsertSymbol
                         ' and 1.5 about 0.059.
                         ratio = 25.4
                     End If
-                    Dim blocktblrec As BlockTableRecord = tr.GetObject(blkRef.BlockTableRecord, OpenMode.ForWrite)
+                    Dim blocktblrec As BlockTableRecord = tr.GetObject(blkRef.BlockTableRecord, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite)
 
                     Dim blkRefExtent As Extents3d = blkRef.GeometryExtentsBestFit()
                     Dim extentMaxPoint As Point3d = blkRefExtent.MaxPoint
@@ -80,7 +80,7 @@ Partial Public Class CInsertSymbol
                     attRef.SetAttributeFromBlock(attDef, blkRef.BlockTransform)
 
                     blkRef.AttributeCollection.AppendAttribute(attRef)
-                    Dim textstyle As TextStyleTable = tr.GetObject(oDocument.Database.TextStyleTableId, OpenMode.ForRead)
+                    Dim textstyle As TextStyleTable = tr.GetObject(oDocument.Database.TextStyleTableId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
                     If textstyle.Has("ISO_TEX_POS") Then
                         attRef.TextStyleId = textstyle.Item("ISO_TEX_POS")
                     End If
@@ -157,7 +157,7 @@ Partial Public Class CInsertSymbol
 
             Dim nSettingData As Settings = HyDrawCAD2021_Utility.CUtility.ReadData(oDocument)
             ScaleFactor = 1
-            If nSettingData.DrawingUnit = Settings.EnumUnitType.Metric Then
+            If nSettingData.DrawingUnit = Settings.EnumUnitType.kMetric Then
                 ' This is 1/25.4 rounded to six places, giving 0.03937.
                 ScaleFactor = Round(0.03937007874015748, 6)
             End If
@@ -172,7 +172,7 @@ Partial Public Class CInsertSymbol
                     ' same library drawing never share a block definition.
                     Dim SymbolModelSpaceBlockID As ObjectId = InsertFile(DrawingFilePath, thisDatabase, tr, ScaleFactor)
                     If IsSubSystem Then
-                        Dim SymbolModelSpaceBlock As BlockTableRecord = tr.GetObject(SymbolModelSpaceBlockID, OpenMode.ForWrite)
+                        Dim SymbolModelSpaceBlock As BlockTableRecord = tr.GetObject(SymbolModelSpaceBlockID, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite)
 
                         SymbolModelSpaceBlock.Name = System.Guid.NewGuid.ToString
                         ' Returned to read so the later reopen for write in this transaction
@@ -190,7 +190,7 @@ Partial Public Class CInsertSymbol
 
                     ' Opened even if erased and on a locked layer so the append cannot fail on
                     ' either state.
-                    Dim CurrentSpaceBlock As BlockTableRecord = tr.GetObject(thisDatabase.CurrentSpaceId, OpenMode.ForWrite, True, True)
+                    Dim CurrentSpaceBlock As BlockTableRecord = tr.GetObject(thisDatabase.CurrentSpaceId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite, True, True)
 
                     ' insert AutoCAD Symbol into current symbol drawing
                     If AskInsertionPoint Then
@@ -232,7 +232,7 @@ Partial Public Class CInsertSymbol
                         symBlockRef.ScaleFactors = New Scale3d(ScaleFactor)
                         Dim oSymbolBlockID As ObjectId = CurrentSpaceBlock.AppendEntity(symBlockRef)
                         tr.AddNewlyCreatedDBObject(symBlockRef, True)
-                        Dim blkRefBlockTableRecordForUpdate As BlockTableRecord = tr.GetObject(symBlockRef.BlockTableRecord, OpenMode.ForWrite)
+                        Dim blkRefBlockTableRecordForUpdate As BlockTableRecord = tr.GetObject(symBlockRef.BlockTableRecord, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite)
                         ' mvarInsertedBlockName holds the GUID chosen in InsertFile.
                         blkRefBlockTableRecordForUpdate.Name = mvarInsertedBlockName
 
@@ -247,7 +247,7 @@ Partial Public Class CInsertSymbol
                         ' here; for duplicate tags only the first position and inside flag are
                         ' recorded, but every definition still gets a reference.
                         For Each attRedId As ObjectId In blkRefBlockTableRecordForUpdate
-                            Dim ent As Entity = tr.GetObject(attRedId, OpenMode.ForRead)
+                            Dim ent As Entity = tr.GetObject(attRedId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
                             If TypeOf (ent) Is AttributeDefinition Then
                                 Dim attDef As AttributeDefinition = ent
 
@@ -336,7 +336,7 @@ Partial Public Class CInsertSymbol
                                     Else
                                         DefaultOffset = 5
                                     End If
-                                    If nSettingData.DrawingUnit = Settings.EnumUnitType.Metric Then
+                                    If nSettingData.DrawingUnit = Settings.EnumUnitType.kMetric Then
                                         ' This factor is unrounded, unlike ScaleFactor: 6.75
                                         ' becomes about 0.2657 and 5 about 0.1969.
                                         DefaultOffset = DefaultOffset * 0.03937007874015748
@@ -355,7 +355,7 @@ Partial Public Class CInsertSymbol
                                         Else
                                             DefaultOffset = 5
                                         End If
-                                        If nSettingData.DrawingUnit = Settings.EnumUnitType.Metric Then
+                                        If nSettingData.DrawingUnit = Settings.EnumUnitType.kMetric Then
                                             DefaultOffset = DefaultOffset * 0.03937007874015748
                                         End If
 
@@ -403,7 +403,7 @@ Partial Public Class CInsertSymbol
 
                         ' Exactly one of the two solenoid label layers is left on: EU for simple
                         ' numbers, US for every other style.
-                        If nSettingData.SolinoidNamingStyle = Settings.EnumSolenoidNamingStyle.SimpleNumber Then
+                        If nSettingData.SolinoidNamingStyle = Settings.EnumSolenoidNamingStyle.kEurope Then
                             ' Each call runs its own transaction, nested inside tr.
                             ChangeSolinoidLayer("ISO_TEX_DES_EU", True)
                             ChangeSolinoidLayer("ISO_TEX_DES_US", False)
@@ -445,7 +445,7 @@ Partial Public Class CInsertSymbol
     Private Function InsertFile(ByVal DrawingFilePath As String, ByVal dwgdb As Database, ByVal tr As Transaction, ByVal ScaleFactor As Double) As ObjectId
         Using newDb As New Database(False, True)
 
-            Dim bt As BlockTable = tr.GetObject(dwgdb.BlockTableId, OpenMode.ForWrite, False)
+            Dim bt As BlockTable = tr.GetObject(dwgdb.BlockTableId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite, False)
             mvarInsertedBlockName = System.Guid.NewGuid.ToString
             If Not bt.Has(mvarInsertedBlockName) Then
 
@@ -481,10 +481,10 @@ Partial Public Class CInsertSymbol
                 Dim oLayerTableRecord As LayerTableRecord
 
                 Dim IsLayerExist As Boolean = False
-                oLayerTable = trans.GetObject(oDocument.Database.LayerTableId, OpenMode.ForRead)
+                oLayerTable = trans.GetObject(oDocument.Database.LayerTableId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
 
                 For Each LayerID As ObjectId In oLayerTable
-                    oLayerTableRecord = trans.GetObject(LayerID, OpenMode.ForRead)
+                    oLayerTableRecord = trans.GetObject(LayerID, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
 
                     If oLayerTableRecord.Name = LayerName Then
                         IsLayerExist = True

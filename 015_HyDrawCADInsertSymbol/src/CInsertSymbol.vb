@@ -399,7 +399,7 @@ Partial Public Class CInsertSymbol
         IsTDPCS = False
         ' IsTDPCS is True for imperial drawings and is passed on when placeholder item-id text is
         ' added.
-        If oSettings.DrawingUnit = Settings.EnumUnitType.Imperial Then
+        If oSettings.DrawingUnit = Settings.EnumUnitType.kImperial Then
             IsTDPCS = True
         End If
 
@@ -408,7 +408,7 @@ Partial Public Class CInsertSymbol
         ' Non-subsystem symbols are assumed to be metric, so only an imperial drawing changes
         ' their scale. Subsystems are decided at 444, once the symbol's own unit is known.
         If Not IsSubSystem Then
-            If oSettings.DrawingUnit = Settings.EnumUnitType.Imperial Then
+            If oSettings.DrawingUnit = Settings.EnumUnitType.kImperial Then
                 ' This is 1/25.4, the millimetre-to-inch ratio, rounded to 0.03937. A 100 mm
                 ' symbol becomes 3.937 drawing units.
                 Dim inche As Double = 0.03937007874015748
@@ -418,7 +418,7 @@ Partial Public Class CInsertSymbol
 
         Dim oDatabase As Database = oDocument.Database
 
-        Dim SymbolDrawingUnits As Settings.EnumUnitType = Settings.EnumUnitType.Metric
+        Dim SymbolDrawingUnits As Settings.EnumUnitType = Settings.EnumUnitType.kMetric
 
         ' Changes to the database need a document lock when this runs outside a command, for
         ' example from a dialog.
@@ -452,13 +452,13 @@ Partial Public Class CInsertSymbol
                 ' imperial drawing with a metric symbol uses 0.03937. A metric drawing with an
                 ' imperial symbol uses 25.4. Matching units keep 1.
                 If IsSubSystem Then
-                    If oSettings.DrawingUnit = Settings.EnumUnitType.Imperial Then
-                        If SymbolDrawingUnits = Settings.EnumUnitType.Metric Then
+                    If oSettings.DrawingUnit = Settings.EnumUnitType.kImperial Then
+                        If SymbolDrawingUnits = Settings.EnumUnitType.kMetric Then
                             Dim inche As Double = 0.03937007874015748
                             ScaleFactor = CDbl(Math.Round(inche, 6))
                         End If
                     Else
-                        If SymbolDrawingUnits = Settings.EnumUnitType.Imperial Then
+                        If SymbolDrawingUnits = Settings.EnumUnitType.kImperial Then
                             Dim mm As Double = 25.4
                             ScaleFactor = mm
                         End If
@@ -643,7 +643,7 @@ Partial Public Class CInsertSymbol
                                     yscl = 5
                                 End If
 
-                                If oSettings.DrawingUnit = Settings.EnumUnitType.Imperial Then
+                                If oSettings.DrawingUnit = Settings.EnumUnitType.kImperial Then
                                     yscl = yscl * 0.03937007874015748
                                 End If
                                 oSymbolProperty.AddDisplayProperties(oBlockRef.ObjectId, oPropertyDataTable.Rows(indx).Item(1), appID, Me.ComponentType, symbolTextHeight, yscl, isVisible, "", False, IsArchiEng, False)
@@ -659,7 +659,7 @@ Partial Public Class CInsertSymbol
                                         yscl = 5
                                     End If
 
-                                    If oSettings.DrawingUnit = Settings.EnumUnitType.Imperial Then
+                                    If oSettings.DrawingUnit = Settings.EnumUnitType.kImperial Then
                                         yscl = yscl * 0.03937007874015748
                                     End If
                                     oSymbolProperty.AddDisplayProperties(oBlockRef.ObjectId, oPropertyDataTable.Rows(indx).Item(1), appID, Me.ComponentType, symbolTextHeight, yscl, isVisible, "", False, IsArchiEng, False)
@@ -789,7 +789,7 @@ Partial Public Class CInsertSymbol
     End Sub
 
     Private Function ReadSymbolDrawingUnit(oDB As Database) As Settings.EnumUnitType
-        Dim oUnit As Settings.EnumUnitType = Settings.EnumUnitType.Metric
+        Dim oUnit As Settings.EnumUnitType = Settings.EnumUnitType.kMetric
 
         Try
 

@@ -78,7 +78,7 @@ Module MInsertSymbol
             Dim strPrimaryUnit As String
 
             ' Any unit type other than Imperial uses the metric pair.
-            If iSettings.DrawingUnit = Settings.EnumUnitType.Imperial Then
+            If iSettings.DrawingUnit = Settings.EnumUnitType.kImperial Then
                 strPrimaryUnit = oCat.PrimaryUnitImperial
                 strAlternateUnit = oCat.AlternateUnitImperial
             Else
@@ -124,7 +124,7 @@ Module MInsertSymbol
                 strAlternateUnit = String.Empty
                 Dim strPrimaryUnit As String
 
-                If oUtilitySetting.DrawingUnit = Settings.EnumUnitType.Imperial Then
+                If oUtilitySetting.DrawingUnit = Settings.EnumUnitType.kImperial Then
                     strPrimaryUnit = oCat.PrimaryUnitImperial
                     strAlternateUnit = oCat.AlternateUnitImperial
                 Else
