@@ -234,6 +234,8 @@ Public Class Settings
         SequentialDotNumeric = kOption2
         Sequential_CustomGroup = kOption3
         SequentialDashNumeric = kOption3
+        GUIDBased
+        HyDrawDesignNotes
     End Enum
     Public Enum EnumSolenoidNamingStyle
         kus
