@@ -4,14 +4,18 @@ Imports OpenMode = Autodesk.AutoCAD.DatabaseServices.OpenMode
 
 ''' <summary>
 ''' Design notes (010) through the host: created on two symbols, edited by a double-click, hidden and shown.
-''' Symbols are block references whose block holds the ITEM# attribute that the add-in places notes at.
 ''' </summary>
 Public Class P010_ValnoNex
 
-    Private Shared Function NewSymbols(ByVal doc As Document) As ObjectId()
+    ''' <summary>
+    ''' Symbols as the insert command writes them: block references of a block holding the ITEM# attribute
+    ''' that the add-in places notes at, with the component XML in their Xrecord and the short XML in their
+    ''' "VESTHyDraw" XData; one a given item ID, 20 units apart.
+    ''' </summary>
+    Friend Shared Function NewSymbols(ByVal doc As Document, ParamArray ItemIDs() As String) As ObjectId()
         Host.Load(GetType(ValnoNex.DesignNote).Assembly.Location)
         Dim db As Database = doc.Database
-        Dim ids(1) As ObjectId
+        Dim ids(ItemIDs.Length - 1) As ObjectId
         Using t As Transaction = db.TransactionManager.StartTransaction()
             Dim bt As BlockTable = t.GetObject(db.BlockTableId, OpenMode.ForWrite)
             Dim btr As New BlockTableRecord() With {.Name = "VALVE"}
@@ -21,15 +25,17 @@ Public Class P010_ValnoNex
             btr.AppendEntity(ad)
             t.AddNewlyCreatedDBObject(ad, True)
             Dim ms As BlockTableRecord = t.GetObject(bt(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
-            For i As Integer = 0 To 1
+            For i As Integer = 0 To ItemIDs.Length - 1
                 Dim br As New BlockReference(New Point3d(i * 20, 0, 0), bid)
                 ids(i) = ms.AppendEntity(br)
                 t.AddNewlyCreatedDBObject(br, True)
                 Dim ar As New AttributeReference()
                 ar.SetAttributeFromBlock(ad, br.BlockTransform)
-                ar.TextString = "V" & (i + 1)
+                ar.TextString = ItemIDs(i)
                 br.AttributeCollection.AppendAttribute(ar)
                 t.AddNewlyCreatedDBObject(ar, True)
+                SymbolProperty.AddXRecordData(t, br, SymbolProperty.GetBufferFromString("<Component><InternalProperties/><ModelData/><DesignData/></Component>", "VESTHyDraw"))
+                SymbolProperty.AddXDataToEntity(doc, t, br, SymbolProperty.GetBufferFromString("<SymbolProperties><Property InternalName=""ComponentType"" Value=""Valve""/></SymbolProperties>", "VESTHyDraw"), "VESTHyDraw")
             Next
             t.Commit()
         End Using
@@ -67,7 +73,7 @@ Public Class P010_ValnoNex
     <Fact>
     Public Sub NoteOnTwoSymbolsIsEditedHiddenAndShown()
         Dim doc As Document = NewDrawing()
-        Dim ids() As ObjectId = NewSymbols(doc)
+        Dim ids() As ObjectId = NewSymbols(doc, "V1", "V2")
         AnswerEditor("Check pressure")
         Run("HyDrawDesignNotes", ids(0).Handle.ToString() & " " & ids(1).Handle.ToString())
         Dim icons As List(Of BlockReference) = Notes(doc)
@@ -94,7 +100,7 @@ Public Class P010_ValnoNex
     <Fact>
     Public Sub NoteOnEmptySelectionDoesNothing()
         Dim doc As Document = NewDrawing()
-        NewSymbols(doc)
+        NewSymbols(doc, "V1", "V2")
         Run("HyDrawDesignNotes", "")
         Assert.Empty(Notes(doc))
         Assert.Empty(System.Windows.Forms.Application.OpenForms.Cast(Of Form).Where(Function(f) f.Name = "EditDesignNote"))

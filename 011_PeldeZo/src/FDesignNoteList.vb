@@ -312,12 +312,12 @@ Public Class FDesignNoteList
             ' textHeight and DrawingUnit are set here because UpdateTableStyleProperties and
             ' SetTableStyleProperties read them; this must stay ahead of the style block.
             oSettings = CUtility.ReadData(Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument)
-            If oSettings.DrawingUnit = ZalviNex2021_Utility.Settings.EnumUnitType.Imperial Then
+            If oSettings.DrawingUnit = ZalviNex2021_Utility.Settings.EnumUnitType.kImperial Then
                 textHeight = CDbl(CurrentFormat.TextSizeInch)
-                DrawingUnit = ZalviNex2021_Utility.Settings.EnumDrawingLengthUnit.Inch
+                DrawingUnit = ZalviNex2021_Utility.Settings.EnumDrawingLengthUnit.kInch
             Else
                 textHeight = CDbl(CurrentFormat.TextSizeMM)
-                DrawingUnit = ZalviNex2021_Utility.Settings.EnumDrawingLengthUnit.Millimeter
+                DrawingUnit = ZalviNex2021_Utility.Settings.EnumDrawingLengthUnit.kMm
             End If
 
             'Open the Block table for write
@@ -586,7 +586,7 @@ Public Class FDesignNoteList
         acTableStyle.SetTextHeight(textHeight, RowType.HeaderRow)
         ' Margins are in drawing units: 1 for millimetre drawings and 0.04 for inch drawings.
         Dim dCellMargin As Double = 1
-        If DrawingUnit = ZalviNex2021_Utility.Settings.EnumDrawingLengthUnit.Inch Then
+        If DrawingUnit = ZalviNex2021_Utility.Settings.EnumDrawingLengthUnit.kInch Then
             dCellMargin = 0.04
         End If
         ' Set the cell margin data type of rows
@@ -631,7 +631,7 @@ Public Class FDesignNoteList
         acTableStyle.SetTextHeight(textHeight, RowType.HeaderRow)
 
         Dim dCellMargin As Double = 1
-        If DrawingUnit = ZalviNex2021_Utility.Settings.EnumDrawingLengthUnit.Inch Then
+        If DrawingUnit = ZalviNex2021_Utility.Settings.EnumDrawingLengthUnit.kInch Then
             dCellMargin = 0.04
         End If
         ' Set the cell margin data type of rows
@@ -757,7 +757,7 @@ Public Class FDesignNoteList
                 Call AlignmentHashTable.Add("Key" & selectedColumns(i).InternalName.ToUpper(resManager.GetEnCurrentCulture), selectedColumns(i).IntColAlignment)
                 ' Define the width of the column
                 oArrayofWidth(i) = selectedColumns(i).GetWidthinCurrentUnit(oSettings.DrawingUnit)
-                If DrawingUnit = ZalviNex2021_Utility.Settings.EnumDrawingLengthUnit.Millimeter Then
+                If DrawingUnit = ZalviNex2021_Utility.Settings.EnumDrawingLengthUnit.kMm Then
                     oArrayofWidth(i) = oArrayofWidth(i)
                 End If
             End If
@@ -954,7 +954,8 @@ Public Class FDesignNoteList
                 For i = 0 To iLength - 1
                     If IsNumeric(TextToSplit.Substring(i, TextToSplit.Length - i)) Then
                         SecondPart = TextToSplit.Substring(i, TextToSplit.Length - i)
-                        FirstPart = TextToSplit.Substring(0, TextToSplit.Length - i)
+                        FirstPart = TextToSplit.Substring(0, i)
+                        Exit For
                     End If
                 Next
             Else
