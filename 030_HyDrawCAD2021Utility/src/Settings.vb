@@ -198,19 +198,6 @@ Public Class Settings
         kOption2
         kOption3
         kCustomStyle
-        ' The names the settings dialog (026) gives the same values.
-        Sequential = kOptionSequential
-        SequentialnoCount = kOptionSequential
-        ISO_Standard = kISOStyle
-        ISO1219 = kISOStyle
-        Sequential_Individual = kOption0
-        SequentialNoGroup = kOption0
-        Sequential_Common = kOption1
-        SequentialAlphaGroup = kOption1
-        Sequential_Class = kOption2
-        SequentialDotNumeric = kOption2
-        Sequential_CustomGroup = kOption3
-        SequentialDashNumeric = kOption3
         GUIDBased
         HyDrawDesignNotes
     End Enum
