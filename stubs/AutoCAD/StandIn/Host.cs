@@ -196,9 +196,29 @@ namespace Autodesk.AutoCAD.StandIn
                     }
                 if (e is Table tb) ListTable(tb);
                 var x = e.XData;
-                if (x != null) HostIO.WriteLine("    xdata " + string.Join(" ", x.AsArray().Select(v => v.TypeCode + "=" + Convert.ToString(v.Value, CultureInfo.InvariantCulture))));
+                if (x != null) HostIO.WriteLine("    xdata " + XDataText(x.AsArray()));
             }
             HostIO.WriteLine(n + " entities in model space");
+        }
+        /// <summary>XData as code=value; consecutive binary chunks are joined and shown as their UTF-8 text.</summary>
+        private static string XDataText(TypedValue[] values)
+        {
+            var parts = new List<string>();
+            for (int i = 0; i < values.Length; i++)
+            {
+                if (!(values[i].Value is byte[]))
+                {
+                    parts.Add(values[i].TypeCode + "=" + Convert.ToString(values[i].Value, CultureInfo.InvariantCulture));
+                    continue;
+                }
+                var bytes = new List<byte>();
+                int code = values[i].TypeCode;
+                for (; i < values.Length && values[i].Value is byte[] b; i++) bytes.AddRange(b);
+                i--;
+                var text = System.Text.Encoding.UTF8.GetString(bytes.ToArray());
+                parts.Add(code + "=" + (text.All(c => !char.IsControl(c) || char.IsWhiteSpace(c)) ? "\"" + text.Replace("\r", "").Replace("\n", " ") + "\"" : "<" + bytes.Count + " bytes>"));
+            }
+            return string.Join(" ", parts);
         }
         private static string Deg(double r) => (r * 180 / Math.PI).ToString("0.##", CultureInfo.InvariantCulture);
     }
