@@ -70,7 +70,7 @@ Public Class Lists
             End Set
         End Property
 #Region "Procedures"
-        Friend Sub AddFormats(ByVal Format As ListFormats)
+        Public Sub AddFormats(ByVal Format As ListFormats)
 
             If (itemsLists Is Nothing) Then
                 ' ReDim Preserve arr(arr.Length) grows the array by one, because VB gives the
@@ -129,7 +129,7 @@ Public Class ListFormats
     End Property
 
 #Region "Procedures"
-    Friend Sub AddFormat(ByVal Format As Formats)
+    Public Sub AddFormat(ByVal Format As Formats)
 
         ' The first format ever added becomes DefaultFormat. Later additions leave it unchanged.
         If (formatField Is Nothing) Then
@@ -386,7 +386,7 @@ Public Class Columns
     ''' that width is not positive. For example, 50.8 mm gives 2.00 in, and 1.5 in gives 38.1 mm.
     ''' </summary>
     Public Function GetWidthinCurrentUnit(ByVal CurrentUnit As Settings.EnumUnitType) As Double
-        If CurrentUnit = Settings.EnumUnitType.Inch Then
+        If CurrentUnit = Settings.EnumUnitType.kImperial Then
             If mvrcolWidthIN > 0 Then
                 Return mvrcolWidthIN
             ElseIf mvrcolWidthMM > 0 Then
@@ -413,7 +413,7 @@ Public Class Columns
     ''' GetWidthinCurrentUnit reads the stored value for that unit first.
     ''' </summary>
     Public Function SetWidthInCurrentUnit(ByVal CurrentUnit As Settings.EnumUnitType, ByVal Value As Double) As Double
-        If CurrentUnit = Settings.EnumUnitType.Inch Then
+        If CurrentUnit = Settings.EnumUnitType.kImperial Then
             mvrcolWidthIN = Value
         Else
             Try
