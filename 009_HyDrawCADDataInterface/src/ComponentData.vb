@@ -2992,6 +2992,7 @@ Public Class ComponentData
     End Function
 
     Public Function GetComponentCodeFromComponentType(ByVal componentType As String)
+        If UseWCFService() Then Return GetComponentCode(GetCompTypeIDFromCompType(componentType, 0))
         Return oDataComponent.GetComponentCodeFromComponentType(componentType)
     End Function
 
@@ -3069,16 +3070,19 @@ Public Class ComponentData
     End Function
 
     Public Function GetComponentDisplayProperties(ByVal ComponentType As String, ByVal ApplicationId As Integer) As DataTable
+        If UseWCFService() Then Return GetComponentDisplayProperties(GetCompTypeIDFromCompType(ComponentType, ApplicationId))
         Return oDataComponent.GetComponentDisplayProperties(ComponentType, ApplicationId)
 
     End Function
 
     Public Function GetPropertiesInsertSymbol(ByVal componentType As String, ByVal ApplicationId As Integer, ByVal unitType As HyDrawSystem.Utilities.EnumUnitType, Optional ByVal modelcode As String = "") As HyDrawSystem.Properties
+        If UseWCFService() Then Return GetPropertiesInsertSymbol(componentType, CStr(ApplicationId), unitType, modelcode)
         Dim oProperties As HyDrawSystem.Properties = oDataComponent.GetPropertiesInsertSymbol(componentType, ApplicationId, unitType, modelcode)
         Return ChangePropValueToCurrentUnit(oProperties, unitType)
     End Function
 
     Public Function GetComponentDesignPropertiesInsertSymbol(ByVal componentType As String, ByVal ApplicationID As Integer, ByVal unitType As HyDrawSystem.Utilities.EnumUnitType) As HyDrawSystem.Properties
+        If UseWCFService() Then Return GetComponentDesignPropertiesInsertSymbol(componentType, CStr(ApplicationID), unitType)
         Dim oProperties As HyDrawSystem.Properties = oDataComponent.GetComponentDesignPropertiesInsertSymbol(componentType, ApplicationID, unitType)
         Return ChangePropValueToCurrentUnit(oProperties, unitType)
     End Function

@@ -472,6 +472,8 @@ Friend Module MDataInterface
         Next
     End Sub
     Public Function ChangePropValueToCurrentUnit(ByVal oProp As HyDrawSystem.Properties, ByVal UnitType As Utilities.EnumUnitType) As HyDrawSystem.Properties
+        ' The data service returns its values already in UnitType's units.
+        If UseWCFService() Then Return oProp
         Dim oDoc As Document = Core.Application.DocumentManager.MdiActiveDocument
         Dim oMsgCount As Integer = 0
         Dim oHyDrawunits As HyDrawCAD2021_Utility.HyDrawUnits = New HyDrawCAD2021_Utility.HyDrawUnits(oDoc, False)

@@ -595,8 +595,8 @@ Partial Public Class CInsertSymbol
                         oPortData = New ExternalPortData
                     End If
 
-                    Dim atributesDefaultProperties As Properties = Nothing
-                    Dim displayDefaultProperties As Properties = Nothing
+                    Dim atributesDefaultProperties As HyDrawSystem.Properties = Nothing
+                    Dim displayDefaultProperties As HyDrawSystem.Properties = Nothing
                     Dim oSymbolProperty As SymbolProperty = New SymbolProperty(oDocument)
 
                     Dim appID As Integer = oHyDrawData.GetApplicationID(SymbolType)

@@ -111,7 +111,7 @@ namespace HyDrawDataServiceStandIn
     }
 
     [ServiceContract(Name = "IHyDrawCAD80032BitDataService", Namespace = "http://tempuri.org/")]
-    public interface IHyDrawCAD80032BitDataService
+    public partial interface IHyDrawCAD80032BitDataService
     {
         [OperationContract] void OpenConnection_ComponentData(string DataPath);
         [OperationContract] void CloseConnection_ComponentData();
@@ -164,7 +164,7 @@ namespace HyDrawDataServiceStandIn
     }
 
     [ServiceBehavior(InstanceContextMode = InstanceContextMode.Single, ConcurrencyMode = ConcurrencyMode.Multiple)]
-    public class ComponentDataService : IHyDrawCAD80032BitDataService
+    public partial class ComponentDataService : IHyDrawCAD80032BitDataService
     {
         static readonly CultureInfo Inv = CultureInfo.InvariantCulture;
 

@@ -1,0 +1,134 @@
+Imports Autodesk.AutoCAD.StandIn
+Imports HyDrawCAD_InsertSymbol
+Imports OpenMode = Autodesk.AutoCAD.DatabaseServices.OpenMode
+
+''' <summary>
+''' A library symbol inserted as the library's callers insert one (015): at the point picked at the
+''' prompt, turned or flipped on the way, with its properties, item ID and solenoid IDs.
+''' </summary>
+Public Class P015_HyDrawCADInsertSymbol
+    Implements IClassFixture(Of DataServiceFixture)
+
+    ''' <summary>
+    ''' The objects manager, which numbers what is inserted, as the host loads it.
+    ''' </summary>
+    Public Sub New(ByVal fixture As DataServiceFixture)
+        Host.Load(GetType(HyDrawCAD_ObjectsManager.HyDrawObjectsManager).Assembly.Location)
+    End Sub
+
+    ''' <summary>
+    ''' The 4/3 valve of the library, set up as the library's callers set up an insert; the answers
+    ''' go to the insertion point prompt.
+    ''' </summary>
+    Private Shared Function InsertValve(ByRef SymbolID As ObjectId, ByVal ItemID As String, ParamArray Answers() As String) As Boolean
+        Dim oUtility As New HyDrawCAD2021_Utility.CUtility
+        oUtility.SymbolLibraryPath = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(CInsertSymbol).Assembly.Location), "Symbol Library")
+        Dim oInsert As New CInsertSymbol
+        oInsert.DrawingFolderPath = oUtility.SymbolLibraryPath & "\Hydraulic Symbols\Symbols\Valves\Valvesdwg"
+        oInsert.DrawingName = "VALVE_43.dwg"
+        oInsert.DataLibrary = "Hydraulic Symbols"
+        oInsert.SymbolType = "Hydraulic"
+        oInsert.ComponentType = "Directional Valve"
+        oInsert.ModelCode = "FV-43-24DC"
+        oInsert.ItemID = ItemID
+        HostIO.In = New IO.StringReader(String.Join(vbLf, Answers) & vbLf)
+        HostIO.Out = New IO.StringWriter()
+        Dim Message As String = ""
+        Return oInsert.InsertSymbol(SymbolID, Message, False)
+    End Function
+
+    Private Shared Function Attributes(ByVal tr As Transaction, ByVal br As BlockReference) As Dictionary(Of String, AttributeReference)
+        Return br.AttributeCollection.Cast(Of ObjectId).Select(Function(id) CType(tr.GetObject(id, OpenMode.ForRead), AttributeReference)).ToDictionary(Function(a) a.Tag.ToUpperInvariant)
+    End Function
+
+    ''' <summary>
+    ''' Where the symbol's port with this name lies in the drawing.
+    ''' </summary>
+    Private Shared Function PortPosition(ByVal tr As Transaction, ByVal br As BlockReference, ByVal Name As String) As Point3d
+        For Each id As ObjectId In CType(tr.GetObject(br.BlockTableRecord, OpenMode.ForRead), BlockTableRecord)
+            Dim port As BlockReference = TryCast(tr.GetObject(id, OpenMode.ForRead), BlockReference)
+            If port IsNot Nothing AndAlso Attributes(tr, port)("PORT_NAME").TextString = Name Then Return port.Position.TransformBy(br.BlockTransform)
+        Next
+        Throw New InvalidOperationException("no port " & Name)
+    End Function
+
+    ''' <summary>
+    ''' A point of the valve's drawing (port P at (13,-5), A at (13,15)) where it lands when the valve is
+    ''' placed at (100,50) in an inch drawing, which takes the millimetre symbol at 1/25.4.
+    ''' </summary>
+    Private Shared Function Placed(ByVal X As Double, ByVal Y As Double) As Point3d
+        Return New Point3d(100 + X * 0.03937, 50 + Y * 0.03937, 0)
+    End Function
+
+    Private Shared Sub AssertNear(ByVal Expected As Point3d, ByVal Actual As Point3d)
+        Assert.True(Expected.DistanceTo(Actual) < 0.0001, "expected " & Expected.ToString() & ", got " & Actual.ToString())
+    End Sub
+
+    <Fact>
+    Public Sub TheSymbolIsInsertedAtThePickedPointWithItsPropertiesAndItemID()
+        Dim doc As Document = NewDrawing()
+        Dim SymbolID As ObjectId
+        Assert.True(InsertValve(SymbolID, "", "100,50"))
+        Dim list As String = Run("LIST")
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim br As BlockReference = tr.GetObject(SymbolID, OpenMode.ForRead)
+            AssertNear(New Point3d(100, 50, 0), br.Position)
+            AssertNear(Placed(13, -5), PortPosition(tr, br, "P"))
+            Dim oSymbolProperty As New SymbolProperty(doc)
+            Assert.Equal("Directional Valve", oSymbolProperty.GetComponentType(br))
+            Assert.Equal("FV-43-24DC", oSymbolProperty.ReadSymbolProperties(br, "ModelData")("ModelCode").Value)
+            Assert.Equal("FV-43-24DC", Attributes(tr, br)("MODELCODE").TextString)
+            Assert.Equal("1", Attributes(tr, br)("ITEM#").TextString)
+        End Using
+        Assert.Contains("attribute ITEM# = ""1""", list)
+        Assert.Contains("xdata 1001=VESTHyDraw", list)
+    End Sub
+
+    <Fact>
+    Public Sub RotatedOrFlippedAtThePromptTheSymbolTurnsItsShapeAboutThePickedPoint()
+        Dim doc As Document = NewDrawing()
+        Dim Rotated, Flipped As ObjectId
+        Assert.True(InsertValve(Rotated, "", "Rotate", "Left", "100,50"))
+        Assert.True(InsertValve(Flipped, "", "Flip", "Horizontal", "100,50"))
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            AssertNear(Placed(5, 13), PortPosition(tr, tr.GetObject(Rotated, OpenMode.ForRead), "P"))
+            AssertNear(Placed(-15, 13), PortPosition(tr, tr.GetObject(Rotated, OpenMode.ForRead), "A"))
+            AssertNear(Placed(-13, -5), PortPosition(tr, tr.GetObject(Flipped, OpenMode.ForRead), "P"))
+            AssertNear(Placed(-13, 15), PortPosition(tr, tr.GetObject(Flipped, OpenMode.ForRead), "A"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WithoutAutomaticNumberingTheSymbolTakesTheItemIDGivenAndItsSolenoidIDs()
+        Dim doc As Document = NewDrawing()
+        Dim SettingsFile As String = New HyDrawCAD2021_Utility.CUtility().SettingsFile
+        Dim Saved As Byte() = IO.File.ReadAllBytes(SettingsFile)
+        Try
+            Dim oSettings As HyDrawCAD2021_Utility.Settings = HyDrawCAD2021_Utility.CUtility.ReadData(doc)
+            oSettings.AutomaticNumbering = False
+            HyDrawCAD2021_Utility.CUtility.SaveData(oSettings, doc)
+            Dim SymbolID As ObjectId
+            Assert.True(InsertValve(SymbolID, "V7", "100,50"))
+            Using tr As Transaction = doc.TransactionManager.StartTransaction()
+                Dim att As Dictionary(Of String, AttributeReference) = Attributes(tr, tr.GetObject(SymbolID, OpenMode.ForRead))
+                Assert.Equal("V7", att("ITEM#").TextString)
+                Assert.Equal("Y1", att("SOLENOID1ID").TextString)
+                Assert.Equal("Y2", att("SOLENOID2ID").TextString)
+                Assert.Equal({"Y1", "a"}, att("SOLENOID1ID").GetXDataForApplication("Solenoid1ID").AsArray().Where(Function(v) v.TypeCode = 1000).Select(Function(v) CStr(v.Value)).ToArray())
+            End Using
+        Finally
+            IO.File.WriteAllBytes(SettingsFile, Saved)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AnInsertCancelledAtThePointPromptLeavesTheDrawingUnchanged()
+        NewDrawing()
+        Dim SymbolID As ObjectId
+        Dim Before As String = Run("LIST")
+        Assert.True(InsertValve(SymbolID, "", "*Cancel*"))
+        Assert.True(SymbolID.IsNull)
+        Assert.Equal(Before, Run("LIST"))
+    End Sub
+
+End Class
