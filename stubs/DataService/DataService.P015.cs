@@ -1,6 +1,6 @@
 // Stand-in for the maker's 32-bit component data service: the operations that inserting a symbol (part 015)
 // calls, over the same library file: a model's or a component type's properties, its design properties,
-// the properties a symbol shows, those of an external port, and what the library links to a model.
+// the properties a symbol shows and those of an external port, and what the library links to a model.
 using System;
 using System.Collections.Generic;
 using System.Data;
@@ -22,7 +22,6 @@ namespace HyDrawDataServiceStandIn
         [OperationContract] DataTable GetComponentDisplayProperties(int comTypeId);
         [OperationContract] PropertySpec[] GetPortPropertiesInsertSymbol(UnitType UnitType);
         [OperationContract] PropertySpec[] GetPortDesignProperties(UnitType UnitType);
-        [OperationContract] DataTable GetDisplayProperties_ExternalPort();
         [OperationContract] DataTable GetLinkDataByModelCodeID_CAD(short modelCodeID);
     }
 
@@ -53,7 +52,7 @@ namespace HyDrawDataServiceStandIn
             DataRow type = ComponentTypeRow(componentType, applicationType);
             DataRow model = Library.Rows("Models", "ModelCode", modelcode ?? "").FirstOrDefault();
             if (type == null) return new PropertySpec[0];
-            var shown = new HashSet<string>(IDs("DisplayProperties", "ComponentTypeID", type["ComponentTypeID"]));
+            var shown = new HashSet<string>(IDs("ComponentTypeDisplayProperties", "ComponentTypeID", type["ComponentTypeID"]));
             var ids = new[] { "ModelCode", "BaseModel", "PartNumber", "Manufacturer" }.Select(c => Library.Rows("Properties", "InternalName", c).First()["PropertyID"].ToString())
                 .Concat(IDs("ComponentTypeProperties", "ComponentTypeID", type["ComponentTypeID"])).Distinct();
             return ids.Select(id => Library.Rows("Properties", "PropertyID", id).First()).Select(p =>
@@ -100,23 +99,14 @@ namespace HyDrawDataServiceStandIn
         static DataTable PropertyRows(string name, IEnumerable<string> ids) =>
             Library.Copy("Properties", name, ids.Select(id => Library.Rows("Properties", "PropertyID", id).First()), "PropertyID:int", "InternalName", "DisplayName");
 
-        public DataTable GetComponentDisplayProperties(int comTypeId) => Library.Use(d => PropertyRows("DisplayProperties", IDs("DisplayProperties", "ComponentTypeID", comTypeId)));
+        public DataTable GetComponentDisplayProperties(int comTypeId) => Library.Use(d => PropertyRows("DisplayProperties", IDs("ComponentTypeDisplayProperties", "ComponentTypeID", comTypeId)));
 
-        static IEnumerable<string> PortPropertyIDs => Library.Table("ExternalPortProperties") == null
-            ? Enumerable.Empty<string>() : Library.Table("ExternalPortProperties").Rows.Cast<DataRow>().Select(r => r["PropertyID"].ToString());
-
+        /// <summary>The properties of an external port, with no values, all shown on its symbol.</summary>
         public PropertySpec[] GetPortPropertiesInsertSymbol(UnitType UnitType) => Library.Use(d =>
-            PortPropertyIDs.Select(id => Spec(Library.Rows("Properties", "PropertyID", id).First(), "", true)).ToArray());
+            Library.Table("PortProperties").Rows.Cast<DataRow>().Select(r => new PropertySpec(r["InternalName"].ToString(), r["DisplayName"].ToString(), "") { Displayable = true, Visible = true }).ToArray());
 
-        /// <summary>The design properties that go with a port's properties, with no values.</summary>
         public PropertySpec[] GetPortDesignProperties(UnitType UnitType) => Library.Use(d =>
-        {
-            var ids = new HashSet<string>(PortPropertyIDs);
-            return Library.Table("DesignProperties").Rows.Cast<DataRow>().Where(r => ids.Contains(r["ModelPropertyID"].ToString()))
-                .Select(r => new PropertySpec(r["InternalName"].ToString(), r["DisplayName"].ToString(), "") { DesignProperty = true }).ToArray();
-        });
-
-        public DataTable GetDisplayProperties_ExternalPort() => Library.Use(d => PropertyRows("DisplayProperties", PortPropertyIDs));
+            Library.Table("PortDesignProperties").Rows.Cast<DataRow>().Select(r => new PropertySpec(r["InternalName"].ToString(), r["DisplayName"].ToString(), "") { DesignProperty = true }).ToArray());
 
         /// <summary>The geometries the library links to a model: ID, file name, description, file and folder.</summary>
         public DataTable GetLinkDataByModelCodeID_CAD(short modelCodeID) => Library.Use(d =>
