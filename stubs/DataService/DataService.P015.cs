@@ -16,7 +16,10 @@ namespace HyDrawDataServiceStandIn
     {
         [OperationContract] PropertySpec[] GetPropertiesInsertSymbol(string componentType, string applicationType, UnitType UnitType, string modelcode);
         [OperationContract] PropertySpec[] GetComponentDesignPropertiesInsertSymbol(string componentType, string applicationType, UnitType UnitType);
+        [OperationContract] PropertySpec[] GetComponentDesignProperties(string componentType, string applicationType, UnitType UnitType);
+        [OperationContract] string GetConnectionInternalName(string displayName);
         [OperationContract] string GetComponentTypeGroupInternalName(string CompType);
+        [OperationContract] DataTable GetComponentTypeFromComponentGroup(string ComponentGroupInternalName);
         [OperationContract] string GetComponentCode(int ComponentTypeID);
         [OperationContract] DataTable GetLinkAccessoryData(int modelCodeID);
         [OperationContract] DataTable GetComponentDisplayProperties(int comTypeId);
@@ -79,12 +82,25 @@ namespace HyDrawDataServiceStandIn
             }).ToArray();
         });
 
+        public PropertySpec[] GetComponentDesignProperties(string componentType, string applicationType, UnitType UnitType) =>
+            GetComponentDesignPropertiesInsertSymbol(componentType, applicationType, UnitType);
+
+        /// <summary>The internal name of a connection type given by its display or internal name.</summary>
+        public string GetConnectionInternalName(string displayName) => Library.Use(d =>
+            Library.Table("ConnectionTypes").Rows.Cast<DataRow>().Where(r => string.Equals(r["DisplayName"].ToString(), displayName, StringComparison.OrdinalIgnoreCase)
+                || string.Equals(r["InternalName"].ToString(), displayName, StringComparison.OrdinalIgnoreCase)).Select(r => r["InternalName"].ToString()).FirstOrDefault() ?? string.Empty);
+
         static string TypeColumn(string column, string key, object value) => Library.Use(d =>
             Library.Table("ComponentTypes").Columns.Contains(column) ? Library.Rows("ComponentTypes", key, value).Select(r => r[column].ToString()).FirstOrDefault() ?? "" : "");
 
         public string GetComponentTypeGroupInternalName(string CompType) => TypeColumn("ComponentGroup", "ComponentType", CompType);
 
         public string GetComponentCode(int ComponentTypeID) => TypeColumn("ComponentCode", "ComponentTypeID", ComponentTypeID);
+
+        /// <summary>The component types of a group (none where the library keeps no groups).</summary>
+        public DataTable GetComponentTypeFromComponentGroup(string ComponentGroupInternalName) => Library.Use(d =>
+            Library.Copy("ComponentTypes", "ComponentTypes", Library.Table("ComponentTypes").Columns.Contains("ComponentGroup")
+                ? Library.Rows("ComponentTypes", "ComponentGroup", ComponentGroupInternalName) : Enumerable.Empty<DataRow>(), "ComponentType", "ComponentTypeID:int"));
 
         /// <summary>The accessories the library links to a model: model code, manufacturer, description, part number,
         /// component type and quantity.</summary>
