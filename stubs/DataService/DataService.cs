@@ -331,8 +331,14 @@ namespace HyDrawDataServiceStandIn
             return t;
         });
 
+        /// <summary>As 009 reads them: ID, file name, document type, its folder, the folder that holds that, and whether it is a link.</summary>
         public DataTable GetLinkDocs(int modelCodeID) => Library.Use(d =>
-            Library.Copy("LinkedDocuments", "LinkedDocuments", Library.Rows("LinkedDocuments", "ModelCodeID", modelCodeID), "DocumentID:int", "Description", "Path"));
+        {
+            DataTable t = Library.NewTable("LinkedDocuments", "DocumentID:int", "FileName", "Description", "SubFolder", "Folder", "IsLink");
+            foreach (DataRow r in Library.Rows("LinkedDocuments", "ModelCodeID", modelCodeID))
+                t.Rows.Add(int.Parse(r["DocumentID"].ToString(), Inv), Path.GetFileName(r["Path"].ToString()), r["Description"], Path.GetDirectoryName(r["Path"].ToString()), "", "False");
+            return t;
+        });
 
         public bool IsNumericProperty_InternalName(string InternalName) => Library.Use(d =>
             Library.Rows("Properties", "InternalName", InternalName).Any(p => p["PropertyDataType"].ToString() == "2"));
