@@ -383,10 +383,10 @@ Partial Public Class ConnectionLineData
     End Function
 
     ''' <summary>
-    ''' Despite the name, this updates the ConnectionType row with the given internal name and
-    ''' removes nothing. ApplicationID defaults to 1 when omitted.
+    ''' Updates the ConnectionType row with the given internal name. ApplicationID defaults to 1
+    ''' when omitted.
     ''' </summary>
-    Public Function DeleteConnectionLine(ByVal internalName As String, ByVal ConnectionName As String, ByVal colorStr As String, ByVal lineType As String, ByVal LineWeight As Double, ByVal LineLayer As String, Optional ByVal ApplicationID As Integer = 1)
+    Public Function UpdateConnectionLine(ByVal internalName As String, ByVal ConnectionName As String, ByVal colorStr As String, ByVal lineType As String, ByVal LineWeight As Double, ByVal LineLayer As String, Optional ByVal ApplicationID As Integer = 1)
         Dim strCmdString As String= "Update ConnectionType Set ConnectionType = " _
                                     & MiscFunctions.AddQuotes(ConnectionName) _
                                     & ", Color = " & MiscFunctions.AddQuotes(colorStr) _

@@ -45,8 +45,8 @@ Partial Public Class ConnectionLineData
     ''' <summary>
     ''' 0 when the query gives no value.
     ''' </summary>
-    Private Function GetIntegerValueUsingCommandExecuteScalar(ByVal sSql As String) As Integer
-        Dim oValue As Object = ExecuteScalar(oConn, sSql)
+    Private Function GetIntegerValueUsingCommandExecuteScalar(ByVal sSql As String, ByVal ParamArray Values() As Object) As Integer
+        Dim oValue As Object = ExecuteScalar(oConn, sSql, Values)
         If oValue Is Nothing OrElse IsDBNull(oValue) Then Return 0
         Return CInt(oValue)
     End Function
@@ -54,24 +54,24 @@ Partial Public Class ConnectionLineData
     ''' <summary>
     ''' A count or a Yes/No value: True when it is not zero.
     ''' </summary>
-    Private Function GetBooleanValueUsingCommandExecuteScalar(ByVal sSql As String) As Boolean
-        Dim oValue As Object = ExecuteScalar(oConn, sSql)
+    Private Function GetBooleanValueUsingCommandExecuteScalar(ByVal sSql As String, ByVal ParamArray Values() As Object) As Boolean
+        Dim oValue As Object = ExecuteScalar(oConn, sSql, Values)
         If oValue Is Nothing OrElse IsDBNull(oValue) Then Return False
         Return CBool(oValue)
     End Function
 
-    Private Function GetStringValueUsingCommandExecuteScalar(ByVal sSql As String) As String
-        Dim oValue As Object = ExecuteScalar(oConn, sSql)
+    Private Function GetStringValueUsingCommandExecuteScalar(ByVal sSql As String, ByVal ParamArray Values() As Object) As String
+        Dim oValue As Object = ExecuteScalar(oConn, sSql, Values)
         If oValue Is Nothing OrElse IsDBNull(oValue) Then Return String.Empty
         Return CStr(oValue)
     End Function
 
     Public Function GetConnectionTypeID(ByVal ConnectionTypeIntName As String) As Integer
-        Return GetIntegerValueUsingCommandExecuteScalar("Select ConnectionTypeID From ConnectionType Where InternalName = " & AddQuotes(ConnectionTypeIntName))
+        Return GetIntegerValueUsingCommandExecuteScalar("Select ConnectionTypeID From ConnectionType Where InternalName = ?", ConnectionTypeIntName)
     End Function
 
     Public Function GetPropertyDataTypeID(ByVal InternalName As String) As Integer
-        Return GetIntegerValueUsingCommandExecuteScalar("Select PropertyDataType From ConnectionProperty Where InternalName = " & AddQuotes(InternalName))
+        Return GetIntegerValueUsingCommandExecuteScalar("Select PropertyDataType From ConnectionProperty Where InternalName = ?", InternalName)
     End Function
 
     ''' <summary>
@@ -81,7 +81,7 @@ Partial Public Class ConnectionLineData
     ''' the library's unit. For example, a bore in inches to a metric library gives 25.4.
     ''' </summary>
     Private Function GetCurntUnitToDBUnitConFactor(ByVal oGenData As HyDrawGenData, ByRef SigDigits As Integer, ByVal InternalName As String, ByVal UnitType As EnumUnitType) As Double
-        Dim iCategoryID As Integer = GetIntegerValueUsingCommandExecuteScalar("Select UnitCategory From ConnectionProperty Where InternalName = " & AddQuotes(InternalName))
+        Dim iCategoryID As Integer = GetIntegerValueUsingCommandExecuteScalar("Select UnitCategory From ConnectionProperty Where InternalName = ?", InternalName)
         Dim dtCategory As DataTable = oGenData.GetUnitCategoryWithDefaultUnit(iCategoryID)
         If dtCategory.Rows.Count <> 1 Then Return 1
         Dim iFromUnitID As Integer = DefaultUnitID(dtCategory.Rows(0), UnitType)

@@ -2,7 +2,8 @@ Imports System.Data.OleDb
 
 ''' <summary>
 ''' The queries that the data managers run on their open connection. A failed query, or one with
-''' no connection, gives an empty table, Nothing or False; a failed write is rolled back.
+''' no connection, gives an empty table, Nothing or False; a failed write is rolled back. Values
+''' are bound in order to the ? placeholders of the SQL, so no value is written into its text.
 ''' </summary>
 Friend Module DataAccess
 
@@ -21,11 +22,28 @@ Friend Module DataAccess
         End Try
     End Function
 
-    Friend Function FillDataTable(ByVal oConn As OleDbConnection, ByVal sSql As String, ByVal TableName As String) As DataTable
+    ''' <summary>
+    ''' Adds the values as the command's positional parameters; Nothing is sent as a null.
+    ''' </summary>
+    Friend Sub AddParameters(ByVal oCmd As OleDbCommand, ByVal Values() As Object)
+        For Each oValue As Object In Values
+            oCmd.Parameters.AddWithValue("?", If(oValue Is Nothing, DBNull.Value, oValue))
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The placeholders of an IN list of Count values: 3 gives "?, ?, ?".
+    ''' </summary>
+    Friend Function Placeholders(ByVal Count As Integer) As String
+        Return String.Join(", ", Enumerable.Repeat("?", Count))
+    End Function
+
+    Friend Function FillDataTable(ByVal oConn As OleDbConnection, ByVal sSql As String, ByVal TableName As String, ByVal ParamArray Values() As Object) As DataTable
         Dim oTable As New DataTable(TableName)
         If oConn Is Nothing Then Return oTable
         Try
             Using oAdapter As New OleDbDataAdapter(sSql, oConn)
+                AddParameters(oAdapter.SelectCommand, Values)
                 oAdapter.Fill(oTable)
             End Using
         Catch ex As Exception
@@ -33,10 +51,11 @@ Friend Module DataAccess
         Return oTable
     End Function
 
-    Friend Function ExecuteScalar(ByVal oConn As OleDbConnection, ByVal sSql As String) As Object
+    Friend Function ExecuteScalar(ByVal oConn As OleDbConnection, ByVal sSql As String, ByVal ParamArray Values() As Object) As Object
         If oConn Is Nothing Then Return Nothing
         Try
             Using oCmd As New OleDbCommand(sSql, oConn)
+                AddParameters(oCmd, Values)
                 Return oCmd.ExecuteScalar()
             End Using
         Catch ex As Exception
@@ -48,18 +67,36 @@ Friend Module DataAccess
     ''' Runs the statement in a transaction of its own: committed when it succeeds, rolled back
     ''' when it fails.
     ''' </summary>
-    Friend Function ExecuteNonQuery(ByVal oConn As OleDbConnection, ByVal sSql As String) As Boolean
+    Friend Function ExecuteNonQuery(ByVal oConn As OleDbConnection, ByVal sSql As String, ByVal ParamArray Values() As Object) As Boolean
         Dim oTrans As OleDbTransaction = Nothing
         If oConn Is Nothing Then Return False
         Try
             oTrans = oConn.BeginTransaction()
             Using oCmd As New OleDbCommand(sSql, oConn, oTrans)
+                AddParameters(oCmd, Values)
                 oCmd.ExecuteNonQuery()
             End Using
             oTrans.Commit()
             Return True
         Catch ex As Exception
             If oTrans IsNot Nothing Then oTrans.Rollback()
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Runs the statement in the caller's transaction, which the caller commits or rolls back;
+    ''' without one it runs in a transaction of its own, as ExecuteNonQuery.
+    ''' </summary>
+    Friend Function ExecuteNonQueryIn(ByVal oConn As OleDbConnection, ByVal oTrans As OleDbTransaction, ByVal sSql As String, ByVal ParamArray Values() As Object) As Boolean
+        If oTrans Is Nothing Then Return ExecuteNonQuery(oConn, sSql, Values)
+        Try
+            Using oCmd As New OleDbCommand(sSql, oTrans.Connection, oTrans)
+                AddParameters(oCmd, Values)
+                oCmd.ExecuteNonQuery()
+            End Using
+            Return True
+        Catch ex As Exception
             Return False
         End Try
     End Function
