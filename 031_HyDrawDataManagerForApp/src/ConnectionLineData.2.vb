@@ -194,7 +194,7 @@ Partial Public Class ConnectionLineData
     ''' Brackets the name and doubles any closing bracket so it cannot end the identifier early:
     ''' "a]b" becomes "[a]]b]".
     ''' </summary>
-    Private Shared Function BracketName(ByVal name As String) As String
+    Friend Shared Function BracketName(ByVal name As String) As String
         Return "[" & Replace(name, "]", "]]") & "]"
     End Function
 
