@@ -378,20 +378,10 @@ Partial Public Class ComponentData
 
     ''' <summary>
     ''' The parts of the display properties whose IDs stand in the first column of the table, with
-    ''' the InternalName, DisplayName, PropertyDataType and UnitCategory of their model property,
-    ''' or DesignInternalName, DesignDispName and DesignUnitCat of their design property, in
-    ''' PropIndex order.
+    ''' the details of their model or design property (see DataAccess.GetDisplayPropertyInfoWithDetails).
     ''' </summary>
     Public Function GetDisplayPropertyInfoWithPropDetails(ByVal DisplayPropIDs As DataTable) As DataTable
-        Dim oFilter As New ModelFilter
-        oFilter.AddIn("ComponentDisplayPropertyInfo.DisplayPropID", ColumnValues(DisplayPropIDs, DisplayPropIDs.Columns(0).ColumnName))
-        If oFilter.WhereClause = String.Empty Then Return New DataTable("DisplayPropertyInfo")
-        Dim sSql As String = "Select ComponentDisplayPropertyInfo.DisplayPropID, ComponentDisplayPropertyInfo.isDesignProperty, ComponentDisplayPropertyInfo.Prefix, ComponentDisplayPropertyInfo.Suffix," &
-            " ComponentDisplayPropertyInfo.ShowUnit, ComponentDisplayPropertyInfo.PropIndex, ComponentProperty.InternalName, ComponentProperty.DisplayName, ComponentProperty.PropertyDataType, ComponentProperty.UnitCategory," &
-            " ComponentDesignProperty.InternalName As DesignInternalName, ComponentDesignProperty.DisplayName As DesignDispName, ComponentDesignProperty.UnitCategory As DesignUnitCat" &
-            " From (ComponentDisplayPropertyInfo Left Join ComponentProperty On ComponentDisplayPropertyInfo.PropertyID = ComponentProperty.PropertyID)" &
-            " Left Join ComponentDesignProperty On ComponentDisplayPropertyInfo.PropertyID = ComponentDesignProperty.PropertyID" & oFilter.WhereClause & " Order By ComponentDisplayPropertyInfo.PropIndex"
-        Return FillUsingAdapterAndReturnDataTable(sSql, "DisplayPropertyInfo", oFilter.Values.ToArray())
+        Return GetDisplayPropertyInfoWithDetails(oConn, "Component", DisplayPropIDs)
     End Function
 
     Public Function AddDisplayProperty(ByVal Name As String, ByVal IntName As String) As Boolean

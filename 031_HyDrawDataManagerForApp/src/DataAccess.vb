@@ -8,13 +8,14 @@ Imports System.Data.OleDb
 Friend Module DataAccess
 
     ''' <summary>
-    ''' Opens a connection to the data library; Nothing when it cannot be opened (a missing file or
-    ''' server, or a runtime without OLE DB).
+    ''' Opens a connection to the data library in DataPath, or to the library of another name
+    ''' there (a symbol library's menu data, the subsystem library); Nothing when it cannot be
+    ''' opened (a missing file or server, or a runtime without OLE DB).
     ''' </summary>
-    Friend Function OpenConnection(ByVal DataPath As String, ByVal oUtility As HyDrawCAD2021_Utility.CUtility) As OleDbConnection
+    Friend Function OpenConnection(ByVal DataPath As String, ByVal oUtility As HyDrawCAD2021_Utility.CUtility, Optional ByVal LibraryName As String = Nothing) As OleDbConnection
         Try
             MiscFunctions.UseSQLLibrary = oUtility.UseSQLLibrary
-            Dim oConn As New OleDbConnection(GetConnectionString(DataPath, oUtility.LibraryName))
+            Dim oConn As New OleDbConnection(GetConnectionString(DataPath, If(LibraryName, oUtility.LibraryName)))
             oConn.Open()
             Return oConn
         Catch ex As Exception
@@ -99,6 +100,26 @@ Friend Module DataAccess
         Catch ex As Exception
             Return False
         End Try
+    End Function
+
+    ''' <summary>
+    ''' The parts of the display properties whose IDs stand in the first column of the table, in
+    ''' PropIndex order, from the tables of the kind named (Component or Port): DisplayPropID,
+    ''' isDesignProperty, Prefix, Suffix, ShowUnit and PropIndex, with the InternalName,
+    ''' DisplayName, PropertyDataType and UnitCategory of their model property, or
+    ''' DesignInternalName, DesignDispName and DesignUnitCat of their design property.
+    ''' </summary>
+    Friend Function GetDisplayPropertyInfoWithDetails(ByVal oConn As OleDbConnection, ByVal Kind As String, ByVal DisplayPropIDs As DataTable) As DataTable
+        Dim oFilter As New ModelFilter
+        oFilter.AddIn(Kind & "DisplayPropertyInfo.DisplayPropID", ColumnValues(DisplayPropIDs, DisplayPropIDs.Columns(0).ColumnName))
+        If oFilter.WhereClause = String.Empty Then Return New DataTable("DisplayPropertyInfo")
+        Dim sInfo As String = Kind & "DisplayPropertyInfo", sProperty As String = Kind & "Property", sDesign As String = Kind & "DesignProperty"
+        Dim sSql As String = "Select " & sInfo & ".DisplayPropID, " & sInfo & ".isDesignProperty, " & sInfo & ".Prefix, " & sInfo & ".Suffix, " & sInfo & ".ShowUnit, " & sInfo & ".PropIndex," &
+            " " & sProperty & ".InternalName, " & sProperty & ".DisplayName, " & sProperty & ".PropertyDataType, " & sProperty & ".UnitCategory," &
+            " " & sDesign & ".InternalName As DesignInternalName, " & sDesign & ".DisplayName As DesignDispName, " & sDesign & ".UnitCategory As DesignUnitCat" &
+            " From (" & sInfo & " Left Join " & sProperty & " On " & sInfo & ".PropertyID = " & sProperty & ".PropertyID)" &
+            " Left Join " & sDesign & " On " & sInfo & ".PropertyID = " & sDesign & ".PropertyID" & oFilter.WhereClause & " Order By " & sInfo & ".PropIndex"
+        Return FillDataTable(oConn, sSql, "DisplayPropertyInfo", oFilter.Values.ToArray())
     End Function
 
 End Module
