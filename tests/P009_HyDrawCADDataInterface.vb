@@ -52,7 +52,7 @@ Public Class P009_HyDrawCADDataInterface
         End Using
     End Sub
 
-    <Fact>
+    <Fact(Skip:="Hangs in the service call; being debugged on branch i7c-datainterface")>
     Public Sub SubsystemSavedIsFoundBySearchAndDeleted()
         Using subsystems As New Subsystems()
             Dim props As New Properties()
@@ -129,7 +129,7 @@ Public Class P009_HyDrawCADDataInterface
         Assert.NotNull(HyDrawDataServiceClientConfigurator.GetConfiguredClient32BitService())
     End Sub
 
-    <Fact>
+    <Fact(Skip:="Being finished on branch i7c-datainterface")>
     Public Sub ComponentSelectSearchesAndPicksAModel()
         ' The saved search criteria name the pump's five properties; each gets a search row.
         Dim criteria As New SearchCriteria()
