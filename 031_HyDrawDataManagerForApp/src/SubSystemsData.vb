@@ -19,11 +19,13 @@ Public Class SubSystemsData
 
     Private oConn As OleDbConnection
     Private mvarHyDrawGenData As HyDrawGenData
+    Private mvarUtility As HyDrawCAD2021_Utility.CUtility
 
     Private Const SubSystemSql As String = "Select SubSystem.SubSystemID, SubSystem.ModelCode, SubSystem.Description, SubSystem.Manufacturer, SubSystem.DrawingName, SubSystemCategory.Category" &
         " From SubSystem Left Join SubSystemCategory On SubSystem.CategoryID = SubSystemCategory.CategoryID"
 
     Public Sub New(ByVal SubSystemDataPath As String, ByVal DataPath As String, ByVal oUtility As HyDrawCAD2021_Utility.CUtility)
+        mvarUtility = oUtility
         oConn = OpenConnection(SubSystemDataPath, oUtility, oUtility.SubsystemDatabaseName)
         mvarHyDrawGenData = New HyDrawGenData(DataPath, oUtility)
     End Sub
@@ -240,7 +242,7 @@ Public Class SubSystemsData
     ''' </summary>
     Public Function DeleteSubSystemFolder(ByVal SubsystemID As Integer, ByVal SymbolLibraryPath As String, ByVal SymbolLibrary As String) As Boolean
         Dim sDrawingName As String = GetDrawingName(SubsystemID)
-        Dim oMenu As OleDbConnection = OpenConnection(IO.Path.GetDirectoryName(SymbolLibrary), New HyDrawCAD2021_Utility.CUtility, IO.Path.GetFileName(SymbolLibrary))
+        Dim oMenu As OleDbConnection = OpenConnection(IO.Path.GetDirectoryName(SymbolLibrary), mvarUtility, IO.Path.GetFileName(SymbolLibrary))
         Try
             Dim dtSymbol As DataTable = FillDataTable(oMenu, "Select Path From Symbols Where DrawingName = ?", "Symbols", sDrawingName)
             If dtSymbol.Rows.Count > 0 Then LibrariesData.DeleteSymbolFiles(SymbolLibraryPath, CStr(dtSymbol.Rows(0)("Path")), sDrawingName)
