@@ -2996,6 +2996,15 @@ Public Class ComponentData
     End Function
 
     Public Function GetPropertyUnitCategoryIDFromInternalName(ByVal InternalName() As String) As Data.DataTable
+        ' In service mode the unit category and display name of each property are asked for by its name.
+        If UseWCFService() Then
+            Dim oTable As New DataTable
+            oTable.Columns.Add("InternalName") : oTable.Columns.Add("UnitCategory") : oTable.Columns.Add("DisplayName")
+            For Each Name As String In InternalName
+                oTable.Rows.Add(Name, GetPropertyUnitCategoryID(Name), GetPropertyDisplayname(Name))
+            Next
+            Return oTable
+        End If
         Return oDataComponent.GetPropertyUnitCategoryIDFromInternalName(InternalName)
     End Function
 

@@ -828,6 +828,15 @@ Public Class ConnectionLineData
     ''' property.
     ''' </summary>
     Public Function GetPropertyUnitCategoryIDFromInternalName(ByVal InternalName() As String) As DataTable
+        ' In service mode the unit category of each property is asked for by its name.
+        If MDataInterface.UseWCFService Then
+            Dim oTable As New DataTable
+            oTable.Columns.Add("InternalName") : oTable.Columns.Add("UnitCategory")
+            For Each Name As String In InternalName
+                oTable.Rows.Add(Name, GetPropertyUnitCategoryID(Name))
+            Next
+            Return oTable
+        End If
         Return oLineData.GetPropertyUnitCategoryIDFromInternalName(InternalName)
     End Function
     ''' <summary>

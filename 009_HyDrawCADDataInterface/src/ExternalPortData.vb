@@ -873,8 +873,15 @@ Public Class ExternalPortData
        End Function
 
        Public Function GetPropertyUnitCategoryIDFromInternalName(ByVal InternalName() As String) As DataTable
-           ' Local library only, as above. oPortData must have been created, which requires
-           ' UseWCFService() to have been False in New.
+           ' In service mode the unit category of each property is asked for by its name.
+           If UseWCFService() Then
+               Dim oTable As New DataTable
+               oTable.Columns.Add("InternalName") : oTable.Columns.Add("UnitCategory")
+               For Each Name As String In InternalName
+                   oTable.Rows.Add(Name, GetPropertyUnitCategoryID(Name))
+               Next
+               Return oTable
+           End If
            Return oPortData.GetPropertyUnitCategoryIDFromInternalName(InternalName)
        End Function
    End Class

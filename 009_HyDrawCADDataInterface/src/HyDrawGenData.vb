@@ -4,6 +4,7 @@ Imports HyDrawSystem.Utilities
 Public Class HyDrawGenData
     Implements IDisposable
     Private oHyDrawData As HyDrawDataManagerForApp.HyDrawGenData
+    Private clientHyDraw32BitDataService As HyDraw32BitDataService.HyDrawCAD80032BitDataServiceClient
     Private disposed As Boolean = False
     Private oResManager As New RenneRo.ResManager
 
@@ -15,7 +16,10 @@ Public Class HyDrawGenData
         If Not disposed Then
             If disposing Then
                 If UseWCFService() Then
-
+                    If Not clientHyDraw32BitDataService Is Nothing AndAlso clientHyDraw32BitDataService.State = System.ServiceModel.CommunicationState.Opened Then
+                        clientHyDraw32BitDataService.CloseConnection_HyDrawGenData()
+                        clientHyDraw32BitDataService.Close()
+                    End If
                 End If
                 disposed = True
             End If
@@ -36,8 +40,10 @@ Public Class HyDrawGenData
 
         Dim oUT As New HyDrawCAD2021_Utility.CUtility
         If UseWCFService() Then
+            clientHyDraw32BitDataService = HyDrawDataServiceClientConfigurator.GetConfiguredClient32BitService()
             Try
-
+                clientHyDraw32BitDataService.Open()
+                clientHyDraw32BitDataService.OpenConnection_HyDrawGenData(oUT.DataPath)
             Catch ex As Exception
                 ' Connection failures are recognised by exception type name only, so any other
                 ' exception type gets the generic error message.
@@ -68,7 +74,7 @@ Public Class HyDrawGenData
     Public Function GetApplications() As DataTable
         If UseWCFService() Then
             Try
-
+                Return clientHyDraw32BitDataService.GetApplications()
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 Return Nothing
@@ -82,7 +88,7 @@ Public Class HyDrawGenData
     Public Function GetLibraryDetailsList() As DataTable
         If UseWCFService() Then
             Try
-
+                Return clientHyDraw32BitDataService.GetLibraryDetailsList()
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 Return Nothing
@@ -95,7 +101,7 @@ Public Class HyDrawGenData
     Public Function GetLibraryDetail(ByVal LibraryID As Integer) As DataTable
         If UseWCFService() Then
             Try
-
+                Return clientHyDraw32BitDataService.GetLibraryDetail(LibraryID)
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 Return Nothing
@@ -109,7 +115,7 @@ Public Class HyDrawGenData
     Public Function GetLibraryName(ByVal libraryID As Integer) As String
         If UseWCFService() Then
             Try
-
+                Return clientHyDraw32BitDataService.GetLibraryName(libraryID)
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 Return String.Empty
@@ -123,7 +129,7 @@ Public Class HyDrawGenData
     Public Function GetApplicationList() As String()
         If UseWCFService() Then
             Try
-
+                Return clientHyDraw32BitDataService.GetApplicationList()
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 Return Nothing
@@ -137,7 +143,7 @@ Public Class HyDrawGenData
     Public Function GetParentLibraryID(ByVal libraryName As String) As Integer
         If UseWCFService() Then
             Try
-
+                Return clientHyDraw32BitDataService.GetParentLibraryID(libraryName)
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 Return 0
@@ -150,7 +156,7 @@ Public Class HyDrawGenData
     Public Function GetLibraryID(ByVal libraryName As String) As Integer
         If UseWCFService() Then
             Try
-
+                Return clientHyDraw32BitDataService.GetLibraryID(libraryName)
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 Return 0
@@ -163,7 +169,7 @@ Public Class HyDrawGenData
     Public Function GetApplicationID(ByVal application As String) As Integer
         If UseWCFService() Then
             Try
-
+                Return clientHyDraw32BitDataService.GetApplicationID(application)
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 Return 0
@@ -177,7 +183,7 @@ Public Class HyDrawGenData
     Public Function GetApplicationName(ByVal applicationID As Integer) As String
         If UseWCFService() Then
             Try
-
+                Return clientHyDraw32BitDataService.GetApplicationName(applicationID)
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 Return String.Empty
@@ -194,7 +200,7 @@ Public Class HyDrawGenData
     Public Function IsEvalLibrary(ByVal libraryName As String) As Integer
         If UseWCFService() Then
             Try
-
+                Return clientHyDraw32BitDataService.IsEvalLibrary(libraryName)
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 Return 0
@@ -210,7 +216,7 @@ Public Class HyDrawGenData
     Public Function GetCategoryIDByInternalName(ByVal Internalname As String) As Integer
         If UseWCFService() Then
             Try
-
+                Return clientHyDraw32BitDataService.GetCategoryIDByInternalName_HydrawData(Internalname)
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 Return 0
@@ -379,7 +385,7 @@ Public Class HyDrawGenData
 
         If UseWCFService() Then
             Try
-
+                Return clientHyDraw32BitDataService.GetDefaultUnitID_ByCategoryID(UnitCategoryID, UnitType)
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 Return String.Empty
@@ -392,7 +398,7 @@ Public Class HyDrawGenData
     Public Function GetDefaultUnit(ByVal categoryName As String, ByVal UnitType As EnumUnitType) As String
         If UseWCFService() Then
             Try
-
+                Return clientHyDraw32BitDataService.GetDefaultUnit_categoryName(categoryName, UnitType)
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 Return String.Empty
@@ -408,7 +414,7 @@ Public Class HyDrawGenData
     Public Function SetDefaultUnit(ByVal categoryID As Integer, ByVal ImperialUnitID As Integer, ByVal MetricUnitID As Integer) As Boolean
         If UseWCFService() Then
             Try
-
+                Return clientHyDraw32BitDataService.SetDefaultUnit(categoryID, ImperialUnitID, MetricUnitID)
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 Return False
@@ -420,7 +426,7 @@ Public Class HyDrawGenData
     Public Function IsUnitCategoryExist(ByVal categoryName As String) As Boolean
         If UseWCFService() Then
             Try
-
+                Return clientHyDraw32BitDataService.IsUnitCategoryExist_ByCatName(categoryName)
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 Return False
@@ -434,6 +440,7 @@ Public Class HyDrawGenData
 
         If UseWCFService() Then
             Try
+                Return clientHyDraw32BitDataService.IsUnitCategoryExist_ByCatID(CategoryID)
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 Return False
@@ -450,7 +457,7 @@ Public Class HyDrawGenData
 
         If UseWCFService() Then
             Try
-
+                Return clientHyDraw32BitDataService.GetUnitDisplayName_ByUnitID(UnitID)
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 Return False
@@ -463,7 +470,7 @@ Public Class HyDrawGenData
     Public Function GetUnitDisplayName(ByVal InternalName As String) As String
         If UseWCFService() Then
             Try
-
+                Return clientHyDraw32BitDataService.GetUnitDisplayName_ByInternalName(InternalName)
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 Return False
@@ -476,7 +483,7 @@ Public Class HyDrawGenData
     Public Function GetUnitsByCategoryID(ByVal CategoryID As Integer) As DataTable
         If UseWCFService() Then
             Try
-
+                Return clientHyDraw32BitDataService.GetUnitsByCategoryID_HydrawData(CategoryID)
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 Return Nothing
@@ -488,7 +495,7 @@ Public Class HyDrawGenData
     Public Function GetCurrentDataUnitType() As EnumUnitType
         If UseWCFService() Then
             Try
-
+                Return clientHyDraw32BitDataService.GetCurrentDataUnitType_HyDrawGen()
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 Return Nothing
@@ -501,7 +508,7 @@ Public Class HyDrawGenData
 
         If UseWCFService() Then
             Try
-
+                Return clientHyDraw32BitDataService.GetUnitsCategories()
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 Return Nothing
@@ -514,7 +521,7 @@ Public Class HyDrawGenData
     Public Function GetUnitConversionFactor(ByVal FromUnitID As Integer, ByVal ToUnitID As Integer) As Double
         If UseWCFService() Then
             Try
-
+                Return clientHyDraw32BitDataService.GetUnitConversionFactor_HydrawData(FromUnitID, ToUnitID)
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 Return 0.0
@@ -528,7 +535,7 @@ Public Class HyDrawGenData
     Public Function GetUnitID(ByVal unitStr As String) As Integer
         If UseWCFService() Then
             Try
-
+                Return clientHyDraw32BitDataService.GetUnitID_HydrawData(unitStr)
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 Return 0
@@ -541,7 +548,7 @@ Public Class HyDrawGenData
     Public Function GetUnitInternalName(ByVal unitStr As String) As String
         If UseWCFService() Then
             Try
-
+                Return clientHyDraw32BitDataService.GetUnitInternalName_HydrawData(unitStr)
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 Return Nothing
@@ -554,7 +561,7 @@ Public Class HyDrawGenData
     Public Function GetUnitInternalName(ByVal unitid As Integer) As String
         If UseWCFService() Then
             Try
-
+                Return clientHyDraw32BitDataService.GetUnitInternalName_HydrawDataByID(unitid)
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 Return Nothing
@@ -572,7 +579,7 @@ Public Class HyDrawGenData
 
         If UseWCFService() Then
             Try
-
+                Return clientHyDraw32BitDataService.GetUnitIDByInternalName_HydrawDataByInternalName(InternalName)
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 Return String.Empty
@@ -590,7 +597,7 @@ Public Class HyDrawGenData
 
         If UseWCFService() Then
             Try
-
+                Return clientHyDraw32BitDataService.GetUnitPrecision_HydrawData(UnitID)
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 Return String.Empty
@@ -603,7 +610,7 @@ Public Class HyDrawGenData
     Public Function GetDefaultUnit(ByVal categoryID As Integer, ByVal UnitType As EnumUnitType) As String
         If UseWCFService() Then
             Try
-
+                Return clientHyDraw32BitDataService.GetDefaultUnit_categoryID(categoryID, UnitType)
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 Return String.Empty
@@ -615,11 +622,10 @@ Public Class HyDrawGenData
 
     Public Function GetUnitCatIDByUnitDisplayname(ByVal unitDisplayName As String) As Integer
         Dim UnitID, UnitGroupID As Integer
-        ' The unit ID is looked up through the local data manager before the mode is checked.
-        UnitID = oHyDrawData.GetUnitID(unitDisplayName)
+        UnitID = GetUnitID(unitDisplayName)
         If UseWCFService() Then
             Try
-
+                Return clientHyDraw32BitDataService.GetUnitCatIDByUnitID(UnitID)
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 Return 0
@@ -651,7 +657,7 @@ Public Class HyDrawGenData
     Public Function GetUnitCatInternalName(ByVal UnitID As Integer) As String
         If UseWCFService() Then
             Try
-
+                Return clientHyDraw32BitDataService.GetUnitCatInternalNameByUnitID_HydrawData(UnitID)
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 Return Nothing
@@ -661,9 +667,9 @@ Public Class HyDrawGenData
         End If
     End Function
     ''' <summary>
-    ''' Every method from here to the end of the class calls the local data manager directly without
-    ''' checking UseWCFService(), and that manager is only assigned when the constructor took the
-    ''' local branch.
+    ''' The methods from here to the end of the class call the local data manager directly, which is
+    ''' only assigned when the constructor took the local branch; the unit tables and the default
+    ''' unit of a category answer from the service in service mode.
     ''' </summary>
     Public Sub UpdateConnectionLineAsperISO()
         Dim oUT As New HyDrawCAD2021_Utility.CUtility
@@ -679,16 +685,21 @@ Public Class HyDrawGenData
     End Function
 
     Public Function GetUnitDetailsForProperties(ByVal UnitCategory As DataTable) As DataTable
+        ' The service's unit categories hold the same columns; the callers pick the ones they need.
+        If UseWCFService() Then Return GetUnitsCategories()
 
         Return oHyDrawData.GetUnitDetailsForProperties(UnitCategory)
 
     End Function
     Public Function GetUnitsTable() As DataTable
+        If UseWCFService() Then Return clientHyDraw32BitDataService.GetAllUnits_HydrawData()
 
         Return oHyDrawData.Units()
 
     End Function
     Public Function GetUnitConversiontable() As DataTable
+        ' The service gives no table; its factors are asked for one pair at a time.
+        If UseWCFService() Then Return New DataTable
 
         Return oHyDrawData.UnitConversion()
 
@@ -700,7 +711,7 @@ Public Class HyDrawGenData
     ''' of 0 is returned.
     ''' </summary>
     Public Function GetDefaultUnitID(ByVal categoryID As Integer) As Integer
-
+        If UseWCFService() Then Return GetDefaultUnitID(categoryID, GetCurrentDataUnitType())
         Dim dtUnitDetails As DataTable = oHyDrawData.GetUnitCategoryWithDefaultUnit(categoryID)
         Dim unitType As EnumUnitType
 

@@ -46,8 +46,6 @@ Friend Module MDataInterface
         Return oHyDrawData
     End Function
     Public Sub ChangeTableValuesToCurrentUnitForPipeNTube(ByRef oTempTable As DataTable, ByVal UnitType As Utilities.EnumUnitType)
-        ' The data service returns its tables already in UnitType's units.
-        If UseWCFService() Then Exit Sub
         Dim oDoc As Document = Core.Application.DocumentManager.MdiActiveDocument
         ' Target units come from the active drawing, so the result depends on which document is
         ' active when this is called.
@@ -283,8 +281,6 @@ Friend Module MDataInterface
         Next
     End Sub
     Public Sub ChangeTableValuesToCurrentUnit(ByRef oTempTable As DataTable, ByVal UnitType As Utilities.EnumUnitType)
-        ' The data service returns its tables already in UnitType's units.
-        If UseWCFService() Then Exit Sub
         Dim oUnitID As Integer, oCount As Integer, oPrimaryUnit As String
         Dim CurrentUnitType As HyDrawSystem.Utilities.EnumUnitType
         oHyDrawData = GetHyDrawGentData()
@@ -380,8 +376,6 @@ Friend Module MDataInterface
         Next
     End Sub
     Public Sub ChangeTableValuesToCurrentUnitForPort(ByRef oTempTable As DataTable, ByVal UnitType As Utilities.EnumUnitType)
-        ' The data service returns its tables already in UnitType's units.
-        If UseWCFService() Then Exit Sub
         Dim oUnitID As Integer, oCount As Integer, oPrimaryUnit As String
         Dim CurrentUnitType As HyDrawSystem.Utilities.EnumUnitType
         oHyDrawData = GetHyDrawGentData()
@@ -538,6 +532,8 @@ Friend Module MDataInterface
     ''' throws.
     ''' </summary>
     Private Function GetUnitConversionFactor(ByVal FromPropId As Integer, ByVal ToPropID As Integer, ByVal oUnitConversion As DataTable) As Double
+        ' The service has no conversion table and gives the factor itself.
+        If UseWCFService() Then Return oHyDrawData.GetUnitConversionFactor(FromPropId, ToPropID)
         Dim strFilter As String
         strFilter = "FromUnitID ='" & FromPropId.ToString & "' AND ToUnitID='" & ToPropID.ToString & "'"
         Dim oTempdatarow() As DataRow

@@ -5,7 +5,10 @@
 // kept in an XML file (DataService.xml: manufacturers, component types, models and their properties,
 // units, pipes and tubes, ports, subsystems, symbol library menus, linked documents). It does the real
 // look-ups, inserts, updates and deletes on that file. Only the operations that part 009 calls are here;
-// the online service grants no subscription.
+// the online service grants no subscription. The library keeps its values in metric units: they go out as
+// kept where the client converts them to the drawing's units (model properties, searches, pipes and tubes)
+// and come in as the client converted them; a model's data, port sizes and subsystems go out in the unit
+// system asked for.
 using System;
 using System.Collections.Generic;
 using System.Configuration;
@@ -111,7 +114,7 @@ namespace HyDrawDataServiceStandIn
     }
 
     [ServiceContract(Name = "IHyDrawCAD80032BitDataService", Namespace = "http://tempuri.org/")]
-    public interface IHyDrawCAD80032BitDataService
+    public partial interface IHyDrawCAD80032BitDataService
     {
         [OperationContract] void OpenConnection_ComponentData(string DataPath);
         [OperationContract] void CloseConnection_ComponentData();
@@ -163,8 +166,8 @@ namespace HyDrawDataServiceStandIn
         [OperationContract] bool IsMenuItemExist(int ParentNodeID, string NodeName);
     }
 
-    [ServiceBehavior(InstanceContextMode = InstanceContextMode.Single, ConcurrencyMode = ConcurrencyMode.Multiple)]
-    public class ComponentDataService : IHyDrawCAD80032BitDataService
+    [ServiceBehavior(InstanceContextMode = InstanceContextMode.Single, ConcurrencyMode = ConcurrencyMode.Multiple, UseSynchronizationContext = false)]
+    public partial class ComponentDataService : IHyDrawCAD80032BitDataService
     {
         static readonly CultureInfo Inv = CultureInfo.InvariantCulture;
 
@@ -260,8 +263,7 @@ namespace HyDrawDataServiceStandIn
             foreach (DataRow link in Library.Rows("ComponentTypeProperties", "ComponentTypeID", model["ComponentTypeID"]))
             {
                 DataRow p = Library.Rows("Properties", "PropertyID", link["PropertyID"]).First();
-                specs.Add(new PropertySpec(p["InternalName"].ToString(), p["DisplayName"].ToString(),
-                    Library.ToUnitType(Value(id, p["PropertyID"].ToString()), p["UnitCategory"].ToString(), UnitType))
+                specs.Add(new PropertySpec(p["InternalName"].ToString(), p["DisplayName"].ToString(), Value(id, p["PropertyID"].ToString()))
                 {
                     Datatype = (PropertySpec.EnumDataType)int.Parse(p["PropertyDataType"].ToString(), Inv),
                     UnitCategory = int.Parse(p["UnitCategory"].ToString(), Inv),
@@ -285,7 +287,7 @@ namespace HyDrawDataServiceStandIn
                     if (model.Table.Columns.Contains(spec.InternalName) && spec.InternalName != "ModelCodeID") { model[spec.InternalName] = spec.Value ?? string.Empty; continue; }
                     DataRow p = Library.Rows("Properties", "InternalName", spec.InternalName).FirstOrDefault();
                     if (p == null) { message += spec.InternalName + " is not a property of the library. "; continue; }
-                    string value = Library.FromUnitType(spec.Value ?? string.Empty, p["UnitCategory"].ToString(), UnitType);
+                    string value = spec.Value ?? string.Empty;
                     DataRow v = Library.Table("ModelValues").Rows.Cast<DataRow>()
                         .FirstOrDefault(r => r["ModelCodeID"].ToString() == IDModelCode.ToString(Inv) && r["PropertyID"].ToString() == p["PropertyID"].ToString());
                     if (v == null) Library.Table("ModelValues").Rows.Add(IDModelCode.ToString(Inv), p["PropertyID"].ToString(), value);
@@ -323,7 +325,7 @@ namespace HyDrawDataServiceStandIn
                 && (manufacturers == null || manufacturers.Length == 0 || manufacturers.Contains(m["Manufacturer"].ToString(), StringComparer.OrdinalIgnoreCase))
                 && m["ModelCode"].ToString().IndexOf(modelCode ?? string.Empty, StringComparison.OrdinalIgnoreCase) >= 0
                 && (string.IsNullOrEmpty(symbolName) || string.Equals(m["SymbolName"].ToString(), symbolName, StringComparison.OrdinalIgnoreCase)));
-            DataTable t = ModelTable(models, UnitType);
+            DataTable t = ModelTable(models, UnitType.Metric);
             foreach (var (name, condition, value1, value2) in filters)
                 if (!string.IsNullOrEmpty(name) && t.Columns.Contains(name))
                     foreach (DataRow r in t.Rows.Cast<DataRow>().ToList())
@@ -366,7 +368,7 @@ namespace HyDrawDataServiceStandIn
             specs.TryGetValue("Manufacturer", out PropertySpec manufacturer);
             Library.Table("SubSystems").Rows.Add(id, code.Value, manufacturer?.Value ?? string.Empty, DrawingName, Application, Category);
             foreach (PropertySpec s in specs.Values)
-                Library.Table("SubSystemValues").Rows.Add(id, s.InternalName, s.Name, s.UnitCategory.ToString(Inv), Library.FromUnitType(s.Value ?? string.Empty, s.UnitCategory.ToString(Inv), UnitType));
+                Library.Table("SubSystemValues").Rows.Add(id, s.InternalName, s.Name, s.UnitCategory.ToString(Inv), s.Value ?? string.Empty);
             return true;
         });
 
@@ -399,7 +401,7 @@ namespace HyDrawDataServiceStandIn
         public DataTable SearchSubSystemsForCAD(string CategoryName, string manufacturer, string modelCode, int ApplicationID, UnitType UnitType,
             string param1, string param1value1, string param1value2, string param2, string param2value1, string param2value2, string param3, string param3value1, string param3value2) => Library.Use(d =>
         {
-            DataTable t = SubSystemTable(SubSystems(CategoryName, manufacturer, modelCode, ApplicationID), UnitType);
+            DataTable t = SubSystemTable(SubSystems(CategoryName, manufacturer, modelCode, ApplicationID), UnitType.Metric);
             foreach (var (name, value1, value2) in new[] { (param1, param1value1, param1value2), (param2, param2value1, param2value2), (param3, param3value1, param3value2) })
                 if (!string.IsNullOrEmpty(name) && t.Columns.Contains(name))
                     foreach (DataRow r in t.Rows.Cast<DataRow>().ToList())
@@ -440,8 +442,7 @@ namespace HyDrawDataServiceStandIn
                 .OrderBy(r => Library.Number(r["InsideDiameter"].ToString())).ThenBy(r => Library.Number(r["Pressure"].ToString()));
             DataTable t = Library.NewTable("PipesTubes", "PartNumber", "LineType", "Material", "OutsideDiameter", "InsideDiameter", "Pressure");
             foreach (DataRow r in rows)
-                t.Rows.Add(r["PartNumber"], r["LineType"], r["Material"], Library.ToUnitType(r["OutsideDiameter"].ToString(), "1", UnitType),
-                    Library.ToUnitType(r["InsideDiameter"].ToString(), "1", UnitType), Library.ToUnitType(r["Pressure"].ToString(), "2", UnitType));
+                t.Rows.Add(r["PartNumber"], r["LineType"], r["Material"], r["OutsideDiameter"], r["InsideDiameter"], r["Pressure"]);
             return t;
         });
 
@@ -484,7 +485,7 @@ namespace HyDrawDataServiceStandIn
     }
 
     /// <summary>The online data service: the same library, and no subscription for anyone.</summary>
-    [ServiceBehavior(InstanceContextMode = InstanceContextMode.Single, ConcurrencyMode = ConcurrencyMode.Multiple)]
+    [ServiceBehavior(InstanceContextMode = InstanceContextMode.Single, ConcurrencyMode = ConcurrencyMode.Multiple, UseSynchronizationContext = false)]
     public class OnlineDataService : IHyDrawDataService
     {
         readonly ComponentDataService library = new ComponentDataService();
