@@ -6,7 +6,8 @@ Imports UnitType = HyDrawSystem.Utilities.EnumUnitType
 
 ''' <summary>
 ''' Starts the data services' stand-in once, in this process, at the addresses of
-''' HyDrawCADDataInterface.dll.config, over a fresh copy of its library.
+''' HyDrawCADDataInterface.dll.config, over a fresh copy of its library. Dialogs get no
+''' synchronization context, as in the host.
 ''' </summary>
 Public Class DataServiceFixture
     Implements IDisposable
@@ -14,6 +15,7 @@ Public Class DataServiceFixture
     Private ReadOnly hosts() As System.ServiceModel.ServiceHost
 
     Public Sub New()
+        WindowsFormsSynchronizationContext.AutoInstall = False
         Dim folder As String = Path.GetDirectoryName(GetType(ComponentData).Assembly.Location)
         Dim library As String = Path.Combine(Path.GetTempPath(), "HyDrawDataService" & Guid.NewGuid().ToString("N") & ".xml")
         File.Copy(Path.Combine(folder, "DataService.xml"), library)
@@ -49,6 +51,30 @@ Public Class P009_HyDrawCADDataInterface
             Assert.Equal("50", data.GetModelData(0, "CYL-50-30-200", UnitType.Metric).Rows(0)("Bore"))
             Assert.Equal("1.97", data.GetModelData(0, "CYL-50-30-200", UnitType.Imperial).Rows(0)("Bore"))
             Assert.Equal(0, data.getModelCodeIDbyModelCode("NO-SUCH-MODEL"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ModelsFoundForAnImperialDrawingShowImperialValues()
+        Using data As New ComponentData()
+            Dim found As DataTable = data.GetLinkedCompData("1", {"Northwind Hydraulics"}, "NWP-25", "", 0, Enumerable.Repeat("", 15).ToArray(), {"", "", ""}, UnitType.Imperial)
+            Assert.Equal("3626", found.Rows(0)("Pressure"))
+            Assert.Equal("6.6", found.Rows(0)("Flow"))
+            Assert.Equal("176", found.Rows(0)("Temperature"))
+            Dim stroke As PropertySpec = data.GetModelProperties("CYL-63-36-300", UnitType.Imperial).GetPropertyByInternalName("Stroke")
+            Assert.Equal("Stroke {in}", stroke.Name)
+            Assert.Equal("11.8", stroke.Value)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GenDataConvertsBetweenUnitsAndFindsLibraries()
+        Using data As New HyDrawGenData()
+            Assert.Equal("212", data.GetConvertedValue("100", "°C", "°F"))
+            Assert.Equal("50.8", data.GetConvertedValue("2", "in", "mm"))
+            Assert.Equal("", data.GetConvertedValue("", "in", "mm"))
+            Assert.Equal("ISO 1219", data.GetLibraryDetail(data.GetLibraryID("ISO 1219")).Rows(0)("SymbolLibraryPath"))
+            Assert.Equal("Hydraulic", data.GetApplicationName(data.GetApplicationID("Hydraulic")))
         End Using
     End Sub
 
@@ -131,7 +157,98 @@ Public Class P009_HyDrawCADDataInterface
 
     <Fact>
     Public Sub ComponentSelectSearchesAndPicksAModel()
-        ' The saved search criteria name the pump's five properties; each gets a search row.
+        Dim picked As ModelData = Nothing
+        Dim includeAcc, addAcc, online As Boolean, sheet As LinkedDocument = Nothing
+        Dim pump As Component = PumpToSelect()
+        Answer(Sub() picked = New FComponentSelect().SelectComponent(pump, UnitType.Metric, includeAcc, addAcc, online, sheet, "", "2021", False, False),
+               Sub(f)
+                   CType(Find(f, "rbLocalComponentData"), RadioButton).PerformClick()
+                   Find(f, "TxtModelCode").Text = "NWP"
+                   CType(Find(f, "ButtSearch"), Button).PerformClick()
+                   Dim grid As DataGridView = CType(Find(f, "DGVModelProperties"), DataGridView)
+                   Assert.Equal(2, grid.Rows.Count)
+                   grid.CurrentCell = grid.Rows(1).Cells(1)
+                   Click(grid, 1, 1)
+                   CType(Find(f, "ButtOK"), Button).PerformClick()
+               End Sub)
+        Assert.Equal("NWP-25-250", picked.GetPropertyByInternalName("ModelCode").Value)
+        Assert.False(online)
+    End Sub
+
+    <Fact>
+    Public Sub OnlineSearchAfterTheSubscriptionNoticeShowsModelsInTheDrawingUnitsToViewOnly()
+        Dim notices As New List(Of String)
+        Dim picked As ModelData = Nothing
+        Dim includeAcc, addAcc, online As Boolean, sheet As LinkedDocument = Nothing
+        Dim pump As Component = PumpToSelect()
+        Answer(Sub() picked = New FComponentSelect().SelectComponent(pump, UnitType.Metric, includeAcc, addAcc, online, sheet, "HD-0001", "2021", False, False),
+               Sub(f)
+                   If TypeOf f Is SubscriptionExpired Then
+                       notices.Add(f.Text)
+                       CType(Find(f, "butOK"), Button).PerformClick()
+                       Return
+                   End If
+                   CType(Find(f, "rbVESTOnlineData"), RadioButton).PerformClick()
+                   Find(f, "TxtModelCode").Text = "NWP-25"
+                   CType(Find(f, "ButtSearch"), Button).PerformClick()
+                   Dim grid As DataGridView = CType(Find(f, "DGVModelProperties"), DataGridView)
+                   Assert.Equal(1, grid.Rows.Count)
+                   ' The service gives 3626 lbf/in² and 6.6 US gal/min; the drawing is metric.
+                   Assert.Equal("250", grid.Rows(0).Cells("Pressure").Value)
+                   Assert.Equal("25", grid.Rows(0).Cells("Flow").Value)
+                   Click(grid, 1, 0)
+                   Assert.False(CType(Find(f, "ButtOK"), Button).Enabled)
+                   f.Close()
+               End Sub)
+        Assert.Equal({"CydeVik.com Data Service"}, notices.ToArray())
+        Assert.Null(picked)
+    End Sub
+
+    <Fact>
+    Public Sub LinkedAccessoryUntickedIsRemovedFromTheSymbol()
+        Dim accessories As New Accessories()
+        For Each code As String In {"NWF-10", "CPG-400"}
+            Dim accessory As New Accessory()
+            accessory.ModelData.AddProperty(New PropertySpec("ModelCode", "Model Code", code))
+            accessories.Add(accessory, False)
+        Next
+        Dim result As String = Nothing
+        Answer(Sub() result = New FLinkedAccessories().SelectLinkedAccessories(accessories, "NWP-16-210", "Hydraulic", UnitType.Metric, False),
+               Sub(f)
+                   Dim grid As DataGridView = CType(Find(f, "LVComp"), DataGridView)
+                   Assert.Equal({"NWF-10", "CPG-400"}, grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.Cells("ModelCode").Value.ToString()).ToArray())
+                   Assert.Equal("Pressure Gauge", grid.Rows(1).Cells("Description").Tag)
+                   grid.Rows(0).Cells("Included").Value = False
+                   CType(Find(f, "ButSave"), Button).PerformClick()
+               End Sub)
+        Assert.Equal("OK", result)
+        Assert.Equal({"CPG-400"}, accessories.Cast(Of Accessory)().Select(Function(a) a.ModelData.Item("ModelCode").Value).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub ManufacturersChosenForOnlineDataAreKept()
+        Dim chosen As DialogResult
+        Answer(Sub() chosen = New ManufacturerNames("HD-0001", False).ShowSettingsOption(),
+               Sub(f)
+                   Dim list As CheckedListBox = CType(Find(f, "chkLstBxManufacturers"), CheckedListBox)
+                   Assert.Equal({"Northwind Hydraulics", "Contoso Fluid Power", "Fabrikam Valves"}, list.Items.Cast(Of Object)().Select(Function(i) i.ToString()).ToArray())
+                   list.SetItemChecked(1, True)
+                   CType(Find(f, "BtnOK"), Button).PerformClick()
+               End Sub)
+        Assert.Equal(DialogResult.OK, chosen)
+        Dim checkedAgain As String() = Nothing
+        Answer(Sub() Call New ManufacturerNames("HD-0001", False).ShowSettingsOption(),
+               Sub(f)
+                   checkedAgain = CType(Find(f, "chkLstBxManufacturers"), CheckedListBox).CheckedItems.Cast(Of Object)().Select(Function(i) i.ToString()).ToArray()
+                   f.Close()
+               End Sub)
+        Assert.Equal({"Contoso Fluid Power"}, checkedAgain)
+    End Sub
+
+    ''' <summary>
+    ''' A pump symbol to find a model for, with the saved search criteria naming its five properties.
+    ''' </summary>
+    Private Shared Function PumpToSelect() As Component
         Dim criteria As New SearchCriteria()
         criteria.SearchUsing = "MODELCODE"
         For Each name As String In {"Pressure", "Flow", "Displacement", "Speed", "Power"}
@@ -150,19 +267,16 @@ Public Class P009_HyDrawCADDataInterface
         For Each name As String In {"ModelCode", "BaseModel", "Pressure", "Flow", "Displacement", "Speed", "Power"}
             pump.ModelData.AddProperty(New PropertySpec(name, name, ""))
         Next
-        Dim picked As ModelData = Nothing
-        Dim includeAcc, addAcc, online As Boolean, sheet As LinkedDocument = Nothing
-        Answer(Sub() picked = New FComponentSelect().SelectComponent(pump, UnitType.Metric, includeAcc, addAcc, online, sheet, "", "2021", False, False),
-               Sub(f)
-                   Find(f, "TxtModelCode").Text = "NWP"
-                   CType(Find(f, "ButtSearch"), Button).PerformClick()
-                   Dim grid As DataGridView = CType(Find(f, "DGVModelProperties"), DataGridView)
-                   Assert.Equal(2, grid.Rows.Count)
-                   grid.CurrentCell = grid.Rows(1).Cells(1)
-                   CType(Find(f, "ButtOK"), Button).PerformClick()
-               End Sub)
-        Assert.Equal("NWP-25-250", picked.GetPropertyByInternalName("ModelCode").Value)
-        Assert.False(online)
+        FComponentSelect.SetResourceManager(New RenneRo.ResManager())
+        Return pump
+    End Function
+
+    ''' <summary>
+    ''' A left click on a cell of the grid, as the mouse gives it.
+    ''' </summary>
+    Private Shared Sub Click(ByVal grid As DataGridView, ByVal column As Integer, ByVal row As Integer)
+        Dim args As New DataGridViewCellMouseEventArgs(column, row, 1, 1, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+        GetType(DataGridView).GetMethod("OnCellMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, {args})
     End Sub
 
     Private Shared Function Find(ByVal f As Form, ByVal name As String) As Control

@@ -166,7 +166,7 @@ namespace HyDrawDataServiceStandIn
         [OperationContract] bool IsMenuItemExist(int ParentNodeID, string NodeName);
     }
 
-    [ServiceBehavior(InstanceContextMode = InstanceContextMode.Single, ConcurrencyMode = ConcurrencyMode.Multiple, UseSynchronizationContext = false)]
+    [ServiceBehavior(InstanceContextMode = InstanceContextMode.Single, ConcurrencyMode = ConcurrencyMode.Multiple)]
     public partial class ComponentDataService : IHyDrawCAD80032BitDataService
     {
         static readonly CultureInfo Inv = CultureInfo.InvariantCulture;
@@ -475,7 +475,7 @@ namespace HyDrawDataServiceStandIn
     }
 
     [ServiceContract(Name = "IHyDrawDataService", Namespace = "http://tempuri.org/")]
-    public interface IHyDrawDataService
+    public partial interface IHyDrawDataService
     {
         [OperationContract] DataTable GetManufacturersWithComponentDataNew(string HyDrawSerialNo, bool IsUserOnlineData);
         [OperationContract] DataTable GetComponentTypesWithComponentDataNew(string HyDrawSerialNo, bool IsUserOnlineData);
@@ -485,8 +485,8 @@ namespace HyDrawDataServiceStandIn
     }
 
     /// <summary>The online data service: the same library, and no subscription for anyone.</summary>
-    [ServiceBehavior(InstanceContextMode = InstanceContextMode.Single, ConcurrencyMode = ConcurrencyMode.Multiple, UseSynchronizationContext = false)]
-    public class OnlineDataService : IHyDrawDataService
+    [ServiceBehavior(InstanceContextMode = InstanceContextMode.Single, ConcurrencyMode = ConcurrencyMode.Multiple)]
+    public partial class OnlineDataService : IHyDrawDataService
     {
         readonly ComponentDataService library = new ComponentDataService();
 

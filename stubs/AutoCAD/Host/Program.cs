@@ -20,9 +20,6 @@ namespace AutoCADHost
                 else plugins.Add(args[i]);
             }
             Application.EnableVisualStyles();
-            // Under Mono a web request (a data service's call) continues on the synchronization context of
-            // the thread that waits for it: a dialog's handler calling a service would wait on itself.
-            WindowsFormsSynchronizationContext.AutoInstall = false;
             HostIO.Echo = Console.IsInputRedirected;
             Host.Open(drawing);
             foreach (var p in plugins) Host.Load(p);
