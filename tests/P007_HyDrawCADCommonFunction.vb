@@ -8,6 +8,7 @@ Imports OpenMode = Autodesk.AutoCAD.DatabaseServices.OpenMode
 ''' terminators; the selection that every command starts with.
 ''' </summary>
 Public Class P007_HyDrawCADCommonFunction
+    Implements IClassFixture(Of DataServiceFixture)
 
     Private Shared Sub LoadPlugIn()
         Host.Load(GetType(CCommand).Assembly.Location)
@@ -204,6 +205,63 @@ Public Class P007_HyDrawCADCommonFunction
             AssertNear(from, line.StartPoint)
             AssertNear([to], line.EndPoint)
             Assert.Equal("0", CType(tr.GetObject(doc.Database.Clayer, OpenMode.ForRead), LayerTableRecord).Name)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A connection line as the connection command draws one: a polyline from point to point marked
+    ''' by "VESTHyDraw" XData, its properties in the Xrecord of that name.
+    ''' </summary>
+    Private Shared Function AddConnectionLine(ByVal doc As Document, ByVal From As Point3d, ByVal [To] As Point3d) As ObjectId
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim ms As BlockTableRecord = tr.GetObject(CType(tr.GetObject(doc.Database.BlockTableId, OpenMode.ForRead), BlockTable)(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
+            Dim line As New Polyline
+            line.AddVertexAt(0, New Point2d(From.X, From.Y), 0, 0, 0)
+            line.AddVertexAt(1, New Point2d([To].X, [To].Y), 0, 0, 0)
+            ms.AppendEntity(line)
+            tr.AddNewlyCreatedDBObject(line, True)
+            SymbolProperty.AddXDataToEntity(doc, tr, line, SymbolProperty.GetBufferFromString("<HyDrawConnection><DisplayText /></HyDrawConnection>", "VESTHyDraw"), "VESTHyDraw")
+            SymbolProperty.AddXRecordData(tr, line, SymbolProperty.GetBufferFromString("<HyDrawConnection><InternalProperties>" & Prop("ItemID", "L1") & Prop("Connection", "Pressure Line") &
+                                                                                      Prop("ConnectionType", "Hose") & "</InternalProperties><ModelData></ModelData><DesignData></DesignData></HyDrawConnection>", "VESTHyDraw"))
+            tr.Commit()
+            Return line.ObjectId
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub EnvPutsAPortWhereALineCrossesTheEnvelopeAndJoinsTheLineToItsPorts()
+        LoadPlugIn()
+        Host.Load(GetType(HyDrawCAD_ObjectsManager.HyDrawObjectsManager).Assembly.Location)
+        Dim doc As Document = NewDrawing()
+        Dim Inside, Outside As ObjectId
+        Assert.True(P015_HyDrawCADInsertSymbol.InsertValve(Inside, "", "100,50"))
+        Assert.True(P015_HyDrawCADInsertSymbol.InsertValve(Outside, "", "100,60"))
+        Dim Line As ObjectId = AddConnectionLine(doc, PortPosition(Inside, "A"), PortPosition(Outside, "P"))
+        Run("Env", "98,48", "103,52")
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim ms As BlockTableRecord = tr.GetObject(CType(tr.GetObject(doc.Database.BlockTableId, OpenMode.ForRead), BlockTable)(BlockTableRecord.ModelSpace), OpenMode.ForRead)
+            Dim Entities As List(Of Entity) = ms.Cast(Of ObjectId).Select(Function(id) CType(tr.GetObject(id, OpenMode.ForRead), Entity)).ToList()
+            Dim Envelope As Polyline = Entities.OfType(Of Polyline).Single(Function(p) p.GetXDataForApplication("VESTHyDrawEnv") IsNot Nothing)
+            Assert.Equal("1", New SymbolProperty(doc).GetItemID(Envelope.ObjectId))
+            ' The envelope's port sits on its top edge: its outer port above the edge, its inner one below.
+            Dim Port As BlockReference = Entities.OfType(Of BlockReference).Single(Function(b) b.GetXDataForApplication("EnvelopeData") IsNot Nothing)
+            Dim PortEnds As New Dictionary(Of String, Point3d)
+            For Each id As ObjectId In CType(tr.GetObject(Port.BlockTableRecord, OpenMode.ForRead), BlockTableRecord)
+                Dim p As BlockReference = TryCast(tr.GetObject(id, OpenMode.ForRead), BlockReference)
+                If p Is Nothing Then Continue For
+                Dim PortType As AttributeReference = p.AttributeCollection.Cast(Of ObjectId).Select(Function(a) CType(tr.GetObject(a, OpenMode.ForRead), AttributeReference)).Single(Function(a) a.Tag = "PORT_TYPE")
+                PortEnds(PortType.TextString) = p.Position.TransformBy(Port.BlockTransform)
+            Next
+            Assert.True(PortEnds("EXT").Y > 52 AndAlso PortEnds("INT").Y < 52)
+            ' The line runs from the inside valve to the inner port, a new line from the outer port on.
+            Dim Lines As List(Of Polyline) = Entities.OfType(Of Polyline).Where(Function(p) p.GetXDataForApplication("VESTHyDraw") IsNot Nothing).ToList()
+            Assert.Equal(2, Lines.Count)
+            Dim InsideLine As Polyline = tr.GetObject(Line, OpenMode.ForRead)
+            AssertNear(PortPosition(Inside, "A"), InsideLine.StartPoint)
+            AssertNear(PortEnds("INT"), InsideLine.EndPoint)
+            Dim OutsideLine As Polyline = Lines.Single(Function(p) p.ObjectId <> Line)
+            AssertNear(PortEnds("EXT"), OutsideLine.StartPoint)
+            AssertNear(PortPosition(Outside, "P"), OutsideLine.EndPoint)
         End Using
     End Sub
 
