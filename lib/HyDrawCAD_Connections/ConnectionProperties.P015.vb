@@ -1,5 +1,5 @@
 ''' <summary>
-''' What the symbol insert (015) asks of connection lines and their label texts when a drawing is
+''' What the symbol insert (015) asks of connection lines and their display texts when a drawing is
 ''' copied in: telling the texts apart and pointing the copied lines and texts at each other.
 ''' </summary>
 Partial Public Class ConnectionProperties
@@ -9,24 +9,30 @@ Partial Public Class ConnectionProperties
     End Function
 
     ''' <summary>
-    ''' Adds the text's handle (decimal text) to the texts the line lists.
+    ''' Lists the text (its handle, decimal text) among the line's display texts, in the place of a
+    ''' listed text that does not name this line (one of the line it was copied from), else as its
+    ''' label.
     ''' </summary>
     Public Sub AddDisplayTextHandleinConLine(ByVal oLine As Polyline, ByVal TextHandle As String)
-        Dim rb As New ResultBuffer(New TypedValue(DxfCode.ExtendedDataRegAppName, TextHandlesApp))
-        For Each h As String In GetConnectionDisplayTextHandles(oLine)
-            If h <> TextHandle Then rb.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, h))
-        Next
-        rb.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, TextHandle))
-        SetXData(oLine, rb)
+        Dim oXml As XElement = LineXml(oLine)
+        If oXml.DescendantsAndSelf("DisplayText").FirstOrDefault() Is Nothing Then oXml.Add(New XElement("DisplayText"))
+        Dim oDisplayText As XElement = oXml.DescendantsAndSelf("DisplayText").First()
+        If oDisplayText.Attributes.Any(Function(a) a.Value = TextHandle) Then Exit Sub
+        Dim Stale As XAttribute = oDisplayText.Attributes.FirstOrDefault(Function(a) IdOf(a.Value).IsNull OrElse IdOf(a.Value).IsErased OrElse GetLineHandleOfDispText(CType(IdOf(a.Value).GetObject(OpenMode.ForRead), Entity)) <> oLine.Handle.Value.ToString())
+        oDisplayText.SetAttributeValue(If(Stale Is Nothing, LabelName, Stale.Name.LocalName), TextHandle)
+        SetXData(oLine, BufferOf(oXml, XDataAppName))
     End Sub
 
     ''' <summary>
-    ''' Makes the text name the line as the line it labels.
+    ''' Makes the text name the line as the line it shows.
     ''' </summary>
     Public Sub AddConXdataToDisplayText(ByVal acTrans As Transaction, ByVal oText As MText, ByVal oLine As Entity)
-        SetXData(oText, New ResultBuffer(New TypedValue(DxfCode.ExtendedDataRegAppName, TextApp),
-                                         New TypedValue(DxfCode.ExtendedDataAsciiString, oLine.Handle.Value.ToString())))
+        SetXData(oText, TextXData(oLine.Handle))
     End Sub
+
+    Private Shared Function TextXData(ByVal LineHandle As Handle) As ResultBuffer
+        Return BufferOf(New XElement("DisplayText", New XAttribute("LineHandle", LineHandle.Value.ToString())), TextApp)
+    End Function
 
     ''' <summary>
     ''' Copied lines and texts (each mapping from the original to its copy) still name the
@@ -53,19 +59,16 @@ Partial Public Class ConnectionProperties
         Using tr As Transaction = acDoc.Database.TransactionManager.StartTransaction()
             For Each LineID As ObjectId In NewLines.Values
                 Dim oLine As Entity = tr.GetObject(LineID, OpenMode.ForWrite)
-                Dim rb As New ResultBuffer(New TypedValue(DxfCode.ExtendedDataRegAppName, TextHandlesApp))
-                For Each h As String In GetConnectionDisplayTextHandles(oLine)
-                    rb.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, If(NewTexts.ContainsKey(h), NewTexts(h).Handle.Value.ToString(), h)))
+                Dim oXml As XElement = LineXml(oLine)
+                For Each a As XAttribute In oXml.DescendantsAndSelf("DisplayText").Attributes()
+                    If NewTexts.ContainsKey(a.Value) Then a.Value = NewTexts(a.Value).Handle.Value.ToString()
                 Next
-                SetXData(oLine, rb)
+                SetXData(oLine, BufferOf(oXml, XDataAppName))
             Next
             For Each TextID As ObjectId In NewTexts.Values
                 Dim oText As Entity = tr.GetObject(TextID, OpenMode.ForWrite)
                 Dim h As String = GetLineHandleOfDispText(oText)
-                If NewLines.ContainsKey(h) Then
-                    SetXData(oText, New ResultBuffer(New TypedValue(DxfCode.ExtendedDataRegAppName, TextApp),
-                                                     New TypedValue(DxfCode.ExtendedDataAsciiString, NewLines(h).Handle.Value.ToString())))
-                End If
+                If NewLines.ContainsKey(h) Then SetXData(oText, TextXData(NewLines(h).Handle))
             Next
             tr.Commit()
         End Using

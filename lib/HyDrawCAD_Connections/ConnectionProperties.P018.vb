@@ -1,33 +1,47 @@
 ''' <summary>
-''' The texts that show a connection line's label. A line lists the handles (decimal text) of its
-''' texts as 1000 strings of its "HyDrawConTextHandles" XData; each text, an MText, names its line's
-''' handle as the 1000 string of its "HyDrawConText" XData. Texts of the older format are DBTexts,
-''' listed under "HyDrawConTextHandlesOld" and naming their line under "HyDrawConTextOld".
+''' The texts that show a connection line's properties, kept as the common commands (007) keep
+''' them: the DisplayText element of the XML in the line's "VESTHyDraw" XData lists their handles
+''' (decimal text), one attribute a text, the label under "Text"; each text names its line in the
+''' LineHandle attribute of the DisplayText element in its "HyDrawConText" XData. Texts of the older
+''' format are DBTexts, the others MTexts.
 ''' </summary>
 Partial Public Class ConnectionProperties
 
-    Private Const TextHandlesApp As String = "HyDrawConTextHandles"
     Private Const TextApp As String = "HyDrawConText"
+    Private Const LabelName As String = "Text"
 
     Public Function GetConnectionDisplayTextHandles(ByVal oEntity As Entity) As Collection
-        Return StringsOf(oEntity, TextHandlesApp)
-    End Function
-
-    Public Function GetDisplayTextHandlesOld(ByVal oEntity As Entity) As Collection
-        Return StringsOf(oEntity, TextHandlesApp & "Old")
+        Dim col As New Collection
+        For Each a As XAttribute In DisplayTextElement(oEntity).Attributes
+            col.Add(a.Value)
+        Next
+        Return col
     End Function
 
     ''' <summary>
-    ''' The label text of the line (its first display text), or empty.
+    ''' The handles of the line's display texts of the older format (DBTexts).
+    ''' </summary>
+    Public Function GetDisplayTextHandlesOld(ByVal oEntity As Entity) As Collection
+        Dim col As New Collection
+        For Each id As ObjectId In DisplayTextIDs(oEntity)
+            If TypeOf id.GetObject(OpenMode.ForRead) Is DBText Then col.Add(id.Handle.Value.ToString())
+        Next
+        Return col
+    End Function
+
+    ''' <summary>
+    ''' The handle of the line's label text, or empty.
     ''' </summary>
     Public Function GetHandleOfDisplayText(ByVal oEntity As Entity) As String
-        Dim col As Collection = GetConnectionDisplayTextHandles(oEntity)
-        Return If(col.Count > 0, CStr(col(1)), String.Empty)
+        Dim a As XAttribute = DisplayTextElement(oEntity).Attribute(LabelName)
+        Return If(a Is Nothing, String.Empty, a.Value)
     End Function
 
     Public Function GetLineHandleOfDispText(ByVal oText As Entity) As String
-        Dim col As Collection = StringsOf(oText, TextApp)
-        Return If(col.Count > 0, CStr(col(1)), String.Empty)
+        Dim oXml As XElement = XmlOf(oText.GetXDataForApplication(TextApp))
+        Dim oDisplayText As XElement = If(oXml Is Nothing, Nothing, oXml.DescendantsAndSelf("DisplayText").FirstOrDefault())
+        If oDisplayText Is Nothing OrElse oDisplayText.Attribute("LineHandle") Is Nothing Then Return String.Empty
+        Return oDisplayText.Attribute("LineHandle").Value
     End Function
 
     Public Function GetLineHandleOfDispText(ByVal TextID As ObjectId, ByVal acTrans As Transaction) As String
@@ -35,13 +49,14 @@ Partial Public Class ConnectionProperties
     End Function
 
     Public Function GetLineHandleOfDispTextOLD(ByVal oText As DBText) As String
-        Dim col As Collection = StringsOf(oText, TextApp & "Old")
-        Return If(col.Count > 0, CStr(col(1)), String.Empty)
+        Return GetLineHandleOfDispText(oText)
     End Function
 
     Public Sub RemoveAllDisplayTextHandlesFromLine(ByVal oEntity As Entity)
-        oEntity.UpgradeOpen()
-        oEntity.XData = New ResultBuffer(New TypedValue(DxfCode.ExtendedDataRegAppName, TextHandlesApp))
+        Dim oXml As XElement = LineXml(oEntity)
+        oXml.DescendantsAndSelf("DisplayText").Remove()
+        oXml.Add(New XElement("DisplayText"))
+        SetXData(oEntity, BufferOf(oXml, XDataAppName))
     End Sub
 
     ''' <summary>
@@ -74,15 +89,27 @@ Partial Public Class ConnectionProperties
         Return acDoc.Database.GetObjectId(False, New Handle(n), 0)
     End Function
 
-    Private Shared Function StringsOf(ByVal oEntity As Entity, ByVal AppName As String) As Collection
-        Dim col As New Collection
-        Dim rb As ResultBuffer = oEntity.GetXDataForApplication(AppName)
-        If rb IsNot Nothing Then
-            For Each tv As TypedValue In rb
-                If tv.TypeCode = DxfCode.ExtendedDataAsciiString Then col.Add(CStr(tv.Value))
-            Next
-        End If
-        Return col
+    ''' <summary>
+    ''' The XML of the line's XData, a new HyDrawConnection element where it holds none.
+    ''' </summary>
+    Private Shared Function LineXml(ByVal oLine As Entity) As XElement
+        Return If(XmlOf(oLine.GetXDataForApplication(XDataAppName)), New XElement("HyDrawConnection"))
+    End Function
+
+    Private Shared Function DisplayTextElement(ByVal oLine As Entity) As XElement
+        Return If(LineXml(oLine).DescendantsAndSelf("DisplayText").FirstOrDefault(), New XElement("DisplayText"))
+    End Function
+
+    ''' <summary>
+    ''' The XML as XData of the application: its name, then UTF-8 in binary chunks of 127 bytes.
+    ''' </summary>
+    Private Shared Function BufferOf(ByVal oXml As XElement, ByVal AppName As String) As ResultBuffer
+        Dim rb As New ResultBuffer(New TypedValue(DxfCode.ExtendedDataRegAppName, AppName))
+        Dim oBytes() As Byte = System.Text.Encoding.UTF8.GetBytes(oXml.ToString(SaveOptions.DisableFormatting))
+        For iPos As Integer = 0 To oBytes.Length - 1 Step 127
+            rb.Add(New TypedValue(DxfCode.ExtendedDataBinaryChunk, oBytes.Skip(iPos).Take(127).ToArray()))
+        Next
+        Return rb
     End Function
 
 End Class
