@@ -122,6 +122,31 @@ Public Class P015_HyDrawCADInsertSymbol
     End Sub
 
     <Fact>
+    Public Sub ASymbolTakenInExplodedGetsTheCopyOfItsBalloon()
+        Dim doc As Document = NewDrawing()
+        Dim SymbolID As ObjectId
+        Assert.True(InsertValve(SymbolID, "", "100,50"))
+        Dim oSymbolProperty As New SymbolProperty(doc)
+        Dim Copies As New ObjectIdCollection
+        ' The symbol and its balloon copied in as an exploded symbol comes: the originals gone.
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim BalloonID As ObjectId = oSymbolProperty.GetSymbolBalloonIDs(tr, SymbolID.Handle)(0)
+            oSymbolProperty.AddXDataToChildComponent(tr.GetObject(SymbolID, OpenMode.ForWrite))
+            Dim Map As New IdMapping
+            doc.Database.DeepCloneObjects(New ObjectIdCollection({SymbolID, BalloonID}), doc.Database.CurrentSpaceId, Map, False)
+            For Each id As ObjectId In {SymbolID, BalloonID}
+                Copies.Add(Map(id).Value)
+                tr.GetObject(id, OpenMode.ForWrite).Erase()
+            Next
+            tr.Commit()
+        End Using
+        Call New CInsertSymbol().UpdateExplodedChildEntitiesNewHAndle(Copies)
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Assert.Equal({Copies(1)}, oSymbolProperty.GetSymbolBalloonIDs(tr, Copies(0).Handle).Cast(Of ObjectId).ToArray())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AnInsertCancelledAtThePointPromptLeavesTheDrawingUnchanged()
         NewDrawing()
         Dim SymbolID As ObjectId

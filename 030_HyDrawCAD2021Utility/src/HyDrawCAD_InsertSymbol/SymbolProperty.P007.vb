@@ -8,8 +8,8 @@ Namespace Global.HyDrawCAD_InsertSymbol
     ''' <summary>
     ''' What the common commands (007) and the design notes (010) ask of a symbol: its kind, its
     ''' property sets and display texts, the balloons drawn around its IDs (entities of its space
-    ''' whose "HyDrawBalloon" XData holds "handle|TAG"), the envelope a port lies on and its
-    ''' design note.
+    ''' whose "HyDrawBalloon" XData names the symbol and the text), the envelope a port lies on and
+    ''' its design note.
     ''' </summary>
     Partial Public Class SymbolProperty
 
@@ -147,11 +147,11 @@ Namespace Global.HyDrawCAD_InsertSymbol
         End Sub
 
         ''' <summary>
-        ''' Marks a symbol inside a sub-system with its own handle, under "ComponentHandleStr".
+        ''' Marks a symbol inside a sub-system with its own handle, the SymbolID element of the XML
+        ''' in its "ComponentHandleStr" XData.
         ''' </summary>
         Public Sub AddXDataToChildComponent(ByVal oEntity As Entity)
-            Dim rb As New ResultBuffer(New TypedValue(DxfCode.ExtendedDataRegAppName, "ComponentHandleStr"),
-                                       New TypedValue(DxfCode.ExtendedDataAsciiString, oEntity.Handle.Value.ToString))
+            Dim rb As ResultBuffer = GetBufferFromString(New XElement("SymbolID", oEntity.Handle.Value.ToString).ToString, "ComponentHandleStr")
             AddXDataToEntity(acDocument, acDocument.Database.TransactionManager.TopTransaction, oEntity, rb, "ComponentHandleStr")
         End Sub
 
@@ -246,7 +246,7 @@ Namespace Global.HyDrawCAD_InsertSymbol
             If SymbolID.IsNull Then Return ids
             Dim Prefix As String = SymbolHandle.Value.ToString & "|"
             For Each id As ObjectId In CType(acTrans.GetObject(acTrans.GetObject(SymbolID, OpenMode.ForRead, True).OwnerId, OpenMode.ForRead), BlockTableRecord)
-                Dim Key As String = GetStrFromBuffer(CType(acTrans.GetObject(id, OpenMode.ForRead), Entity).GetXDataForApplication("HyDrawBalloon"))
+                Dim Key As String = BalloonKey(acTrans.GetObject(id, OpenMode.ForRead))
                 If Key.StartsWith(Prefix) Then
                     ids.Add(id)
                     BalloonInfo.Add(Key.Substring(Prefix.Length), "k" & id.ToString)
@@ -262,12 +262,12 @@ Namespace Global.HyDrawCAD_InsertSymbol
         Public Sub UpdateChildBalloonsWithNewHandle(ByVal acTrans As Transaction, ByVal oChild As BlockReference)
             Dim rb As ResultBuffer = oChild.GetXDataForApplication("ComponentHandleStr")
             If rb Is Nothing Then Exit Sub
-            Dim OldPrefix As String = rb.AsArray.Where(Function(tv) tv.TypeCode = DxfCode.ExtendedDataAsciiString).Select(Function(tv) CStr(tv.Value)).FirstOrDefault() & "|"
+            Dim OldPrefix As String = XElement.Parse(GetStrFromBuffer(rb)).DescendantsAndSelf("SymbolID").First().Value & "|"
             For Each id As ObjectId In CType(acTrans.GetObject(oChild.OwnerId, OpenMode.ForRead), BlockTableRecord)
                 Dim oBalloon As Entity = acTrans.GetObject(id, OpenMode.ForRead)
-                Dim Key As String = GetStrFromBuffer(oBalloon.GetXDataForApplication("HyDrawBalloon"))
+                Dim Key As String = BalloonKey(oBalloon)
                 If Key.StartsWith(OldPrefix) Then
-                    AddXDataToEntity(acDocument, acTrans, oBalloon, GetBufferFromString(oChild.Handle.Value.ToString & "|" & Key.Substring(OldPrefix.Length), "HyDrawBalloon"), "HyDrawBalloon")
+                    AddXDataToEntity(acDocument, acTrans, oBalloon, BalloonXData(oChild.Handle.Value.ToString, Key.Substring(OldPrefix.Length), BalloonTypeOf(oBalloon)), "HyDrawBalloon")
                 End If
             Next
         End Sub

@@ -119,7 +119,7 @@ Namespace Global.HyDrawCAD_InsertSymbol
             If SymbolID.IsNull Then Return l
             Dim Prefix As String = SymbolHandle.Value.ToString & "|"
             For Each id As ObjectId In CType(acTrans.GetObject(acTrans.GetObject(SymbolID, OpenMode.ForRead, True).OwnerId, OpenMode.ForRead), BlockTableRecord)
-                Dim Key As String = GetStrFromBuffer(CType(acTrans.GetObject(id, OpenMode.ForRead), Entity).GetXDataForApplication("HyDrawBalloon"))
+                Dim Key As String = BalloonKey(acTrans.GetObject(id, OpenMode.ForRead))
                 If Key.StartsWith(Prefix) Then l.Add(New KeyValuePair(Of ObjectId, String)(id, Key.Substring(Prefix.Length)))
             Next
             Return l
@@ -153,15 +153,14 @@ Namespace Global.HyDrawCAD_InsertSymbol
         ''' The handle (decimal text) of the symbol that the balloon belongs to.
         ''' </summary>
         Public Function GetEntityHandleFromBalloon(ByVal oBalloon As Entity) As String
-            Return GetStrFromBuffer(oBalloon.GetXDataForApplication("HyDrawBalloon")).Split("|"c)(0)
+            Return BalloonKey(oBalloon).Split("|"c)(0)
         End Function
 
         ''' <summary>
         ''' Makes the balloon the balloon around this text of the symbol with this handle.
         ''' </summary>
         Public Sub UpdateHandleForBalloon(ByVal oBalloon As Entity, ByVal SymbolHandle As Handle, ByVal BalloonType As Settings.EnumBalloonType, ByVal Tag As String)
-            AddXDataToEntity(acDocument, acDocument.Database.TransactionManager.TopTransaction, oBalloon,
-                             GetBufferFromString(SymbolHandle.Value.ToString & "|" & Tag.ToUpperInvariant, "HyDrawBalloon"), "HyDrawBalloon")
+            AddXDataToEntity(acDocument, acDocument.Database.TransactionManager.TopTransaction, oBalloon, BalloonXData(SymbolHandle.Value.ToString, Tag, BalloonType), "HyDrawBalloon")
         End Sub
 
         ''' <summary>
@@ -170,8 +169,8 @@ Namespace Global.HyDrawCAD_InsertSymbol
         Public Sub ChangeXdataToBalloon(ByVal BalloonID As ObjectId, ByVal SymbolHandle As Handle)
             Using tr As Transaction = acDocument.Database.TransactionManager.StartTransaction()
                 Dim oBalloon As Entity = tr.GetObject(BalloonID, OpenMode.ForWrite)
-                Dim Key As String = GetStrFromBuffer(oBalloon.GetXDataForApplication("HyDrawBalloon"))
-                AddXDataToEntity(acDocument, tr, oBalloon, GetBufferFromString(SymbolHandle.Value.ToString & Key.Substring(Math.Max(Key.IndexOf("|"c), 0)), "HyDrawBalloon"), "HyDrawBalloon")
+                Dim Key As String = BalloonKey(oBalloon)
+                AddXDataToEntity(acDocument, tr, oBalloon, BalloonXData(SymbolHandle.Value.ToString, Key.Substring(Key.IndexOf("|"c) + 1), BalloonTypeOf(oBalloon)), "HyDrawBalloon")
                 tr.Commit()
             End Using
         End Sub
@@ -197,7 +196,7 @@ Namespace Global.HyDrawCAD_InsertSymbol
                 Dim bt As BlockTable = tr.GetObject(acDocument.Database.BlockTableId, OpenMode.ForRead)
                 For Each id As ObjectId In CType(tr.GetObject(bt(BlockTableRecord.ModelSpace), OpenMode.ForRead), BlockTableRecord)
                     Dim oBalloon As Entity = tr.GetObject(id, OpenMode.ForRead)
-                    Dim Key As String = GetStrFromBuffer(oBalloon.GetXDataForApplication("HyDrawBalloon"))
+                    Dim Key As String = BalloonKey(oBalloon)
                     If Key = "" Then Continue For
                     Dim n As Long
                     Dim Symbol As Entity = Nothing

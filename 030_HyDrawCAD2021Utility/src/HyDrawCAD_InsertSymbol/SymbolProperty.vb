@@ -425,6 +425,38 @@ Namespace Global.HyDrawCAD_InsertSymbol
         End Sub
 
         ''' <summary>
+        ''' A balloon's "HyDrawBalloon" XData: XML naming the handle (decimal text) of its symbol
+        ''' (SymbolID), the text it is drawn around (Tag) and its shape (BalloonType, the number), short
+        ''' enough for one binary chunk.
+        ''' </summary>
+        Private Shared Function BalloonXData(ByVal SymbolHandle As String, ByVal Tag As String, ByVal BalloonType As Settings.EnumBalloonType) As ResultBuffer
+            Dim x As New XElement("Balloon", New XElement("SymbolID", SymbolHandle), New XElement("Tag", Tag.ToUpperInvariant), New XElement("BalloonType", CInt(BalloonType)))
+            Return GetBufferFromString(x.ToString(SaveOptions.DisableFormatting), "HyDrawBalloon")
+        End Function
+
+        Private Shared Function BalloonXml(ByVal oEntity As Entity) As XElement
+            Dim s As String = GetStrFromBuffer(oEntity.GetXDataForApplication("HyDrawBalloon"))
+            If s = "" Then Return Nothing
+            Try
+                Return XElement.Parse(s)
+            Catch ex As System.Xml.XmlException
+                Return Nothing
+            End Try
+        End Function
+
+        ''' <summary>
+        ''' The balloon's symbol handle and tag as "handle|TAG", or empty where the entity is no balloon.
+        ''' </summary>
+        Private Shared Function BalloonKey(ByVal oEntity As Entity) As String
+            Dim x As XElement = BalloonXml(oEntity)
+            Return If(x Is Nothing, String.Empty, CStr(x.Element("SymbolID")) & "|" & CStr(x.Element("Tag")))
+        End Function
+
+        Private Shared Function BalloonTypeOf(ByVal oBalloon As Entity) As Settings.EnumBalloonType
+            Return CInt(BalloonXml(oBalloon).Element("BalloonType"))
+        End Function
+
+        ''' <summary>
         ''' Replaces the balloon around one ID text of a symbol (its attribute, or an envelope's
         ''' display text): a circle, or a closed outline for the other shapes, in the space of the
         ''' symbol, tagged with "HyDrawBalloon" XData naming the symbol's handle and the text. No
@@ -437,7 +469,7 @@ Namespace Global.HyDrawCAD_InsertSymbol
                 Dim space As BlockTableRecord = tr.GetObject(sym.OwnerId, OpenMode.ForWrite)
                 For Each id As ObjectId In space
                     Dim old As Entity = tr.GetObject(id, OpenMode.ForRead)
-                    If GetStrFromBuffer(old.GetXDataForApplication("HyDrawBalloon")) = key Then old.UpgradeOpen() : old.Erase()
+                    If BalloonKey(old) = key Then old.UpgradeOpen() : old.Erase()
                 Next
                 Dim text As DBText = Nothing
                 If IsEnvelope(sym) Then
@@ -473,7 +505,7 @@ Namespace Global.HyDrawCAD_InsertSymbol
                     outline.Layer = text.Layer
                     space.AppendEntity(outline)
                     tr.AddNewlyCreatedDBObject(outline, True)
-                    AddXDataToEntity(acDocument, tr, outline, GetBufferFromString(key, "HyDrawBalloon"), "HyDrawBalloon")
+                    AddXDataToEntity(acDocument, tr, outline, BalloonXData(sym.Handle.Value.ToString, Tag, BalloonType), "HyDrawBalloon")
                 End If
                 tr.Commit()
             End Using
