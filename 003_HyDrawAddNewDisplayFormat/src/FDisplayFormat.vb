@@ -419,7 +419,7 @@ Public Class FDisplayFormat
             Dim oAlternateInternalname As String = String.Empty
             Dim oAlternateUnit As String = String.Empty
             If oCategory.ID > 0 Then
-                If SettingConfig.DrawingUnit = Settings.EnumUnitType.IMPERIAL Then
+                If SettingConfig.DrawingUnit = Settings.EnumUnitType.kImperial Then
                     oPrimaryInternalname = oCategory.PrimaryUnitImperial
                     oAlternateInternalname = oCategory.AlternateUnitImperial
                 Else
@@ -463,7 +463,7 @@ Public Class FDisplayFormat
         ' Gap passed for symbol text: 5 in metric drawings, and 5 / 25.4 (about 0.197) in imperial
         ' ones, which is 5 mm expressed in inches.
         Dim MidDiff As Double = 5
-        If SymbolConfig.DrawingUnit = Settings.EnumUnitType.IMPERIAL Then
+        If SymbolConfig.DrawingUnit = Settings.EnumUnitType.kImperial Then
             MidDiff = 5 / 25.4
         End If
 
@@ -644,7 +644,7 @@ Public Class FDisplayFormat
             Next
             ' Units can be shown only for Double properties whose unit category is non-zero. A
             ' property not found in ComProperties counts as having units.
-            If SelProp.SelcectedPropDataType = PropertySpec.EnumDataType.Double Then
+            If SelProp.SelcectedPropDataType = PropertySpec.EnumDataType.Numerical Then
                 If FlagVariableUnitAvailable Then
                     ChkProp1UnitDisplay.Enabled = True
                 Else
@@ -680,7 +680,7 @@ Public Class FDisplayFormat
                         Exit For
                     End If
                 Next
-                If SelProp.SelcectedPropDataType = PropertySpec.EnumDataType.Double Then
+                If SelProp.SelcectedPropDataType = PropertySpec.EnumDataType.Numerical Then
                     If FlagVariableUnitAvailable Then
                         ChkProp2UnitDisplay.Enabled = True
                     Else
@@ -716,7 +716,7 @@ Public Class FDisplayFormat
                         Exit For
                     End If
                 Next
-                If SelProp.SelcectedPropDataType = PropertySpec.EnumDataType.Double Then
+                If SelProp.SelcectedPropDataType = PropertySpec.EnumDataType.Numerical Then
                     If FlagVariableUnitAvailable Then
                         ChkProp3UnitDisplay.Enabled = True
                     Else

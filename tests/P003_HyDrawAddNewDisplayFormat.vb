@@ -1,0 +1,183 @@
+Imports System.IO
+Imports System.Reflection
+Imports Autodesk.AutoCAD.StandIn
+Imports HyDrawCAD_InsertSymbol
+Imports HyDraw_AddNewDisplayFormat
+
+''' <summary>
+''' Display formats (003), started as 004's commands start them: AddNewDispProps (a format of up to three
+''' model properties shown on the selected symbols) and HyDrawLibraryAddDisplayFormat (a format's text put
+''' into the library symbol being edited). Dialogs are driven through a WinForms timer.
+''' </summary>
+Public Class P003_HyDrawAddNewDisplayFormat
+    Implements IClassFixture(Of DataServiceFixture)
+
+    Friend Shared ReadOnly Messages As New List(Of String)
+
+    Public Sub New(ByVal fixture As DataServiceFixture)
+        Host.Load(GetType(HyDrawCAD_ObjectsManager.HyDrawObjectsManager).Assembly.Location)
+    End Sub
+
+    Friend Shared Function Stepping(ByVal formName As String, ByVal action As Action(Of Form)) As KeyValuePair(Of String, Action(Of Form))
+        Return New KeyValuePair(Of String, Action(Of Form))(formName, action)
+    End Function
+
+    Friend Shared Function Find(Of T As Control)(ByVal form As Control, ByVal name As String) As T
+        Return CType(form.Controls.Find(name, True)(0), T)
+    End Function
+
+    ''' <summary>
+    ''' Runs each step on the form it names once that form is the top one showing; a message box is noted
+    ''' in Messages and closed. Stop the returned timer when the dialog has closed.
+    ''' </summary>
+    Friend Shared Function Drive(ParamArray steps() As KeyValuePair(Of String, Action(Of Form))) As Timer
+        Dim nextStep As Integer = 0
+        Dim busy As Boolean = False
+        Messages.Clear()
+        Dim tm As New Timer() With {.Interval = 150}
+        AddHandler tm.Tick, Sub()
+                                Dim shown As List(Of Form) = System.Windows.Forms.Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible).ToList()
+                                Dim box As Form = shown.FirstOrDefault(Function(x) x.GetType().Name = "MessageBoxForm")
+                                If box IsNot Nothing Then
+                                    Messages.Add(CStr(box.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(box)))
+                                    box.Close()
+                                    Return
+                                End If
+                                If busy OrElse nextStep >= steps.Length OrElse shown.Count = 0 OrElse shown.Last().Name <> steps(nextStep).Key Then Return
+                                Dim run As Action(Of Form) = steps(nextStep).Value
+                                Dim top As Form = shown.Last()
+                                nextStep += 1
+                                busy = True
+                                top.BeginInvoke(New Action(Sub()
+                                                               busy = False
+                                                               run(top)
+                                                           End Sub))
+                            End Sub
+        tm.Start()
+        Return tm
+    End Function
+
+    ''' <summary>Picks the property in the property picker and confirms it.</summary>
+    Private Shared Function Pick(ByVal name As String) As KeyValuePair(Of String, Action(Of Form))
+        Return Stepping("SelectPropertyToDisplay", Sub(f)
+                                                       Find(Of ListBox)(f, "lstProperties").SelectedItem = name
+                                                       Find(Of Button)(f, "BtnOK").PerformClick()
+                                                   End Sub)
+    End Function
+
+    ''' <summary>Runs AddNewDispProps on the symbol (picked at the selection prompt) with the dialog steps.</summary>
+    Private Shared Sub AddFormat(ByVal SymbolID As ObjectId, ParamArray steps() As KeyValuePair(Of String, Action(Of Form)))
+        HostIO.In = New StringReader(SymbolID.Handle.ToString() & vbLf)
+        HostIO.Out = New StringWriter()
+        Dim tm As Timer = Drive(steps)
+        Call New ClsAddProperty().AddNewDisplayFormat()
+        tm.Stop()
+    End Sub
+
+    Private Shared Function Valve(ByVal doc As Document) As ObjectId
+        Dim SymbolID As ObjectId
+        Assert.True(P015_HyDrawCADInsertSymbol.InsertValve(SymbolID, "", "100,50"))
+        Return SymbolID
+    End Function
+
+    Private Shared Function Texts(ByVal doc As Document, ByVal SymbolID As ObjectId) As Dictionary(Of String, String)
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim br As BlockReference = tr.GetObject(SymbolID, OpenMode.ForRead)
+            Return br.AttributeCollection.Cast(Of ObjectId).Select(Function(id) CType(tr.GetObject(id, OpenMode.ForRead), AttributeReference)).ToDictionary(Function(a) a.Tag, Function(a) a.TextString)
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub AFormatOfTwoPropertiesIsShownOnTheSymbolAndKeptInItsDisplayProperties()
+        Dim doc As Document = NewDrawing()
+        Dim SymbolID As ObjectId = Valve(doc)
+        AddFormat(SymbolID,
+                  Stepping("FDisplayFormat", Sub(f)
+                                                 Find(Of TextBox)(f, "TxtDisplayName").Text = "pressure and voltage"
+                                                 Find(Of Button)(f, "BtnSelProp1").PerformClick()
+                                             End Sub),
+                  Pick("Pressure"),
+                  Stepping("FDisplayFormat", Sub(f)
+                                                 Find(Of TextBox)(f, "TxtProp1Prefix").Text = "P="
+                                                 Find(Of CheckBox)(f, "ChkProp1UnitDisplay").Checked = True
+                                                 Find(Of TextBox)(f, "TxtProp1Suffix").Text = "; "
+                                                 Find(Of Button)(f, "BtnSelProp2").PerformClick()
+                                             End Sub),
+                  Pick("Voltage"),
+                  Stepping("FDisplayFormat", Sub(f) Find(Of Button)(f, "BtnAdd").PerformClick()))
+        ' The name in proper case without spaces tags the text; the parts are joined as the dialog says.
+        Assert.Equal("P=4569 psi; 24 V DC", Texts(doc, SymbolID)("PressureAndVoltage"))
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim oDisplay As HyDrawSystem.DisplayPropertySpec = New SymbolProperty(doc).ReadDisplayProperties(tr.GetObject(SymbolID, OpenMode.ForRead))("PressureAndVoltage")
+            Assert.Equal("pressure and voltage", oDisplay.DispalyName)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WithoutANameNothingIsAddedAndTheUserIsTold()
+        Dim doc As Document = NewDrawing()
+        Dim SymbolID As ObjectId = Valve(doc)
+        Dim Before As Dictionary(Of String, String) = Texts(doc, SymbolID)
+        AddFormat(SymbolID,
+                  Stepping("FDisplayFormat", Sub(f) Find(Of Button)(f, "BtnAdd").PerformClick()),
+                  Stepping("FDisplayFormat", Sub(f) Find(Of Button)(f, "BtnCancel").PerformClick()))
+        Assert.Equal({"Enter display format name"}, Messages)
+        Assert.Equal(Before, Texts(doc, SymbolID))
+    End Sub
+
+    ''' <summary>
+    ''' The symbol editor's ribbon tab as the menu and 004 make it: the Type panel with the application
+    ''' and component type chosen.
+    ''' </summary>
+    Private Shared Sub RibbonShows(ByVal Application As String, ByVal ComponentType As String)
+        Dim ribbon As Autodesk.Windows.RibbonControl = Autodesk.Windows.ComponentManager.Ribbon
+        ribbon.Tabs.Clear()
+        Dim source As New Autodesk.Windows.RibbonPanelSource With {.Id = "ID_Type"}
+        For Each item As String() In {({"ID_Application", Application}), ({"ID_ComponentType", ComponentType})}
+            Dim combo As New Autodesk.Windows.RibbonCombo With {.Id = item(0)}
+            combo.Items.Add(New Autodesk.Windows.RibbonItem With {.Text = item(1)})
+            combo.Current = combo.Items(0)
+            source.Items.Add(combo)
+        Next
+        Dim tab As New Autodesk.Windows.RibbonTab With {.Id = "HYDRAWCAD.RBNU_240_62CB5"}
+        tab.Panels.Add(New Autodesk.Windows.RibbonPanel With {.Source = source})
+        ribbon.Tabs.Add(tab)
+    End Sub
+
+    <Fact>
+    Public Sub TheLibraryFormatIsPutAtThePickedPointTurnedAsAnswered()
+        Dim doc As Document = NewDrawing()
+        RibbonShows("Hydraulic", "Directional Valve")
+        Call New ClsAddProperty().LibraryAddDisplayFormat("Directional Valve", ItemCheckedEnum.Component)
+        Dim dlg As Form = System.Windows.Forms.Application.OpenForms.Cast(Of Form).Single(Function(f) f.Name = "FDisplayFormat_Library" AndAlso Not f.IsDisposed)
+        Dim list As ListBox = Find(Of ListBox)(dlg, "DisplayFormatList")
+        Assert.Equal({"Model Code", "Manufacturer", "Description"}, list.Items.Cast(Of String))
+        list.SelectedItem = "Model Code"
+        HostIO.In = New StringReader("10,20" & vbLf & "Yes" & vbLf & "Left" & vbLf)
+        Find(Of Button)(dlg, "AddDisplay").PerformClick()
+        Find(Of Button)(dlg, "Cancel").PerformClick()
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim ms As BlockTableRecord = tr.GetObject(doc.Database.CurrentSpaceId, OpenMode.ForRead)
+            Dim att As AttributeDefinition = ms.Cast(Of ObjectId).Select(Function(id) tr.GetObject(id, OpenMode.ForRead)).OfType(Of AttributeDefinition).Single()
+            Assert.Equal("MODELCODE", att.Tag)
+            Assert.Equal("<Model Code>", att.TextString)
+            Assert.Equal(New Point3d(10, 20, 0), att.Position)
+            Assert.Equal(90.0, att.Rotation * 180 / Math.PI, 6)
+            Assert.Equal("ISO_TEX_DES", att.Layer)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ATypeWithoutFormatsIsNamedAndTheDialogCloses()
+        NewDrawing()
+        RibbonShows("Hydraulic", "Nothing Like It")
+        Dim tm As Timer = Drive()
+        Call New ClsAddProperty().LibraryAddDisplayFormat("Nothing Like It", ItemCheckedEnum.Component)
+        System.Windows.Forms.Application.DoEvents()
+        tm.Stop()
+        Assert.Equal({"No display format found for component type Nothing Like It"}, Messages)
+        ' Closed while loading: Mono keeps the disposed form listed.
+        Assert.True(System.Windows.Forms.Application.OpenForms.Cast(Of Form).Single(Function(f) f.Name = "FDisplayFormat_Library").IsDisposed)
+    End Sub
+
+End Class
