@@ -72,7 +72,7 @@ Partial Friend Class FStatus
                         ' is also emptied, whatever its name.
                         If oModelData(PropIndex).InternalName = "Price" Then
                             oModelData(PropIndex).Value = String.Empty
-                        ElseIf oModelData(PropIndex).Datatype = HyDrawSystem.PropertySpec.EnumDataType.BOOLEAN Then
+                        ElseIf oModelData(PropIndex).Datatype = HyDrawSystem.PropertySpec.EnumDataType.YesNo Then
                             oModelData(PropIndex).Value = String.Empty
                         End If
                     Next
@@ -98,7 +98,7 @@ Partial Friend Class FStatus
                         For PropIndex As Integer = 0 To oAccessories(AccessIndex).ModelData.Count - 1
                             If CType(oAccessories(AccessIndex).ModelData, HyDrawSystem.Properties)(PropIndex).InternalName = "Price" Then
                                 CType(oAccessories(AccessIndex).ModelData, HyDrawSystem.Properties)(PropIndex).Value = String.Empty
-                            ElseIf CType(oAccessories(AccessIndex).ModelData, HyDrawSystem.Properties)(PropIndex).Datatype = HyDrawSystem.PropertySpec.EnumDataType.BOOLEAN Then
+                            ElseIf CType(oAccessories(AccessIndex).ModelData, HyDrawSystem.Properties)(PropIndex).Datatype = HyDrawSystem.PropertySpec.EnumDataType.YesNo Then
                                 CType(oAccessories(AccessIndex).ModelData, HyDrawSystem.Properties)(PropIndex).Value = String.Empty
                             End If
                         Next
@@ -136,7 +136,7 @@ Partial Friend Class FStatus
                                 For PropIndex As Integer = 0 To oModelData.PropertyCount - 1
                                     If oModelData(PropIndex).InternalName = "Price" Then
                                         oModelData(PropIndex).Value = String.Empty
-                                    ElseIf oModelData(PropIndex).Datatype = HyDrawSystem.PropertySpec.EnumDataType.BOOLEAN Then
+                                    ElseIf oModelData(PropIndex).Datatype = HyDrawSystem.PropertySpec.EnumDataType.YesNo Then
                                         oModelData(PropIndex).Value = String.Empty
                                     End If
                                 Next
@@ -156,7 +156,7 @@ Partial Friend Class FStatus
                                     For PropIndex As Integer = 0 To oAccessories(AccessIndex).ModelData.Count - 1
                                         If CType(oAccessories(AccessIndex).ModelData, HyDrawSystem.Properties)(PropIndex).InternalName = "Price" Then
                                             CType(oAccessories(AccessIndex).ModelData, HyDrawSystem.Properties)(PropIndex).Value = String.Empty
-                                        ElseIf CType(oAccessories(AccessIndex).ModelData, HyDrawSystem.Properties)(PropIndex).Datatype = HyDrawSystem.PropertySpec.EnumDataType.BOOLEAN Then
+                                        ElseIf CType(oAccessories(AccessIndex).ModelData, HyDrawSystem.Properties)(PropIndex).Datatype = HyDrawSystem.PropertySpec.EnumDataType.YesNo Then
                                             CType(oAccessories(AccessIndex).ModelData, HyDrawSystem.Properties)(PropIndex).Value = String.Empty
                                         End If
                                     Next
@@ -179,7 +179,7 @@ Partial Friend Class FStatus
                                 For PropIndex As Integer = 0 To oModelData.PropertyCount - 1
                                     If oModelData(PropIndex).InternalName = "Price" Then
                                         oModelData(PropIndex).Value = String.Empty
-                                    ElseIf oModelData(PropIndex).Datatype = HyDrawSystem.PropertySpec.EnumDataType.BOOLEAN Then
+                                    ElseIf oModelData(PropIndex).Datatype = HyDrawSystem.PropertySpec.EnumDataType.YesNo Then
                                         oModelData(PropIndex).Value = String.Empty
                                     End If
                                 Next
@@ -199,7 +199,7 @@ Partial Friend Class FStatus
                                     For PropIndex As Integer = 0 To oAccessories(AccessIndex).ModelData.Count - 1
                                         If CType(oAccessories(AccessIndex).ModelData, HyDrawSystem.Properties)(PropIndex).InternalName = "Price" Then
                                             CType(oAccessories(AccessIndex).ModelData, HyDrawSystem.Properties)(PropIndex).Value = String.Empty
-                                        ElseIf CType(oAccessories(AccessIndex).ModelData, HyDrawSystem.Properties)(PropIndex).Datatype = HyDrawSystem.PropertySpec.EnumDataType.BOOLEAN Then
+                                        ElseIf CType(oAccessories(AccessIndex).ModelData, HyDrawSystem.Properties)(PropIndex).Datatype = HyDrawSystem.PropertySpec.EnumDataType.YesNo Then
                                             CType(oAccessories(AccessIndex).ModelData, HyDrawSystem.Properties)(PropIndex).Value = String.Empty
                                         End If
                                     Next
@@ -228,7 +228,7 @@ Partial Friend Class FStatus
                         System.Windows.Forms.Application.DoEvents()
                         If CType(oAccessories(AccessoryIndex).ModelData, HyDrawSystem.Properties)(APIndex).InternalName = "Price" Then
                             CType(oAccessories(AccessoryIndex).ModelData, HyDrawSystem.Properties)(APIndex).Value = String.Empty
-                        ElseIf CType(oAccessories(AccessoryIndex).ModelData, HyDrawSystem.Properties)(APIndex).Datatype = HyDrawSystem.PropertySpec.EnumDataType.BOOLEAN Then
+                        ElseIf CType(oAccessories(AccessoryIndex).ModelData, HyDrawSystem.Properties)(APIndex).Datatype = HyDrawSystem.PropertySpec.EnumDataType.YesNo Then
                             CType(oAccessories(AccessoryIndex).ModelData, HyDrawSystem.Properties)(APIndex).Value = String.Empty
                         End If
                     Next
