@@ -28,7 +28,7 @@ Public Class P003_HyDrawAddNewDisplayFormat
 
     ''' <summary>
     ''' Runs each step on the form it names once that form is the top one showing; a message box is noted
-    ''' in Messages and closed. Stop the returned timer when the dialog has closed.
+    ''' in Messages and answered Yes where it asks, else closed. Stop the returned timer when the dialog has closed.
     ''' </summary>
     Friend Shared Function Drive(ParamArray steps() As KeyValuePair(Of String, Action(Of Form))) As Timer
         Dim nextStep As Integer = 0
@@ -40,7 +40,8 @@ Public Class P003_HyDrawAddNewDisplayFormat
                                 Dim box As Form = shown.FirstOrDefault(Function(x) x.GetType().Name = "MessageBoxForm")
                                 If box IsNot Nothing Then
                                     Messages.Add(CStr(box.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(box)))
-                                    box.Close()
+                                    Dim yes As Button = box.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes")
+                                    If yes IsNot Nothing Then yes.PerformClick() Else box.Close()
                                     Return
                                 End If
                                 If busy OrElse nextStep >= steps.Length OrElse shown.Count = 0 OrElse shown.Last().Name <> steps(nextStep).Key Then Return

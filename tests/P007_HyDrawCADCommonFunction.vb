@@ -19,7 +19,7 @@ Public Class P007_HyDrawCADCommonFunction
     ''' component XML in its Xrecord and an ITEM# attribute. Its texts are hidden, so that its
     ''' extents, about whose centre it turns and flips, are the outline's.
     ''' </summary>
-    Private Shared Function AddSymbol(ByVal doc As Document, ByVal X As Double, ByVal Y As Double, Optional ByVal ComponentType As String = "Valve") As ObjectId
+    Friend Shared Function AddSymbol(ByVal doc As Document, ByVal X As Double, ByVal Y As Double, Optional ByVal ComponentType As String = "Valve", Optional ByVal ItemID As String = "V1") As ObjectId
         Using tr As Transaction = doc.TransactionManager.StartTransaction()
             Dim bt As BlockTable = tr.GetObject(doc.Database.BlockTableId, OpenMode.ForWrite)
             If Not bt.Has("PORT") Then
@@ -58,7 +58,7 @@ Public Class P007_HyDrawCADCommonFunction
             SymbolProperty.AddXRecordData(tr, br, SymbolProperty.GetBufferFromString(xml, "VESTHyDraw"))
             Dim summary As String = "<SymbolProperties>" & Prop("ComponentType", ComponentType) & Prop("ComponentTypeGroup", "Valves") & Prop("IsSubSystem", "False") & "</SymbolProperties>"
             SymbolProperty.AddXDataToEntity(doc, tr, br, SymbolProperty.GetBufferFromString(summary, "VESTHyDraw"), "VESTHyDraw")
-            Dim att As New AttributeReference(New Point3d(X + 11, Y + 11, 0), "V1", "ITEM#", doc.Database.Textstyle) With {.Invisible = True}
+            Dim att As New AttributeReference(New Point3d(X + 11, Y + 11, 0), ItemID, "ITEM#", doc.Database.Textstyle) With {.Invisible = True}
             br.AttributeCollection.AppendAttribute(att)
             tr.AddNewlyCreatedDBObject(att, True)
             tr.Commit()

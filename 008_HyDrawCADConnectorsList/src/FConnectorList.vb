@@ -93,12 +93,12 @@ Public Class FConnectorList
         PanelTop.Dock = DockStyle.Top
         Dim oSettings As New HyDrawCAD2021_Utility.Settings
         oSettings = HyDrawCAD2021_Utility.CUtility.ReadData(Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument)
-        If oSettings.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.Imperial Then
+        If oSettings.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kImperial Then
             textHeight = oSettings.ListTextSizeIN
-            DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumDrawingLengthUnit.Imperial_Inches
+            DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumDrawingLengthUnit.kInch
         Else
             textHeight = oSettings.ListTextSizeMM
-            DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumDrawingLengthUnit.Meters_Centimeters_Millimeters
+            DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumDrawingLengthUnit.kMm
         End If
         LoadFormats()
         ToolTip1.SetToolTip(Me.ButtDelete, resManager.GetString("Delete"))
@@ -189,7 +189,7 @@ Public Class FConnectorList
                 col.Caption = selectedColumns(i).Name
                 AlignmentHashTable.Add("Key" & col.ColumnName.ToUpperInvariant, selectedColumns(i).IntColAlignment)
                 oArrayofWidth(i) = selectedColumns(i).GetWidthinCurrentUnit(oSettings.DrawingUnit)
-                If DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumDrawingLengthUnit.Meters_Centimeters_Millimeters Then
+                If DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumDrawingLengthUnit.kMm Then
                     oArrayofWidth(i) = oArrayofWidth(i)
                 End If
 
@@ -427,7 +427,7 @@ Public Class FConnectorList
             End If
             If UnitID > 0 Then
                 If oUnits.Categories.UnitCategoryExistByID(UnitID) Then
-                    If (oSettings.DrawingUnit = (HyDrawCAD2021_Utility.Settings.EnumUnitType.Imperial)) Then
+                    If (oSettings.DrawingUnit = (HyDrawCAD2021_Utility.Settings.EnumUnitType.kImperial)) Then
                         oUnit = Category.UnitCategory(UnitID).PrimaryUnitImperial
                     Else
                         oUnit = Category.UnitCategory(UnitID).PrimaryUnitMetric
@@ -947,14 +947,14 @@ Public Class FConnectorList
 
         Dim oSettings As New HyDrawCAD2021_Utility.Settings
         oSettings = HyDrawCAD2021_Utility.CUtility.ReadData(Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument)
-        If oSettings.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.Imperial Then
+        If oSettings.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kImperial Then
             ' The text height comes from the chosen format here, replacing the value Load took
             ' from the general settings.
             textHeight = CurrentFormat.TextSizeInch
-            DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumDrawingLengthUnit.Imperial_Inches
+            DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumDrawingLengthUnit.kInch
         Else
             textHeight = CurrentFormat.TextSizeMM
-            DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumDrawingLengthUnit.Meters_Centimeters_Millimeters
+            DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumDrawingLengthUnit.kMm
         End If
 
         Dim acDoc As Autodesk.AutoCAD.ApplicationServices.Document = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument
@@ -1289,7 +1289,7 @@ Public Class FConnectorList
         ' Set the margins for all cell types and all margin channels
         Dim Margins As Double = 1
         ' Margins are 1 drawing unit in metric drawings and 0.04 in inch drawings.
-        If DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumDrawingLengthUnit.Imperial_Inches Then
+        If DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumDrawingLengthUnit.kInch Then
             Margins = 0.04
         End If
         acTableStyle.SetMargin(CellMargins.Top, Margins, "_DATA")
@@ -1324,7 +1324,7 @@ Public Class FConnectorList
 
         ' Set the margins for all cell types and all margin channels
         Dim Margins As Double = 1
-        If DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumDrawingLengthUnit.Imperial_Inches Then
+        If DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumDrawingLengthUnit.kInch Then
             Margins = 0.04
         End If
         acTableStyle.SetMargin(CellMargins.Top, Margins, "_DATA")
@@ -1363,7 +1363,7 @@ Public Class FConnectorList
 
         Dim clsID As System.Guid = New System.Guid("00024500-0000-0000-C000-000000000046")
         Try
-            ExcelApp = CType(Activator.CreateInstance(System.Runtime.InteropServices.Marshal.GetTypeFromCLSID(clsID)), Excel.Application)
+            ExcelApp = CType(CreateObject("Excel.Application"), Excel.Application)
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             MsgBox(ex.Message, vbOKOnly, Me.Text)
             Exit Sub

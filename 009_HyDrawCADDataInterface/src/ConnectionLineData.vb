@@ -854,6 +854,7 @@ Public Class ConnectionLineData
     End Function
 
     Public Function isDesignProperty(ByVal internalName As String) As Boolean
+        If MDataInterface.UseWCFService Then Return returnClientHyDraw32BitDataService.IsDesignProperty(internalName)
         Return oLineData.isDesignProperty(internalName)
     End Function
 #End Region

@@ -26,7 +26,7 @@ Partial Public Class ConnectionProperties
         Return ids
     End Function
 
-    Private Shared Function XmlOf(ByVal rb As ResultBuffer) As XElement
+    Friend Shared Function XmlOf(ByVal rb As ResultBuffer) As XElement
         If rb Is Nothing Then Return Nothing
         Dim oBytes As New List(Of Byte)
         For Each tv As TypedValue In rb

@@ -138,7 +138,7 @@ Public Class Connections
     ''' <summary>
     ''' The PORT_NAME attribute of a port, upper-cased.
     ''' </summary>
-    Private Shared Function PortName(ByVal acTrans As Transaction, ByVal PortID As ObjectId) As String
+    Friend Shared Function PortName(ByVal acTrans As Transaction, ByVal PortID As ObjectId) As String
         Dim oPort As BlockReference = acTrans.GetObject(PortID, OpenMode.ForRead)
         For Each oAttId As ObjectId In oPort.AttributeCollection
             Dim oAtt As AttributeReference = acTrans.GetObject(oAttId, OpenMode.ForRead)

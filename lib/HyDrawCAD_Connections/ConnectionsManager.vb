@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Reads and deletes the connection lines of a drawing for the commands.
 ''' </summary>
-Public Class ConnectionsManager
+Partial Public Class ConnectionsManager
 
     Public Shared Function GetAllConnections(ByVal acDoc As Document) As Connections
         Dim oConnections As New Connections(acDoc)

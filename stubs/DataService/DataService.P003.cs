@@ -14,12 +14,13 @@ namespace HyDrawDataServiceStandIn
 
     public partial class ComponentDataService
     {
-        /// <summary>The unit category of the table's property of that name; 0 for none.</summary>
-        static int UnitCategory(string table, string internalName) => Library.Use(d =>
-            Library.Table(table).Columns.Contains("UnitCategory")
-                ? Library.Rows(table, "InternalName", internalName).Select(r => int.Parse(r["UnitCategory"].ToString(), Inv)).FirstOrDefault() : 0);
+        /// <summary>A number of the table's property of that name (its unit category, data type...); 0 when the
+        /// library has no such table, column or property.</summary>
+        static int PropertyNumber(string table, string column, string internalName) => Library.Use(d =>
+            Library.Table(table) != null && Library.Table(table).Columns.Contains(column)
+                ? Library.Rows(table, "InternalName", internalName).Select(r => int.Parse(r[column].ToString(), Inv)).FirstOrDefault() : 0);
 
-        public int GetPropertyUnitCategoryID_Component(string InternalName) => UnitCategory("Properties", InternalName);
-        public int GetPropertyUnitCategoryID_ExternalPort_ByInternalName(string InternalName) => UnitCategory("PortProperties", InternalName);
+        public int GetPropertyUnitCategoryID_Component(string InternalName) => PropertyNumber("Properties", "UnitCategory", InternalName);
+        public int GetPropertyUnitCategoryID_ExternalPort_ByInternalName(string InternalName) => PropertyNumber("PortProperties", "UnitCategory", InternalName);
     }
 }

@@ -5,5 +5,5 @@ namespace Autodesk.AutoCAD.ApplicationServices
     {
         internal DocumentLock() { }
     }
-    public enum DocumentLockMode { NotLocked = 0, Write = 1, ProtectedAutoWrite = 2, AutoWrite = 4, Read = 8, ExclusiveWrite = 16 }
+    public enum DocumentLockMode { NotLocked = 0, Write = 1, ProtectedAutoWrite = 2, AutoWrite = 4, Read = 8, ExclusiveWrite = 16, ProtectedAutoWriteInBackground = 32 }
 }
