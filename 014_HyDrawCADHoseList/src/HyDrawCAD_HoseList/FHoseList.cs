@@ -118,15 +118,15 @@ namespace HyDrawCAD_HoseList
 			PanelTop.Dock = System.Windows.Forms.DockStyle.Top;
 			Settings oAppSettings = new Settings();
 			oAppSettings = CUtility.ReadData(Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument);
-			if (oAppSettings.DrawingUnit == Settings.EnumUnitType.Imperial)
+			if (oAppSettings.DrawingUnit == Settings.EnumUnitType.kImperial)
 			{
 				textHeight = oAppSettings.ListTextSizeIN;
-				DrawingUnit = Settings.EnumDrawingLengthUnit.Inch;
+				DrawingUnit = Settings.EnumDrawingLengthUnit.kInch;
 			}
 			else
 			{
 				textHeight = oAppSettings.ListTextSizeMM;
-				DrawingUnit = Settings.EnumDrawingLengthUnit.MM;
+				DrawingUnit = Settings.EnumDrawingLengthUnit.kMm;
 			}
 			LoadFormats();
 			RadActivePage.Checked = true;
@@ -153,7 +153,7 @@ namespace HyDrawCAD_HoseList
 			oUtility = CUtility.ReadData(Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument);
 			isGroupIdentical = isQuantity;
 			ReadHoseListSettings(oUtility);
-			if (oUtility.ItemIDSeparator == Settings.EnumItemIDSeparator.Hyphen)
+			if (oUtility.ItemIDSeparator == Settings.EnumItemIDSeparator.kDash)
 			{
 				AssemblyIDSeparator = "-";
 			}
@@ -165,63 +165,63 @@ namespace HyDrawCAD_HoseList
 					// Default naming takes its ID count and separator from the hose settings,
 					// unless hose IDs follow the component settings. In that case the component
 					// settings in the next branch decide.
-					if (numberingOptions == Settings.EnumNamingStyle.Default && !oUtility.HoseItemIDSameAsComponent)
+					if (numberingOptions == Settings.EnumNamingStyle.kOptionSequential && !oUtility.HoseItemIDSameAsComponent)
 					{
 						if (oUtility.HoseGroupIdenticalItems)
 						{
-							if (oUtility.HoseItemIDCount == Settings.EnumItemIDCount.Single)
+							if (oUtility.HoseItemIDCount == Settings.EnumItemIDCount.kAlphabetic)
 							{
 								HoseNamingFormat1();
 							}
-							else if (oUtility.HoseItemIDSeparator == Settings.EnumItemIDSeparator.Hyphen)
+							else if (oUtility.HoseItemIDSeparator == Settings.EnumItemIDSeparator.kDash)
 							{
 								HoseNamingFormat2();
 							}
-							else if (oUtility.HoseItemIDSeparator == Settings.EnumItemIDSeparator.Dot)
+							else if (oUtility.HoseItemIDSeparator == Settings.EnumItemIDSeparator.kDot)
 							{
 								HoseNamingFormat3();
 							}
-							else if (oUtility.HoseItemIDSeparator == Settings.EnumItemIDSeparator.Space & oUtility.HoseItemIDCount == Settings.EnumItemIDCount.Dual)
+							else if (oUtility.HoseItemIDSeparator == Settings.EnumItemIDSeparator.kNone & oUtility.HoseItemIDCount == Settings.EnumItemIDCount.kNone)
 							{
 								HoseNamingFormat4();
 							}
 						}
 					}
-					else if (numberingOptions == Settings.EnumNamingStyle.Default & oUtility.HoseItemIDSameAsComponent)
+					else if (numberingOptions == Settings.EnumNamingStyle.kOptionSequential & oUtility.HoseItemIDSameAsComponent)
 					{
 						if (oUtility.CompGroupIdenticalItems)
 						{
-							if (oUtility.ComponentItemIDCount == Settings.EnumItemIDCount.Single)
+							if (oUtility.ComponentItemIDCount == Settings.EnumItemIDCount.kAlphabetic)
 							{
 								HoseNamingFormat1();
 							}
-							else if (oUtility.ComponentItemIDSeparator == Settings.EnumItemIDSeparator.Hyphen)
+							else if (oUtility.ComponentItemIDSeparator == Settings.EnumItemIDSeparator.kDash)
 							{
 								HoseNamingFormat2();
 							}
-							else if (oUtility.ComponentItemIDSeparator == Settings.EnumItemIDSeparator.Dot)
+							else if (oUtility.ComponentItemIDSeparator == Settings.EnumItemIDSeparator.kDot)
 							{
 								HoseNamingFormat3();
 							}
-							else if (oUtility.ComponentItemIDCount == Settings.EnumItemIDCount.Dual)
+							else if (oUtility.ComponentItemIDCount == Settings.EnumItemIDCount.kNone)
 							{
 								HoseNamingFormat4();
 							}
 						}
 					}
-					else if (numberingOptions == Settings.EnumNamingStyle.SingleNameFormat)
+					else if (numberingOptions == Settings.EnumNamingStyle.kOption1)
 					{
 						HoseNamingFormat1();
 					}
-					else if (numberingOptions == Settings.EnumNamingStyle.TwoHyphenNameFormat)
+					else if (numberingOptions == Settings.EnumNamingStyle.kOption3)
 					{
 						HoseNamingFormat2();
 					}
-					else if (numberingOptions == Settings.EnumNamingStyle.TwoDotNameFormat)
+					else if (numberingOptions == Settings.EnumNamingStyle.kOption2)
 					{
 						HoseNamingFormat3();
 					}
-					else if (numberingOptions == Settings.EnumNamingStyle.TwoPartNameFormat)
+					else if (numberingOptions == Settings.EnumNamingStyle.kOption0)
 					{
 						HoseNamingFormat4();
 					}
@@ -1299,7 +1299,7 @@ namespace HyDrawCAD_HoseList
 				{
 					if (oHyUnit.Categories.get_UnitCategoryExistByID(CategoryID))
 					{
-						if (oAppSettings.DrawingUnit == Settings.EnumUnitType.Imperial)
+						if (oAppSettings.DrawingUnit == Settings.EnumUnitType.kImperial)
 						{
 							PrimaryUnit = oCategories.get_UnitCategory(CategoryID).PrimaryUnitImperial;
 						}
@@ -1828,15 +1828,15 @@ namespace HyDrawCAD_HoseList
 			PromptPointResult pPtRes;
 			Settings oAppSettings = new Settings();
 			oAppSettings = CUtility.ReadData(Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument);
-			if (oAppSettings.DrawingUnit == Settings.EnumUnitType.Imperial)
+			if (oAppSettings.DrawingUnit == Settings.EnumUnitType.kImperial)
 			{
 				textHeight = Conversions.ToDouble(CurrentFormat.TextSizeInch);
-				DrawingUnit = Settings.EnumDrawingLengthUnit.Inch;
+				DrawingUnit = Settings.EnumDrawingLengthUnit.kInch;
 			}
 			else
 			{
 				textHeight = Conversions.ToDouble(CurrentFormat.TextSizeMM);
-				DrawingUnit = Settings.EnumDrawingLengthUnit.MM;
+				DrawingUnit = Settings.EnumDrawingLengthUnit.kMm;
 			}
 			oDwg = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument;
 			oEditor = oDwg.Editor;
@@ -2205,7 +2205,7 @@ namespace HyDrawCAD_HoseList
 			acTableStyle.SetTextHeight(textHeight, (int) RowType.TitleRow);
 			acTableStyle.SetTextHeight(textHeight, (int) RowType.HeaderRow);
 			double DefaultMargin = 1d;
-			if (DrawingUnit == Settings.EnumDrawingLengthUnit.Inch)
+			if (DrawingUnit == Settings.EnumDrawingLengthUnit.kInch)
 			{
 				DefaultMargin = 0.04d;
 			}
@@ -2234,7 +2234,7 @@ namespace HyDrawCAD_HoseList
 			acTableStyle.SetTextHeight(textHeight, (int) RowType.TitleRow);
 			acTableStyle.SetTextHeight(textHeight, (int) RowType.HeaderRow);
 			double DefaultMargin = 1.0d;
-			if (DrawingUnit == Settings.EnumDrawingLengthUnit.Inch)
+			if (DrawingUnit == Settings.EnumDrawingLengthUnit.kInch)
 			{
 				DefaultMargin = 0.04d;
 			}
@@ -2277,7 +2277,7 @@ namespace HyDrawCAD_HoseList
 			try
 			{
 				// Create a new instance of Excel
-				oExcel = Activator.CreateInstance(System.Runtime.InteropServices.Marshal.GetTypeFromCLSID(oExcelGuid));
+				oExcel = new Microsoft.Office.Interop.Excel.Application();
 			}
 			catch (Exception ex)
 			{

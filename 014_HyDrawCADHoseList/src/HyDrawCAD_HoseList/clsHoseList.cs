@@ -2,7 +2,7 @@ using Autodesk.AutoCAD.Runtime;
 using HyDrawCAD_CommonFunction;
 using HyDrawCAD_DataInterface;
 using RenneRen;
-using HyDrawCAD2021_Utility.Settings;
+using HyDrawCAD2021_Utility;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 using System;
