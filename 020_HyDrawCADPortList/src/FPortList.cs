@@ -123,15 +123,15 @@ namespace HyDrawCAD_PortList
             PanelTop.Dock = DockStyle.Top;
             var oSettings = new Settings();
             oSettings = CUtility.ReadData(Application1.DocumentManager.MdiActiveDocument);
-            if (oSettings.DrawingUnit == Settings.EnumUnitType.Imperial)
+            if (oSettings.DrawingUnit == Settings.EnumUnitType.kImperial)
             {
                 textHeight = oSettings.ListTextSizeIN;
-                DrawingUnit = Settings.EnumDrawingLengthUnit.Imperial;
+                DrawingUnit = Settings.EnumDrawingLengthUnit.kInch;
             }
             else
             {
                 textHeight = oSettings.ListTextSizeMM;
-                DrawingUnit = Settings.EnumDrawingLengthUnit.Metric;
+                DrawingUnit = Settings.EnumDrawingLengthUnit.kMm;
             }
 
             LoadFormats();
@@ -245,7 +245,7 @@ namespace HyDrawCAD_PortList
                     // culture's ToUpper.
                     this.AlignmentHashTable.Add("Key" + oDataColumn.ColumnName.ToUpperInvariant(), this.selectedColumns[j].IntColAlignment);
                     this.oArrayofWidth[j] = this.selectedColumns[j].GetWidthinCurrentUnit(oSettings.DrawingUnit);
-                    if (this.DrawingUnit == Settings.EnumDrawingLengthUnit.Metric)
+                    if (this.DrawingUnit == Settings.EnumDrawingLengthUnit.kMm)
                     {
                         this.oArrayofWidth[j] = this.oArrayofWidth[j];
                     }
@@ -573,7 +573,7 @@ namespace HyDrawCAD_PortList
 
                 if (unitCategoryId > 0 && oHyDrawUnits.Categories.get_UnitCategoryExistByID(unitCategoryId))
                 {
-                    if (oSettings.DrawingUnit == Settings.EnumUnitType.Imperial)
+                    if (oSettings.DrawingUnit == Settings.EnumUnitType.kImperial)
                     {
                         unitInternalName = units.get_UnitCategory(unitCategoryId).PrimaryUnitImperial;
                     }
@@ -1292,7 +1292,7 @@ namespace HyDrawCAD_PortList
             acTableStyle.SetTextHeight(textHeight, (int)RowType.HeaderRow);
             // The margin is 1.0 in metric drawings and 0.04 in imperial drawings.
             double cellMargin = 1.0d;
-            if (DrawingUnit == Settings.EnumDrawingLengthUnit.Imperial)
+            if (DrawingUnit == Settings.EnumDrawingLengthUnit.kInch)
             {
                 cellMargin = 0.04d;
             }
@@ -1342,15 +1342,15 @@ namespace HyDrawCAD_PortList
             oSettings = CUtility.ReadData(Application1.DocumentManager.MdiActiveDocument);
             // The text height comes from the format's size for the drawing's unit, which overrides
             // the value read in FPortList_Load.
-            if (oSettings.DrawingUnit == Settings.EnumUnitType.Imperial)
+            if (oSettings.DrawingUnit == Settings.EnumUnitType.kImperial)
             {
                 textHeight = Conversions.ToDouble(CurrentFormat.TextSizeInch);
-                DrawingUnit = Settings.EnumDrawingLengthUnit.Imperial;
+                DrawingUnit = Settings.EnumDrawingLengthUnit.kInch;
             }
             else
             {
                 textHeight = Conversions.ToDouble(CurrentFormat.TextSizeMM);
-                DrawingUnit = Settings.EnumDrawingLengthUnit.Metric;
+                DrawingUnit = Settings.EnumDrawingLengthUnit.kMm;
             }
 
             var doc = Application1.DocumentManager.MdiActiveDocument;
@@ -1780,7 +1780,7 @@ namespace HyDrawCAD_PortList
             acTableStyle.SetTextHeight(textHeight, (int)RowType.TitleRow);
             acTableStyle.SetTextHeight(textHeight, (int)RowType.HeaderRow);
             double cellMargin = 1.0d;
-            if (DrawingUnit == Settings.EnumDrawingLengthUnit.Imperial)
+            if (DrawingUnit == Settings.EnumDrawingLengthUnit.kInch)
             {
                 cellMargin = 0.04d;
             }
@@ -1837,7 +1837,7 @@ namespace HyDrawCAD_PortList
                 {
                     // Only an AutoCAD exception is caught here. Other failures creating the
                     // instance reach the handler in ButtExporttoExcel_Click.
-                    excelApplication = Activator.CreateInstance(Type.GetTypeFromCLSID(new Guid("00024500-0000-0000-C000-000000000046")));
+                    excelApplication = new Microsoft.Office.Interop.Excel.Application();
                 }
                 catch (Autodesk.AutoCAD.Runtime.Exception ex)
                 {
