@@ -96,21 +96,21 @@ Public Class FActuationChart
         ' below.
         LoadActuationlistFormats()
         ReadActuationChartSettings()
-        acDoc = Application.DocumentManager.MdiActiveDocument
+        acDoc = Core.Application.DocumentManager.MdiActiveDocument
         Dim DrawingInfo As New HyDrawCAD2021_Utility.Settings()
-        DrawingInfo = HyDrawCAD2021_Utility.CUtility.ReadData(Application.DocumentManager.MdiActiveDocument)
-        If DrawingInfo.DrawingUnit = EnumUnitType.English Then
+        DrawingInfo = HyDrawCAD2021_Utility.CUtility.ReadData(Core.Application.DocumentManager.MdiActiveDocument)
+        If DrawingInfo.DrawingUnit = EnumUnitType.kImperial Then
             textHeight = CDbl(CurrentFormat.TextSizeInch)
             ' 0.03937007874015748 is 1/25.4, the millimetre-to-inch ratio. It is used as the
             ' on/off symbol scale in English drawings, so a symbol 25.4 units wide is placed 1
             ' unit wide. Metric keeps 1.
             insScale = 0.03937007874015748
-            DrawingUnit = EnumDrawingLengthUnit.English
+            DrawingUnit = EnumDrawingLengthUnit.kInch
         Else
             textHeight = CDbl(CurrentFormat.TextSizeMM)
-            DrawingUnit = EnumDrawingLengthUnit.Metric
+            DrawingUnit = EnumDrawingLengthUnit.kMm
         End If
-        oSymbolProperty = New SymbolProperty(Application.DocumentManager.MdiActiveDocument)
+        oSymbolProperty = New SymbolProperty(Core.Application.DocumentManager.MdiActiveDocument)
         ReadActuationChart()
         ' A duplicate solenoid ID has already shown its own message, so the form closes without
         ' another one.
@@ -1319,7 +1319,7 @@ Public Class FActuationChart
         Dim InsertId As ObjectId
         Dim acDoc As Document
         Dim index As Integer = noOfRowsCreated
-        acDoc = Application.DocumentManager.MdiActiveDocument
+        acDoc = Core.Application.DocumentManager.MdiActiveDocument
         Dim acEd As Editor = acDoc.Editor
         Dim PPtrOptions As New PromptPointOptions(vbLf & resManager.GetString("SelectAreaToCreateActuationListSpecifyFirstCorner"))
         Dim PPtRes As PromptPointResult
@@ -1708,7 +1708,7 @@ Public Class FActuationChart
         acTableStyle.SetTextHeight(textHeight, 4)
         Dim Margin As Double = 1
         ' The margin is in drawing units. 0.04 in is 1.016 mm, close to the metric 1 mm.
-        If DrawingUnit = EnumDrawingLengthUnit.English Then
+        If DrawingUnit = EnumDrawingLengthUnit.kInch Then
             Margin = 0.04
         End If
         acTableStyle.SetMargin(CellMargins.Top, Margin, "_DATA")
@@ -1738,7 +1738,7 @@ Public Class FActuationChart
         Dim Margin As Double = 1
         ' Same margins as UpdateTableStyleProperties: 0.04 in (1.016 mm) for English drawings, 1
         ' for metric.
-        If DrawingUnit = EnumDrawingLengthUnit.English Then
+        If DrawingUnit = EnumDrawingLengthUnit.kInch Then
             Margin = 0.04
         End If
         acTableStyle.SetMargin(CellMargins.Top, Margin, "_DATA")
@@ -2064,7 +2064,7 @@ Public Class FActuationChart
     ''' </summary>
     Private Sub ReadActuationChartSettings()
         Dim usSettingsCU As New HyDrawCAD2021_Utility.Settings
-        usSettingsCU = HyDrawCAD2021_Utility.CUtility.ReadData(Application.DocumentManager.MdiActiveDocument)
+        usSettingsCU = HyDrawCAD2021_Utility.CUtility.ReadData(Core.Application.DocumentManager.MdiActiveDocument)
         Dim DefaultFormatName = oActuationListSetting.Lists("ActuationList").DefaultFormat
         Dim arr As Formats() = oActuationListSetting.Lists("ActuationList").Format
         Dim i As Integer
