@@ -19,7 +19,7 @@ Public Class P007_HyDrawCADCommonFunction
     ''' component XML in its Xrecord and an ITEM# attribute. Its texts are hidden, so that its
     ''' extents, about whose centre it turns and flips, are the outline's.
     ''' </summary>
-    Friend Shared Function AddSymbol(ByVal doc As Document, ByVal X As Double, ByVal Y As Double, Optional ByVal ComponentType As String = "Valve", Optional ByVal ItemID As String = "V1") As ObjectId
+    Friend Shared Function AddSymbol(ByVal doc As Document, ByVal X As Double, ByVal Y As Double, Optional ByVal ComponentType As String = "Valve", Optional ByVal ItemID As String = "V1", Optional ByVal Group As String = "Valves") As ObjectId
         Using tr As Transaction = doc.TransactionManager.StartTransaction()
             Dim bt As BlockTable = tr.GetObject(doc.Database.BlockTableId, OpenMode.ForWrite)
             If Not bt.Has("PORT") Then
@@ -53,10 +53,10 @@ Public Class P007_HyDrawCADCommonFunction
             Dim br As New BlockReference(New Point3d(X, Y, 0), def.ObjectId)
             ms.AppendEntity(br)
             tr.AddNewlyCreatedDBObject(br, True)
-            Dim xml As String = "<Component><InternalProperties>" & Prop("ComponentType", ComponentType) & Prop("ComponentGroup", "Valves") &
+            Dim xml As String = "<Component><InternalProperties>" & Prop("ComponentType", ComponentType) & Prop("ComponentGroup", Group) &
                                 "</InternalProperties><ModelData></ModelData><DesignData></DesignData></Component>"
             SymbolProperty.AddXRecordData(tr, br, SymbolProperty.GetBufferFromString(xml, "VESTHyDraw"))
-            Dim summary As String = "<SymbolProperties>" & Prop("ComponentType", ComponentType) & Prop("ComponentTypeGroup", "Valves") & Prop("IsSubSystem", "False") & "</SymbolProperties>"
+            Dim summary As String = "<SymbolProperties>" & Prop("ComponentType", ComponentType) & Prop("ComponentTypeGroup", Group) & Prop("IsSubSystem", "False") & "</SymbolProperties>"
             SymbolProperty.AddXDataToEntity(doc, tr, br, SymbolProperty.GetBufferFromString(summary, "VESTHyDraw"), "VESTHyDraw")
             Dim att As New AttributeReference(New Point3d(X + 11, Y + 11, 0), ItemID, "ITEM#", doc.Database.Textstyle) With {.Invisible = True}
             br.AttributeCollection.AppendAttribute(att)

@@ -42,7 +42,7 @@ Public Class AutoRename
         Dim Settings As HyDrawCAD2021_Utility.Settings
         Settings = HyDrawCAD2021_Utility.CUtility.ReadData(acDoc)
         ' Custom naming conflicts with automatic renumbering, so the command stops here.
-        If Settings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.CustomNaming Then
+        If Settings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kCustomStyle Then
             MsgBox(oResManager.GetString("CustomNumberingIsSelectedInHydrawOptionYouCanNotReassignItemsInCaseOfCustomNumbering"))
             Exit Sub
         End If

@@ -46,7 +46,7 @@ Partial Class FHoseID
         Me.SplitContainerItemIDOptions = New System.Windows.Forms.SplitContainer()
         Me.GroupLine3 = New HyDrawControls.GroupLine()
         Me.ChkUseCurntBalloonType = New System.Windows.Forms.CheckBox()
-        Me.CompBalloonCtrl = New HyDrawCAD_ReAssignHoseID.HeadingControl()
+        Me.CompBalloonCtrl = New HyDrawCAD_Settings.HeadingControlBalloon()
         Me.PanelISO.SuspendLayout()
         Me.PanelGen.SuspendLayout()
         Me.Panel3.SuspendLayout()
@@ -429,6 +429,6 @@ Partial Class FHoseID
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents CmbMediumCode As ComboBox
     Friend WithEvents ChkSubSystem As System.Windows.Forms.CheckBox
-    Friend WithEvents CompBalloonCtrl As HeadingControl
+    Friend WithEvents CompBalloonCtrl As HyDrawCAD_Settings.HeadingControlBalloon
 #End Region
 End Class

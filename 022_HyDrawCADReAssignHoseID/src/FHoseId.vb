@@ -101,7 +101,7 @@ Friend Class FHoseID
             ' the parsed start number.
             NumberStartAt = "0"
 
-            If OnamingStyle = Settings.EnumNamingStyle.ISO And oHyDwSetting.HoseItemIDSameAsComponent Then
+            If OnamingStyle = Settings.EnumNamingStyle.kISOStyle And oHyDwSetting.HoseItemIDSameAsComponent Then
                 ' The circuit number is required; an empty installation code drops it and its dash
                 ' from the ID.
                 If TxtCircuit.Text = String.Empty Then
@@ -144,24 +144,24 @@ Friend Class FHoseID
             ' If no radio button is checked, BalloonStyle keeps the value loaded from the
             ' settings.
             If CompBalloonCtrl.RbtnCircle.Checked = True Then
-                BalloonStyle = Settings.EnumBalloonType.Circle
+                BalloonStyle = Settings.EnumBalloonType.kCircle
             ElseIf CompBalloonCtrl.RbtnOval.Checked = True Then
-                BalloonStyle = Settings.EnumBalloonType.Oval
+                BalloonStyle = Settings.EnumBalloonType.kOval
             ElseIf CompBalloonCtrl.RbtnRectangle.Checked = True Then
-                BalloonStyle = Settings.EnumBalloonType.Rectangle
+                BalloonStyle = Settings.EnumBalloonType.kRectangle
             ElseIf CompBalloonCtrl.RbtnRoundedRectangle.Checked = True Then
-                BalloonStyle = Settings.EnumBalloonType.RoundedRectangle
+                BalloonStyle = Settings.EnumBalloonType.kRoundedRectangle
             ElseIf CompBalloonCtrl.RbtnHexagon.Checked = True Then
-                BalloonStyle = Settings.EnumBalloonType.Hexagon
+                BalloonStyle = Settings.EnumBalloonType.kHexagon
             ElseIf CompBalloonCtrl.RbtnNone.Checked = True Then
-                BalloonStyle = Settings.EnumBalloonType.None
+                BalloonStyle = Settings.EnumBalloonType.kNone
             End If
 
             ' With no separator the accessory sub-ID is joined directly, e.g. "12" and "1" give
             ' "121".
-            If oHyDwSetting.ItemIDSeparator = Settings.EnumItemIDSeparator.Dash Then
+            If oHyDwSetting.ItemIDSeparator = Settings.EnumItemIDSeparator.kDash Then
                 ItemIdSeparator = "-"
-            ElseIf oHyDwSetting.ItemIDSeparator = Settings.EnumItemIDSeparator.Dot Then
+            ElseIf oHyDwSetting.ItemIDSeparator = Settings.EnumItemIDSeparator.kDot Then
                 ItemIdSeparator = "."
             Else
                 ItemIdSeparator = String.Empty
@@ -193,7 +193,7 @@ Friend Class FHoseID
             CommandGenerateItem.Enabled = True
             lblStatus.Text = String.Empty
 
-            If OnamingStyle <> Settings.EnumNamingStyle.ISO Or Not oHyDwSetting.HoseItemIDSameAsComponent Then
+            If OnamingStyle <> Settings.EnumNamingStyle.kISOStyle Or Not oHyDwSetting.HoseItemIDSameAsComponent Then
                 Call HyDrawCAD2021_Utility.CUtility.SaveLastHoseIDUsed(txtStartWith.Text.Trim, acDoc)
             Else
                 ' Raises the circuit box by one, e.g. 3 to 4, ready for the next circuit; text
@@ -224,18 +224,18 @@ Friend Class FHoseID
     End Sub
 
     Private Sub LoadControl()
-        If BalloonStyle = Settings.EnumBalloonType.Circle Then
-            CompBalloonCtrl.StateChanged(Settings.EnumBalloonType.Circle)
-        ElseIf BalloonStyle = Settings.EnumBalloonType.Hexagon Then
-            CompBalloonCtrl.StateChanged(Settings.EnumBalloonType.Hexagon)
-        ElseIf BalloonStyle = Settings.EnumBalloonType.None Then
-            CompBalloonCtrl.StateChanged(Settings.EnumBalloonType.None)
-        ElseIf BalloonStyle = Settings.EnumBalloonType.Oval Then
-            CompBalloonCtrl.StateChanged(Settings.EnumBalloonType.Oval)
-        ElseIf BalloonStyle = Settings.EnumBalloonType.Rectangle Then
-            CompBalloonCtrl.StateChanged(Settings.EnumBalloonType.Rectangle)
-        ElseIf BalloonStyle = Settings.EnumBalloonType.RoundedRectangle Then
-            CompBalloonCtrl.StateChanged(Settings.EnumBalloonType.RoundedRectangle)
+        If BalloonStyle = Settings.EnumBalloonType.kCircle Then
+            CompBalloonCtrl.StateChanged(Settings.EnumBalloonType.kCircle)
+        ElseIf BalloonStyle = Settings.EnumBalloonType.kHexagon Then
+            CompBalloonCtrl.StateChanged(Settings.EnumBalloonType.kHexagon)
+        ElseIf BalloonStyle = Settings.EnumBalloonType.kNone Then
+            CompBalloonCtrl.StateChanged(Settings.EnumBalloonType.kNone)
+        ElseIf BalloonStyle = Settings.EnumBalloonType.kOval Then
+            CompBalloonCtrl.StateChanged(Settings.EnumBalloonType.kOval)
+        ElseIf BalloonStyle = Settings.EnumBalloonType.kRectangle Then
+            CompBalloonCtrl.StateChanged(Settings.EnumBalloonType.kRectangle)
+        ElseIf BalloonStyle = Settings.EnumBalloonType.kRoundedRectangle Then
+            CompBalloonCtrl.StateChanged(Settings.EnumBalloonType.kRoundedRectangle)
         End If
     End Sub
     ''' <summary>
@@ -274,7 +274,7 @@ Friend Class FHoseID
 
         ' ISO with hose IDs following components shows installation, medium and circuit; otherwise
         ' the start number and prefix.
-        If OnamingStyle = Settings.EnumNamingStyle.ISO And oHyDwSetting.HoseItemIDSameAsComponent Then
+        If OnamingStyle = Settings.EnumNamingStyle.kISOStyle And oHyDwSetting.HoseItemIDSameAsComponent Then
             SplitContainerItemIDOptions.Panel1Collapsed = False
             SplitContainerItemIDOptions.Panel2Collapsed = True
 
@@ -398,7 +398,7 @@ Friend Class FHoseID
                         ReferCount(I + 1) = NumberStartAt
                         CheckIdenticalCount(I + 1) = 0
                     Else
-                        If OnamingStyle = Settings.EnumNamingStyle.ISO And oHyDwSetting.HoseItemIDSameAsComponent Then
+                        If OnamingStyle = Settings.EnumNamingStyle.kISOStyle And oHyDwSetting.HoseItemIDSameAsComponent Then
                             ' ISO numbering ignores the start value and restarts at 1, so hoses of
                             ' a circuit are numbered 1, 2, 3.
                             NumberStartAt = 1
@@ -451,7 +451,7 @@ Friend Class FHoseID
                         ReferCount(I + 1) = NumberStartAt
                         CheckIdenticalCount(I + 1) = 0
                     Else
-                        If OnamingStyle = Settings.EnumNamingStyle.ISO And oHyDwSetting.HoseItemIDSameAsComponent Then
+                        If OnamingStyle = Settings.EnumNamingStyle.kISOStyle And oHyDwSetting.HoseItemIDSameAsComponent Then
                             NumberStartAt = Increment(NumberStartAt)
                             ReferCount(I + 1) = NumberStartAt
                             CheckIdenticalCount(I + 1) = 0
@@ -492,7 +492,7 @@ Friend Class FHoseID
                 End If
             Next
         ElseIf totalSymbol = 1 Then
-            If OnamingStyle = Settings.EnumNamingStyle.ISO And oHyDwSetting.HoseItemIDSameAsComponent Then
+            If OnamingStyle = Settings.EnumNamingStyle.kISOStyle And oHyDwSetting.HoseItemIDSameAsComponent Then
                 ReferCount(I + 1) = NumberStartAt + 1
                 NumberStartAt = NumberStartAt + 1
             Else
@@ -511,7 +511,7 @@ Friend Class FHoseID
                 Dim oItem As System.Object = HyDrawCAD_ObjectsManager.HyDrawObjectsManager.ActiveHydrawSystem.GetItembyID(oSymbolID.Handle.Value.ToString)
 
                 strChildItemID = String.Empty
-                If OnamingStyle = Settings.EnumNamingStyle.ISO And oHyDwSetting.HoseItemIDSameAsComponent Then
+                If OnamingStyle = Settings.EnumNamingStyle.kISOStyle And oHyDwSetting.HoseItemIDSameAsComponent Then
                     ' ISO ID: optional installation code and dash, medium letter, circuit, dot,
                     ' number. Example: installation A1, medium H, circuit 3, number 2 give
                     ' A1-H3.2.
@@ -526,22 +526,22 @@ Friend Class FHoseID
                     ' Grouped hoses: Single count adds a letter (80A, 80B), Dot separator gives
                     ' 80.1, Dash gives 80-1, Double count keeps the bare number 80.
                     If CheckIdenticalCount(I) <> 0 Then
-                        If oHyDwSetting.HoseGroupIdenticalItems And oHyDwSetting.HoseItemIDCount = Settings.EnumItemIDCount.Single Then
+                        If oHyDwSetting.HoseGroupIdenticalItems And oHyDwSetting.HoseItemIDCount = Settings.EnumItemIDCount.kAlphabetic Then
                             If oHyDwSetting.GroupByComponentCode And oHyDwSetting.HoseItemIDSameAsComponent = True Then
                                 strChildItemID = CompTypeArray(I)
                             End If
                             strChildItemID += ReferCount(I) + GetSuffixChar(CInt(CheckIdenticalCount(I)))
-                        ElseIf oHyDwSetting.HoseGroupIdenticalItems And oHyDwSetting.HoseItemIDSeparator = Settings.EnumItemIDSeparator.Dot Then
+                        ElseIf oHyDwSetting.HoseGroupIdenticalItems And oHyDwSetting.HoseItemIDSeparator = Settings.EnumItemIDSeparator.kDot Then
                             If oHyDwSetting.GroupByComponentCode And oHyDwSetting.HoseItemIDSameAsComponent = True Then
                                 strChildItemID = CompTypeArray(I)
                             End If
                             strChildItemID += ReferCount(I) + "." + CheckIdenticalCount(I)
-                        ElseIf oHyDwSetting.HoseGroupIdenticalItems And oHyDwSetting.HoseItemIDSeparator = Settings.EnumItemIDSeparator.Dash Then
+                        ElseIf oHyDwSetting.HoseGroupIdenticalItems And oHyDwSetting.HoseItemIDSeparator = Settings.EnumItemIDSeparator.kDash Then
                             If oHyDwSetting.GroupByComponentCode And oHyDwSetting.HoseItemIDSameAsComponent = True Then
                                 strChildItemID = CompTypeArray(I)
                             End If
                             strChildItemID += ReferCount(I) + "-" + CheckIdenticalCount(I)
-                        ElseIf oHyDwSetting.HoseGroupIdenticalItems And oHyDwSetting.HoseItemIDCount = Settings.EnumItemIDCount.Double Then
+                        ElseIf oHyDwSetting.HoseGroupIdenticalItems And oHyDwSetting.HoseItemIDCount = Settings.EnumItemIDCount.kNumeric Then
                             If oHyDwSetting.GroupByComponentCode And oHyDwSetting.HoseItemIDSameAsComponent = True Then
                                 strChildItemID = CompTypeArray(I)
                             End If
@@ -617,7 +617,7 @@ Friend Class FHoseID
                     ' CompGroupIdenticalItems) or DIN_2. In those styles identical hoses are not
                     ' grouped; numbers follow sort order, per component code when
                     ' GroupByComponentCode is set.
-                    If OnamingStyle = Settings.EnumNamingStyle.GIS_3P And Not oHyDwSetting.CompGroupIdenticalItems Or OnamingStyle = Settings.EnumNamingStyle.DIN_2 Then
+                    If OnamingStyle = Settings.EnumNamingStyle.kOptionSequential And Not oHyDwSetting.CompGroupIdenticalItems Or OnamingStyle = Settings.EnumNamingStyle.kOption0 Then
                         If oHyDwSetting.GroupByComponentCode Then
                             If UCase(ArrComponents(I).ComponentType) = UCase(ArrComponents(I + 1).ComponentType) And ArrComponents(I).ComponentType.Trim <> "" And ArrComponents(I + 1).ComponentType.Trim <> "" Then
                                 CompTypeArray(I + 1) = CompTypeArray(I)
@@ -633,7 +633,7 @@ Friend Class FHoseID
                             ReferCount(I + 1) = NumberStartAt
                             CheckIdenticalCount(I + 1) = 0
                         End If
-                    ElseIf OnamingStyle = Settings.EnumNamingStyle.ISO And oHyDwSetting.HoseItemIDSameAsComponent Then
+                    ElseIf OnamingStyle = Settings.EnumNamingStyle.kISOStyle And oHyDwSetting.HoseItemIDSameAsComponent Then
                         NumberStartAt = "1"
                         ReferCount(I) = NumberStartAt
                         NumberStartAt = Increment(NumberStartAt)
@@ -663,7 +663,7 @@ Friend Class FHoseID
                 Else
                     ' Same precedence as the first step: (GIS_3P without CompGroupIdenticalItems)
                     ' or DIN_2.
-                    If OnamingStyle = Settings.EnumNamingStyle.GIS_3P And Not oHyDwSetting.CompGroupIdenticalItems Or OnamingStyle = Settings.EnumNamingStyle.DIN_2 Then
+                    If OnamingStyle = Settings.EnumNamingStyle.kOptionSequential And Not oHyDwSetting.CompGroupIdenticalItems Or OnamingStyle = Settings.EnumNamingStyle.kOption0 Then
                         If oHyDwSetting.GroupByComponentCode Then
                             If UCase(ArrComponents(I).ComponentType) = UCase(ArrComponents(I + 1).ComponentType) And ArrComponents(I).ComponentType.Trim <> "" And ArrComponents(I + 1).ComponentType.Trim <> "" Then
                                 CompTypeArray(I + 1) = CompTypeArray(I)
@@ -679,7 +679,7 @@ Friend Class FHoseID
                             ReferCount(I + 1) = NumberStartAt
                             CheckIdenticalCount(I + 1) = 0
                         End If
-                    ElseIf OnamingStyle = Settings.EnumNamingStyle.ISO And oHyDwSetting.HoseItemIDSameAsComponent Then
+                    ElseIf OnamingStyle = Settings.EnumNamingStyle.kISOStyle And oHyDwSetting.HoseItemIDSameAsComponent Then
                         NumberStartAt = Increment(NumberStartAt)
                         ReferCount(I + 1) = NumberStartAt
                         CheckIdenticalCount(I + 1) = 0
@@ -716,7 +716,7 @@ Friend Class FHoseID
                 End If
             Next
         ElseIf totalSymbol = 1 Then
-            If OnamingStyle = Settings.EnumNamingStyle.ISO And oHyDwSetting.HoseItemIDSameAsComponent Then
+            If OnamingStyle = Settings.EnumNamingStyle.kISOStyle And oHyDwSetting.HoseItemIDSameAsComponent Then
                 ReferCount(I + 1) = Increment(NumberStartAt)
                 NumberStartAt = Increment(NumberStartAt)
             Else
@@ -737,7 +737,7 @@ Friend Class FHoseID
                 Dim isSymbolAttachedAccessory As Boolean = IsAccessoryPresent(oSymbolID)
 
                 strChildItemID = String.Empty
-                If OnamingStyle = Settings.EnumNamingStyle.ISO And oHyDwSetting.HoseItemIDSameAsComponent Then
+                If OnamingStyle = Settings.EnumNamingStyle.kISOStyle And oHyDwSetting.HoseItemIDSameAsComponent Then
                     If installationNumber <> "" Then
                         strChildItemID += installationNumber + "-"
                     End If
@@ -758,7 +758,7 @@ Friend Class FHoseID
                         ' DIN_3 adds a letter (80A), DIN_4 a dot count (80.1), DIN_5 a dash count
                         ' (80-1); with an accessory and No. 1 display the accessory sub-ID
                         ' follows, e.g. 80A-A with a dash separator and a non-numeric sub-ID.
-                        If OnamingStyle = Settings.EnumNamingStyle.DIN_3 Then
+                        If OnamingStyle = Settings.EnumNamingStyle.kOption1 Then
                             If oHyDwSetting.GroupByComponentCode = True Then
                                 strChildItemID = CompTypeArray(I)
                             End If
@@ -773,7 +773,7 @@ Friend Class FHoseID
                             Else
                                 strChildItemID += ReferCount(I) + GetSuffixChar(CInt(CheckIdenticalCount(I)))
                             End If
-                        ElseIf OnamingStyle = Settings.EnumNamingStyle.DIN_4 Then
+                        ElseIf OnamingStyle = Settings.EnumNamingStyle.kOption2 Then
                             If oHyDwSetting.GroupByComponentCode = True Then
                                 strChildItemID = CompTypeArray(I)
                             End If
@@ -786,7 +786,7 @@ Friend Class FHoseID
                             Else
                                 strChildItemID += ReferCount(I) + "." + CheckIdenticalCount(I)
                             End If
-                        ElseIf OnamingStyle = Settings.EnumNamingStyle.DIN_5 Then
+                        ElseIf OnamingStyle = Settings.EnumNamingStyle.kOption3 Then
                             If oHyDwSetting.GroupByComponentCode = True Then
                                 strChildItemID = CompTypeArray(I)
                             End If
@@ -799,8 +799,8 @@ Friend Class FHoseID
                             Else
                                 strChildItemID += ReferCount(I) + "-" + CheckIdenticalCount(I)
                             End If
-                        ElseIf OnamingStyle = Settings.EnumNamingStyle.GIS_3P Then
-                            If oHyDwSetting.CompGroupIdenticalItems And oHyDwSetting.ComponentItemIDCount = Settings.EnumItemIDCount.Single Then
+                        ElseIf OnamingStyle = Settings.EnumNamingStyle.kOptionSequential Then
+                            If oHyDwSetting.CompGroupIdenticalItems And oHyDwSetting.ComponentItemIDCount = Settings.EnumItemIDCount.kAlphabetic Then
                                 If oHyDwSetting.GroupByComponentCode = True Then
                                     strChildItemID = CompTypeArray(I)
                                 End If
@@ -814,7 +814,7 @@ Friend Class FHoseID
                                 Else
                                     strChildItemID += ReferCount(I) + GetSuffixChar(CInt(CheckIdenticalCount(I)))
                                 End If
-                            ElseIf oHyDwSetting.CompGroupIdenticalItems And oHyDwSetting.ComponentItemIDSeparator = Settings.EnumItemIDSeparator.Dot Then
+                            ElseIf oHyDwSetting.CompGroupIdenticalItems And oHyDwSetting.ComponentItemIDSeparator = Settings.EnumItemIDSeparator.kDot Then
                                 If oHyDwSetting.GroupByComponentCode = True Then
                                     strChildItemID = CompTypeArray(I)
                                 End If
@@ -828,7 +828,7 @@ Friend Class FHoseID
                                 Else
                                     strChildItemID += ReferCount(I) + "." + CheckIdenticalCount(I)
                                 End If
-                            ElseIf oHyDwSetting.CompGroupIdenticalItems And oHyDwSetting.ComponentItemIDSeparator = Settings.EnumItemIDSeparator.Dash Then
+                            ElseIf oHyDwSetting.CompGroupIdenticalItems And oHyDwSetting.ComponentItemIDSeparator = Settings.EnumItemIDSeparator.kDash Then
                                 If oHyDwSetting.GroupByComponentCode = True Then
                                     strChildItemID = CompTypeArray(I)
                                 End If
@@ -841,7 +841,7 @@ Friend Class FHoseID
                                 Else
                                     strChildItemID += ReferCount(I) + "-" + CheckIdenticalCount(I)
                                 End If
-                            ElseIf oHyDwSetting.CompGroupIdenticalItems And oHyDwSetting.ComponentItemIDCount = Settings.EnumItemIDCount.Double Then
+                            ElseIf oHyDwSetting.CompGroupIdenticalItems And oHyDwSetting.ComponentItemIDCount = Settings.EnumItemIDCount.kNumeric Then
                                 ' GIS_3P with Double count: bare number, no component code and no
                                 ' accessory suffix.
                                 strChildItemID = ReferCount(I)
@@ -893,7 +893,7 @@ Friend Class FHoseID
                 Call AddPrefix(oSymbolID, strChildItemID, ReferCount(I))
                 Dim strHoseItemID As String = ""
                 ' ISO IDs are used as built; other styles put the prefix box in front.
-                If oHyDwSetting.NamingStyle = Settings.EnumNamingStyle.ISO And oHyDwSetting.HoseItemIDSameAsComponent Then
+                If oHyDwSetting.NamingStyle = Settings.EnumNamingStyle.kISOStyle And oHyDwSetting.HoseItemIDSameAsComponent Then
                     strHoseItemID = Trim(strChildItemID)
                 Else
                     strHoseItemID = txtPrefix.Text.Trim + Trim(strChildItemID)
@@ -927,17 +927,17 @@ Friend Class FHoseID
         Dim strBalloonType As String = resManager.GetString("None")
 
         Select Case balloontype
-            Case Settings.EnumBalloonType.None
+            Case Settings.EnumBalloonType.kNone
                 strBalloonType = resManager.GetString("None")
-            Case Settings.EnumBalloonType.Circle
+            Case Settings.EnumBalloonType.kCircle
                 strBalloonType = resManager.GetString("Circle")
-            Case Settings.EnumBalloonType.Oval
+            Case Settings.EnumBalloonType.kOval
                 strBalloonType = resManager.GetString("Oval")
-            Case Settings.EnumBalloonType.Rectangle
+            Case Settings.EnumBalloonType.kRectangle
                 strBalloonType = resManager.GetString("Rectangle")
-            Case Settings.EnumBalloonType.RoundedRectangle
+            Case Settings.EnumBalloonType.kRoundedRectangle
                 strBalloonType = resManager.GetString("RoundedRectangle")
-            Case Settings.EnumBalloonType.Hexagon
+            Case Settings.EnumBalloonType.kHexagon
                 strBalloonType = resManager.GetString("Hexagon")
         End Select
 

@@ -8,12 +8,12 @@ Imports HyDrawCAD_InsertSymbol
 Imports HyDrawSystem
 Imports RenneRo
 
-Module FunctionsAndVariables
+Public Module FunctionsAndVariables
 
     Dim oResManager As ResManager
-    Friend Const SelectedBackColor As Integer = 6936057
+    Public Const SelectedBackColor As Integer = 6936057
 
-    Friend Function SelectAllSymbols(ByVal acDoc As Document, ByVal oSymbolProperty As SymbolProperty) As ObjectIdCollection
+    Public Function SelectAllSymbols(ByVal acDoc As Document, ByVal oSymbolProperty As SymbolProperty) As ObjectIdCollection
         Dim aFilter(1) As TypedValue
         ' Only block references carrying VESTHyDraw xdata are taken, so envelopes are never
         ' part of the select-all path.
@@ -32,7 +32,7 @@ Module FunctionsAndVariables
         End If
     End Function
 
-    Friend Function SelectSymbols(ByVal acDoc As Document, ByRef ObjIdCollection As ObjectIdCollection, ByVal oSymbolProperty As SymbolProperty) As Boolean
+    Public Function SelectSymbols(ByVal acDoc As Document, ByRef ObjIdCollection As ObjectIdCollection, ByVal oSymbolProperty As SymbolProperty) As Boolean
         Dim oResMgr As New ResManager
 
         Dim aFilter(1) As TypedValue
@@ -100,7 +100,7 @@ Module FunctionsAndVariables
         Return isValid
     End Function
 
-    Friend Function ReadSymbolAccessories(ByVal oSymbolProperty As SymbolProperty, ByVal SymbolId As ObjectId, ByVal acDoc As Document) As Accessories
+    Public Function ReadSymbolAccessories(ByVal oSymbolProperty As SymbolProperty, ByVal SymbolId As ObjectId, ByVal acDoc As Document) As Accessories
         ' Stays Nothing if the object cannot be opened or read.
         ReadSymbolAccessories = Nothing
 
