@@ -39,7 +39,14 @@ Public Class P022_HyDrawCADReAssignHoseID
         Dim left As ObjectId = P007_HyDrawCADCommonFunction.AddSymbol(doc, 0, 0, "Hose", "H2", "Hoses")
         Dim form As Type = Part.GetType("HyDrawCAD_ReAssignHoseID.FHoseID")
         form.GetMethod("SetResourceManager").Invoke(Nothing, {New RenneRo.ResManager})
-        Dim dlg As Form = Activator.CreateInstance(form, New ObjectIdCollection({right, left}), HyDrawCAD2021_Utility.CUtility.ReadData(doc))
+        ' Numbered in sequence after a prefix, each hose on its own (the other tests may change the user's settings).
+        Dim oSettings As HyDrawCAD2021_Utility.Settings = HyDrawCAD2021_Utility.CUtility.ReadData(doc)
+        oSettings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kOption0
+        oSettings.HoseItemIDSameAsComponent = False
+        oSettings.GroupByComponentCode = False
+        oSettings.HoseGroupIdenticalItems = False
+        oSettings.HoseItemIDPrefix = "H"
+        Dim dlg As Form = Activator.CreateInstance(form, New ObjectIdCollection({right, left}), oSettings)
         Dim tm As Timer = P003_HyDrawAddNewDisplayFormat.Drive(
             P003_HyDrawAddNewDisplayFormat.Stepping("FHoseID", Sub(f)
                                                                   P003_HyDrawAddNewDisplayFormat.Find(Of TextBox)(f, "txtStartWith").Text = "80"
