@@ -47,8 +47,6 @@ namespace HyDrawDataServiceStandIn
         [OperationContract] string GetUnitCatInternalNameByUnitID_HydrawData(int UnitID);
         [OperationContract] double GetUnitConversionFactor_HydrawData(int FromUnitID, int ToUnitID);
         [OperationContract] int GetPropertyUnitCategoryID_Component(string InternalName);
-        [OperationContract] int GetPropertyUnitCategoryID_Connection_ByInternalName(string InternalName);
-        [OperationContract] int GetPropertyUnitCategoryID_ExternalPort_ByInternalName(string InternalName);
         [OperationContract] int GetPropertyUnitCategoryID(string InternalName);
         [OperationContract] bool IsNumericProperty_SubSystem(string InternalName);
     }
@@ -160,12 +158,8 @@ namespace HyDrawDataServiceStandIn
             Library.Table("UnitConversion").Rows.Cast<DataRow>().Where(r => ID(r, "FromUnitID") == FromUnitID && ID(r, "ToUnitID") == ToUnitID)
                 .Select(r => Library.Number(r["MultiplicationFactor"].ToString())).FirstOrDefault());
 
-        // The unit category of a property of the library (components, connection lines, ports and subsystems alike); 0 for none.
+        // The unit category of a property of the library; 0 for none (connection lines and ports: DataService.P008/P003).
         public int GetPropertyUnitCategoryID_Component(string InternalName) => Library.Use(d => ID(First("Properties", "InternalName", InternalName), "UnitCategory"));
-
-        public int GetPropertyUnitCategoryID_Connection_ByInternalName(string InternalName) => GetPropertyUnitCategoryID_Component(InternalName);
-
-        public int GetPropertyUnitCategoryID_ExternalPort_ByInternalName(string InternalName) => GetPropertyUnitCategoryID_Component(InternalName);
 
         public int GetPropertyUnitCategoryID(string InternalName) => GetPropertyUnitCategoryID_Component(InternalName);
 

@@ -1,5 +1,5 @@
 // Part of the data services' stand-in (see DataService.cs): the look-ups of the display formats (part 003),
-// over the same library file: the unit category of a component's or an external port's property.
+// over the same library file: the unit category of an external port's property.
 using System.Data;
 using System.Linq;
 using System.ServiceModel;
@@ -8,7 +8,6 @@ namespace HyDrawDataServiceStandIn
 {
     public partial interface IHyDrawCAD80032BitDataService
     {
-        [OperationContract] int GetPropertyUnitCategoryID_Component(string InternalName);
         [OperationContract] int GetPropertyUnitCategoryID_ExternalPort_ByInternalName(string InternalName);
     }
 
@@ -20,7 +19,6 @@ namespace HyDrawDataServiceStandIn
             Library.Table(table) != null && Library.Table(table).Columns.Contains(column)
                 ? Library.Rows(table, "InternalName", internalName).Select(r => int.Parse(r[column].ToString(), Inv)).FirstOrDefault() : 0);
 
-        public int GetPropertyUnitCategoryID_Component(string InternalName) => PropertyNumber("Properties", "UnitCategory", InternalName);
         public int GetPropertyUnitCategoryID_ExternalPort_ByInternalName(string InternalName) => PropertyNumber("PortProperties", "UnitCategory", InternalName);
     }
 }
