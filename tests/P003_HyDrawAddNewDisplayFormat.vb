@@ -97,7 +97,7 @@ Public Class P003_HyDrawAddNewDisplayFormat
                                                  Find(Of TextBox)(f, "TxtDisplayName").Text = "pressure and voltage"
                                                  Find(Of Button)(f, "BtnSelProp1").PerformClick()
                                              End Sub),
-                  Pick("Pressure"),
+                  Pick("Pressure {psi}"),
                   Stepping("FDisplayFormat", Sub(f)
                                                  Find(Of TextBox)(f, "TxtProp1Prefix").Text = "P="
                                                  Find(Of CheckBox)(f, "ChkProp1UnitDisplay").Checked = True
