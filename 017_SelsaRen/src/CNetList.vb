@@ -52,7 +52,7 @@ Public Class CNetList
         UnconnectedConnector
         VisioApplicationNotSet
     End Enum
-    Dim oResManager As RenneRo.ResManager
+    Dim oResManager As New RenneRo.ResManager
     Dim ProcessedSymForIntNameCheck As ObjectIdCollection
     ''' <summary>
     ''' Shared across documents: while it is True, the NetList command refuses to open a second
@@ -182,7 +182,7 @@ Public Class CNetList
         Dim objsetting As New Settings
         objsetting = ReadData(Core.Application.DocumentManager.MdiActiveDocument)
 
-        If objsetting.DrawingUnit = Settings.EnumUnitType.Metric Then
+        If objsetting.DrawingUnit = Settings.EnumUnitType.kMetric Then
             ConRad = 0.254
         Else
             ConRad = 0.01
@@ -268,6 +268,7 @@ Public Class CNetList
     ''' </summary>
     Public Function CreateNetList(ByVal objectIdColl As ObjectIdCollection) As NetLists
         count = 0
+        oProcessedConn = New Collection
         mvarNetLists = New NetLists
         SymbolBoundingBoxColl = New Collection
 
@@ -283,7 +284,7 @@ Public Class CNetList
 
         oConnections = New Connections(acDoc)
         oConnections.ReadConnections(objectIdColl)
-        If objsetting.DrawingUnit = Settings.EnumUnitType.Metric Then
+        If objsetting.DrawingUnit = Settings.EnumUnitType.kMetric Then
             ConRad = 0.254
         Else
             ConRad = 0.01
@@ -1151,7 +1152,7 @@ Public Class CNetList
         Dim objsetting As Settings
         objsetting = ReadData(acDoc)
         Dim scaleValue As Double
-        If objsetting.DrawingUnit = Settings.EnumUnitType.Imperial Then
+        If objsetting.DrawingUnit = Settings.EnumUnitType.kImperial Then
             ' Imperial drawings scale the dot by Math.Round(1/25.4, 6) = 0.03937; metric drawings
             ' use 1.
             scaleValue = Math.Round(1.0 / 25.4, 6)

@@ -92,7 +92,7 @@ Public Class FShowNetList
             ' Excel is created late-bound through COM. If creation fails, the export ends with a
             ' message before anything else runs.
             Dim clsidExcel As New Guid("00024500-0000-0000-C000-000000000046")
-            xlApp = Activator.CreateInstance(Type.GetTypeFromCLSID(clsidExcel))
+            xlApp = CreateObject("Excel.Application")
         Catch ex As Exception
             MsgBox(resManager.GetString("ErrorOccurredWhileExportingNetListToExcel"), , MsgCaption)
             Exit Sub
@@ -883,7 +883,7 @@ Public Class FShowNetList
 
             DrawingSetting = HyDrawCAD2021_Utility.CUtility.ReadData(acDoc)
             Dim intScale As Double
-            If DrawingSetting.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.Metric Then
+            If DrawingSetting.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kMetric Then
                 intScale = Math.Round(1 / 25.4, 6)
             Else
                 intScale = 1
@@ -903,7 +903,7 @@ Public Class FShowNetList
                         ' pixels per unit an imperial dot gets scale 15 / 3 = 5. In metric, 381 ×
                         ' 0.03937 ≈ 15, which gives about the same screen size.
                         Dim newScale As Double = e.Context.DrawContext.Viewport.GetNumPixelsInUnitSquare(ptPosition).X
-                        If DrawingSetting.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.Metric Then
+                        If DrawingSetting.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kMetric Then
                             newScale = 381 / newScale
                         Else
                             newScale = 15 / newScale
@@ -1062,12 +1062,12 @@ Public Class FShowNetList
         Try
             Dim oSettings As New HyDrawCAD2021_Utility.Settings
             oSettings = HyDrawCAD2021_Utility.CUtility.ReadData(Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument)
-            If oSettings.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.Metric Then
+            If oSettings.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kMetric Then
                 textHeight = CurrentFormat.TextSizeInch
-                DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumDrawingLengthUnit.Inch
+                DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumDrawingLengthUnit.kInch
             Else
                 textHeight = CurrentFormat.TextSizeMM
-                DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumDrawingLengthUnit.Millimeter
+                DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumDrawingLengthUnit.kMm
             End If
             Dim acBlkTbl As Autodesk.AutoCAD.DatabaseServices.BlockTable
             acBlkTbl = acTrans.GetObject(acDb.BlockTableId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite)
@@ -1366,7 +1366,7 @@ Public Class FShowNetList
         acTableStyle.SetTextHeight(textHeight, 4) 'For Header Row
 
         Dim mView As Double = 1
-        If DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumDrawingLengthUnit.Inch Then mView = 0.04
+        If DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumDrawingLengthUnit.kInch Then mView = 0.04
         acTableStyle.SetMargin(Autodesk.AutoCAD.DatabaseServices.CellMargins.Top, mView, "_DATA")
         acTableStyle.SetMargin(Autodesk.AutoCAD.DatabaseServices.CellMargins.Bottom, mView, "_DATA")
         acTableStyle.SetMargin(Autodesk.AutoCAD.DatabaseServices.CellMargins.Left, mView, "_DATA")
@@ -1394,7 +1394,7 @@ Public Class FShowNetList
         acTableStyle.SetTextHeight(textHeight, 4) 'For Header Row
 
         Dim mView As Double = 1
-        If DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumDrawingLengthUnit.Inch Then mView = 0.04
+        If DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumDrawingLengthUnit.kInch Then mView = 0.04
         acTableStyle.SetMargin(Autodesk.AutoCAD.DatabaseServices.CellMargins.Top, mView, "_DATA")
         acTableStyle.SetMargin(Autodesk.AutoCAD.DatabaseServices.CellMargins.Bottom, mView, "_DATA")
         acTableStyle.SetMargin(Autodesk.AutoCAD.DatabaseServices.CellMargins.Left, mView, "_DATA")
@@ -1663,7 +1663,7 @@ Public Class FShowNetList
                     NetListDataGridView.Columns(colIndex).Width = 140
                     Dim MyGetUnitsObject As New HyDrawCAD2021_Utility.HyDrawUnits(Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument, False)
                     Dim LineLengthUnit As String
-                    If oSettings.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.Metric Then
+                    If oSettings.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kMetric Then
                         LineLengthUnit = MyGetUnitsObject.Categories.UnitByInternalName("Pressure").PrimaryUnitImperial
                     Else
                         LineLengthUnit = MyGetUnitsObject.Categories.UnitByInternalName("Pressure").PrimaryUnitMetric
@@ -1693,7 +1693,7 @@ Public Class FShowNetList
                 ' InternalName throws here.
                 AlignmentHashTable.Add("Key" & selectedColumns(intIndex).InternalName.ToUpper(resManager.GetEnCurrentCulture), selectedColumns(intIndex).IntColAlignment)
                 oArrayofWidth(intIndex) = selectedColumns(intIndex).GetWidthinCurrentUnit(oSettings.DrawingUnit)
-                If DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumDrawingLengthUnit.Millimeter Then
+                If DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumDrawingLengthUnit.kMm Then
                     oArrayofWidth(intIndex) = oArrayofWidth(intIndex)
                 End If
             End If

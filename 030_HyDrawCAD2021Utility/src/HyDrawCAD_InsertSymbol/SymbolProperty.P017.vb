@@ -1,0 +1,57 @@
+Imports Autodesk.AutoCAD.DatabaseServices
+
+Namespace Global.HyDrawCAD_InsertSymbol
+
+    ''' <summary>
+    ''' What the net list (017) asks of a symbol or a connection line: its kind and item ID within
+    ''' an open transaction, whether it is counted in the parts list, and its model and design
+    ''' properties (the design pressure that a net passes on).
+    ''' </summary>
+    Partial Public Class SymbolProperty
+
+        Public Function GetComponentType(ByVal acTrans As Transaction, ByVal SymbolID As ObjectId) As String
+            Return GetComponentType(CType(acTrans.GetObject(SymbolID, OpenMode.ForRead), Entity))
+        End Function
+
+        Public Function GetComponentTypeGroup(ByVal acTrans As Transaction, ByVal SymbolID As ObjectId) As String
+            Return GetComponentTypeGroup(CType(acTrans.GetObject(SymbolID, OpenMode.ForRead), Entity))
+        End Function
+
+        Public Function GetItemID(ByVal oEntity As Entity, ByVal acTrans As Transaction) As String
+            Return GetItemID(oEntity)
+        End Function
+
+        ''' <summary>
+        ''' False only when the symbol's IncludedinPartsList internal property is False; symbols
+        ''' inserted without it (ports) count.
+        ''' </summary>
+        Public Function IsIncludedinPartList(ByVal oEntity As Entity) As Boolean
+            Return Not String.Equals(GetInternalProperty(oEntity, "IncludedinPartsList"), "False", StringComparison.OrdinalIgnoreCase)
+        End Function
+
+        Public Function ReadModelProperties(ByVal oEntity As Entity) As HyDrawSystem.Properties
+            Return ReadSymbolProperties(oEntity, "ModelData")
+        End Function
+
+        Public Function ReadDesignProperties(ByVal oEntity As Entity) As HyDrawSystem.Properties
+            Return ReadSymbolProperties(oEntity, "DesignData")
+        End Function
+
+        Public Sub SaveDesignProperties(ByVal oEntity As Entity, ByVal oProps As HyDrawSystem.Properties)
+            SaveSymbolProperties(oEntity, oProps, "DesignData")
+        End Sub
+
+        ''' <summary>
+        ''' Sets one design property of the symbol or line (added when it has none), in the open
+        ''' transaction.
+        ''' </summary>
+        Public Sub UpadateDesignPropertyValue(ByVal oEntity As Entity, ByVal Prop As HyDrawSystem.PropertySpec)
+            Dim doc As XDocument = ReadComponentXml(oEntity)
+            If doc Is Nothing Then Exit Sub
+            SetXmlProperty(doc, "DesignData", Prop.InternalName, Prop.Value)
+            SaveComponentXml(oEntity, doc)
+        End Sub
+
+    End Class
+
+End Namespace
