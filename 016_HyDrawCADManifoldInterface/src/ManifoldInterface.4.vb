@@ -106,7 +106,7 @@ Partial Public Class ManifoldInterface
                 If drgSettig.DisplayAssemblyID Then
                     If Not hydSysOrifice.Item(iOri).Symbol.AssemblyID.Value.Trim = "" Then
                         Select Case drgSettig.ItemIDSeparator
-                            Case HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dash
+                            Case HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash
                                 OrificeCavity.ComponentID = hydSysOrifice.Item(iOri).Symbol.AssemblyID.Value & "-" & hydSysOrifice.Item(iOri).Symbol.ItemID.Value
                             Case Else
                                 OrificeCavity.ComponentID = hydSysOrifice.Item(iOri).Symbol.AssemblyID.Value & "." & hydSysOrifice.Item(iOri).Symbol.ItemID.Value

@@ -152,7 +152,7 @@ Partial Public Class ManifoldInterface
                     ' AssemblyID "A1" and ItemID "V3" give "A1-V3" with the Dash separator and
                     ' "A1.V3" otherwise.
                     If (hydSysComp(index).Symbol.AssemblyID.Value.Trim <> "") Then
-                        If drgSettig.ItemIDSeparator = Settings.EnumItemIDSeparator.Dash Then
+                        If drgSettig.ItemIDSeparator = Settings.EnumItemIDSeparator.kDash Then
                             cavity.ComponentID = hydSysComp(index).Symbol.AssemblyID.Value & "-" & hydSysComp(index).Symbol.ItemID.Value
                         Else
                             cavity.ComponentID = hydSysComp(index).Symbol.AssemblyID.Value & "." & hydSysComp(index).Symbol.ItemID.Value

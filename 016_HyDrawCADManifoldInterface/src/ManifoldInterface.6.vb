@@ -77,7 +77,7 @@ Partial Public Class ManifoldInterface
 
         ' The gap allowed between touching edges is 0.1 in inch drawings and 2.54 otherwise,
         ' which is 0.1 inch when the unit is millimetres.
-        If drgSettig.DrawingUnit = Settings.EnumUnitType.Inch Then tolerance2 = 0.1 Else tolerance2 = 2.54
+        If drgSettig.DrawingUnit = Settings.EnumUnitType.kImperial Then tolerance2 = 0.1 Else tolerance2 = 2.54
 
         ' Vertical stacking means the left and right edges line up within the X tolerance and
         ' one symbol's bottom meets the other's top within tolerance2. Because of ElseIf, the

@@ -42,6 +42,13 @@ Partial Public Class ManifoldInterface
 
 	Private drgSettig As Settings
 
+	''' <summary>
+	''' The instance that AutoCAD makes for the EXpManifold command, which takes no arguments.
+	''' </summary>
+	Public Sub New()
+		Me.New("Export to MDTools")
+	End Sub
+
 	Public Sub New(Optional ByVal msgBoxTitle As String = "Export to MDTools")
 
 		msgBoxCaption = msgBoxTitle
@@ -200,7 +207,7 @@ Partial Public Class ManifoldInterface
 		UpdateNetsInCavity()
 
 		' Any drawing unit other than Inch is written as "MM".
-		If (drgSettig.DrawingUnit = Settings.EnumUnitType.Inch) Then
+		If (drgSettig.DrawingUnit = Settings.EnumUnitType.kImperial) Then
 			ObjManifold.LengthUnit = "Inch"
 		Else
 			ObjManifold.LengthUnit = "MM"
@@ -321,7 +328,7 @@ Partial Public Class ManifoldInterface
 
 		ProcessForSlipInCartridge()
 
-		If (drgSettig.DrawingUnit = Settings.EnumUnitType.Inch) Then
+		If (drgSettig.DrawingUnit = Settings.EnumUnitType.kImperial) Then
 			ObjManifold.LengthUnit = "Inch"
 		Else
 			ObjManifold.LengthUnit = "MM"
@@ -410,7 +417,7 @@ Partial Public Class ManifoldInterface
 
 		ProcessForSlipInCartridge()
 
-		If (drgSettig.DrawingUnit = Settings.EnumUnitType.Inch) Then
+		If (drgSettig.DrawingUnit = Settings.EnumUnitType.kImperial) Then
 			ObjManifold.LengthUnit = "Inch"
 		Else
 			ObjManifold.LengthUnit = "MM"
