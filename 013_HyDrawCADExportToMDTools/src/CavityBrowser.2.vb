@@ -13,7 +13,6 @@ Imports HyDrawSystem.Exception
 Imports HyDrawSystem.Message
 Imports HyDrawSystem.DataInterface
 Imports Autodesk.AutoCAD.Interop
-Imports Interop = Autodesk.AutoCAD.Interop
 
 
 

@@ -13,7 +13,6 @@ Imports RenneRo
 Partial Public Class CavityBrowser
     Inherits System.Windows.Forms.UserControl
 
-    Private Property acDoc As Document
 
     Private Sub ReadDrawing()
         Dim blkRef As BlockReference

@@ -11,7 +11,6 @@ Imports Autodesk
 Partial Public Class CavityBrowser
     Inherits System.Windows.Forms.UserControl
 
-    Private Property acDoc As Document
 
     ''' <summary>
     ''' Fills a component's or port's QM properties from its drawing block. It expects
@@ -186,7 +185,7 @@ Partial Public Class CavityBrowser
 
         objAddProp.Value = ReadUserPropValue(OBlk, "UseMaxPortDia")
         ' The stored value is still the XData string, typed as Boolean here.
-        objAddProp.Datatype = HyDrawSystem.PropertySpec.EnumDataType.Boolean
+        objAddProp.Datatype = HyDrawSystem.PropertySpec.EnumDataType.YesNo
         intProperty.AddProperty(objAddProp)
 
         objAddProp = New HyDrawSystem.PropertySpec

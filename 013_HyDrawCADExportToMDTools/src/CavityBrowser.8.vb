@@ -673,7 +673,7 @@ Partial Public Class CavityBrowser
                     Dim PrimaryUnit As String
                     ' Imperial drawings show the imperial primary pressure unit; every other
                     ' setting shows the metric one.
-                    If oSettings.DrawingUnit = Settings.EnumUnitType.Imperial Then
+                    If oSettings.DrawingUnit = Settings.EnumUnitType.kImperial Then
                         PrimaryUnit = oHyDrawUnits.Categories.UnitByInternalName("Pressure").PrimaryUnitImperial
                     Else
                         PrimaryUnit = oHyDrawUnits.Categories.UnitByInternalName("Pressure").PrimaryUnitMetric

@@ -87,8 +87,8 @@ Public Class ShowReportUserControl1
         Dim sortColumn As New DataGridViewColumn
         'sort by ascending order
         sortColumn = ShowReportDatagrid.Columns(0)
-        Dim sortDirec As ComponentModel.ListSortDirection
-        sortDirec = ComponentModel.ListSortDirection.Ascending
+        Dim sortDirec As System.ComponentModel.ListSortDirection
+        sortDirec = System.ComponentModel.ListSortDirection.Ascending
         ShowReportDatagrid.Sort(sortColumn, sortDirec)
     End Sub
     Public ReadOnly Property GridCount() As Object

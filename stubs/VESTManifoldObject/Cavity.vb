@@ -78,6 +78,16 @@ Namespace VESTManifoldObject
         Public IsFootPrint As Boolean
         Public IsOrifice As Boolean
         Public IsSinkable As Boolean = True
+        ''' <summary>
+        ''' The footprint's envelope as the library gives it, e.g. "20 x 30 x 15".
+        ''' </summary>
+        Public EnvelopDimensions As String = String.Empty
+        ''' <summary>
+        ''' The first step of the drilled cavity: diameter, depth and point angle.
+        ''' </summary>
+        Public Circle0Dia As Double
+        Public Circle0Depth As Double
+        Public Circle0Angle As Double
         Public ComponentProperties As New ValveProperty
         ''' <summary>
         ''' The ports by number (1 to 6 in use).

@@ -5,6 +5,7 @@ Namespace VESTManifoldObject
     Public Class Net
         Public NetName As String = String.Empty
         Public Pressure As String = "0"
+        Public Flow As String = "0"
     End Class
 
 End Namespace
