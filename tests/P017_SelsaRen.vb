@@ -54,7 +54,7 @@ Public Class P017_SelsaRen
             Dim br As New BlockReference(New Point3d(X, Y, 0), def.ObjectId)
             ms.AppendEntity(br)
             tr.AddNewlyCreatedDBObject(br, True)
-            Dim xml As String = "<Component><InternalProperties>" & Prop("ComponentType", ComponentType) & Prop("ComponentGroup", Group) &
+            Dim xml As String = "<Component><InternalProperties>" & Prop("ComponentType", ComponentType) & Prop("ComponentGroup", Group) & Prop("IncludedinPartsList", "True") &
                                 "</InternalProperties><ModelData>" & ModelData & "</ModelData><DesignData>" & Prop("DesignPressure", "") & "</DesignData></Component>"
             SymbolProperty.AddXRecordData(tr, br, SymbolProperty.GetBufferFromString(xml, "VESTHyDraw"))
             Dim summary As String = "<SymbolProperties>" & Prop("ComponentType", ComponentType) & Prop("ComponentTypeGroup", Group) & Prop("IsSubSystem", "False") & "</SymbolProperties>"
