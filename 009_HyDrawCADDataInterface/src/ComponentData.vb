@@ -3001,11 +3001,13 @@ Public Class ComponentData
     End Function
 
     Public Function GetPropertiesInsertSymbolByID(ByVal ComonentID As Integer, ByVal ApplicationID As Integer, ByVal UnitType As HyDrawSystem.Utilities.EnumUnitType, Optional ByVal modelcode As String = "") As HyDrawSystem.Properties
+        If UseWCFService() Then Return GetPropertiesInsertSymbol(GetCompTypeFromCompTypeID(ComonentID), CStr(ApplicationID), UnitType, modelcode)
         Dim oProperties As HyDrawSystem.Properties = oDataComponent.GetPropertiesInsertSymbolByID(ComonentID, ApplicationID, UnitType, modelcode)
         Return ChangePropValueToCurrentUnit(oProperties, UnitType)
     End Function
 
     Public Function GetComponentDesignPropertiesInsertSymbolByID(ByVal componentTypeID As Integer, ByVal applicationTypeID As Integer, ByVal UnitType As HyDrawSystem.Utilities.EnumUnitType) As HyDrawSystem.Properties
+        If UseWCFService() Then Return GetComponentDesignPropertiesInsertSymbol(GetCompTypeFromCompTypeID(componentTypeID), CStr(applicationTypeID), UnitType)
         Dim oProperties As HyDrawSystem.Properties = New HyDrawSystem.Properties
         oProperties = oDataComponent.GetComponentDesignPropertiesInsertSymbolByID(componentTypeID, applicationTypeID, UnitType)
         Return ChangePropValueToCurrentUnit(oProperties, UnitType)

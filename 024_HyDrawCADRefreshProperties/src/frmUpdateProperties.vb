@@ -1164,12 +1164,12 @@ Public Class frmUpdateProperties
     ''' </summary>
     Private Function IsValidValueForDatatype(ByVal oValue As String, ByVal oDataType As HyDrawSystem.PropertySpec.EnumDataType) As Boolean
         'Code Check if value is numeric
-        If oDataType = HyDrawSystem.PropertySpec.EnumDataType.STRING_BOOLEAN Then
+        If oDataType = HyDrawSystem.PropertySpec.EnumDataType.YesNo Then
             ' A boolean accepts only YES or NO, in any case.
             If oValue.ToUpperInvariant = "YES" Or oValue.ToUpperInvariant = "NO" Then
                 Return True
             End If
-        ElseIf oDataType = HyDrawSystem.PropertySpec.EnumDataType.STRING_NUMERIC_DEC_1 Then
+        ElseIf oDataType = HyDrawSystem.PropertySpec.EnumDataType.Numerical Then
             Dim strValue() As String
             Try
                 ' Needs a dot followed by at least two characters: "2.50" passes, while "2.5" and
@@ -1183,12 +1183,12 @@ Public Class frmUpdateProperties
             Catch ex As Exception
                 Return False
             End Try
-        ElseIf oDataType = HyDrawSystem.PropertySpec.EnumDataType.STRING_NUMERIC_INT Then
+        ElseIf oDataType = HyDrawSystem.PropertySpec.EnumDataType.IntegerNumerical Then
             ' IsNumeric also accepts decimals such as "2.5".
             If IsNumeric(oValue) Then
                 Return True
             End If
-        ElseIf oDataType = HyDrawSystem.PropertySpec.EnumDataType.STRING_TEXT Then
+        ElseIf oDataType = HyDrawSystem.PropertySpec.EnumDataType.Text Then
             ' Text accepts any value IsNumeric rejects, so a numeric value keeps its old type.
             If IsNumeric(oValue) = False Then
                 Return True
