@@ -24,7 +24,6 @@ Imports AcApp = Autodesk.AutoCAD.ApplicationServices.Application
 Partial Public Class PropertyManager
     Inherits UserControl
 
-    Private Property oDocument As Autodesk.AutoCAD.ApplicationServices.Document
 
 
     ''' <summary>

@@ -25,7 +25,6 @@ Imports HyDrawCAD_DataInterface
 Partial Public Class PropertyManager
     Inherits System.Windows.Forms.UserControl
 
-    Private Property oDocument As Autodesk.AutoCAD.ApplicationServices.Document
 
 #Region "Component Accessory ItemID Methods"
     ''' <summary>

@@ -27,7 +27,6 @@ Imports Acad = Autodesk.AutoCAD
 
 Partial Public Class PropertyManager
     Inherits System.Windows.Forms.UserControl
-    Friend WithEvents JalnoVikPropertyGrid As JalnoVikSystem.JalnoVikPropertyGrid
     ''' <summary>
     ''' Numbers the accessories of the component selected in the property grid. Only accessories
     ''' with an empty ItemID are filled. Any exception ends the numbering silently, leaving ids
@@ -37,7 +36,7 @@ Partial Public Class PropertyManager
         Try
             Dim ID As String
             Dim KeyValue As String
-            Dim oMainComponent = JalnoVikPropertyGrid.SelectedObject
+            Dim oMainComponent = HyDrawPropertyGrid.SelectedObject
             Dim oCompData As ComponentData
             Dim ltDrawingSetting As Settings
             Try
