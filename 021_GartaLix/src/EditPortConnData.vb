@@ -408,7 +408,7 @@ Public Class EditPortConnData
 
         ' The unit labels follow the drawing setting, not the unit type passed to the constructor.
         ' CalculateVelocity uses the constructor's unit type instead.
-        If Setting.DrawingUnit = Settings.EnumUnitType.Imperial Then
+        If Setting.DrawingUnit = Settings.EnumUnitType.kImperial Then
             sPressureUnit = oHyDrawUnits.Categories.UnitByInternalName("Pressure").PrimaryUnitImperial
             sFlowUnit = oHyDrawUnits.Categories.UnitByInternalName("Flow").PrimaryUnitImperial
         Else

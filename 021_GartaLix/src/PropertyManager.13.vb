@@ -56,7 +56,7 @@ Partial Public Class PropertyManager
 
                 ' Str2 joins the component id to the accessory id. It is "." for a dot item-id
                 ' separator and "-" for any other setting.
-                If oDrgSettings.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dot Then
+                If oDrgSettings.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                     Str1 = "-"
                     Str2 = "."
                 End If
@@ -126,10 +126,10 @@ Partial Public Class PropertyManager
         If DrgSetting.CompGroupIdenticalItems = True Then
 
             Dim strSeparator As String = String.Empty
-            If DrgSetting.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dash Then
+            If DrgSetting.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash Then
                 strSeparator = "-"
             Else
-                If DrgSetting.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dot Then
+                If DrgSetting.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                     strSeparator = "."
                 End If
             End If
@@ -144,7 +144,7 @@ Partial Public Class PropertyManager
                     Return ItemID
                 End If
             Else
-                If DrgSetting.ComponentItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.Numeric Then
+                If DrgSetting.ComponentItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kNumeric Then
                     Dim istart As Integer = ItemID.Length
                     ' Without a separator, the id is cut just after its last digit, so trailing
                     ' non-digits drop: "12A" gives "12". An id with no digit comes back whole.
@@ -160,10 +160,10 @@ Partial Public Class PropertyManager
             End If
         ElseIf DrgSetting.DisplayItemIDAsNo1 = True Then
             Dim strSeparator As String = String.Empty
-            If DrgSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dash Then
+            If DrgSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash Then
                 strSeparator = "-"
             Else
-                If DrgSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Dot Then
+                If DrgSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                     strSeparator = "."
                 End If
             End If
@@ -176,7 +176,7 @@ Partial Public Class PropertyManager
                     Return ItemID
                 End If
             Else
-                If DrgSetting.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.Numeric Then
+                If DrgSetting.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kNumeric Then
                     Dim istart As Integer = ItemID.Length
                     For k As Integer = istart To 1 Step -1
                         If IsNumeric(ItemID.Substring(k - 1, 1)) = True Then

@@ -65,7 +65,7 @@ Partial Public Class PropertyManager
             ' The gap between texts depends on the drawing unit; millimetre drawings use a
             ' different value.
             Dim dTextGap As Double = 5
-            If DrgSetting.DrawingUnit = Settings.EnumUnitType.DrawingUnitType_MilliMeter Then
+            If DrgSetting.DrawingUnit = Settings.EnumUnitType.kMetric Then
                 dTextGap = 0.19685039370078738
             End If
 
@@ -126,7 +126,7 @@ Partial Public Class PropertyManager
             Else
                 Dim sStyleID As String = String.Empty
                 If oSymbolProperty.IsHyDrawConnector(oEntity) Then
-                    Dim oConnection As Connection = e.ObjectChanged
+                    Dim oConnection As HyDrawSystem.Connection = e.ObjectChanged
                     ' Model data is checked before design data; only the first match is updated,
                     ' then the text visibility is set.
                     If oConnection.ModelData.PropertyExists(e.PropertyChanged.InternalName) Then
@@ -232,7 +232,7 @@ Partial Public Class PropertyManager
                     ' the document's current stored data.
                     DrgSetting = CUtility.ReadData(oDocument)
 
-                    If DrgSetting.NamingStyle = Settings.EnumNamingStyle.NamingStyle_ISO Then
+                    If DrgSetting.NamingStyle = Settings.EnumNamingStyle.kISOStyle Then
                         Dim strPrefix As String = String.Empty
                         ' In ISO naming the prefix is everything before the last dot, so "2.1.3"
                         ' saves "2.1". A value with no dot, or whose only dot is at index 0, saves

@@ -45,7 +45,7 @@ Partial Public Class PropertyManager
             ' Leader length is 5.0 in inch drawings; millimeter drawings use 5.0 / 25.4, about
             ' 0.197.
             Dim lineLen As Double = 5.0 * 1.0
-            If DrgSetting.DrawingUnit = Settings.EnumUnitType.Millimeter Then
+            If DrgSetting.DrawingUnit = Settings.EnumUnitType.kMetric Then
                 lineLen = 5.0 / 25.4 '(1 inch = 25.4 mm)
             End If
             Dim Displayunit As String = String.Empty
@@ -95,7 +95,7 @@ Partial Public Class PropertyManager
                             Dim oComponet As Component = CType(HyDrawPropertyGrid.SelectedObject, Component)
                             Display = oComponet.Symbol.DisplayProperties.PropertyVisible(e.PropertyChanged.InternalName)
                         Else
-                            Dim oPort As Port = CType(HyDrawPropertyGrid.SelectedObject, Port)
+                            Dim oPort As HyDrawSystem.Port = CType(HyDrawPropertyGrid.SelectedObject, HyDrawSystem.Port)
                             Display = oPort.Symbol.DisplayProperties.PropertyVisible(e.PropertyChanged.InternalName)
                         End If
                         oSymbolProperty.AddDisplayProperties(dbobject.Id, e.PropertyChanged.InternalName, ApplicationTypeID, typeOfcomp, textsize, lineLen, Display, Displayunit, False, False, False)

@@ -269,7 +269,7 @@ Partial Public Class PropertyManager
     ''' </summary>
     Private Function GetSubSystemObjId() As ObjectId
         Dim SubSystemObjID As ObjectId
-        Dim transId As ObjectId = LongTransactionManager.CurrentLongTransactionFor(oDocument)
+        Dim transId As ObjectId = Autodesk.AutoCAD.ApplicationServices.Core.Application.LongTransactionManager.CurrentLongTransactionFor(oDocument)
         Using lock = oDocument.LockDocument(DocumentLockMode.ProtectedAutoWrite, Nothing, Nothing, False)
             Dim tr As Transaction = oDocument.Database.TransactionManager.StartTransaction()
             Using tr

@@ -286,8 +286,8 @@ Partial Public Class PropertyManager
         oHydrwSystem.Connections.Add(oConnector)
         Return oConnector
     End Function
-    Private Function AddPort(ByVal oEntity As Entity) As Port
-        Dim oPort As New Port
+    Private Function AddPort(ByVal oEntity As Entity) As HyDrawSystem.Port
+        Dim oPort As New HyDrawSystem.Port
 
         oSymbolProperty.ReadData(oEntity, oPort)
         oHydrwSystem.Ports.Add(oPort)

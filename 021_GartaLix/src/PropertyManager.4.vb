@@ -131,7 +131,7 @@ Partial Public Class PropertyManager
                     sSeparator = "."
                     If DrgSetting.DisplayAssemblyID = True Then
                         sID = oSymbolProperty.GetAssemblyID(oEntity)
-                        If DrgSetting.ItemIDSeparator = Settings.EnumItemIDSeparator.Hyphen Then
+                        If DrgSetting.ItemIDSeparator = Settings.EnumItemIDSeparator.kDash Then
                             sSeparator = "-"
                         End If
                     End If

@@ -182,7 +182,7 @@ Partial Public Class PropertyManager
         ' assembly "A3" and item "2" give "A3.2", or "A3-2" with the hyphen setting.
         If DrgSetting.DisplayAssemblyID Then
             sAssemblyID = oSymbolProperty.GetAssemblyID(oEntity)
-            If DrgSetting.ItemIDSeparator = Settings.EnumItemIDSeparator.Hyphen Then sSeparator = "-"
+            If DrgSetting.ItemIDSeparator = Settings.EnumItemIDSeparator.kDash Then sSeparator = "-"
         End If
 
         For i = 0 To oTmpAccessories.Count - 1

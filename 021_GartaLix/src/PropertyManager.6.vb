@@ -65,7 +65,7 @@ Partial Public Class PropertyManager
                     Dim StrItemID As String
                     For j As Integer = 0 To oAccessories.Count - 1
                         If oAccessories(j).ItemID.Value = String.Empty Then
-                            If ltDrawingSetting.NamingStyle = Settings.EnumNamingStyle.MediumInitial Then
+                            If ltDrawingSetting.NamingStyle = Settings.EnumNamingStyle.kISOStyle Then
                                 Dim typegroup As String = oCompData.GetComponentTypeGroupInternalName(oAccessories(j).ComponentType)
                                 Dim MediumCode As String = oCompData.GetMediumCode(typegroup)
                                 StrItemID = CUtility.GetNewItemIDMediumCode(oDocument, MediumCode)
@@ -98,9 +98,9 @@ Partial Public Class PropertyManager
                 Dim strOriginalCode As String = ""
                 ' Any other separator setting leaves the separator empty, so ids are built by
                 ' plain concatenation.
-                If DrgSetting.ItemIDSeparator = Settings.EnumItemIDSeparator.Hyphen Then
+                If DrgSetting.ItemIDSeparator = Settings.EnumItemIDSeparator.kDash Then
                     strOriginalCode = "-"
-                ElseIf DrgSetting.ItemIDSeparator = Settings.EnumItemIDSeparator.Dot Then
+                ElseIf DrgSetting.ItemIDSeparator = Settings.EnumItemIDSeparator.kDot Then
                     strOriginalCode = "."
                 End If
                 ' A key such as "12-1" is shortened by two characters to "12", and the accessories
@@ -131,15 +131,15 @@ Partial Public Class PropertyManager
                         If LastCode = "" Then
                             Dim iFrstChar As Integer = Asc("@")
                             If blnItemIDExit Then
-                                If DrgSetting.AccessoryItemIDCount = Settings.EnumItemIDCount.Numeric Then
+                                If DrgSetting.AccessoryItemIDCount = Settings.EnumItemIDCount.kNumeric Then
                                     StrItemID = KeyValue & strOriginalCode & CStr(i + 2)
-                                ElseIf DrgSetting.AccessoryItemIDCount = Settings.EnumItemIDCount.Alphabet Then
+                                ElseIf DrgSetting.AccessoryItemIDCount = Settings.EnumItemIDCount.kAlphabetic Then
                                     StrItemID = KeyValue & strOriginalCode & Chr(iFrstChar + 2)
                                 End If
                             Else
-                                If DrgSetting.AccessoryItemIDCount = Settings.EnumItemIDCount.Numeric Then
+                                If DrgSetting.AccessoryItemIDCount = Settings.EnumItemIDCount.kNumeric Then
                                     StrItemID = KeyValue & strOriginalCode & CStr(i + 1)
-                                ElseIf DrgSetting.AccessoryItemIDCount = Settings.EnumItemIDCount.Alphabet Then
+                                ElseIf DrgSetting.AccessoryItemIDCount = Settings.EnumItemIDCount.kAlphabetic Then
                                     StrItemID = KeyValue & strOriginalCode & Chr(iFrstChar + 1)
                                 End If
                             End If
@@ -156,7 +156,7 @@ Partial Public Class PropertyManager
                                     If strOriginalCode = String.Empty Then
                                         StrLastNumber = LastCode.Substring(KeyValue.Length, 2)
                                     ElseIf LastCode.Contains(strOriginalCode) Then
-                                        If ltDrawingSetting.NamingStyle = Settings.EnumNamingStyle.MediumInitial Then
+                                        If ltDrawingSetting.NamingStyle = Settings.EnumNamingStyle.kISOStyle Then
                                             StrLastNumber = LastCode.Substring(LastCode.LastIndexOf(strOriginalCode))
                                         Else
                                             StrLastNumber = LastCode.Substring(LastCode.IndexOf(strOriginalCode) + 1, 2)
@@ -174,7 +174,7 @@ Partial Public Class PropertyManager
                                         StrLastNumber = CStr(LastCode(KeyValue.Length))
                                         StrLastCode = LastCode.Remove(KeyValue.Length)
                                     ElseIf LastCode.Contains(strOriginalCode) Then
-                                        If ltDrawingSetting.NamingStyle = Settings.EnumNamingStyle.MediumInitial Then
+                                        If ltDrawingSetting.NamingStyle = Settings.EnumNamingStyle.kISOStyle Then
                                             StrLastNumber = CStr(LastCode(LastCode.LastIndexOf(strOriginalCode) + 1))
                                             StrLastCode = LastCode.Remove(LastCode.LastIndexOf(strOriginalCode) + 1)
                                         Else
@@ -189,7 +189,7 @@ Partial Public Class PropertyManager
                                     If strOriginalCode = String.Empty Then
                                         StrLastCode = LastCode.Remove(KeyValue.Length)
                                     ElseIf LastCode.Contains(strOriginalCode) Then
-                                        If ltDrawingSetting.NamingStyle = Settings.EnumNamingStyle.MediumInitial Then
+                                        If ltDrawingSetting.NamingStyle = Settings.EnumNamingStyle.kISOStyle Then
                                             StrLastCode = LastCode.Remove(LastCode.LastIndexOf(strOriginalCode) + 1)
                                         Else
                                             StrLastCode = LastCode.Remove(LastCode.IndexOf(strOriginalCode) + 1)
@@ -401,17 +401,17 @@ Partial Public Class PropertyManager
     'Added on 17 Jun 09
     Public Function GetBallonTypeString(ByVal BalloonType As Settings.EnumBalloonType) As String
         Select Case BalloonType
-            Case Settings.EnumBalloonType.None
+            Case Settings.EnumBalloonType.kNone
                 Return resManager.GetString("None")
-            Case Settings.EnumBalloonType.Circle
+            Case Settings.EnumBalloonType.kCircle
                 Return resManager.GetString("Circle")
-            Case Settings.EnumBalloonType.Oval
+            Case Settings.EnumBalloonType.kOval
                 Return resManager.GetString("Oval")
-            Case Settings.EnumBalloonType.Rectangle
+            Case Settings.EnumBalloonType.kRectangle
                 Return resManager.GetString("Rectangle")
-            Case Settings.EnumBalloonType.RoundedRectangle
+            Case Settings.EnumBalloonType.kRoundedRectangle
                 Return resManager.GetString("RoundedRectangle")
-            Case Settings.EnumBalloonType.Hexagon
+            Case Settings.EnumBalloonType.kHexagon
                 Return resManager.GetString("Hexagon")
             ' Balloon types not listed fall back to the "None" text.
             Case Else

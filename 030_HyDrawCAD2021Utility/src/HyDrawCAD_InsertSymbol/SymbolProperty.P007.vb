@@ -65,14 +65,15 @@ Namespace Global.HyDrawCAD_InsertSymbol
         End Sub
 
         ''' <summary>
-        ''' Shows the value in the symbol's attribute for that property, where it has one.
+        ''' Shows the value in the symbol's attribute for that property, where it has one (True then).
         ''' </summary>
-        Public Sub UpdateEntityDisplayText(ByVal acTrans As Transaction, ByVal oEntity As Entity, ByVal DisplayName As String, ByVal InternalName As String, ByVal Value As String)
+        Public Function UpdateEntityDisplayText(ByVal acTrans As Transaction, ByVal oEntity As Entity, ByVal DisplayName As String, ByVal InternalName As String, ByVal Value As String) As Boolean
             Dim att As AttributeReference = FindAttribute(oEntity, InternalName)
-            If att Is Nothing Then Exit Sub
+            If att Is Nothing Then Return False
             att.UpgradeOpen()
             att.TextString = Value
-        End Sub
+            Return True
+        End Function
 
         ''' <summary>
         ''' Adds the text that shows an envelope property below the envelope's other texts, and

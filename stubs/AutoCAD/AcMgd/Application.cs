@@ -16,7 +16,7 @@ namespace Autodesk.AutoCAD.ApplicationServices
         public static void ShowAlertDialog(string message) => Core.Application.ShowAlertDialog(message);
         public static void UpdateScreen() { }
         public static Version Version => Core.Application.Version;
-        public static Windows.Window MainWindow { get; } = new Windows.Window();
+        public static Windows.Window MainWindow => Core.Application.MainWindow;
         public static object AcadApplication => null;
         public static DialogResult ShowModalDialog(Form formToShow) => ShowModalDialog(null, formToShow, true);
         public static DialogResult ShowModalDialog(IWin32Window owner, Form formToShow) => ShowModalDialog(owner, formToShow, true);
