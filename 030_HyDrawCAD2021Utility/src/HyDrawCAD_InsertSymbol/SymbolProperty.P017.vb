@@ -25,10 +25,6 @@ Namespace Global.HyDrawCAD_InsertSymbol
             Return ReadSymbolProperties(oEntity, "DesignData")
         End Function
 
-        Public Sub SaveDesignProperties(ByVal oEntity As Entity, ByVal oProps As HyDrawSystem.Properties)
-            SaveSymbolProperties(oEntity, oProps, "DesignData")
-        End Sub
-
         ''' <summary>
         ''' Sets one design property of the symbol or line (added when it has none), in the open
         ''' transaction.
