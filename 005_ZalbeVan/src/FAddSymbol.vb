@@ -475,7 +475,7 @@ Friend Class FAddSymbol
         Dim setting As Settings
         setting = CUtility.ReadData(acDoc)
         Dim ScaleValue As Double
-        If setting.DrawingUnit = Settings.EnumUnitType.Metric Then
+        If setting.DrawingUnit = Settings.EnumUnitType.kMetric Then
             ' 0.03937007874015748 is 1/25.4; rounded to six places it becomes 0.03937. For metric
             ' drawings it is applied to the symbol's reference before the explosion.
             ScaleValue = Math.Round(0.03937007874015748, 6)

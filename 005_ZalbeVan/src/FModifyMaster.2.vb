@@ -19,44 +19,6 @@ Partial Friend Class FModifyMaster
     '============================================================================================
 	'This Form is as the Library build
 	'============================================================================================
-    Friend WithEvents DataGridViewPorts As System.Windows.Forms.DataGridView
-    Friend WithEvents GroupLine3 As HyDrawControls.GroupLine
-    Friend WithEvents GroupLine2 As HyDrawControls.GroupLine
-    Friend WithEvents TxtOtherName As System.Windows.Forms.TextBox
-    Friend WithEvents LabelOtherName As System.Windows.Forms.Label
-    Friend WithEvents chkName As System.Windows.Forms.CheckBox
-    Friend WithEvents GroupLine5 As HyDrawControls.GroupLine
-    Friend WithEvents ChkOtherName As System.Windows.Forms.CheckBox
-    Friend WithEvents BtnBluildingBlocks As System.Windows.Forms.Button
-    Friend WithEvents butMax As System.Windows.Forms.Button
-    Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
-    Friend WithEvents listProps As System.Windows.Forms.ListBox
-    Friend WithEvents BtnAddProp As System.Windows.Forms.Button
-    Friend WithEvents BtnRotateRight As System.Windows.Forms.Button
-    Friend WithEvents butDeleteProp As System.Windows.Forms.Button
-    Friend WithEvents BtnRotateLeft As System.Windows.Forms.Button
-    Friend WithEvents GroupLine1 As HyDrawControls.GroupLine
-    Friend WithEvents GroupLine4 As HyDrawControls.GroupLine
-    Friend WithEvents Timer1 As System.Windows.Forms.Timer
-    Friend WithEvents ErrorProvider1 As System.Windows.Forms.ErrorProvider
-    Friend WithEvents Button1 As System.Windows.Forms.Button
-    Friend WithEvents DataGridViewSolenoid As System.Windows.Forms.DataGridView
-    Friend WithEvents Sol As System.Windows.Forms.DataGridViewTextBoxColumn
-    Friend WithEvents SolId As System.Windows.Forms.DataGridViewTextBoxColumn
-    Friend WithEvents PanelBottom As System.Windows.Forms.Panel
-    Friend WithEvents BtnAddSol As System.Windows.Forms.Button
-    Friend WithEvents butAddUpdateSolInfo As System.Windows.Forms.Button
-    Friend WithEvents ID As System.Windows.Forms.DataGridViewTextBoxColumn
-    Friend WithEvents NewName As System.Windows.Forms.DataGridViewTextBoxColumn
-    Friend WithEvents OtherName As System.Windows.Forms.DataGridViewTextBoxColumn
-    Friend WithEvents ApplicationType As System.Windows.Forms.DataGridViewComboBoxColumn
-    Friend WithEvents ConnectionType As System.Windows.Forms.DataGridViewComboBoxColumn
-    Friend WithEvents PortType As System.Windows.Forms.DataGridViewComboBoxColumn
-    Friend WithEvents Delete As System.Windows.Forms.DataGridViewButtonColumn
-    Friend WithEvents GroupLine6 As HyDrawControls.GroupLine
-    Friend WithEvents butDeleteSol As System.Windows.Forms.Button
-    Private WithEvents acDoc As Autodesk.AutoCAD.ApplicationServices.Document
-    Private WithEvents TxtChange As System.Windows.Forms.DataGridViewTextBoxEditingControl
 
     Private Sub DataGridViewSolenoid_EditingControlShowing(sender As Object, e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles DataGridViewSolenoid.EditingControlShowing
         ' Assigning the WithEvents field moves the KeyDown handler onto the grid's current editing

@@ -10,17 +10,6 @@ Imports RenneRo
 
 Partial Friend Class FModifyMaster
     Inherits System.Windows.Forms.Form
-    Public ToolTip1 As System.Windows.Forms.ToolTip
-    Dim oWindow As Window
-    Dim ClosedFrmGUI As Boolean
-    Dim PageLoad As Boolean
-    Dim oHydSettings As HyDrawCAD2021_Utility.Settings
-    Dim acDocMgr As DocumentCollection
-    Dim PressedESC As Boolean
-    Dim PressedESCANDCancel As Boolean
-    Friend Shared myInstance As FModifyMaster
-    Private msgboxCap As String
-    Dim Application As String
 
     ''' <summary>
     ''' Records the solenoid edits first, then saves and closes the drawing, renders the preview
@@ -211,7 +200,7 @@ Partial Friend Class FModifyMaster
 
             ' Each branch turns one label layer on and the other off. A layer that does not exist
             ' is created.
-            If oHydSettings.SolinoidNamingStyle = EnumSolenoidNamingStyle.US_Naming Then
+            If oHydSettings.SolinoidNamingStyle = EnumSolenoidNamingStyle.kus Then
                 ChangeSolinoidLayer("ISO_TEX_DES_EU", True)
                 ChangeSolinoidLayer("ISO_TEX_DES_US", False)
             Else

@@ -10,12 +10,6 @@ Imports HyDrawCAD_Utility
 Partial Friend Class FModifyMaster
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Row.Tag holds the PORT block's handle value, set in Readports. The save methods match grid
-    ''' rows to blocks by that handle.
-    ''' </summary>
-    Private Shared resManager As ResManager
-    Private Property acDoc As Document
 
     ''' <summary>
     ''' Sets the PORT_NAME attribute height to 2 on every PORT block in model space, in one

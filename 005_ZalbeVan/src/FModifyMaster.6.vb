@@ -10,8 +10,6 @@ Imports HyDrawCAD2021_CommonFunction
 Partial Class FModifyMaster
     Inherits System.Windows.Forms.Form
 
-    Private minBoundryExt() As Double
-    Private maxBoundryExt() As Double
 
 
 
@@ -307,7 +305,7 @@ Partial Class FModifyMaster
                     ' variable. The grid was cleared above and gains one row per pass, so that
                     ' index equals the loop counter and the loop keeps its step.
                     tb_row = DataGridViewSolenoid.Rows.Add()
-                    If oHydSettings.SolinoidNamingStyle = HyDrawCAD2021_Utility.Settings.EnumSolenoidNamingStyle.USESTYLE_EU Then
+                    If oHydSettings.SolinoidNamingStyle = HyDrawCAD2021_Utility.Settings.EnumSolenoidNamingStyle.kEurope Then
                         DataGridViewSolenoid.Rows.Item(tb_row).Cells(0).Value = resManager.GetString("Solenoid") & " " & usname
                     Else
                         DataGridViewSolenoid.Rows.Item(tb_row).Cells(0).Value = resManager.GetString("Solenoid") & " " & eusname

@@ -8,10 +8,6 @@ Imports Autodesk.AutoCAD.Geometry
 Partial Friend Class FModifyMaster
     Inherits System.Windows.Forms.Form
 
-#Region " Type Declarations "
-    Dim mvarCompType As String
-    Dim oDisplayPropTable As DataTable
-#End Region
 
     Public Function ReadSolenoidID(ByVal ShapeName As String, ByRef ID As String, ByRef Visible As Boolean, ByRef SolNameUS As String, ByRef SolNameEU As String) As ObjectId
         ID = String.Empty
@@ -98,7 +94,7 @@ Partial Friend Class FModifyMaster
                             Dim oText As DBText = TryCast(oEntity, DBText)
                             ' Only labels on the layer of the active naming style are shown. Row
                             ' oInt must already exist in the grid.
-                            If oHydSettings.SolinoidNamingStyle = HyDrawCAD2021_Utility.Settings.EnumSolenoidNamingStyle.US Then
+                            If oHydSettings.SolinoidNamingStyle = HyDrawCAD2021_Utility.Settings.EnumSolenoidNamingStyle.kus Then
                                 If oText.Layer.ToString = "ISO_TEX_DES_US" Then
                                     DataGridViewSolenoid.Rows(oInt).Cells(0).Value = resManager.GetString("Solenoid") & " " & oText.TextString
                                     ' The tag holds "shown name|other-style name". Every matching
@@ -144,7 +140,7 @@ Partial Friend Class FModifyMaster
                             ' Pairing runs in the opposite direction to the active style. US style
                             ' looks for the nearby EU label, and other styles look for the nearby
                             ' US label.
-                            If oHydSettings.SolinoidNamingStyle = HyDrawCAD2021_Utility.Settings.EnumSolenoidNamingStyle.US Then
+                            If oHydSettings.SolinoidNamingStyle = HyDrawCAD2021_Utility.Settings.EnumSolenoidNamingStyle.kus Then
                                 If oText.Layer.ToString = "ISO_TEX_DES_EU" Then
                                     Dim oEU_X As Double = oText.Position.X
                                     Dim oEU_Y As Double = oText.Position.Y

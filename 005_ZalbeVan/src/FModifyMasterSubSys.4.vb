@@ -188,7 +188,7 @@ Partial Class FModifyMasterSubSys
 
         ' AutoCAD rejects XData whose application name is not registered, so the RegApp record is
         ' created once before XData is assigned.
-        Dim oRegAppTable As RegAppTable = DirectCast(acDoc.Database.RegAppTableId.GetObject(OpenMode.ForWrite), RegAppTable)
+        Dim oRegAppTable As RegAppTable = DirectCast(acDoc.Database.RegAppTableId.GetObject(Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite), RegAppTable)
         If oRegAppTable.Has(oResBuf.AsArray()(0).Value) = False Then
             Dim oRegAppTableRecord As New RegAppTableRecord
             oRegAppTableRecord.Name = oResBuf.AsArray()(0).Value
@@ -332,7 +332,7 @@ Partial Class FModifyMasterSubSys
                 oResBufX.Add(New TypedValue(1000, String.Empty))
                 oResBufX.Add(New TypedValue(1040, Display))
 
-                Dim oRegAppTable As RegAppTable = DirectCast(acDoc.Database.RegAppTableId.GetObject(OpenMode.ForWrite), RegAppTable)
+                Dim oRegAppTable As RegAppTable = DirectCast(acDoc.Database.RegAppTableId.GetObject(Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite), RegAppTable)
                 If oRegAppTable.Has(oResBufX.AsArray()(0).Value) = False Then
                     Dim oRegAppTableRecord As New RegAppTableRecord
                     oRegAppTableRecord.Name = oResBufX.AsArray()(0).Value

@@ -68,7 +68,7 @@ Partial Friend Class FModifyMasterSubSys
                 SolenoidID = ReadSolenoidID(ID, SolenoidTagName, OmitSolenoidNa, SymbolSolenoidTextUS, SymbolSolenoidTextEU)
                 If Not SolenoidID.IsNull Then
                     cnt = DataGridViewSolenoid.Rows.Add
-                    If oHydSettings.SolinoidNamingStyle = HyDrawCAD2021_Utility.Settings.EnumSolenoidNamingStyle.USA Then
+                    If oHydSettings.SolinoidNamingStyle = HyDrawCAD2021_Utility.Settings.EnumSolenoidNamingStyle.kus Then
                         DataGridViewSolenoid.Rows.Item(cnt).Cells(0).Value = resManager.GetString("Solenoid") + " " + SymbolSolenoidTextUS
                     Else
                         DataGridViewSolenoid.Rows.Item(cnt).Cells(0).Value = resManager.GetString("Solenoid") + " " + SymbolSolenoidTextEU
@@ -180,11 +180,6 @@ Partial Friend Class FModifyMasterSubSys
     End Function
 
     ''' <summary>
-    ''' Must be set before any method that reads the drawing is called.
-    ''' </summary>
-    Private Property acDoc As Document
-
-    ''' <summary>
     ''' ShapeName is an XData application name. The last model-space text carrying it sets ID and
     ''' the returned id; ObjectId.Null comes back when none does.
     ''' </summary>
@@ -270,7 +265,7 @@ Partial Friend Class FModifyMasterSubSys
                             If TypeOf oEntity Is DBText Then
                                 Dim DbText As DBText
                                 DbText = CType(oEntity, DBText)
-                                If oHydSettings.SolinoidNamingStyle = HyDrawCAD2021_Utility.Settings.EnumSolenoidNamingStyle.USA Then
+                                If oHydSettings.SolinoidNamingStyle = HyDrawCAD2021_Utility.Settings.EnumSolenoidNamingStyle.kus Then
                                     If CType(DbText, Entity).Layer.ToString = "ISO_TEX_DES_US" Then
                                         DataGridViewSolenoid.Rows.Item(oInt).Cells(0).Value = resManager.GetString("Solenoid") + " " + DbText.TextString
                                         ' Here the tag is the shown style first, so in European
@@ -323,7 +318,7 @@ Partial Friend Class FModifyMasterSubSys
                             If TypeOf oEntity Is DBText And Not oEntity.Handle.Equals(ForSolShape.Handle) Then
                                 Dim DbText As DBText
                                 DbText = CType(oEntity, DBText)
-                                If oHydSettings.SolinoidNamingStyle = HyDrawCAD2021_Utility.Settings.EnumSolenoidNamingStyle.USA Then
+                                If oHydSettings.SolinoidNamingStyle = HyDrawCAD2021_Utility.Settings.EnumSolenoidNamingStyle.kus Then
                                     If CType(DbText, Entity).Layer.ToString = "ISO_TEX_DES_EU" Then
                                         atPointX1 = DbText.Position.X
                                         atPointY1 = DbText.Position.Y

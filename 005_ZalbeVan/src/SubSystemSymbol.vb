@@ -99,13 +99,13 @@ Public Class SubSystemSymbol
 
             Dim os As HyDrawCAD2021_Utility.Settings
             os = HyDrawCAD2021_Utility.CUtility.ReadData(acDoc)
-            If os.DrawingUnit = Settings.EnumUnitType.MilliMeters Then
+            If os.DrawingUnit = Settings.EnumUnitType.kMetric Then
                 ' Millimetre drawings are scaled by 25.4 about basepoint. For example, a point 10
                 ' units right of basepoint ends up 254 units right of it. Any other unit keeps a
                 ' factor of 1 and no entity is transformed.
                 UnitScaleFactor = 25.4
             End If
-            os.DrawingUnit = Settings.EnumUnitType.Fractional
+            os.DrawingUnit = Settings.EnumUnitType.kImperial
             HyDrawCAD2021_Utility.CUtility.SaveData(os, acTempDoc)
 
             Dim acCurDb As Database = acTempDoc.Database
@@ -370,12 +370,12 @@ Public Class SubSystemSymbol
         Dim UnitScaleFactor As Double = 1
         Dim os As HyDrawCAD2021_Utility.Settings
         os = HyDrawCAD2021_Utility.CUtility.ReadData(acDoc)
-        If os.DrawingUnit = Settings.EnumUnitType.MilliMeters Then
+        If os.DrawingUnit = Settings.EnumUnitType.kMetric Then
             ' Millimetre sources get a factor of 25.4, applied about basepoint in GetHeightWidth.
             ' For example, an entity 2 units from basepoint moves to 50.8 units away.
             UnitScaleFactor = 25.4
         End If
-        os.DrawingUnit = Settings.EnumUnitType.Fractional
+        os.DrawingUnit = Settings.EnumUnitType.kImperial
         ' The new drawing is always stored as Fractional. A millimetre source is handled only by
         ' the 25.4 scaling of its geometry.
         HyDrawCAD2021_Utility.CUtility.SaveData(os, acTempDocCurrent)

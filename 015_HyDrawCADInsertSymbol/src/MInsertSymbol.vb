@@ -25,7 +25,7 @@ Imports HyDrawCAD2021_Utility
 ''' Shared state for the insert-symbol code. oDocument must be set before any member that reads its
 ''' Database is called.
 ''' </summary>
-Module MInsertSymbol
+Public Module MInsertSymbol
     Public oDocument As Autodesk.AutoCAD.ApplicationServices.Document
     Public Const CDrawingTempFolder As String = "DrawingTempFolder"
     Public Const strXDataAppName As String = "VESTHyDraw"

@@ -4,7 +4,7 @@ Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
 
 Namespace Global.HyDrawCAD_CommonFunction
-Module CommonFunction
+Public Module CommonFunction
 
     '参数存储控件中事项关联标识
     Public Const ItemIDTag As String = "ITEM#"

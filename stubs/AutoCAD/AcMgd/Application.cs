@@ -17,7 +17,8 @@ namespace Autodesk.AutoCAD.ApplicationServices
         public static void UpdateScreen() { }
         public static Version Version => Core.Application.Version;
         public static Windows.Window MainWindow { get; } = new Windows.Window();
-        public static object AcadApplication => null;
+        public static object AcadApplication { get; } = new Interop.AcadApplication();
+        public static object Preferences { get; } = new Interop.AcadPreferences();
         public static DialogResult ShowModalDialog(Form formToShow) => ShowModalDialog(null, formToShow, true);
         public static DialogResult ShowModalDialog(IWin32Window owner, Form formToShow) => ShowModalDialog(owner, formToShow, true);
         public static DialogResult ShowModalDialog(IWin32Window owner, Form formToShow, bool persist)

@@ -23,7 +23,7 @@ namespace Autodesk.AutoCAD.ApplicationServices
                 if (value != null) { DocumentActivated?.Invoke(this, new DocumentCollectionEventArgs(value)); DocumentBecameCurrent?.Invoke(this, new DocumentCollectionEventArgs(value)); }
             }
         }
-        public Document CurrentDocument => active;
+        public Document CurrentDocument { get => active; set => MdiActiveDocument = value; }
         public int Count => docs.Count;
         public bool IsApplicationContext => false;
         public bool DocumentActivationEnabled { get; set; } = true;

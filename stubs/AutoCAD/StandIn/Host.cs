@@ -106,7 +106,8 @@ namespace Autodesk.AutoCAD.StandIn
                     HostIO.WriteLine("Saved " + doc.Name); return true;
                 case "ERASE": Erase(doc); return true;
                 case "LINE": Line(doc); return true;
-                case "REGEN": case "REDRAW": case "ZOOM": case "QUIT": return true;
+                case "REGEN": case "REDRAW": case "QUIT": return true;
+                case "ZOOM": HostIO.Write("\n[All/Extents/Window/Previous] <real time>: "); HostIO.ReadLine(); return true;
                 case "DBLCLICK": DoubleClick(doc, arg); return true;
             }
             if (!commands.TryGetValue(name, out var m))
