@@ -517,7 +517,6 @@ Public Class LibraryEditPort
     ''' </summary>
     Private Sub LibraryEditPort_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
         LibraryEditPort.myInstance = Nothing
-        Me.Finalize()
     End Sub
 
     Private Sub cmdSave_Click(sender As Object, e As EventArgs) Handles cmdSave.Click

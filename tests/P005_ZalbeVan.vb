@@ -1,0 +1,132 @@
+Imports System.IO
+Imports System.Reflection
+Imports Autodesk.AutoCAD.StandIn
+Imports OpenMode = Autodesk.AutoCAD.DatabaseServices.OpenMode
+
+''' <summary>
+''' The symbol library's editing side (005): symbols and ports added to the library from a selection,
+''' a library symbol's ports renamed. The library explorer (outside these parts) and 004's
+''' HyDrawLibraryEditSymbolPort start these through CAddSymbol, behind the licence check, which refuses
+''' here; the tests start the dialogs as CAddSymbol does once the licence is granted.
+''' </summary>
+Public Class P005_ZalbeVan
+
+    Private Shared ReadOnly SymbolLibrary As String = Path.Combine(Path.GetDirectoryName(GetType(P005_ZalbeVan).Assembly.Location), "Symbol Library")
+
+    ''' <summary>A copy of the library's 4/3 valve opened as the drawing being edited.</summary>
+    Private Shared Function OpenValve() As Document
+        Dim copy As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".dwg")
+        File.Copy(Path.Combine(SymbolLibrary, "Hydraulic Symbols\Symbols\Valves\Valvesdwg\VALVE_43.dwg".Replace("\", Path.DirectorySeparatorChar)), copy)
+        Return Host.Open(copy)
+    End Function
+
+    ''' <summary>The attributes of each PORT reference of model space, by their port name.</summary>
+    Private Shared Function PortNames(ByVal doc As Document) As Dictionary(Of String, AttributeReference)
+        Dim result As New Dictionary(Of String, AttributeReference)
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            For Each id As ObjectId In CType(tr.GetObject(doc.Database.CurrentSpaceId, OpenMode.ForRead), BlockTableRecord)
+                Dim br As BlockReference = TryCast(tr.GetObject(id, OpenMode.ForRead), BlockReference)
+                If br IsNot Nothing AndAlso br.Name.ToUpper = "PORT" Then
+                    For Each aid As ObjectId In br.AttributeCollection
+                        Dim ar As AttributeReference = tr.GetObject(aid, OpenMode.ForRead)
+                        If ar.Tag = "PORT_NAME" Then result(ar.TextString) = ar
+                    Next
+                End If
+            Next
+            tr.Commit()
+        End Using
+        Return result
+    End Function
+
+    ''' <summary>Runs the action on the dialog of this name once it shows.</summary>
+    Private Shared Sub WhenShown(ByVal FormName As String, ByVal Action As Action(Of Form))
+        Dim tm As New Timer() With {.Interval = 100}
+        AddHandler tm.Tick, Sub()
+                                For Each f As Form In System.Windows.Forms.Application.OpenForms
+                                    If f.Name = FormName AndAlso f.Visible Then
+                                        tm.Stop()
+                                        Action(f)
+                                        Return
+                                    End If
+                                Next
+                            End Sub
+        tm.Start()
+    End Sub
+
+    Private Shared Function Find(Of T As Control)(ByVal parent As Control, ByVal Name As String) As T
+        Return CType(parent.Controls.Find(Name, True)(0), T)
+    End Function
+
+    <Fact>
+    Public Sub TheLibraryCommandsAreRefusedWithoutALicence()
+        Dim doc As Document = NewDrawing()
+        HostIO.In = New StringReader("")
+        Dim output As New StringWriter()
+        HostIO.Out = output
+        Dim oAddSymbol As New ZalbeVan.CAddSymbol()
+        ' As 004's HyDrawLibraryEditSymbolPort and the library explorer start them.
+        oAddSymbol.EditLibraryPort(False)
+        oAddSymbol.AddSymbol("", False)
+        oAddSymbol.EditSymbol("VALVE_43.gif", "VALVE_43.dwg")
+        oAddSymbol.EditSubSystem("Unit.gif", "Unit.dwg")
+        Call New ZalbeVan.ExternalPort().EditPortSymbol("Port.gif", "Port.dwg")
+        Assert.Empty(System.Windows.Forms.Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType().Assembly Is GetType(ZalbeVan.CAddSymbol).Assembly))
+        Assert.DoesNotContain("Select", output.ToString())
+        Assert.Same(doc, Core.Application.DocumentManager.MdiActiveDocument)
+    End Sub
+
+    <Fact>
+    Public Sub PortsOfTheSymbolBeingEditedAreRenamedWithTheirOtherNames()
+        Dim doc As Document = OpenValve()
+        Assert.Contains("P", PortNames(doc).Keys)
+        WhenShown("LibraryEditPort", Sub(f)
+                                         Dim grid As DataGridView = Find(Of DataGridView)(f, "DGVPorts")
+                                         ' The name as read is kept in its cell's tag too (Mono's grid, editing the
+                                         ' first cell on entry, may have emptied the cell).
+                                         grid.EndEdit()
+                                         Dim row As DataGridViewRow = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(1).Tag) = "P")
+                                         row.Cells(1).Value = "P1"
+                                         row.Cells(2).Value = "PUMP"
+                                         Find(Of CheckBox)(f, "ChkOtherName").Checked = True
+                                         Find(Of Button)(f, "cmdSave").PerformClick()
+                                     End Sub)
+        ZalbeVan.LibraryEditPort.SetResourceManager(New RenneRo.ResManager)
+        Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(New ZalbeVan.LibraryEditPort(True, New Collection))
+        Dim names As Dictionary(Of String, AttributeReference) = PortNames(doc)
+        Assert.Contains("P1(PUMP)", names.Keys)
+        Assert.Contains("T", names.Keys)
+        Dim xdata As TypedValue() = names("P1(PUMP)").GetXDataForApplication("DualPortName").AsArray()
+        Assert.Equal({"P1", "PUMP"}, xdata.Where(Function(v) v.TypeCode = 1000).Select(Function(v) CStr(v.Value)))
+        Assert.Equal(2.0, xdata.First(Function(v) v.TypeCode = 1040).Value)
+    End Sub
+
+    <Fact>
+    Public Sub ASelectionIsWrittenAsAPortDrawingAroundThePickedPoint()
+        Dim doc As Document = NewDrawing()
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim ms As BlockTableRecord = tr.GetObject(doc.Database.CurrentSpaceId, OpenMode.ForWrite)
+            Dim ln As New Line(New Point3d(10, 10, 0), New Point3d(20, 10, 0))
+            ms.AppendEntity(ln)
+            tr.AddNewlyCreatedDBObject(ln, True)
+            Dim c As New Circle(New Point3d(15, 15, 0), Vector3d.ZAxis, 2)
+            ms.AppendEntity(c)
+            tr.AddNewlyCreatedDBObject(c, True)
+            tr.Commit()
+        End Using
+        Dim folder As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        HostIO.In = New StringReader("all" & vbLf & "15,10" & vbLf)
+        HostIO.Out = New StringWriter()
+        Call New ZalbeVan.CAddSymbol().AddPORTDWGSymbol(folder, "MyPort.dwg")
+        Assert.Same(doc, Core.Application.DocumentManager.MdiActiveDocument)
+        Using db As New Database(False, True)
+            db.ReadDwgFile(Path.Combine(folder, "MyPort.dwg"), FileOpenMode.OpenForReadAndAllShare, True, "")
+            Using tr As Transaction = db.TransactionManager.StartTransaction()
+                Dim ents As List(Of Entity) = CType(tr.GetObject(db.CurrentSpaceId, OpenMode.ForRead), BlockTableRecord).Cast(Of ObjectId).Select(Function(id) CType(tr.GetObject(id, OpenMode.ForRead), Entity)).ToList()
+                Assert.Equal(2, ents.Count)
+                Assert.Equal(New Point3d(-5, 0, 0), ents.OfType(Of Line).Single().StartPoint)
+                Assert.Equal(New Point3d(0, 5, 0), ents.OfType(Of Circle).Single().Center)
+            End Using
+        End Using
+    End Sub
+
+End Class
