@@ -15,7 +15,7 @@ Public Class HyDrawGenData
         If Not disposed Then
             If disposing Then
                 If UseWCFService() Then
-
+                    If clientHyDraw32BitDataService IsNot Nothing Then clientHyDraw32BitDataService.Close()
                 End If
                 disposed = True
             End If
@@ -37,7 +37,8 @@ Public Class HyDrawGenData
         Dim oUT As New HyDrawCAD2021_Utility.CUtility
         If UseWCFService() Then
             Try
-
+                clientHyDraw32BitDataService = HyDrawDataServiceClientConfigurator.GetConfiguredClient32BitService()
+                clientHyDraw32BitDataService.Open()
             Catch ex As Exception
                 ' Connection failures are recognised by exception type name only, so any other
                 ' exception type gets the generic error message.
@@ -68,7 +69,7 @@ Public Class HyDrawGenData
     Public Function GetApplications() As DataTable
         If UseWCFService() Then
             Try
-
+                Return clientHyDraw32BitDataService.GetApplications()
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 Return Nothing
@@ -95,7 +96,7 @@ Public Class HyDrawGenData
     Public Function GetLibraryDetail(ByVal LibraryID As Integer) As DataTable
         If UseWCFService() Then
             Try
-
+                Return clientHyDraw32BitDataService.GetLibraryDetail(LibraryID)
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 Return Nothing
@@ -163,7 +164,7 @@ Public Class HyDrawGenData
     Public Function GetApplicationID(ByVal application As String) As Integer
         If UseWCFService() Then
             Try
-
+                Return clientHyDraw32BitDataService.GetApplicationID(application)
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 Return 0
