@@ -10,6 +10,10 @@ Imports OpenMode = Autodesk.AutoCAD.DatabaseServices.OpenMode
 ''' here; the tests start the dialogs as CAddSymbol does once the licence is granted.
 ''' </summary>
 Public Class P005_ZalbeVan
+    Implements IClassFixture(Of DataServiceFixture)
+
+    Public Sub New(ByVal fixture As DataServiceFixture)
+    End Sub
 
     Private Shared ReadOnly SymbolLibrary As String = Path.Combine(Path.GetDirectoryName(GetType(P005_ZalbeVan).Assembly.Location), "Symbol Library")
 
@@ -51,6 +55,48 @@ Public Class P005_ZalbeVan
                                 Next
                             End Sub
         tm.Start()
+    End Sub
+
+    ''' <summary>Points the settings' symbol library at a copy of the library shipped with the add-in.</summary>
+    Private Shared Function UseLibraryCopy() As String
+        Dim copy As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        For Each f As String In Directory.GetFiles(SymbolLibrary, "*", SearchOption.AllDirectories)
+            Dim target As String = copy & f.Substring(SymbolLibrary.Length)
+            Directory.CreateDirectory(Path.GetDirectoryName(target))
+            File.Copy(f, target)
+        Next
+        Dim oUtility As New HyDrawCAD2021_Utility.CUtility
+        oUtility.SymbolLibraryPath = copy
+        Return copy
+    End Function
+
+    ''' <summary>A dialog of 005 that only CAddSymbol creates (once the licence is granted), created as it does.</summary>
+    Private Shared Function NewDialog(ByVal TypeName As String, ParamArray Arguments() As Object) As Form
+        Dim t As Type = GetType(ZalbeVan.CAddSymbol).Assembly.GetType("ZalbeVan." & TypeName)
+        t.GetMethod("SetResourceManager").Invoke(Nothing, {New RenneRo.ResManager})
+        Return CType(Activator.CreateInstance(t, Arguments), Form)
+    End Function
+
+    Private Shared Function Entities(ByVal FileName As String) As List(Of Entity)
+        Dim db As New Database(False, True)
+        db.ReadDwgFile(FileName, FileOpenMode.OpenForReadAndAllShare, True, "")
+        Using tr As Transaction = db.TransactionManager.StartTransaction()
+            Return CType(tr.GetObject(db.CurrentSpaceId, OpenMode.ForRead), BlockTableRecord).Cast(Of ObjectId).Select(Function(id) CType(tr.GetObject(id, OpenMode.ForRead), Entity)).ToList()
+        End Using
+    End Function
+
+    ''' <summary>A line from (10,10) to (20,10) and a circle about (15,15).</summary>
+    Private Shared Sub AddGeometry(ByVal doc As Document)
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim ms As BlockTableRecord = tr.GetObject(doc.Database.CurrentSpaceId, OpenMode.ForWrite)
+            Dim ln As New Line(New Point3d(10, 10, 0), New Point3d(20, 10, 0))
+            ms.AppendEntity(ln)
+            tr.AddNewlyCreatedDBObject(ln, True)
+            Dim c As New Circle(New Point3d(15, 15, 0), Vector3d.ZAxis, 2)
+            ms.AppendEntity(c)
+            tr.AddNewlyCreatedDBObject(c, True)
+            tr.Commit()
+        End Using
     End Sub
 
     Private Shared Function Find(Of T As Control)(ByVal parent As Control, ByVal Name As String) As T
@@ -103,30 +149,44 @@ Public Class P005_ZalbeVan
     <Fact>
     Public Sub ASelectionIsWrittenAsAPortDrawingAroundThePickedPoint()
         Dim doc As Document = NewDrawing()
-        Using tr As Transaction = doc.TransactionManager.StartTransaction()
-            Dim ms As BlockTableRecord = tr.GetObject(doc.Database.CurrentSpaceId, OpenMode.ForWrite)
-            Dim ln As New Line(New Point3d(10, 10, 0), New Point3d(20, 10, 0))
-            ms.AppendEntity(ln)
-            tr.AddNewlyCreatedDBObject(ln, True)
-            Dim c As New Circle(New Point3d(15, 15, 0), Vector3d.ZAxis, 2)
-            ms.AppendEntity(c)
-            tr.AddNewlyCreatedDBObject(c, True)
-            tr.Commit()
-        End Using
+        AddGeometry(doc)
         Dim folder As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
         HostIO.In = New StringReader("all" & vbLf & "15,10" & vbLf)
         HostIO.Out = New StringWriter()
         Call New ZalbeVan.CAddSymbol().AddPORTDWGSymbol(folder, "MyPort.dwg")
         Assert.Same(doc, Core.Application.DocumentManager.MdiActiveDocument)
-        Using db As New Database(False, True)
-            db.ReadDwgFile(Path.Combine(folder, "MyPort.dwg"), FileOpenMode.OpenForReadAndAllShare, True, "")
-            Using tr As Transaction = db.TransactionManager.StartTransaction()
-                Dim ents As List(Of Entity) = CType(tr.GetObject(db.CurrentSpaceId, OpenMode.ForRead), BlockTableRecord).Cast(Of ObjectId).Select(Function(id) CType(tr.GetObject(id, OpenMode.ForRead), Entity)).ToList()
-                Assert.Equal(2, ents.Count)
-                Assert.Equal(New Point3d(-5, 0, 0), ents.OfType(Of Line).Single().StartPoint)
-                Assert.Equal(New Point3d(0, 5, 0), ents.OfType(Of Circle).Single().Center)
-            End Using
-        End Using
+        Dim ents As List(Of Entity) = Entities(Path.Combine(folder, "MyPort.dwg"))
+        Assert.Equal(2, ents.Count)
+        Assert.Equal(New Point3d(-5, 0, 0), ents.OfType(Of Line).Single().StartPoint)
+        Assert.Equal(New Point3d(0, 5, 0), ents.OfType(Of Circle).Single().Center)
+    End Sub
+
+    <Fact>
+    Public Sub ASelectionIsAddedToTheLibraryFolderAsASymbolOfTheChosenType()
+        Dim doc As Document = NewDrawing()
+        AddGeometry(doc)
+        Dim library As String = UseLibraryCopy()
+        ' The library explorer names the library (1, its hydraulic symbols) and the folder (4, Valves).
+        Dim oLibraryFolder As New ZalbeVan.CAddSymbol(1, 4)
+        HostIO.In = New StringReader("all" & vbLf & "10,10" & vbLf)
+        HostIO.Out = New StringWriter()
+        Dim applications As New List(Of String)
+        WhenShown("FAddSymbol", Sub(f)
+                                    applications.AddRange(Find(Of ComboBox)(f, "ComboSymbolType").Items.Cast(Of Object).Select(Function(o) CStr(o)))
+                                    Find(Of ComboBox)(f, "ComboCompType").Text = "Directional Valve"
+                                    Find(Of Button)(f, "cmdOk").PerformClick()
+                                End Sub)
+        Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(NewDialog("FAddSymbol", "", False))
+        Assert.Equal({"Hydraulic", "Pneumatic"}, applications)
+        Assert.Same(doc, Core.Application.DocumentManager.MdiActiveDocument)
+        Dim written() As String = Directory.GetFiles(Path.Combine(library, "Hydraulic Symbols", "Symbols", "001", "001dwg"))
+        Assert.Single(written)
+        Dim ents As List(Of Entity) = Entities(written(0))
+        Assert.Equal(New Point3d(0, 0, 0), ents.OfType(Of Line).Single().StartPoint)
+        ' The library's item ID, put at the symbol's bottom right corner.
+        Assert.Equal("ITEM#", ents.OfType(Of AttributeDefinition).Single().Tag)
+        Dim record As DataRow = HyDrawDataServiceStandIn.Library.Rows("Symbols", "DrawingName", Path.GetFileNameWithoutExtension(written(0))).Single()
+        Assert.Equal({"4", "3", "1"}, {CStr(record("NodeID")), CStr(record("ComponentTypeID")), CStr(record("ApplicationID"))})
     End Sub
 
 End Class

@@ -66,7 +66,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
             a %= 2 * Math.PI; Rotation = a < 0 ? a + 2 * Math.PI : a;
             foreach (ObjectId id in AttributeCollection) (id.Target as Entity)?.TransformBy(m);
         }
-        /// <summary>Copies of the block's entities, placed by this reference (attribute definitions become text).</summary>
+        /// <summary>Copies of the block's entities (its attribute definitions too), placed by this reference; its visible attributes become text.</summary>
         public override void Explode(DBObjectCollection entitySet)
         {
             if (!(BlockTableRecord.Target is BlockTableRecord btr)) return;
@@ -74,7 +74,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
             foreach (var id in btr.EntityIds)
             {
                 var e = (Entity)id.Target;
-                if (e is AttributeDefinition) continue;
                 var c = (Entity)e.Clone(); c.TransformBy(m);
                 if (c.Layer == "0") c.Layer = Layer;
                 entitySet.Add(c);
