@@ -47,7 +47,7 @@ Public Class P005_ZalbeVan
         Dim tm As New Timer() With {.Interval = 100}
         AddHandler tm.Tick, Sub()
                                 For Each f As Form In System.Windows.Forms.Application.OpenForms
-                                    If f.Name = FormName AndAlso f.Visible Then
+                                    If (f.Name = FormName OrElse f.GetType().Name = FormName) AndAlso f.Visible Then
                                         tm.Stop()
                                         Action(f)
                                         Return
@@ -187,6 +187,54 @@ Public Class P005_ZalbeVan
         Assert.Equal("ITEM#", ents.OfType(Of AttributeDefinition).Single().Tag)
         Dim record As DataRow = HyDrawDataServiceStandIn.Library.Rows("Symbols", "DrawingName", Path.GetFileNameWithoutExtension(written(0))).Single()
         Assert.Equal({"4", "3", "1"}, {CStr(record("NodeID")), CStr(record("ComponentTypeID")), CStr(record("ApplicationID"))})
+    End Sub
+
+    <Fact>
+    Public Sub APortSymbolIsAddedToTheLibrarysCustomPortsAsPlugged()
+        Dim doc As Document = NewDrawing()
+        AddGeometry(doc)
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim bt As BlockTable = tr.GetObject(doc.Database.BlockTableId, OpenMode.ForWrite)
+            Dim port As New BlockTableRecord() With {.Name = "PORT"}
+            Dim portID As ObjectId = bt.Add(port)
+            tr.AddNewlyCreatedDBObject(port, True)
+            Dim ad As New AttributeDefinition() With {.Tag = "PORT_NAME", .Position = New Point3d(0, 1, 0), .Height = 1}
+            port.AppendEntity(ad)
+            tr.AddNewlyCreatedDBObject(ad, True)
+            Dim ms As BlockTableRecord = tr.GetObject(doc.Database.CurrentSpaceId, OpenMode.ForWrite)
+            Dim br As New BlockReference(New Point3d(10, 10, 0), portID)
+            ms.AppendEntity(br)
+            tr.AddNewlyCreatedDBObject(br, True)
+            Dim ar As New AttributeReference()
+            ar.SetAttributeFromBlock(ad, br.BlockTransform)
+            ar.TextString = "P"
+            br.AttributeCollection.AppendAttribute(ar)
+            tr.AddNewlyCreatedDBObject(ar, True)
+            tr.Commit()
+        End Using
+        Dim library As String = UseLibraryCopy()
+        HostIO.In = New StringReader("all" & vbLf & "10,10" & vbLf & "Plugged" & vbLf)
+        HostIO.Out = New StringWriter()
+        Assert.True(New ZalbeVan.ExternalPort().CreatExternalPort())
+        Assert.Same(doc, Core.Application.DocumentManager.MdiActiveDocument)
+        Dim written As String = Directory.GetFiles(Path.Combine(library, "Miscellaneous Symbols", "custom", "dwg")).Single()
+        Assert.Matches("Custom_[0-9A-F-]+_Plugged1\.dwg$", written)
+        Dim ents As List(Of Entity) = Entities(written)
+        Assert.Equal(New Point3d(0, 0, 0), ents.OfType(Of Line).Single().StartPoint)
+        Assert.Equal("PORT", ents.OfType(Of BlockReference).Single().Name)
+        Assert.Equal("ITEM#", ents.OfType(Of AttributeDefinition).Single().Tag)
+    End Sub
+
+    <Fact>
+    Public Sub APortSymbolNeedsAPortInTheSelection()
+        Dim doc As Document = NewDrawing()
+        AddGeometry(doc)
+        Dim library As String = UseLibraryCopy()
+        HostIO.In = New StringReader("all" & vbLf & "10,10" & vbLf & vbLf)
+        HostIO.Out = New StringWriter()
+        WhenShown("MessageBoxForm", Sub(f) f.Close())
+        Assert.False(New ZalbeVan.ExternalPort().CreatExternalPort())
+        Assert.False(Directory.Exists(Path.Combine(library, "Miscellaneous Symbols", "custom")))
     End Sub
 
 End Class
