@@ -31,7 +31,7 @@ Public Class P011_PeldeZo
     End Function
 
     ''' <summary>Answers the save dialog when it opens: the file name typed, Save clicked.</summary>
-    Private Shared Sub AnswerSaveDialog(ByVal FileName As String)
+    Friend Shared Sub AnswerSaveDialog(ByVal FileName As String)
         Dim tm As New Timer() With {.Interval = 100}
         AddHandler tm.Tick, Sub()
                                 For Each f As Form In System.Windows.Forms.Application.OpenForms

@@ -173,11 +173,11 @@ namespace HyDrawCAD_HoseList
 							{
 								HoseNamingFormat1();
 							}
-							else if (oUtility.HoseItemIDSeparator == Settings.EnumItemIDSeparator.kDash)
+							else if (oUtility.HoseItemIDSeparator == Settings.EnumItemIDSeparator.kDot)
 							{
 								HoseNamingFormat2();
 							}
-							else if (oUtility.HoseItemIDSeparator == Settings.EnumItemIDSeparator.kDot)
+							else if (oUtility.HoseItemIDSeparator == Settings.EnumItemIDSeparator.kDash)
 							{
 								HoseNamingFormat3();
 							}
@@ -195,11 +195,11 @@ namespace HyDrawCAD_HoseList
 							{
 								HoseNamingFormat1();
 							}
-							else if (oUtility.ComponentItemIDSeparator == Settings.EnumItemIDSeparator.kDash)
+							else if (oUtility.ComponentItemIDSeparator == Settings.EnumItemIDSeparator.kDot)
 							{
 								HoseNamingFormat2();
 							}
-							else if (oUtility.ComponentItemIDSeparator == Settings.EnumItemIDSeparator.kDot)
+							else if (oUtility.ComponentItemIDSeparator == Settings.EnumItemIDSeparator.kDash)
 							{
 								HoseNamingFormat3();
 							}
@@ -213,11 +213,11 @@ namespace HyDrawCAD_HoseList
 					{
 						HoseNamingFormat1();
 					}
-					else if (numberingOptions == Settings.EnumNamingStyle.kOption3)
+					else if (numberingOptions == Settings.EnumNamingStyle.kOption2)
 					{
 						HoseNamingFormat2();
 					}
-					else if (numberingOptions == Settings.EnumNamingStyle.kOption2)
+					else if (numberingOptions == Settings.EnumNamingStyle.kOption3)
 					{
 						HoseNamingFormat3();
 					}
