@@ -1,0 +1,92 @@
+Imports System.IO
+Imports Autodesk.AutoCAD.StandIn
+Imports OfficeOpenXml
+Imports DatabaseServices = Autodesk.AutoCAD.DatabaseServices
+
+''' <summary>
+''' The external ports list (020), started as 004's PortsList command starts it (behind the licence
+''' check, which refuses here): the ports among the selected symbols listed, identical ones joined,
+''' inserted as a table and exported to Excel.
+''' </summary>
+Public Class P020_HyDrawCADPortList
+    Implements IClassFixture(Of DataServiceFixture)
+
+    Public Sub New(ByVal fixture As DataServiceFixture)
+    End Sub
+
+    ''' <summary>
+    ''' Ports with these item IDs, types, sizes and flows, and a valve, listed as PortList lists them once the
+    ''' licence is granted: the dialog opened, its first page passed with identical ports joined or not.
+    ''' </summary>
+    Private Shared Function OpenList(ByVal doc As Document, ByVal Group As Boolean, ByVal ParamArray Ports()() As String) As HyDrawCAD_PortList.FPortList
+        Dim ids As New List(Of ObjectId)(P014_HyDrawCADHoseList.NewSymbols(doc, "<SymbolProperties><Property InternalName=""ComponentType"" Value=""Port""/></SymbolProperties>",
+                                           Ports.Select(Function(p) "<Property InternalName=""PortType"" Value=""" & p(1) & """/><Property InternalName=""NominalSize"" Value=""" & p(2) & """/><Property InternalName=""PortFlow"" Value=""" & p(3) & """/>").ToArray(),
+                                           Ports.Select(Function(p) p(0)).ToArray()))
+        ids.AddRange(P014_HyDrawCADHoseList.NewSymbols(doc, "<SymbolProperties><Property InternalName=""ComponentType"" Value=""Valve""/></SymbolProperties>", {""}, "V1"))
+        HyDrawCAD_PortList.FPortList.SetResourceManager(New RenneRo.ResManager)
+        Dim list As HyDrawCAD_PortList.FPortList = HyDrawCAD_PortList.FPortList.GetInstance(New ObjectIdCollection(ids.ToArray()))
+        Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(list)
+        P014_HyDrawCADHoseList.Find(Of CheckBox)(list, "ChkQuantity").Checked = Group
+        P014_HyDrawCADHoseList.Find(Of Button)(list, "ButtNext").PerformClick()
+        Return list
+    End Function
+
+    Private Shared Function Rows(ByVal list As HyDrawCAD_PortList.FPortList) As String()
+        Dim grid As DataGridView = P014_HyDrawCADHoseList.Find(Of DataGridView)(list, "DataGridPortList")
+        Return grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join("|", Enumerable.Range(0, grid.ColumnCount - 1).Select(Function(c) r.Cells(c).Value))).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub PortsListIsRefusedWithoutALicence()
+        P014_HyDrawCADHoseList.NewSymbols(NewDrawing(), "<SymbolProperties><Property InternalName=""ComponentType"" Value=""Port""/></SymbolProperties>", {""}, "P1")
+        Call New HyDrawCAD_PortList.PortList().CreatePortList()
+        Assert.Empty(System.Windows.Forms.Application.OpenForms.OfType(Of HyDrawCAD_PortList.FPortList))
+    End Sub
+
+    ''' <summary>
+    ''' Only the ports are listed, by item ID as numbers count; ports equal in every column make one row
+    ''' when identical ones are joined, but not where a column is blank in both.
+    ''' </summary>
+    <Fact>
+    Public Sub PortsAreListedByItemIDAndIdenticalOnesJoined()
+        Dim list As HyDrawCAD_PortList.FPortList = OpenList(NewDrawing(), False, {"P10", "SAE", "1/2", "20"}, {"P2", "BSPP", "3/8", "10"}, {"P3", "SAE", "1/2", "20"})
+        Dim listed() As String = Rows(list)
+        list.Close()
+        Assert.Equal({"P2|BSPP|3/8|10", "P3|SAE|1/2|20", "P10|SAE|1/2|20"}, listed)
+        list = OpenList(NewDrawing(), True, {"P10", "SAE", "1/2", "20"}, {"P2", "BSPP", "3/8", "10"}, {"P3", "SAE", "1/2", "20"}, {"P4", "BSPP", "3/8", ""}, {"P5", "BSPP", "3/8", ""})
+        listed = Rows(list)
+        list.Close()
+        Assert.Equal({"P2|BSPP|3/8|10", "P4|BSPP|3/8|", "P5|BSPP|3/8|", "P10, P3|SAE|1/2|20"}, listed)
+    End Sub
+
+    <Fact>
+    Public Sub ListIsInsertedAsATableAtThePickedCorner()
+        Dim doc As Document = NewDrawing()
+        Dim list As HyDrawCAD_PortList.FPortList = OpenList(doc, False, {"P1", "SAE", "1/2", "20"}, {"P2", "BSPP", "3/8", "10"})
+        HostIO.In = New StringReader("100,50" & vbLf & "300,0" & vbLf)
+        P014_HyDrawCADHoseList.Find(Of Button)(list, "ButtInsert").PerformClick()
+        Dim table As DatabaseServices.Table = Assert.Single(P014_HyDrawCADHoseList.Tables(doc))
+        Assert.Equal(New Point3d(100, 50, 0), table.Position)
+        Assert.Equal({"Item", "Port Type", "Size", "Flow"}, Enumerable.Range(0, 4).Select(Function(c) table.Cells(0, c).TextString))
+        Assert.Equal({"P1", "SAE", "1/2", "20"}, Enumerable.Range(0, 4).Select(Function(c) table.Cells(1, c).TextString))
+        Assert.Equal("P2", table.Cells(2, 0).TextString)
+    End Sub
+
+    <Fact>
+    Public Sub ListIsExportedToExcelWithItsHeading()
+        Dim list As HyDrawCAD_PortList.FPortList = OpenList(NewDrawing(), False, {"P1", "SAE", "1/2", "20"})
+        Dim xlsx As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xlsx")
+        P011_PeldeZo.AnswerSaveDialog(xlsx)
+        P014_HyDrawCADHoseList.Find(Of Button)(list, "ButtExporttoExcel").PerformClick()
+        list.Close()
+        Using p As New ExcelPackage(New FileInfo(xlsx))
+            Dim sheet As ExcelWorksheet = p.Workbook.Worksheets(1)
+            Assert.Equal({"Item", "Port Type", "Size", "Flow"}, Enumerable.Range(1, 4).Select(Function(c) sheet.Cells(1, c).Text))
+            Assert.True(sheet.Cells(1, 1).Style.Font.Bold)
+            Assert.Equal({"P1", "SAE", "1/2", "20"}, Enumerable.Range(1, 4).Select(Function(c) sheet.Cells(2, c).Text))
+            Assert.Equal(2, sheet.Dimension.End.Row)
+        End Using
+        File.Delete(xlsx)
+    End Sub
+
+End Class
