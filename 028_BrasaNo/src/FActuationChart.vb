@@ -753,7 +753,7 @@ Public Class FActuationChart
         Dim acEnt As Entity = Nothing
         Dim acBlkRef As BlockReference = Nothing
 
-        Dim solData As New Generic.Dictionary(Of String, Collection)
+        Dim solData As New Generic.Dictionary(Of String, Collection)(StringComparer.OrdinalIgnoreCase)
         ' A write lock is taken because ChangeTagString may rename attributes and rewrite their
         ' XData while the data is being read.
         Using acLckDoc As DocumentLock = acDoc.LockDocument(DocumentLockMode.ProtectedAutoWrite, Nothing, Nothing, False)
