@@ -96,10 +96,14 @@ Public Class P014_HyDrawCADHoseList
         Dim doc As Document = NewDrawing()
         Dim settings As HyDrawCAD2021_Utility.Settings = HyDrawCAD2021_Utility.CUtility.ReadData(doc)
         settings.HoseGroupIdenticalItems = True
+        settings.HoseItemIDSameAsComponent = False
+        settings.HoseItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kNumeric
+        settings.HoseItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash
         HyDrawCAD2021_Utility.CUtility.SaveData(settings, doc)
         Dim list As HyDrawCAD_HoseList.FHoseList = OpenList(doc, True, {"H1-1", "Hose 1/2in"}, {"H2", "Hose 3/4in"}, {"H1-2", "Hose 1/2in"})
-        Assert.Equal({"H1|2|Hose 1/2in|500", "H2|1|Hose 3/4in|500"}, Rows(list))
+        Dim listed() As String = Rows(list)
         list.Close()
+        Assert.Equal({"H1|2|Hose 1/2in|500", "H2|1|Hose 3/4in|500"}, listed)
     End Sub
 
     ''' <summary>
