@@ -1,18 +1,16 @@
 // Part of the data services' stand-in (see DataService.cs): what the port list (part 020) asks of a list
-// column's external port property: its unit category (0 for none).
+// column that is no model property of an external port: the unit category of the port design property.
 using System.ServiceModel;
 
 namespace HyDrawDataServiceStandIn
 {
     public partial interface IHyDrawCAD80032BitDataService
     {
-        [OperationContract] int GetPropertyUnitCategoryID_ExternalPort_ByInternalName(string InternalName);
         [OperationContract] int GetDesignPropertyUnitCategoryID_ExternalPort_ByInternalName(string InternalName);
     }
 
     public partial class ComponentDataService
     {
-        public int GetPropertyUnitCategoryID_ExternalPort_ByInternalName(string InternalName) => Library.Use(d => UnitCategoryOf("PortProperties", "InternalName", InternalName));
-        public int GetDesignPropertyUnitCategoryID_ExternalPort_ByInternalName(string InternalName) => Library.Use(d => UnitCategoryOf("PortDesignProperties", "InternalName", InternalName));
+        public int GetDesignPropertyUnitCategoryID_ExternalPort_ByInternalName(string InternalName) => PropertyNumber("PortDesignProperties", "UnitCategory", InternalName);
     }
 }
