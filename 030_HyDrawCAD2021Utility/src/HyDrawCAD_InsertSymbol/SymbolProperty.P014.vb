@@ -3,17 +3,18 @@ Imports Autodesk.AutoCAD.DatabaseServices
 Namespace Global.HyDrawCAD_InsertSymbol
 
     ''' <summary>
-    ''' What the hose list (014) and the property palette (021) ask of a symbol: whether it goes into
-    ''' the lists.
+    ''' What the lists (014's hoses, 017's nets) and the property palette (021) ask of a symbol: whether
+    ''' it goes into the lists.
     ''' </summary>
     Partial Public Class SymbolProperty
 
         ''' <summary>
-        ''' The insert gives every component but a port the internal property IncludedinPartsList "True";
-        ''' the property palette sets it False to leave the symbol out of the lists.
+        ''' False only when the symbol's internal property IncludedinPartsList is False (the property
+        ''' palette sets it so); the insert gives every component but a port that property True, and
+        ''' ports, which have none, count.
         ''' </summary>
         Public Function IsIncludedinPartList(ByVal oEntity As Entity) As Boolean
-            Return GetInternalProperty(oEntity, "IncludedinPartsList").ToUpperInvariant = "TRUE"
+            Return Not String.Equals(GetInternalProperty(oEntity, "IncludedinPartsList"), "False", StringComparison.OrdinalIgnoreCase)
         End Function
 
     End Class
