@@ -73,7 +73,7 @@ Public Class P009_HyDrawCADDataInterface
             Assert.Equal("212", data.GetConvertedValue("100", "°C", "°F"))
             Assert.Equal("50.8", data.GetConvertedValue("2", "in", "mm"))
             Assert.Equal("", data.GetConvertedValue("", "in", "mm"))
-            Assert.Equal("ISO 1219", data.GetLibraryDetail(data.GetLibraryID("ISO 1219")).Rows(0)("SymbolLibraryPath"))
+            Assert.Equal("Hydraulic Symbols", data.GetLibraryDetail(data.GetLibraryID("Hydraulic Symbols")).Rows(0)("SymbolLibraryPath"))
             Assert.Equal("Hydraulic", data.GetApplicationName(data.GetApplicationID("Hydraulic")))
         End Using
     End Sub
@@ -263,7 +263,7 @@ Public Class P009_HyDrawCADDataInterface
         Dim pump As New Component()
         pump.InternalProperties.AddProperty(New PropertySpec("ComponentType", "Component Type", "Pump"))
         pump.InternalProperties.AddProperty(New PropertySpec("SymbolName", "Symbol", "PUMP_FIXED"))
-        pump.InternalProperties.AddProperty(New PropertySpec("LibraryName", "Library", "ISO 1219"))
+        pump.InternalProperties.AddProperty(New PropertySpec("LibraryName", "Library", "Hydraulic Symbols"))
         For Each name As String In {"ModelCode", "BaseModel", "Pressure", "Flow", "Displacement", "Speed", "Power"}
             pump.ModelData.AddProperty(New PropertySpec(name, name, ""))
         Next
