@@ -61,7 +61,7 @@ namespace HyDrawDataServiceStandIn
             return ids.Select(id => Library.Rows("Properties", "PropertyID", id).First()).Select(p =>
             {
                 string value = model == null ? "" : model.Table.Columns.Contains(p["InternalName"].ToString()) ? model[p["InternalName"].ToString()].ToString()
-                    : Library.ToUnitType(Value(model["ModelCodeID"].ToString(), p["PropertyID"].ToString()), p["UnitCategory"].ToString(), UnitType);
+                    : Value(model["ModelCodeID"].ToString(), p["PropertyID"].ToString());
                 return Spec(p, value, shown.Contains(p["PropertyID"].ToString()));
             }).ToArray();
         });
