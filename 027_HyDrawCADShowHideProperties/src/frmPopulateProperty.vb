@@ -284,7 +284,7 @@ Public Class frmPopulateProperty
             Dim showproproperty As New ShowProproperty
 
             Dim oDisPrpSpec As New HyDrawSystem.DisplayProperties
-            If Settings.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.Metric Then
+            If Settings.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kMetric Then
                 tempText = 5 / 25.4
             End If
 
