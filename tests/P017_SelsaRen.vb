@@ -21,7 +21,7 @@ Public Class P017_SelsaRen
     ''' </summary>
     Friend Shared Function AddSymbol(ByVal doc As Document, ByVal X As Double, ByVal Y As Double, ByVal ItemID As String,
                                      Optional ByVal ComponentType As String = "Valve", Optional ByVal Group As String = "Valves",
-                                     Optional ByVal ModelData As String = "") As ObjectId
+                                     Optional ByVal ModelData As String = "", Optional ByVal IncludedinPartsList As String = "True") As ObjectId
         Using tr As Transaction = doc.TransactionManager.StartTransaction()
             Dim bt As BlockTable = tr.GetObject(doc.Database.BlockTableId, OpenMode.ForWrite)
             If Not bt.Has("PORT") Then
@@ -54,7 +54,7 @@ Public Class P017_SelsaRen
             Dim br As New BlockReference(New Point3d(X, Y, 0), def.ObjectId)
             ms.AppendEntity(br)
             tr.AddNewlyCreatedDBObject(br, True)
-            Dim xml As String = "<Component><InternalProperties>" & Prop("ComponentType", ComponentType) & Prop("ComponentGroup", Group) & Prop("IncludedinPartsList", "True") &
+            Dim xml As String = "<Component><InternalProperties>" & Prop("ComponentType", ComponentType) & Prop("ComponentGroup", Group) & Prop("IncludedinPartsList", IncludedinPartsList) &
                                 "</InternalProperties><ModelData>" & ModelData & "</ModelData><DesignData>" & Prop("DesignPressure", "") & "</DesignData></Component>"
             SymbolProperty.AddXRecordData(tr, br, SymbolProperty.GetBufferFromString(xml, "VESTHyDraw"))
             Dim summary As String = "<SymbolProperties>" & Prop("ComponentType", ComponentType) & Prop("ComponentTypeGroup", Group) & Prop("IsSubSystem", "False") & "</SymbolProperties>"

@@ -307,7 +307,7 @@ Partial Public Class SchematicCheck
 
         ' 0.0004 is about 0.01 / 25.4, so inch drawings use roughly the same tolerance as the
         ' default unit, converted.
-        If drgSettig.DrawingUnit = Settings.EnumUnitType.Inch Then dTol = 0.0004
+        If drgSettig.DrawingUnit = Settings.EnumUnitType.kImperial Then dTol = 0.0004
 
         'Removes the test connection so that it is not compared with itself
         objidColl.Remove(acPline.ObjectId)
@@ -449,7 +449,7 @@ Partial Public Class SchematicCheck
         Dim CheckNameTxt As String
         Dim DistEnvDb As Double = 0.5
 
-        If drgSettig.DrawingUnit = Settings.EnumUnitType.Inch Then
+        If drgSettig.DrawingUnit = Settings.EnumUnitType.kImperial Then
             DistEnvDb = 0.5
         Else
             ' 12.7 is 0.5 × 25.4, the same distance as the 0.5 used for inch drawings.

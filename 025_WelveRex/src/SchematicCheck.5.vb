@@ -87,7 +87,7 @@ Partial Public Class SchematicCheck
 
                 For Each oId As ObjectId In StackEntityIDCol
 
-                    oSecondStackEntity = CType(acTrans.GetObject(oId, OpenMode.ForRead), Autodesk.AutoCAD.DatabaseServices.BlockReference)
+                    oSecondStackEntity = CType(acTrans.GetObject(oId, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead), Autodesk.AutoCAD.DatabaseServices.BlockReference)
 
                     Dim oSecondStackEntityExtents As Extents3d = oSecondStackEntity.GeometryExtentsBestFit
 
@@ -172,13 +172,13 @@ Partial Public Class SchematicCheck
 
         Try
 
-            btr = acTrans.GetObject(FirstEntity.BlockTableRecord, OpenMode.ForRead)
+            btr = acTrans.GetObject(FirstEntity.BlockTableRecord, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
 
             PortBlkEnumerator = btr.GetEnumerator()
 
             While PortBlkEnumerator.MoveNext()
 
-                Dim oDbObj As DBObject = acTrans.GetObject(PortBlkEnumerator.Current, OpenMode.ForRead)
+                Dim oDbObj As DBObject = acTrans.GetObject(PortBlkEnumerator.Current, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
 
                 If TypeOf oDbObj Is BlockReference Then
 
@@ -235,7 +235,7 @@ Partial Public Class SchematicCheck
 
         Dim acblkTblRec As BlockTableRecord
         acblkTblRec = acTrans.GetObject(blkRef.BlockTableRecord,
-                                     OpenMode.ForRead)
+                                     Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
         Dim oTblRecIterator As BlockTableRecordEnumerator = acblkTblRec.GetEnumerator()
 
         ' Stacked symbols contribute ports only at the open ends of the stack. Ports between
@@ -260,7 +260,7 @@ Partial Public Class SchematicCheck
             While oTblRecIterator.MoveNext()
 
                 Dim oDbObj As DBObject = acTrans.GetObject(oTblRecIterator.Current,
-                                                      OpenMode.ForRead)
+                                                      Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
 
                 If TypeOf oDbObj Is BlockReference Then
                     Dim oInsertedBlkRef As BlockReference = oDbObj

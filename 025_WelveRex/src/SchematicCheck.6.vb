@@ -36,7 +36,6 @@ Partial Public Class SchematicCheck
         Return mvarComponent
     End Function
 
-    Private Property mvarComponent As Object
     ''' <summary>
     ''' Builds a closed four-vertex rectangle from the extents with zero bulge and zero width. The
     ''' polyline is returned without being added to the database.

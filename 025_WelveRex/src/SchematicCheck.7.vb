@@ -156,7 +156,7 @@ Partial Public Class SchematicCheck
 
         Dim oSett As Settings = CUtility.ReadData(oDoc)
 
-        If oSett.DrawingUnit = Settings.EnumUnitType.e_Metric Then
+        If oSett.DrawingUnit = Settings.EnumUnitType.kMetric Then
             ' Metric drawings scale the dot by 1/25.4, rounded to 6 places, giving 0.03937; other
             ' drawings use 1.
             BlockScale = Math.Round(1 / 25.4, 6)
