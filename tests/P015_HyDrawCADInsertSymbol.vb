@@ -20,7 +20,7 @@ Public Class P015_HyDrawCADInsertSymbol
     ''' The 4/3 valve of the library, set up as the library's callers set up an insert; the answers
     ''' go to the insertion point prompt.
     ''' </summary>
-    Private Shared Function InsertValve(ByRef SymbolID As ObjectId, ByVal ItemID As String, ParamArray Answers() As String) As Boolean
+    Friend Shared Function InsertValve(ByRef SymbolID As ObjectId, ByVal ItemID As String, ParamArray Answers() As String) As Boolean
         Dim oUtility As New HyDrawCAD2021_Utility.CUtility
         oUtility.SymbolLibraryPath = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(CInsertSymbol).Assembly.Location), "Symbol Library")
         Dim oInsert As New CInsertSymbol

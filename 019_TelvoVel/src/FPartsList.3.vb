@@ -292,7 +292,7 @@ Partial Public Class FPartsList
         End Try
 
         Dim sepStr As String = "."
-        If oSettings.ItemIDSeparator = Settings.EnumItemIDSeparator.Dash Then
+        If oSettings.ItemIDSeparator = Settings.EnumItemIDSeparator.kDash Then
             sepStr = "-"
         End If
 

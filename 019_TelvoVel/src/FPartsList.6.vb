@@ -29,10 +29,10 @@ Partial Public Class FPartsList
         ' A setting of 1 means inches; any other value falls back to millimetres.
         If objSetting.DrawingUnit = 1 Then
             textHeight = CurrentFormat.TextSizeInch
-            DrawingUnit = Settings.EnumDrawingLengthUnit.Inch
+            DrawingUnit = Settings.EnumDrawingLengthUnit.kInch
         Else
             textHeight = CurrentFormat.TextSizeMM
-            DrawingUnit = Settings.EnumDrawingLengthUnit.Millimeter
+            DrawingUnit = Settings.EnumDrawingLengthUnit.kMm
         End If
 
         ''***************GETTING THE POINTS FROM USER

@@ -87,7 +87,7 @@ Partial Public Class FPartsList
         ' The margin is 1 drawing unit for non-metric drawings and 0.04 for metric. The same gap
         ' goes on all sides of the data, title and header styles.
         Dim Gap As Double = 1
-        If DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumDrawingLengthUnit.Metric Then
+        If DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumDrawingLengthUnit.kMm Then
             Gap = 0.04
         End If
         acTableStyle.SetMargin(CellMargins.Top, Gap, "_DATA")
@@ -122,7 +122,7 @@ Partial Public Class FPartsList
         ' This matches UpdateTableStyleProperties; the two must agree or a refreshed style will
         ' differ from a new one.
         Dim Gap As Double = 1
-        If DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumDrawingLengthUnit.Metric Then
+        If DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumDrawingLengthUnit.kMm Then
             Gap = 0.04
         End If
 
@@ -225,7 +225,7 @@ Partial Public Class FPartsList
                     ' unit.
                     If (CategoryID > 0) Then
                         If objHyDrawCADUnits.Categories.UnitCategoryExistByID(CategoryID) Then
-                            If (oSettings.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.Imperial) Then
+                            If (oSettings.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kImperial) Then
                                 strprimaryUnitForUnitcategory = objUnitCategories.UnitCategory(CategoryID).PrimaryUnitImperial
                             Else
                                 strprimaryUnitForUnitcategory = objUnitCategories.UnitCategory(CategoryID).PrimaryUnitMetric

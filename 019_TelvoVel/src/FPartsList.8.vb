@@ -41,12 +41,12 @@ Partial Public Class FPartsList
         Dim Readedsettings As Settings = New Settings()
         Readedsettings = ReadData(Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument)
         ' Text height comes from the inch or millimetre setting, matching the drawing's unit.
-        If Readedsettings.DrawingUnit = Settings.EnumUnitType.Inch Then
+        If Readedsettings.DrawingUnit = Settings.EnumUnitType.kImperial Then
             textHeight = Readedsettings.ListTextSizeIN
-            DrawingUnit = Settings.EnumDrawingLengthUnit.inch
+            DrawingUnit = Settings.EnumDrawingLengthUnit.kInch
         Else
             textHeight = Readedsettings.ListTextSizeMM
-            DrawingUnit = Settings.EnumDrawingLengthUnit.Metric
+            DrawingUnit = Settings.EnumDrawingLengthUnit.kMm
         End If
         numberingOptions = Readedsettings.NamingStyle
 
@@ -56,7 +56,7 @@ Partial Public Class FPartsList
         ToolTip1.SetToolTip(ButtDown, resManager.GetString("MoveDown"))
         ' Grouping identical items is unavailable when naming is numeric or grouping is turned off
         ' in the settings.
-        If Readedsettings.NamingStyle = Settings.EnumNamingStyle.Numeric Or Readedsettings.CompGroupIdenticalItems = False Then
+        If Readedsettings.NamingStyle = Settings.EnumNamingStyle.kOptionSequential Or Readedsettings.CompGroupIdenticalItems = False Then
             ChkGroupIdentical.CheckState = CheckState.Unchecked
             ChkGroupIdentical.Enabled = False
         End If

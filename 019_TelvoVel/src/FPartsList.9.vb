@@ -169,7 +169,7 @@ Partial Public Class FPartsList
     Private Sub IsAssemblyIDUsed(ByVal AssemblyID As String, ByRef StringToComapre As String, ByRef StringComapreWith As String)
         If oSettings.DisplayAssemblyID And Not AssemblyID = String.Empty Then
             Dim sSeperator As String = "."
-            If oSettings.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.Hyphen Then
+            If oSettings.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash Then
                 sSeperator = "-"
             End If
             If StringToComapre.StartsWith(AssemblyID) Then

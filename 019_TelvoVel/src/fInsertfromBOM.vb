@@ -540,7 +540,7 @@ Friend Class fInsertfromBOM
                                             ' first symbol's right edge plus 0.393701 in inch
                                             ' drawings, or plus 10 otherwise. For a first symbol
                                             ' ending at X = 50 in a non-inch drawing, xMax is 60.
-                                            If oSettings.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.Inch Then
+                                            If oSettings.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kImperial Then
                                                 xMax = leftCorner.X + Math.Round(0.3937007874015748, 6)
                                             Else
                                                 xMax = leftCorner.X + 10

@@ -57,6 +57,7 @@ Public Class Settings
     Public Enum EnumDrawingLengthUnit
         kInch = 1
         kMm = 2
+        FEETINCHES = 3
     End Enum
     ''' <summary>
     ''' The members take values from declaration order: kAlphabetic 0, kNumeric 1, kNone 2.

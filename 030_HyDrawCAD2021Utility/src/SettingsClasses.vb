@@ -175,6 +175,11 @@ Public Class Formats
         End Get
         Set(ByVal value As Columns())
             columnsField = value
+            If value IsNot Nothing Then
+                For i As Integer = 0 To value.Length - 1
+                    value(i).Index = i
+                Next
+            End If
         End Set
     End Property
 
