@@ -4,18 +4,14 @@ Imports HyDrawCAD2021_Utility
 Namespace Global.HyDrawCAD_InsertSymbol
 
     ''' <summary>
-    ''' What the parts list (019) asks of a symbol: whether it and its accessories are listed (its
-    ''' "IncludedinPartsList" and "IncludedAccessoriesinPartsList" internal properties, listed unless
-    ''' "False"), property values edited in the list written back, and its property texts updated.
+    ''' What the parts list (019) asks of a symbol: whether its accessories are listed (its
+    ''' "IncludedAccessoriesinPartsList" internal property, which the insert sets "True"), property
+    ''' values edited in the list written back, and its property texts updated.
     ''' </summary>
     Partial Public Class SymbolProperty
 
-        Public Function IsIncludedinPartList(ByVal oEntity As Entity) As Boolean
-            Return Not GetInternalProperty(oEntity, "IncludedinPartsList").Equals("False", StringComparison.OrdinalIgnoreCase)
-        End Function
-
         Public Function IsAccessoryIncludedinPartList(ByVal oEntity As Entity) As Boolean
-            Return Not GetInternalProperty(oEntity, "IncludedAccessoriesinPartsList").Equals("False", StringComparison.OrdinalIgnoreCase)
+            Return GetInternalProperty(oEntity, "IncludedAccessoriesinPartsList").ToUpperInvariant = "TRUE"
         End Function
 
         Public Sub UpadateModelPropertyValue(ByVal oEntity As Entity, ByVal oProp As HyDrawSystem.PropertySpec)
@@ -24,22 +20,6 @@ Namespace Global.HyDrawCAD_InsertSymbol
 
         Public Sub UpadateDesignPropertyValue(ByVal oEntity As Entity, ByVal oProp As HyDrawSystem.PropertySpec)
             UpadatePropertyValueByInternalName(oEntity, oProp, "DesignData")
-        End Sub
-
-        ''' <summary>
-        ''' Sets the value of the property in the set (ModelData or DesignData) of the symbol's
-        ''' component XML, and in the text that shows it.
-        ''' </summary>
-        Public Sub UpadatePropertyValueByInternalName(ByVal oEntity As Entity, ByVal oProp As HyDrawSystem.PropertySpec, ByVal SetName As String)
-            Dim doc As XDocument = ReadComponentXml(oEntity)
-            If doc Is Nothing Then Exit Sub
-            SetXmlProperty(doc, SetName, oProp.InternalName, oProp.Value)
-            SaveComponentXml(oEntity, doc)
-            If IsEnvelope(oEntity) Then
-                UpdateEnvelopeDisplayText(oEntity.ObjectId, oProp.InternalName, oProp.Value)
-            Else
-                UpdateEntityDisplayText(Nothing, oEntity, oProp.Name, oProp.InternalName, oProp.Value)
-            End If
         End Sub
 
         ''' <summary>
