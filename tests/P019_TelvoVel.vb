@@ -23,7 +23,12 @@ Public Class P019_TelvoVel
 
     ''' <summary>Two identical valves and a third, the parts list of all three opened as CreatePartList opens it.</summary>
     Private Shared Function OpenList(ByRef ids() As ObjectId) As TelvoVel.FPartsList
-        NewDrawing()
+        Dim doc As Document = NewDrawing()
+        ' Identical items share their item ID, which the list groups by (no count, no separator).
+        Dim oSettings As HyDrawCAD2021_Utility.Settings = HyDrawCAD2021_Utility.CUtility.ReadData(doc)
+        oSettings.ComponentItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kNone
+        oSettings.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kNone
+        HyDrawCAD2021_Utility.CUtility.SaveData(oSettings, doc)
         ReDim ids(2)
         For i As Integer = 0 To 2
             Assert.True(P015_HyDrawCADInsertSymbol.InsertValve(ids(i), "", (i * 40) & ",0"))
@@ -57,15 +62,40 @@ Public Class P019_TelvoVel
     End Sub
 
     <Fact>
-    Public Sub PartsAreListedGroupedWithTheirQuantity()
+    Public Sub PartsAreListedGroupedExportedAndInsertedAsATable()
         Dim ids() As ObjectId = Nothing
         Dim list As TelvoVel.FPartsList = OpenList(ids)
-        Find(Of Button)(list, "ButtNext").PerformClick()
-        Dim grid As DataGridView = Find(Of DataGridView)(list, "DataGridPartsList")
-        Assert.Equal(1, grid.RowCount)
-        Assert.Equal("3", grid.Rows(0).Cells("Quantity").Value)
-        Assert.Equal("FV-43-24DC", grid.Rows(0).Cells("ModelCode").Value)
-        list.Close()
+        Try
+            Find(Of Button)(list, "ButtNext").PerformClick()
+            Dim grid As DataGridView = Find(Of DataGridView)(list, "DataGridPartsList")
+            ' The three valves share item ID and model: one row of quantity 3, its symbols' keys joined.
+            Assert.Equal(1, grid.RowCount)
+            Assert.Equal({"1", "3", "FV-43-24DC", "Fabrikam Valves"}, {"ItemID", "Quantity", "ModelCode", "Manufacturer"}.Select(Function(c) CStr(grid.Rows(0).Cells(c).Value)))
+            Assert.Equal(3, CStr(grid.Rows(0).Cells("Name").Value).Split(";"c).Length)
+
+            Dim xlsx As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xlsx")
+            P011_PeldeZo.AnswerSaveDialog(xlsx)
+            Find(Of Button)(list, "ButtExporttoExcel").PerformClick()
+            Using p As New ExcelPackage(New FileInfo(xlsx))
+                Dim sheet As ExcelWorksheet = p.Workbook.Worksheets(1)
+                Assert.Equal({"Item", "Qty", "Model Code"}, {sheet.Cells(1, 1).Text, sheet.Cells(1, 2).Text, sheet.Cells(1, 3).Text})
+                Assert.Equal({"1", "3", "FV-43-24DC"}, {sheet.Cells(2, 1).Text, sheet.Cells(2, 2).Text, sheet.Cells(2, 3).Text})
+                Assert.Equal(2, sheet.Dimension.End.Row)
+            End Using
+            File.Delete(xlsx)
+
+            HostIO.In = New StringReader("100,50" & vbLf & "300,0" & vbLf)
+            Find(Of Button)(list, "ButtInsert").PerformClick()
+            Dim doc As Document = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument
+            Dim table As DatabaseServices.Table = CType(doc.Database.CurrentSpaceId.GetObject(OpenMode.ForRead), BlockTableRecord).Cast(Of ObjectId).
+                Select(Function(id) TryCast(id.GetObject(OpenMode.ForRead), DatabaseServices.Table)).Single(Function(t) t IsNot Nothing)
+            Assert.Equal(New Point3d(100, 50, 0), table.Position)
+            Assert.Equal({"Item", "1"}, {table.Cells(0, 0).TextString, table.Cells(1, 0).TextString})
+            Assert.Equal("FV-43-24DC", table.Cells(1, 2).TextString)
+            Assert.NotNull(table.GetXDataForApplication("VESTHyDrawPartsList"))
+        Finally
+            list.Close()
+        End Try
     End Sub
 
 End Class

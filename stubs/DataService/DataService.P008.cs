@@ -18,7 +18,7 @@ namespace HyDrawDataServiceStandIn
     public partial class ComponentDataService
     {
         public bool IsDesignProperty(string internalName) => Library.Use(d =>
-            Library.Table("ConnectionDesignProperties") != null && Library.Rows("ConnectionDesignProperties", "InternalName", internalName).Any());
+            new[] { "ConnectionDesignProperties", "DesignProperties" }.Any(t => Library.Table(t) != null && Library.Rows(t, "InternalName", internalName).Any()));
 
         public int GetPropertyUnitCategoryID_Connection_ByInternalName(string InternalName) => PropertyNumber("ConnectionProperties", "UnitCategory", InternalName);
         public int GetDesignPropertyUnitCategoryID_Connection_ByInternalName(string InternalName) => PropertyNumber("ConnectionDesignProperties", "UnitCategory", InternalName);
