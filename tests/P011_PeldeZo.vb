@@ -30,8 +30,8 @@ Public Class P011_PeldeZo
         Return CType(parent.Controls.Find(Name, True)(0), T)
     End Function
 
-    ''' <summary>Answers the save dialog when it opens: the file name typed, Save clicked.</summary>
-    Friend Shared Sub AnswerSaveDialog(ByVal FileName As String)
+    ''' <summary>Answers the save (or open) dialog when it opens: the file name typed, Save (or Open) clicked.</summary>
+    Friend Shared Sub AnswerSaveDialog(ByVal FileName As String, Optional ByVal Caption As String = "Save")
         Dim tm As New Timer() With {.Interval = 100}
         AddHandler tm.Tick, Sub()
                                 For Each f As Form In System.Windows.Forms.Application.OpenForms
@@ -46,7 +46,7 @@ Public Class P011_PeldeZo
                                                                          End Sub
                                         walk(f)
                                         all.OfType(Of ComboBox).First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = FileName
-                                        all.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Save").PerformClick()
+                                        all.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = Caption).PerformClick()
                                         Return
                                     End If
                                 Next

@@ -98,4 +98,48 @@ Public Class P019_TelvoVel
         End Try
     End Sub
 
+    <Fact>
+    Public Sub SymbolsAreInsertedFromAPartsListReadFromExcel()
+        Dim doc As Document = NewDrawing()
+        Dim oUtility As New HyDrawCAD2021_Utility.CUtility
+        oUtility.SymbolLibraryPath = Path.Combine(Path.GetDirectoryName(GetType(CInsertSymbol).Assembly.Location), "Symbol Library")
+        Dim xlsx As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xlsx")
+        Using p As New ExcelPackage(New FileInfo(xlsx))
+            Dim sheet As ExcelWorksheet = p.Workbook.Worksheets.Add("Parts")
+            sheet.Cells("A1:B3").Value = {{"Model Code", "Qty"}, {"FV-43-24DC", "2"}, {"NO-SUCH-MODEL", "1"}}
+            p.Save()
+        End Using
+        ' The dialog is a Friend class of 019, opened as InsertFromPartList opens it once the licence is granted.
+        Dim form As Type = GetType(TelvoVel.PartsList).Assembly.GetType("TelvoVel.fInsertfromBOM")
+        form.GetMethod("SetResourceManager").Invoke(Nothing, {New RenneRo.ResManager})
+        Dim dlg As Form = form.GetMethod("GetInstance").Invoke(Nothing, Nothing)
+        Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(dlg)
+        Try
+            P011_PeldeZo.AnswerSaveDialog(xlsx, "Open")
+            Find(Of Button)(dlg, "ButtBrowse").PerformClick()
+            Dim rows As ListView = Find(Of ListView)(dlg, "LVBOM")
+            Assert.Equal({"FV-43-24DC", "NO-SUCH-MODEL"}, rows.Items.Cast(Of ListViewItem).Select(Function(r) r.Text))
+            Assert.Equal("A", Find(Of TextBox)(dlg, "TxtModelCode").Text)
+            ' The first row's quantity of 2 asks for two insertion points.
+            rows.Items(0).Selected = True
+            HostIO.In = New StringReader("10,10" & vbLf & "60,10" & vbLf)
+            HostIO.Out = New StringWriter()
+            Find(Of Button)(dlg, "ButtInsert").PerformClick()
+            Assert.Equal(System.Drawing.Color.PaleGreen, rows.Items(0).BackColor)
+            Dim valves As List(Of BlockReference) = CType(doc.Database.CurrentSpaceId.GetObject(OpenMode.ForRead), BlockTableRecord).Cast(Of ObjectId).
+                Select(Function(id) TryCast(id.GetObject(OpenMode.ForRead), BlockReference)).Where(Function(b) b IsNot Nothing).ToList()
+            Assert.Equal({New Point3d(10, 10, 0), New Point3d(60, 10, 0)}, valves.Select(Function(b) b.Position))
+            Assert.Equal("FV-43-24DC", New SymbolProperty(doc).ReadSymbolProperties(valves(1), "ModelData")("ModelCode").Value)
+            ' A model the library does not hold is marked red and logged.
+            rows.Items(0).Selected = False
+            rows.Items(1).Selected = True
+            Find(Of Button)(dlg, "ButtInsert").PerformClick()
+            Assert.Equal(System.Drawing.Color.Red, rows.Items(1).BackColor)
+            Assert.Contains("NO-SUCH-MODEL", TelvoVel.Log.LogText)
+        Finally
+            dlg.Close()
+            File.Delete(xlsx)
+        End Try
+    End Sub
+
 End Class
