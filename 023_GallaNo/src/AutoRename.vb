@@ -121,10 +121,10 @@ Public Class AutoRename
             Subsystem = CheckSubsystemAvailable(oSelSymbolObjIds, oSymbolProperty, acDoc)
             ' These Circle values are only initial values; each one is overwritten from the
             ' settings before any prompt.
-            Dim BalloonStyle As Settings.EnumBalloonType = Settings.EnumBalloonType.Circle
-            Dim SubSystemBalloonStyle As Settings.EnumBalloonType = Settings.EnumBalloonType.Circle
-            Dim AccessoryBalloonStyle As Settings.EnumBalloonType = Settings.EnumBalloonType.Circle
-            Dim HoseBalloonStyle As Settings.EnumBalloonType = Settings.EnumBalloonType.Circle
+            Dim BalloonStyle As Settings.EnumBalloonType = Settings.EnumBalloonType.kCircle
+            Dim SubSystemBalloonStyle As Settings.EnumBalloonType = Settings.EnumBalloonType.kCircle
+            Dim AccessoryBalloonStyle As Settings.EnumBalloonType = Settings.EnumBalloonType.kCircle
+            Dim HoseBalloonStyle As Settings.EnumBalloonType = Settings.EnumBalloonType.kCircle
             Dim UseCurntBalloonType As Boolean = False
             Dim IncludeChild As Boolean = False
             ' Stored balloon types are the starting values for all four styles. Any prompt that is
@@ -166,17 +166,17 @@ Public Class AutoRename
                         oResult = acDoc.Editor.GetKeywords(oPrKeyword)
                         If oResult.Status = PromptStatus.OK Then
                             If oResult.StringResult = oResManager.GetString("PromptoptionCircle") Then
-                                BalloonStyle = Settings.EnumBalloonType.Circle
+                                BalloonStyle = Settings.EnumBalloonType.kCircle
                             ElseIf oResult.StringResult = oResManager.GetString("PromptoptionEllipse") Then
-                                BalloonStyle = Settings.EnumBalloonType.Ellipse
+                                BalloonStyle = Settings.EnumBalloonType.kOval
                             ElseIf oResult.StringResult = oResManager.GetString("PromptoptionREctangle") Then
-                                BalloonStyle = Settings.EnumBalloonType.Rectangle
+                                BalloonStyle = Settings.EnumBalloonType.kRectangle
                             ElseIf oResult.StringResult = oResManager.GetString("PromptoptionROunded") Then
-                                BalloonStyle = Settings.EnumBalloonType.RoundedRectangle
+                                BalloonStyle = Settings.EnumBalloonType.kRoundedRectangle
                             ElseIf oResult.StringResult = oResManager.GetString("PromptoptionHexagon") Then
-                                BalloonStyle = Settings.EnumBalloonType.Hexagon
+                                BalloonStyle = Settings.EnumBalloonType.kHexagon
                             ElseIf oResult.StringResult = oResManager.GetString("PromptoptionNone") Then
-                                BalloonStyle = Settings.EnumBalloonType.None
+                                BalloonStyle = Settings.EnumBalloonType.kNone
                             End If
 
                             ' The subsystem questions appear only if the selection contains at
@@ -202,17 +202,17 @@ Public Class AutoRename
                                         oResult = acDoc.Editor.GetKeywords(oPrKeyword)
                                         If oResult.Status = PromptStatus.OK Then
                                             If oResult.StringResult = oResManager.GetString("PromptoptionCircle") Then
-                                                SubSystemBalloonStyle = Settings.EnumBalloonType.Circle
+                                                SubSystemBalloonStyle = Settings.EnumBalloonType.kCircle
                                             ElseIf oResult.StringResult = oResManager.GetString("PromptoptionEllipse") Then
-                                                SubSystemBalloonStyle = Settings.EnumBalloonType.Ellipse
+                                                SubSystemBalloonStyle = Settings.EnumBalloonType.kOval
                                             ElseIf oResult.StringResult = oResManager.GetString("PromptoptionREctangle") Then
-                                                SubSystemBalloonStyle = Settings.EnumBalloonType.Rectangle
+                                                SubSystemBalloonStyle = Settings.EnumBalloonType.kRectangle
                                             ElseIf oResult.StringResult = oResManager.GetString("PromptoptionROunded") Then
-                                                SubSystemBalloonStyle = Settings.EnumBalloonType.RoundedRectangle
+                                                SubSystemBalloonStyle = Settings.EnumBalloonType.kRoundedRectangle
                                             ElseIf oResult.StringResult = oResManager.GetString("PromptoptionHexagon") Then
-                                                SubSystemBalloonStyle = Settings.EnumBalloonType.Hexagon
+                                                SubSystemBalloonStyle = Settings.EnumBalloonType.kHexagon
                                             ElseIf oResult.StringResult = oResManager.GetString("PromptoptionNone") Then
-                                                SubSystemBalloonStyle = Settings.EnumBalloonType.None
+                                                SubSystemBalloonStyle = Settings.EnumBalloonType.kNone
                                             End If
                                         End If
                                     Else
@@ -260,17 +260,17 @@ Public Class AutoRename
                         ' type keeps the value from the settings and balloons are still updated.
                         If oResult.Status = PromptStatus.OK Then
                             If oResult.StringResult = oResManager.GetString("PromptoptionCircle") Then
-                                AccessoryBalloonStyle = Settings.EnumBalloonType.Circle
+                                AccessoryBalloonStyle = Settings.EnumBalloonType.kCircle
                             ElseIf oResult.StringResult = oResManager.GetString("PromptoptionEllipse") Then
-                                AccessoryBalloonStyle = Settings.EnumBalloonType.Ellipse
+                                AccessoryBalloonStyle = Settings.EnumBalloonType.kOval
                             ElseIf oResult.StringResult = oResManager.GetString("PromptoptionREctangle") Then
-                                AccessoryBalloonStyle = Settings.EnumBalloonType.Rectangle
+                                AccessoryBalloonStyle = Settings.EnumBalloonType.kRectangle
                             ElseIf oResult.StringResult = oResManager.GetString("PromptoptionROunded") Then
-                                AccessoryBalloonStyle = Settings.EnumBalloonType.RoundedRectangle
+                                AccessoryBalloonStyle = Settings.EnumBalloonType.kRoundedRectangle
                             ElseIf oResult.StringResult = oResManager.GetString("PromptoptionHexagon") Then
-                                AccessoryBalloonStyle = Settings.EnumBalloonType.Hexagon
+                                AccessoryBalloonStyle = Settings.EnumBalloonType.kHexagon
                             ElseIf oResult.StringResult = oResManager.GetString("PromptoptionNone") Then
-                                AccessoryBalloonStyle = Settings.EnumBalloonType.None
+                                AccessoryBalloonStyle = Settings.EnumBalloonType.kNone
                             End If
                         End If
 
@@ -295,17 +295,17 @@ Public Class AutoRename
                                 oResult = acDoc.Editor.GetKeywords(oPrKeyword)
                                 If oResult.Status = PromptStatus.OK Then
                                     If oResult.StringResult = oResManager.GetString("PromptoptionCircle") Then
-                                        HoseBalloonStyle = Settings.EnumBalloonType.Circle
+                                        HoseBalloonStyle = Settings.EnumBalloonType.kCircle
                                     ElseIf oResult.StringResult = oResManager.GetString("PromptoptionEllipse") Then
-                                        HoseBalloonStyle = Settings.EnumBalloonType.Ellipse
+                                        HoseBalloonStyle = Settings.EnumBalloonType.kOval
                                     ElseIf oResult.StringResult = oResManager.GetString("PromptoptionREctangle") Then
-                                        HoseBalloonStyle = Settings.EnumBalloonType.Rectangle
+                                        HoseBalloonStyle = Settings.EnumBalloonType.kRectangle
                                     ElseIf oResult.StringResult = oResManager.GetString("PromptoptionROunded") Then
-                                        HoseBalloonStyle = Settings.EnumBalloonType.RoundedRectangle
+                                        HoseBalloonStyle = Settings.EnumBalloonType.kRoundedRectangle
                                     ElseIf oResult.StringResult = oResManager.GetString("PromptoptionHexagon") Then
-                                        HoseBalloonStyle = Settings.EnumBalloonType.Hexagon
+                                        HoseBalloonStyle = Settings.EnumBalloonType.kHexagon
                                     ElseIf oResult.StringResult = oResManager.GetString("PromptoptionNone") Then
-                                        HoseBalloonStyle = Settings.EnumBalloonType.None
+                                        HoseBalloonStyle = Settings.EnumBalloonType.kNone
                                     End If
                                 End If
                             End If
@@ -322,59 +322,59 @@ Public Class AutoRename
                 ' in a group is checked, that style keeps its value from the settings.
                 If Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(FUpdateBalloon) = DialogResult.OK Then
                     If FUpdateBalloon.CompBalloonCtrl.RbtnCircle.Checked = True Then
-                        BalloonStyle = Settings.EnumBalloonType.Circle
+                        BalloonStyle = Settings.EnumBalloonType.kCircle
                     ElseIf FUpdateBalloon.CompBalloonCtrl.RbtnOval.Checked = True Then
-                        BalloonStyle = Settings.EnumBalloonType.Ellipse
+                        BalloonStyle = Settings.EnumBalloonType.kOval
                     ElseIf FUpdateBalloon.CompBalloonCtrl.RbtnRectangle.Checked = True Then
-                        BalloonStyle = Settings.EnumBalloonType.Rectangle
+                        BalloonStyle = Settings.EnumBalloonType.kRectangle
                     ElseIf FUpdateBalloon.CompBalloonCtrl.RbtnRoundedRectangle.Checked = True Then
-                        BalloonStyle = Settings.EnumBalloonType.RoundedRectangle
+                        BalloonStyle = Settings.EnumBalloonType.kRoundedRectangle
                     ElseIf FUpdateBalloon.CompBalloonCtrl.RbtnHexagon.Checked = True Then
-                        BalloonStyle = Settings.EnumBalloonType.Hexagon
+                        BalloonStyle = Settings.EnumBalloonType.kHexagon
                     ElseIf FUpdateBalloon.CompBalloonCtrl.RbtnNone.Checked = True Then
-                        BalloonStyle = Settings.EnumBalloonType.None
+                        BalloonStyle = Settings.EnumBalloonType.kNone
                     End If
 
                     If FUpdateBalloon.SubSystemBalloonCtrl.RbtnCircle.Checked = True Then
-                        SubSystemBalloonStyle = Settings.EnumBalloonType.Circle
+                        SubSystemBalloonStyle = Settings.EnumBalloonType.kCircle
                     ElseIf FUpdateBalloon.SubSystemBalloonCtrl.RbtnOval.Checked = True Then
-                        SubSystemBalloonStyle = Settings.EnumBalloonType.Ellipse
+                        SubSystemBalloonStyle = Settings.EnumBalloonType.kOval
                     ElseIf FUpdateBalloon.SubSystemBalloonCtrl.RbtnRectangle.Checked = True Then
-                        SubSystemBalloonStyle = Settings.EnumBalloonType.Rectangle
+                        SubSystemBalloonStyle = Settings.EnumBalloonType.kRectangle
                     ElseIf FUpdateBalloon.SubSystemBalloonCtrl.RbtnRoundedRectangle.Checked = True Then
-                        SubSystemBalloonStyle = Settings.EnumBalloonType.RoundedRectangle
+                        SubSystemBalloonStyle = Settings.EnumBalloonType.kRoundedRectangle
                     ElseIf FUpdateBalloon.SubSystemBalloonCtrl.RbtnHexagon.Checked = True Then
-                        SubSystemBalloonStyle = Settings.EnumBalloonType.Hexagon
+                        SubSystemBalloonStyle = Settings.EnumBalloonType.kHexagon
                     ElseIf FUpdateBalloon.SubSystemBalloonCtrl.RbtnNone.Checked = True Then
-                        SubSystemBalloonStyle = Settings.EnumBalloonType.None
+                        SubSystemBalloonStyle = Settings.EnumBalloonType.kNone
                     End If
 
                     If FUpdateBalloon.AccessoryBalloonCtrl.RbtnCircle.Checked = True Then
-                        AccessoryBalloonStyle = Settings.EnumBalloonType.Circle
+                        AccessoryBalloonStyle = Settings.EnumBalloonType.kCircle
                     ElseIf FUpdateBalloon.AccessoryBalloonCtrl.RbtnOval.Checked = True Then
-                        AccessoryBalloonStyle = Settings.EnumBalloonType.Ellipse
+                        AccessoryBalloonStyle = Settings.EnumBalloonType.kOval
                     ElseIf FUpdateBalloon.AccessoryBalloonCtrl.RbtnRectangle.Checked = True Then
-                        AccessoryBalloonStyle = Settings.EnumBalloonType.Rectangle
+                        AccessoryBalloonStyle = Settings.EnumBalloonType.kRectangle
                     ElseIf FUpdateBalloon.AccessoryBalloonCtrl.RbtnRoundedRectangle.Checked = True Then
-                        AccessoryBalloonStyle = Settings.EnumBalloonType.RoundedRectangle
+                        AccessoryBalloonStyle = Settings.EnumBalloonType.kRoundedRectangle
                     ElseIf FUpdateBalloon.AccessoryBalloonCtrl.RbtnHexagon.Checked = True Then
-                        AccessoryBalloonStyle = Settings.EnumBalloonType.Hexagon
+                        AccessoryBalloonStyle = Settings.EnumBalloonType.kHexagon
                     ElseIf FUpdateBalloon.AccessoryBalloonCtrl.RbtnNone.Checked = True Then
-                        AccessoryBalloonStyle = Settings.EnumBalloonType.None
+                        AccessoryBalloonStyle = Settings.EnumBalloonType.kNone
                     End If
 
                     If FUpdateBalloon.HoseBalloonCtrl.RbtnCircle.Checked = True Then
-                        HoseBalloonStyle = Settings.EnumBalloonType.Circle
+                        HoseBalloonStyle = Settings.EnumBalloonType.kCircle
                     ElseIf FUpdateBalloon.HoseBalloonCtrl.RbtnOval.Checked = True Then
-                        HoseBalloonStyle = Settings.EnumBalloonType.Ellipse
+                        HoseBalloonStyle = Settings.EnumBalloonType.kOval
                     ElseIf FUpdateBalloon.HoseBalloonCtrl.RbtnRectangle.Checked = True Then
-                        HoseBalloonStyle = Settings.EnumBalloonType.Rectangle
+                        HoseBalloonStyle = Settings.EnumBalloonType.kRectangle
                     ElseIf FUpdateBalloon.HoseBalloonCtrl.RbtnRoundedRectangle.Checked = True Then
-                        HoseBalloonStyle = Settings.EnumBalloonType.RoundedRectangle
+                        HoseBalloonStyle = Settings.EnumBalloonType.kRoundedRectangle
                     ElseIf FUpdateBalloon.HoseBalloonCtrl.RbtnHexagon.Checked = True Then
-                        HoseBalloonStyle = Settings.EnumBalloonType.Hexagon
+                        HoseBalloonStyle = Settings.EnumBalloonType.kHexagon
                     ElseIf FUpdateBalloon.HoseBalloonCtrl.RbtnNone.Checked = True Then
-                        HoseBalloonStyle = Settings.EnumBalloonType.None
+                        HoseBalloonStyle = Settings.EnumBalloonType.kNone
                     End If
 
                     UseCurntBalloonType = FUpdateBalloon.ChkUseCurntBalloonType.Checked

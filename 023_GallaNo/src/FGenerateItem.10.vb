@@ -65,7 +65,7 @@ Partial Public Class FGenerateItem
             ' with a Nothing key are skipped. If none match, arrAccessories stays Nothing, the
             ' Length access below throws, and the method ends through the outer Catch with nothing
             ' written.
-            If OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.ComponentID Or OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.ComponentIDPrefix Then
+            If OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.kOptionSequential Or OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.kOption0 Then
                 For iComp = 0 To ArrComponentAccessories.Length - 1
                     If ArrComponentAccessories(iComp).CompID IsNot Nothing Then
                         If ArrComponentAccessories(iComp).CompID = InputPrifix Then
@@ -106,20 +106,20 @@ Partial Public Class FGenerateItem
                         ' Index iItem + 1 is valid here because this branch only runs when there
                         ' are at least two items.
                         If UCase(arrAccessories(iItem).ModelCode) = UCase(arrAccessories(iItem + 1).ModelCode) And arrAccessories(iItem).ModelCode <> "" And arrAccessories(iItem + 1).ModelCode <> "" Then
-                            If OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.AlphabetSuffix Then
+                            If OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.kOption1 Then
                                 strSuffix = GetSuffixChar(nSuffix)
-                            ElseIf OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.DotNumberSuffix Then
+                            ElseIf OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.kOption2 Then
                                 strSuffix = "." & CStr(nSuffix)
-                            ElseIf OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.DashNumberSuffix Then
+                            ElseIf OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.kOption3 Then
                                 strSuffix = "-" & CStr(nSuffix)
-                            ElseIf OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.Default And oHyDwSetting.CompGroupIdenticalItems Then
-                                If oHyDwSetting.ComponentItemIDCount = ZalviNex2021_Utility.Settings.EnumItemIDCount.Alphabetic Then
+                            ElseIf OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.kOption0 And oHyDwSetting.CompGroupIdenticalItems Then
+                                If oHyDwSetting.ComponentItemIDCount = ZalviNex2021_Utility.Settings.EnumItemIDCount.kAlphabetic Then
                                     strSuffix = GetSuffixChar(nSuffix)
-                                ElseIf oHyDwSetting.ComponentItemIDSeparator = ZalviNex2021_Utility.Settings.EnumItemIDSeparator.Dot Then
+                                ElseIf oHyDwSetting.ComponentItemIDSeparator = ZalviNex2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                                     strSuffix = "." & CStr(nSuffix)
-                                ElseIf oHyDwSetting.ComponentItemIDSeparator = ZalviNex2021_Utility.Settings.EnumItemIDSeparator.Dash Then
+                                ElseIf oHyDwSetting.ComponentItemIDSeparator = ZalviNex2021_Utility.Settings.EnumItemIDSeparator.kDash Then
                                     strSuffix = "-" & CStr(nSuffix)
-                                ElseIf oHyDwSetting.ComponentItemIDSeparator = ZalviNex2021_Utility.Settings.EnumItemIDSeparator.None And oHyDwSetting.ComponentItemIDCount = ZalviNex2021_Utility.Settings.EnumItemIDCount.NoCount Then
+                                ElseIf oHyDwSetting.ComponentItemIDSeparator = ZalviNex2021_Utility.Settings.EnumItemIDSeparator.kNone And oHyDwSetting.ComponentItemIDCount = ZalviNex2021_Utility.Settings.EnumItemIDCount.kNone Then
                                     strSuffix = String.Empty
                                 End If
                             End If
@@ -132,20 +132,20 @@ Partial Public Class FGenerateItem
                     If UCase(arrAccessories(iItem).ModelCode) = UCase(arrAccessories(iItem + 1).ModelCode) And arrAccessories(iItem).ModelCode <> "" And arrAccessories(iItem + 1).ModelCode <> "" Then
                         If UCase(arrAccessories(iItem).ModelCode) = UCase(arrAccessories(iItem - 1).ModelCode) And arrAccessories(iItem).ModelCode <> "" And arrAccessories(iItem - 1).ModelCode <> "" Then
                             nSuffix += 1
-                            If OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.AlphabetSuffix Then
+                            If OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.kOption1 Then
                                 strSuffix = GetSuffixChar(nSuffix)
-                            ElseIf OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.DotNumberSuffix Then
+                            ElseIf OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.kOption2 Then
                                 strSuffix = "." & CStr(nSuffix)
-                            ElseIf OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.DashNumberSuffix Then
+                            ElseIf OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.kOption3 Then
                                 strSuffix = "-" & CStr(nSuffix)
-                            ElseIf OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.Default And oHyDwSetting.CompGroupIdenticalItems Then
-                                If oHyDwSetting.ComponentItemIDCount = ZalviNex2021_Utility.Settings.EnumItemIDCount.Alphabetic Then
+                            ElseIf OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.kOption0 And oHyDwSetting.CompGroupIdenticalItems Then
+                                If oHyDwSetting.ComponentItemIDCount = ZalviNex2021_Utility.Settings.EnumItemIDCount.kAlphabetic Then
                                     strSuffix = GetSuffixChar(nSuffix)
-                                ElseIf oHyDwSetting.ComponentItemIDSeparator = ZalviNex2021_Utility.Settings.EnumItemIDSeparator.Dot Then
+                                ElseIf oHyDwSetting.ComponentItemIDSeparator = ZalviNex2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                                     strSuffix = "." & CStr(nSuffix)
-                                ElseIf oHyDwSetting.ComponentItemIDSeparator = ZalviNex2021_Utility.Settings.EnumItemIDSeparator.Dash Then
+                                ElseIf oHyDwSetting.ComponentItemIDSeparator = ZalviNex2021_Utility.Settings.EnumItemIDSeparator.kDash Then
                                     strSuffix = "-" & CStr(nSuffix)
-                                ElseIf oHyDwSetting.ComponentItemIDSeparator = ZalviNex2021_Utility.Settings.EnumItemIDSeparator.None And oHyDwSetting.ComponentItemIDCount = ZalviNex2021_Utility.Settings.EnumItemIDCount.NoCount Then
+                                ElseIf oHyDwSetting.ComponentItemIDSeparator = ZalviNex2021_Utility.Settings.EnumItemIDSeparator.kNone And oHyDwSetting.ComponentItemIDCount = ZalviNex2021_Utility.Settings.EnumItemIDCount.kNone Then
                                     strSuffix = String.Empty
                                 End If
                             Else
@@ -158,20 +158,20 @@ Partial Public Class FGenerateItem
                             ' at 1.
                             nSuffix = 1
                             nItemNo += 1
-                            If OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.AlphabetSuffix Then
+                            If OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.kOption1 Then
                                 strSuffix = GetSuffixChar(nSuffix)
-                            ElseIf OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.DotNumberSuffix Then
+                            ElseIf OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.kOption2 Then
                                 strSuffix = "." & CStr(nSuffix)
-                            ElseIf OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.DashNumberSuffix Then
+                            ElseIf OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.kOption3 Then
                                 strSuffix = "-" & CStr(nSuffix)
-                            ElseIf OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.Default And oHyDwSetting.CompGroupIdenticalItems Then
-                                If oHyDwSetting.ComponentItemIDCount = ZalviNex2021_Utility.Settings.EnumItemIDCount.Alphabetic Then
+                            ElseIf OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.kOption0 And oHyDwSetting.CompGroupIdenticalItems Then
+                                If oHyDwSetting.ComponentItemIDCount = ZalviNex2021_Utility.Settings.EnumItemIDCount.kAlphabetic Then
                                     strSuffix = GetSuffixChar(nSuffix)
-                                ElseIf oHyDwSetting.ComponentItemIDSeparator = ZalviNex2021_Utility.Settings.EnumItemIDSeparator.Dot Then
+                                ElseIf oHyDwSetting.ComponentItemIDSeparator = ZalviNex2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                                     strSuffix = "." & CStr(nSuffix)
-                                ElseIf oHyDwSetting.ComponentItemIDSeparator = ZalviNex2021_Utility.Settings.EnumItemIDSeparator.Dash Then
+                                ElseIf oHyDwSetting.ComponentItemIDSeparator = ZalviNex2021_Utility.Settings.EnumItemIDSeparator.kDash Then
                                     strSuffix = "-" & CStr(nSuffix)
-                                ElseIf oHyDwSetting.ComponentItemIDSeparator = ZalviNex2021_Utility.Settings.EnumItemIDSeparator.None And oHyDwSetting.ComponentItemIDCount = ZalviNex2021_Utility.Settings.EnumItemIDCount.NoCount Then
+                                ElseIf oHyDwSetting.ComponentItemIDSeparator = ZalviNex2021_Utility.Settings.EnumItemIDSeparator.kNone And oHyDwSetting.ComponentItemIDCount = ZalviNex2021_Utility.Settings.EnumItemIDCount.kNone Then
                                     strSuffix = String.Empty
                                 End If
                             End If
@@ -179,20 +179,20 @@ Partial Public Class FGenerateItem
                     Else
                         If UCase(arrAccessories(iItem).ModelCode) = UCase(arrAccessories(iItem - 1).ModelCode) And arrAccessories(iItem).ModelCode <> "" And arrAccessories(iItem - 1).ModelCode <> "" Then
                             nSuffix += 1
-                            If OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.AlphabetSuffix Then
+                            If OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.kOption1 Then
                                 strSuffix = GetSuffixChar(nSuffix)
-                            ElseIf OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.DotNumberSuffix Then
+                            ElseIf OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.kOption2 Then
                                 strSuffix = "." & CStr(nSuffix)
-                            ElseIf OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.DashNumberSuffix Then
+                            ElseIf OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.kOption3 Then
                                 strSuffix = "-" & CStr(nSuffix)
-                            ElseIf OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.Default And oHyDwSetting.CompGroupIdenticalItems Then
-                                If oHyDwSetting.ComponentItemIDCount = ZalviNex2021_Utility.Settings.EnumItemIDCount.Alphabetic Then
+                            ElseIf OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.kOption0 And oHyDwSetting.CompGroupIdenticalItems Then
+                                If oHyDwSetting.ComponentItemIDCount = ZalviNex2021_Utility.Settings.EnumItemIDCount.kAlphabetic Then
                                     strSuffix = GetSuffixChar(nSuffix)
-                                ElseIf oHyDwSetting.ComponentItemIDSeparator = ZalviNex2021_Utility.Settings.EnumItemIDSeparator.Dot Then
+                                ElseIf oHyDwSetting.ComponentItemIDSeparator = ZalviNex2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                                     strSuffix = "." & CStr(nSuffix)
-                                ElseIf oHyDwSetting.ComponentItemIDSeparator = ZalviNex2021_Utility.Settings.EnumItemIDSeparator.Dash Then
+                                ElseIf oHyDwSetting.ComponentItemIDSeparator = ZalviNex2021_Utility.Settings.EnumItemIDSeparator.kDash Then
                                     strSuffix = "-" & CStr(nSuffix)
-                                ElseIf oHyDwSetting.ComponentItemIDSeparator = ZalviNex2021_Utility.Settings.EnumItemIDSeparator.None And oHyDwSetting.ComponentItemIDCount = ZalviNex2021_Utility.Settings.EnumItemIDCount.NoCount Then
+                                ElseIf oHyDwSetting.ComponentItemIDSeparator = ZalviNex2021_Utility.Settings.EnumItemIDSeparator.kNone And oHyDwSetting.ComponentItemIDCount = ZalviNex2021_Utility.Settings.EnumItemIDCount.kNone Then
                                     strSuffix = String.Empty
                                 End If
                             Else
@@ -210,20 +210,20 @@ Partial Public Class FGenerateItem
                     ' whether it continues a run.
                     If UCase(arrAccessories(iItem).ModelCode) = UCase(arrAccessories(iItem - 1).ModelCode) And arrAccessories(iItem).ModelCode <> "" And arrAccessories(iItem - 1).ModelCode <> "" Then
                         nSuffix += 1
-                        If OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.AlphabetSuffix Then
+                        If OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.kOption1 Then
                             strSuffix = GetSuffixChar(nSuffix)
-                        ElseIf OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.DotNumberSuffix Then
+                        ElseIf OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.kOption2 Then
                             strSuffix = "." & CStr(nSuffix)
-                        ElseIf OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.DashNumberSuffix Then
+                        ElseIf OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.kOption3 Then
                             strSuffix = "-" & CStr(nSuffix)
-                        ElseIf OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.Default And oHyDwSetting.CompGroupIdenticalItems Then
-                            If oHyDwSetting.ComponentItemIDCount = ZalviNex2021_Utility.Settings.EnumItemIDCount.Alphabetic Then
+                        ElseIf OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.kOption0 And oHyDwSetting.CompGroupIdenticalItems Then
+                            If oHyDwSetting.ComponentItemIDCount = ZalviNex2021_Utility.Settings.EnumItemIDCount.kAlphabetic Then
                                 strSuffix = GetSuffixChar(nSuffix)
-                            ElseIf oHyDwSetting.ComponentItemIDSeparator = ZalviNex2021_Utility.Settings.EnumItemIDSeparator.Dot Then
+                            ElseIf oHyDwSetting.ComponentItemIDSeparator = ZalviNex2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                                 strSuffix = "." & CStr(nSuffix)
-                            ElseIf oHyDwSetting.ComponentItemIDSeparator = ZalviNex2021_Utility.Settings.EnumItemIDSeparator.Dash Then
+                            ElseIf oHyDwSetting.ComponentItemIDSeparator = ZalviNex2021_Utility.Settings.EnumItemIDSeparator.kDash Then
                                 strSuffix = "-" & CStr(nSuffix)
-                            ElseIf oHyDwSetting.ComponentItemIDSeparator = ZalviNex2021_Utility.Settings.EnumItemIDSeparator.None And oHyDwSetting.ComponentItemIDCount = ZalviNex2021_Utility.Settings.EnumItemIDCount.NoCount Then
+                            ElseIf oHyDwSetting.ComponentItemIDSeparator = ZalviNex2021_Utility.Settings.EnumItemIDSeparator.kNone And oHyDwSetting.ComponentItemIDCount = ZalviNex2021_Utility.Settings.EnumItemIDCount.kNone Then
                                 strSuffix = String.Empty
                             End If
                         Else
@@ -272,7 +272,7 @@ Partial Public Class FGenerateItem
             ' The assembly ID separator is "." unless the settings choose Dash. A None setting
             ' also yields ".".
             strSeparator = "."
-            If oHyDwSetting.ComponentItemIDSeparator = ZalviNex2021_Utility.Settings.EnumItemIDSeparator.Dash Then strSeparator = "-"
+            If oHyDwSetting.ComponentItemIDSeparator = ZalviNex2021_Utility.Settings.EnumItemIDSeparator.kDash Then strSeparator = "-"
             ' Example: assembly ID "A1" with item ID "P-2" is displayed as "A1.P-2". The assembly
             ' ID is only prepended when DisplayAssemblyID is on and this text is not empty.
             strAssemblyID = txtAssemblyID.Text

@@ -61,7 +61,7 @@ Partial Public Class FGenerateItem
                     ' In CompItem every entry gets its own ID. It is either the next value from
                     ' GetNewItemID or, without a start ID, the next number unless grouping
                     ' applies.
-                    If OnamingStyle = Settings.EnumNamingStyle.CompItem Then
+                    If OnamingStyle = Settings.EnumNamingStyle.kOptionSequential Then
 
                         If ItemIdStartAt <> String.Empty Then
                             ' The start ID is advanced before use, so slot 2 gets the ID after the
@@ -93,7 +93,7 @@ Partial Public Class FGenerateItem
                             End If
                         End If
 
-                    ElseIf OnamingStyle = Settings.EnumNamingStyle.CompItemSyBlSame Then
+                    ElseIf OnamingStyle = Settings.EnumNamingStyle.kISOStyle Then
 
                         ' This style numbers every entry in sequence. Slot 1 is set to
                         ' NumberStartAt here even when a start ID was given above.
@@ -140,7 +140,7 @@ Partial Public Class FGenerateItem
                         End If
                     End If
                 Else
-                    If OnamingStyle = Settings.EnumNamingStyle.CompItem Then
+                    If OnamingStyle = Settings.EnumNamingStyle.kOptionSequential Then
 
                         If ItemIdStartAt <> String.Empty Then
                             'i always greater than 1, check for i
@@ -168,7 +168,7 @@ Partial Public Class FGenerateItem
                             End If
                         End If
 
-                    ElseIf OnamingStyle = Settings.EnumNamingStyle.CompItemSyBlSame Then
+                    ElseIf OnamingStyle = Settings.EnumNamingStyle.kISOStyle Then
 
                         NumberStartAt = NumberStartAt + 1
                         oSymAccssryCount(i + 1) = NumberStartAt
@@ -264,7 +264,7 @@ Partial Public Class FGenerateItem
                                 ' Example: installation 12, medium W, circuit 3 and count 4 give
                                 ' "12-W3.4". The installation part and its dash are dropped when
                                 ' empty.
-                                If OnamingStyle = Settings.EnumNamingStyle.CompItemSyBlSame Then
+                                If OnamingStyle = Settings.EnumNamingStyle.kISOStyle Then
                                     If installationNumber <> "" Then
                                         Suffix = Suffix & installationNumber & "-"
                                     End If
@@ -274,25 +274,25 @@ Partial Public Class FGenerateItem
                                     Suffix = Suffix & circuitNumber & "." & oSymAccssryCount(j)
 
                                 ElseIf CountSubSystemAccessories(j) <> 0 Then
-                                    If OnamingStyle = Settings.EnumNamingStyle.CompSyblItemChar Then
+                                    If OnamingStyle = Settings.EnumNamingStyle.kOption1 Then
                                         If oHyDwSetting.GroupByComponentCode Then
                                             Suffix = UqAccyID(j)
                                         End If
                                         Suffix = Suffix & oSymAccssryCount(j) & GetSuffixChar(CountSubSystemAccessories(j))
 
-                                    ElseIf OnamingStyle = Settings.EnumNamingStyle.CompSyblItem Then
+                                    ElseIf OnamingStyle = Settings.EnumNamingStyle.kOption2 Then
                                         If oHyDwSetting.GroupByComponentCode Then
                                             Suffix = UqAccyID(j)
                                         End If
                                         Suffix = Suffix & oSymAccssryCount(j) & "." & CountSubSystemAccessories(j)
 
-                                    ElseIf OnamingStyle = Settings.EnumNamingStyle.CompSyblItemDash Then
+                                    ElseIf OnamingStyle = Settings.EnumNamingStyle.kOption3 Then
                                         If oHyDwSetting.GroupByComponentCode Then
                                             Suffix = UqAccyID(j)
                                         End If
                                         Suffix = Suffix & oSymAccssryCount(j) & "-" & CountSubSystemAccessories(j)
 
-                                    ElseIf OnamingStyle = Settings.EnumNamingStyle.NoPrefix Then
+                                    ElseIf OnamingStyle = Settings.EnumNamingStyle.kOption0 Then
                                         If oHyDwSetting.GroupByComponentCode Then
                                             Suffix = UqAccyID(j)
                                         End If
@@ -333,7 +333,7 @@ Partial Public Class FGenerateItem
                 '------------------------------------------------------------------------------------------------------Symbol
                 Dim textheight As Double = oHyDwSetting.ItemIDTextSize
                 Dim AsmbleIDSeperator As String = "."
-                If oHyDwSetting.ComponentItemIDSeparator = Settings.EnumItemIDSeparator.Dash Then
+                If oHyDwSetting.ComponentItemIDSeparator = Settings.EnumItemIDSeparator.kDash Then
                     AsmbleIDSeperator = "-"
                 End If
                 Dim AssmbleID As String = txtAssemblyID.Text

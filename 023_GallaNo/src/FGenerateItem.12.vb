@@ -66,7 +66,7 @@ Partial Public Class FGenerateItem
                         NumberIDArray(cntrl) = NumberStartAt
                         SuffixArray(cntrl) = 0
                     End If
-                    If OnamingStyle = EnumNamingStyle.Sequence Then
+                    If OnamingStyle = EnumNamingStyle.kOptionSequential Then
                         If ItemIdStartAt <> String.Empty Then
                             ItemIdStartAt = CUtility.GetNewItemID(ItemIdStartAt)
                             IDArray(Cntrl + 1) = ItemIdStartAt
@@ -77,7 +77,7 @@ Partial Public Class FGenerateItem
                             NumberIDArray(Cntrl + 1) = NumberStartAt
                             SuffixArray(Cntrl + 1) = 0
                         End If
-                    ElseIf OnamingStyle = EnumNamingStyle.Serial Then
+                    ElseIf OnamingStyle = EnumNamingStyle.kISOStyle Then
                         NumberStartAt = NumberStartAt + 1
                         NumberIDArray(Cntrl + 1) = NumberStartAt
                         SuffixArray(Cntrl + 1) = 0
@@ -98,7 +98,7 @@ Partial Public Class FGenerateItem
                         End If
                     End If
                 Else
-                    If OnamingStyle = EnumNamingStyle.Sequence Then
+                    If OnamingStyle = EnumNamingStyle.kOptionSequential Then
                         If ItemIdStartAt <> String.Empty Then
                             ItemIdStartAt = CUtility.GetNewItemID(ItemIdStartAt)
                             IDArray(Cntrl + 1) = ItemIdStartAt
@@ -109,7 +109,7 @@ Partial Public Class FGenerateItem
                             NumberIDArray(Cntrl + 1) = NumberStartAt
                             SuffixArray(Cntrl + 1) = 0
                         End If
-                    ElseIf OnamingStyle = EnumNamingStyle.Serial Then
+                    ElseIf OnamingStyle = EnumNamingStyle.kISOStyle Then
                         NumberStartAt = NumberStartAt + 1
                         NumberIDArray(Cntrl + 1) = NumberStartAt
                         SuffixArray(Cntrl + 1) = 0
@@ -156,7 +156,7 @@ Partial Public Class FGenerateItem
                 ' slot with its model code. This maps the grouped IDs back onto the original list.
                 If ((oHydAccessries(cntrl).ModelData("ModelCode").Value)) = ModelCodesArray(IdcmpCount) Then
                     CompareItemID = String.Empty
-                    If OnamingStyle = EnumNamingStyle.Serial Then 'Serial Code Numbeing
+                    If OnamingStyle = EnumNamingStyle.kISOStyle Then 'Serial Code Numbeing
                         If installationNumber <> "" Then CompareItemID = CompareItemID & installationNumber & "-"
                         If MediumCode.Trim <> "" Then CompareItemID = CompareItemID & MediumCode.Trim
                         ' Serial IDs read installation-medium circuit.number. For example,
@@ -165,13 +165,13 @@ Partial Public Class FGenerateItem
                         CompareItemID = CompareItemID & circuitNumber & "." & NumberIDArray(IdcmpCount)
                     Else
                         If SuffixArray(IdcmpCount) <> 0 Then
-                            If OnamingStyle = EnumNamingStyle.NumericWithAlpha Then 'Numbering with alphabetical
+                            If OnamingStyle = EnumNamingStyle.kOption1 Then 'Numbering with alphabetical
                                 CompareItemID = NumberIDArray(IdcmpCount) & GetSuffixChar(SuffixArray(IdcmpCount))
-                            ElseIf OnamingStyle = EnumNamingStyle.NumericWithDot Then 'Numbering with dot
+                            ElseIf OnamingStyle = EnumNamingStyle.kOption2 Then 'Numbering with dot
                                 CompareItemID = NumberIDArray(IdcmpCount) & "." & SuffixArray(IdcmpCount)
-                            ElseIf OnamingStyle = EnumNamingStyle.NumericWithHyphen Then  'Numbering with hyphen
+                            ElseIf OnamingStyle = EnumNamingStyle.kOption3 Then  'Numbering with hyphen
                                 CompareItemID = NumberIDArray(IdcmpCount) & "-" & SuffixArray(IdcmpCount)
-                            ElseIf OnamingStyle = EnumNamingStyle.NumericWithOutAlphabet Then  'Numbering Without Alphabet
+                            ElseIf OnamingStyle = EnumNamingStyle.kOption0 Then  'Numbering Without Alphabet
                                 ' Without the alphabet, every member of a group shows the same
                                 ' number.
                                 CompareItemID = NumberIDArray(IdcmpCount)
@@ -285,17 +285,17 @@ Partial Public Class FGenerateItem
             ' listed balloon types default to circle.
             If Not CompBalloonCtrl.RbtnCircle.Checked And Not CompBalloonCtrl.RbtnOval.Checked And Not CompBalloonCtrl.RbtnRectangle.Checked And Not CompBalloonCtrl.RbtnRoundedRectangle.Checked And Not CompBalloonCtrl.RbtnHexagon.Checked And Not CompBalloonCtrl.RbtnNone.Checked Then
                 Select Case oHyDwSetting.BalloonType
-                    Case EnumBalloonType.Circle
+                    Case EnumBalloonType.kCircle
                         CompBalloonCtrl.RbtnCircle.Checked = True
-                    Case EnumBalloonType.Oval
+                    Case EnumBalloonType.kOval
                         CompBalloonCtrl.RbtnOval.Checked = True
-                    Case EnumBalloonType.Rectangle
+                    Case EnumBalloonType.kRectangle
                         CompBalloonCtrl.RbtnRectangle.Checked = True
-                    Case EnumBalloonType.RoundedRectangle
+                    Case EnumBalloonType.kRoundedRectangle
                         CompBalloonCtrl.RbtnRoundedRectangle.Checked = True
-                    Case EnumBalloonType.Hexagon
+                    Case EnumBalloonType.kHexagon
                         CompBalloonCtrl.RbtnHexagon.Checked = True
-                    Case EnumBalloonType.None
+                    Case EnumBalloonType.kNone
                         CompBalloonCtrl.RbtnNone.Checked = True
                     Case Else
                         CompBalloonCtrl.RbtnCircle.Checked = True
@@ -303,17 +303,17 @@ Partial Public Class FGenerateItem
             End If
             If Not SubSystemBalloonCtrl.RbtnCircle.Checked And Not SubSystemBalloonCtrl.RbtnOval.Checked And Not SubSystemBalloonCtrl.RbtnRectangle.Checked And Not SubSystemBalloonCtrl.RbtnRoundedRectangle.Checked And Not SubSystemBalloonCtrl.RbtnHexagon.Checked And Not SubSystemBalloonCtrl.RbtnNone.Checked Then
                 Select Case oHyDwSetting.SubSystemBalloonType
-                    Case EnumBalloonType.Circle
+                    Case EnumBalloonType.kCircle
                         SubSystemBalloonCtrl.RbtnCircle.Checked = True
-                    Case EnumBalloonType.Oval
+                    Case EnumBalloonType.kOval
                         SubSystemBalloonCtrl.RbtnOval.Checked = True
-                    Case EnumBalloonType.Rectangle
+                    Case EnumBalloonType.kRectangle
                         SubSystemBalloonCtrl.RbtnRectangle.Checked = True
-                    Case EnumBalloonType.RoundedRectangle
+                    Case EnumBalloonType.kRoundedRectangle
                         SubSystemBalloonCtrl.RbtnRoundedRectangle.Checked = True
-                    Case EnumBalloonType.Hexagon
+                    Case EnumBalloonType.kHexagon
                         SubSystemBalloonCtrl.RbtnHexagon.Checked = True
-                    Case EnumBalloonType.None
+                    Case EnumBalloonType.kNone
                         SubSystemBalloonCtrl.RbtnNone.Checked = True
                     Case Else
                         SubSystemBalloonCtrl.RbtnCircle.Checked = True
@@ -321,17 +321,17 @@ Partial Public Class FGenerateItem
             End If
             If Not AccessoryBalloonCtrl.RbtnCircle.Checked And Not AccessoryBalloonCtrl.RbtnOval.Checked And Not AccessoryBalloonCtrl.RbtnRectangle.Checked And Not AccessoryBalloonCtrl.RbtnRoundedRectangle.Checked And Not AccessoryBalloonCtrl.RbtnHexagon.Checked And Not AccessoryBalloonCtrl.RbtnNone.Checked Then
                 Select Case oHyDwSetting.AccessoryBalloonType
-                    Case EnumBalloonType.Circle
+                    Case EnumBalloonType.kCircle
                         AccessoryBalloonCtrl.RbtnCircle.Checked = True
-                    Case EnumBalloonType.Oval
+                    Case EnumBalloonType.kOval
                         AccessoryBalloonCtrl.RbtnOval.Checked = True
-                    Case EnumBalloonType.Rectangle
+                    Case EnumBalloonType.kRectangle
                         AccessoryBalloonCtrl.RbtnRectangle.Checked = True
-                    Case EnumBalloonType.RoundedRectangle
+                    Case EnumBalloonType.kRoundedRectangle
                         AccessoryBalloonCtrl.RbtnRoundedRectangle.Checked = True
-                    Case EnumBalloonType.Hexagon
+                    Case EnumBalloonType.kHexagon
                         AccessoryBalloonCtrl.RbtnHexagon.Checked = True
-                    Case EnumBalloonType.None
+                    Case EnumBalloonType.kNone
                         AccessoryBalloonCtrl.RbtnNone.Checked = True
                     Case Else
                         AccessoryBalloonCtrl.RbtnCircle.Checked = True

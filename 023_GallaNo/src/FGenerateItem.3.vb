@@ -30,7 +30,7 @@ Partial Public Class FGenerateItem
             My.Settings.UseCurrentBalloon = ChkUseCurntBalloonType.Checked
             My.Settings.IncludeChildItems = ChkIncludeChild.Checked
             NumberStartAt = 0
-            If OnamingStyle = EnumNamingStyle.ISO Then 'Circuit number and Installation Number & ItemNumber
+            If OnamingStyle = EnumNamingStyle.kISOStyle Then 'Circuit number and Installation Number & ItemNumber
                 ' The circuit text is not trimmed, so only a completely empty box is rejected
                 ' here.
                 If TxtCircuit.Text = String.Empty Then
@@ -85,7 +85,7 @@ Partial Public Class FGenerateItem
                     ' General without grouping by component code. In that case NumberStartAt stays
                     ' 0 and ItemIdStartAt carries the start.
                     If IsAlphabetic(txtStartWith.Text) = True Then
-                        If OnamingStyle = EnumNamingStyle.General And oHyDwSetting.GroupByComponentCode = False Then
+                        If OnamingStyle = EnumNamingStyle.kOptionSequential And oHyDwSetting.GroupByComponentCode = False Then
                             ItemIdStartAt = txtStartWith.Text
                         Else
                             MsgBox(
@@ -113,66 +113,66 @@ Partial Public Class FGenerateItem
             ' If no radio button is checked, each style keeps the value loaded from the settings
             ' in Load.
             If CompBalloonCtrl.RbtnCircle.Checked Then
-                BalloonStyle = EnumBalloonType.CirclarBalloon
+                BalloonStyle = EnumBalloonType.kCircle
             ElseIf CompBalloonCtrl.RbtnOval.Checked Then
-                BalloonStyle = EnumBalloonType.OvalBalloon
+                BalloonStyle = EnumBalloonType.kOval
             ElseIf CompBalloonCtrl.RbtnRectangle.Checked Then
-                BalloonStyle = EnumBalloonType.RectangularBalloon
+                BalloonStyle = EnumBalloonType.kRectangle
             ElseIf CompBalloonCtrl.RbtnRoundedRectangle.Checked Then
-                BalloonStyle = EnumBalloonType.RoundRectangle
+                BalloonStyle = EnumBalloonType.kRoundedRectangle
             ElseIf CompBalloonCtrl.RbtnHexagon.Checked Then
-                BalloonStyle = EnumBalloonType.Hexagon
+                BalloonStyle = EnumBalloonType.kHexagon
             ElseIf CompBalloonCtrl.RbtnNone.Checked Then
-                BalloonStyle = EnumBalloonType.None
+                BalloonStyle = EnumBalloonType.kNone
             End If
             If SubSystemBalloonCtrl.RbtnCircle.Checked Then
-                SubsystemBalloonStyle = EnumBalloonType.CirclarBalloon
+                SubsystemBalloonStyle = EnumBalloonType.kCircle
             ElseIf SubSystemBalloonCtrl.RbtnOval.Checked Then
-                SubsystemBalloonStyle = EnumBalloonType.OvalBalloon
+                SubsystemBalloonStyle = EnumBalloonType.kOval
             ElseIf SubSystemBalloonCtrl.RbtnRectangle.Checked Then
-                SubsystemBalloonStyle = EnumBalloonType.RectangularBalloon
+                SubsystemBalloonStyle = EnumBalloonType.kRectangle
             ElseIf SubSystemBalloonCtrl.RbtnRoundedRectangle.Checked Then
-                SubsystemBalloonStyle = EnumBalloonType.RoundRectangle
+                SubsystemBalloonStyle = EnumBalloonType.kRoundedRectangle
             ElseIf SubSystemBalloonCtrl.RbtnHexagon.Checked Then
-                SubsystemBalloonStyle = EnumBalloonType.Hexagon
+                SubsystemBalloonStyle = EnumBalloonType.kHexagon
             ElseIf SubSystemBalloonCtrl.RbtnNone.Checked Then
-                SubsystemBalloonStyle = EnumBalloonType.None
+                SubsystemBalloonStyle = EnumBalloonType.kNone
             End If
             If AccessoryBalloonCtrl.RbtnCircle.Checked Then
-                AccessoryBalloonStyle = EnumBalloonType.CirclarBalloon
+                AccessoryBalloonStyle = EnumBalloonType.kCircle
             ElseIf AccessoryBalloonCtrl.RbtnOval.Checked Then
-                AccessoryBalloonStyle = EnumBalloonType.OvalBalloon
+                AccessoryBalloonStyle = EnumBalloonType.kOval
             ElseIf AccessoryBalloonCtrl.RbtnRectangle.Checked Then
-                AccessoryBalloonStyle = EnumBalloonType.RectangularBalloon
+                AccessoryBalloonStyle = EnumBalloonType.kRectangle
             ElseIf AccessoryBalloonCtrl.RbtnRoundedRectangle.Checked Then
-                AccessoryBalloonStyle = EnumBalloonType.RoundRectangle
+                AccessoryBalloonStyle = EnumBalloonType.kRoundedRectangle
             ElseIf AccessoryBalloonCtrl.RbtnHexagon.Checked Then
-                AccessoryBalloonStyle = EnumBalloonType.Hexagon
+                AccessoryBalloonStyle = EnumBalloonType.kHexagon
             ElseIf AccessoryBalloonCtrl.RbtnNone.Checked Then
-                AccessoryBalloonStyle = EnumBalloonType.None
+                AccessoryBalloonStyle = EnumBalloonType.kNone
             End If
             If HoseBalloonControl.RbtnCircle.Checked Then
-                HoseBalloonStyle = EnumBalloonType.CirclarBalloon
+                HoseBalloonStyle = EnumBalloonType.kCircle
             ElseIf HoseBalloonControl.RbtnOval.Checked Then
-                HoseBalloonStyle = EnumBalloonType.OvalBalloon
+                HoseBalloonStyle = EnumBalloonType.kOval
             ElseIf HoseBalloonControl.RbtnRectangle.Checked Then
-                HoseBalloonStyle = EnumBalloonType.RectangularBalloon
+                HoseBalloonStyle = EnumBalloonType.kRectangle
             ElseIf HoseBalloonControl.RbtnRoundedRectangle.Checked Then
-                HoseBalloonStyle = EnumBalloonType.RoundRectangle
+                HoseBalloonStyle = EnumBalloonType.kRoundedRectangle
             ElseIf HoseBalloonControl.RbtnHexagon.Checked Then
-                HoseBalloonStyle = EnumBalloonType.Hexagon
+                HoseBalloonStyle = EnumBalloonType.kHexagon
             ElseIf HoseBalloonControl.RbtnNone.Checked Then
-                HoseBalloonStyle = EnumBalloonType.None
+                HoseBalloonStyle = EnumBalloonType.kNone
             End If
             ' Dash maps to "-" and Period to "."; any other setting gives IDs with no separator.
-            If oHyDwSetting.ItemIDSeparator = EnumItemIDSeparator.Dash Then
+            If oHyDwSetting.ItemIDSeparator = EnumItemIDSeparator.kDash Then
                 ItemIdSeparator = "-"
-            ElseIf oHyDwSetting.ItemIDSeparator = EnumItemIDSeparator.Period Then
+            ElseIf oHyDwSetting.ItemIDSeparator = EnumItemIDSeparator.kDot Then
                 ItemIdSeparator = "."
             Else
                 ItemIdSeparator = String.Empty
             End If
-            If oHyDwSetting.AccessoryItemIDCount = EnumItemIDCount.Numeric Then
+            If oHyDwSetting.AccessoryItemIDCount = EnumItemIDCount.kNumeric Then
                 IsAccerySubIDNumeric = True
             Else
                 IsAccerySubIDNumeric = False
@@ -230,7 +230,7 @@ Partial Public Class FGenerateItem
             CommandCancel.Enabled = True
             CommandGenerateItem.Enabled = True
             lblStatus.Text = String.Empty
-            If OnamingStyle <> EnumNamingStyle.ISO Then
+            If OnamingStyle <> EnumNamingStyle.kISOStyle Then
                 If oHyDwSetting.GroupByComponentCode = False Then
                     ' This stores NumberStartAt - 1, so with NumberStartAt at 25 it saves "24".
                     Call SaveLastItemIDUsed(CStr(NumberStartAt - 1), acDoc)
@@ -293,7 +293,7 @@ Partial Public Class FGenerateItem
         ' 196 is the splitter distance at 96 DPI and is scaled to the screen, so at 120 DPI it
         ' becomes 196 × 1.25 = 245.
         SplitContainerItemID.SplitterDistance = ChangeDimValueAccordingToDPI("196", Me)
-        If OnamingStyle = EnumNamingStyle.ISO Then
+        If OnamingStyle = EnumNamingStyle.kISOStyle Then
             FillMediumCodeCombo()
             SplitContainerItemIDOptions.Panel1Collapsed = False
             SplitContainerItemIDOptions.Panel2Collapsed = True
@@ -353,64 +353,64 @@ Partial Public Class FGenerateItem
     ''' handled styles leaves that control unchanged.
     ''' </summary>
     Private Sub LoadControl()
-        If BalloonStyle = EnumBalloonType.CirclarBalloon Then
-            CompBalloonCtrl.StateChanged(EnumBalloonType.CirclarBalloon)
-        ElseIf BalloonStyle = EnumBalloonType.Hexagon Then
-            CompBalloonCtrl.StateChanged(EnumBalloonType.Hexagon)
-        ElseIf BalloonStyle = EnumBalloonType.None Then
-            CompBalloonCtrl.StateChanged(EnumBalloonType.None)
-        ElseIf BalloonStyle = EnumBalloonType.OvalBalloon Then
-            CompBalloonCtrl.StateChanged(EnumBalloonType.OvalBalloon)
-        ElseIf BalloonStyle = EnumBalloonType.RectangularBalloon Then
-            CompBalloonCtrl.StateChanged(EnumBalloonType.RectangularBalloon)
-        ElseIf BalloonStyle = EnumBalloonType.RoundRectangle Then
-            CompBalloonCtrl.StateChanged(EnumBalloonType.RoundRectangle)
+        If BalloonStyle = EnumBalloonType.kCircle Then
+            CompBalloonCtrl.StateChanged(EnumBalloonType.kCircle)
+        ElseIf BalloonStyle = EnumBalloonType.kHexagon Then
+            CompBalloonCtrl.StateChanged(EnumBalloonType.kHexagon)
+        ElseIf BalloonStyle = EnumBalloonType.kNone Then
+            CompBalloonCtrl.StateChanged(EnumBalloonType.kNone)
+        ElseIf BalloonStyle = EnumBalloonType.kOval Then
+            CompBalloonCtrl.StateChanged(EnumBalloonType.kOval)
+        ElseIf BalloonStyle = EnumBalloonType.kRectangle Then
+            CompBalloonCtrl.StateChanged(EnumBalloonType.kRectangle)
+        ElseIf BalloonStyle = EnumBalloonType.kRoundedRectangle Then
+            CompBalloonCtrl.StateChanged(EnumBalloonType.kRoundedRectangle)
         End If
         ' Only the component and accessory controls are brought to the front; all four are
         ' rescaled.
         CompBalloonCtrl.BringToFront()
         CompBalloonCtrl.ScaleControls()
-        If AccessoryBalloonStyle = EnumBalloonType.CirclarBalloon Then
-            AccessoryBalloonCtrl.StateChanged(EnumBalloonType.CirclarBalloon)
-        ElseIf AccessoryBalloonStyle = EnumBalloonType.Hexagon Then
-            AccessoryBalloonCtrl.StateChanged(EnumBalloonType.Hexagon)
-        ElseIf AccessoryBalloonStyle = EnumBalloonType.None Then
-            AccessoryBalloonCtrl.StateChanged(EnumBalloonType.None)
-        ElseIf AccessoryBalloonStyle = EnumBalloonType.OvalBalloon Then
-            AccessoryBalloonCtrl.StateChanged(EnumBalloonType.OvalBalloon)
-        ElseIf AccessoryBalloonStyle = EnumBalloonType.RectangularBalloon Then
-            AccessoryBalloonCtrl.StateChanged(EnumBalloonType.RectangularBalloon)
-        ElseIf AccessoryBalloonStyle = EnumBalloonType.RoundRectangle Then
-            AccessoryBalloonCtrl.StateChanged(EnumBalloonType.RoundRectangle)
+        If AccessoryBalloonStyle = EnumBalloonType.kCircle Then
+            AccessoryBalloonCtrl.StateChanged(EnumBalloonType.kCircle)
+        ElseIf AccessoryBalloonStyle = EnumBalloonType.kHexagon Then
+            AccessoryBalloonCtrl.StateChanged(EnumBalloonType.kHexagon)
+        ElseIf AccessoryBalloonStyle = EnumBalloonType.kNone Then
+            AccessoryBalloonCtrl.StateChanged(EnumBalloonType.kNone)
+        ElseIf AccessoryBalloonStyle = EnumBalloonType.kOval Then
+            AccessoryBalloonCtrl.StateChanged(EnumBalloonType.kOval)
+        ElseIf AccessoryBalloonStyle = EnumBalloonType.kRectangle Then
+            AccessoryBalloonCtrl.StateChanged(EnumBalloonType.kRectangle)
+        ElseIf AccessoryBalloonStyle = EnumBalloonType.kRoundedRectangle Then
+            AccessoryBalloonCtrl.StateChanged(EnumBalloonType.kRoundedRectangle)
         End If
         AccessoryBalloonCtrl.BringToFront()
         AccessoryBalloonCtrl.ScaleControls()
-        If SubsystemBalloonStyle = EnumBalloonType.CirclarBalloon Then
-            SubSystemBalloonCtrl.StateChanged(EnumBalloonType.CirclarBalloon)
-        ElseIf SubsystemBalloonStyle = EnumBalloonType.Hexagon Then
-            SubSystemBalloonCtrl.StateChanged(EnumBalloonType.Hexagon)
-        ElseIf SubsystemBalloonStyle = EnumBalloonType.None Then
-            SubSystemBalloonCtrl.StateChanged(EnumBalloonType.None)
-        ElseIf SubsystemBalloonStyle = EnumBalloonType.OvalBalloon Then
-            SubSystemBalloonCtrl.StateChanged(EnumBalloonType.OvalBalloon)
-        ElseIf SubsystemBalloonStyle = EnumBalloonType.RectangularBalloon Then
-            SubSystemBalloonCtrl.StateChanged(EnumBalloonType.RectangularBalloon)
-        ElseIf SubsystemBalloonStyle = EnumBalloonType.RoundRectangle Then
-            SubSystemBalloonCtrl.StateChanged(EnumBalloonType.RoundRectangle)
+        If SubsystemBalloonStyle = EnumBalloonType.kCircle Then
+            SubSystemBalloonCtrl.StateChanged(EnumBalloonType.kCircle)
+        ElseIf SubsystemBalloonStyle = EnumBalloonType.kHexagon Then
+            SubSystemBalloonCtrl.StateChanged(EnumBalloonType.kHexagon)
+        ElseIf SubsystemBalloonStyle = EnumBalloonType.kNone Then
+            SubSystemBalloonCtrl.StateChanged(EnumBalloonType.kNone)
+        ElseIf SubsystemBalloonStyle = EnumBalloonType.kOval Then
+            SubSystemBalloonCtrl.StateChanged(EnumBalloonType.kOval)
+        ElseIf SubsystemBalloonStyle = EnumBalloonType.kRectangle Then
+            SubSystemBalloonCtrl.StateChanged(EnumBalloonType.kRectangle)
+        ElseIf SubsystemBalloonStyle = EnumBalloonType.kRoundedRectangle Then
+            SubSystemBalloonCtrl.StateChanged(EnumBalloonType.kRoundedRectangle)
         End If
         SubSystemBalloonCtrl.ScaleControls()
-        If HoseBalloonStyle = EnumBalloonType.CirclarBalloon Then
-            HoseBalloonControl.StateChanged(EnumBalloonType.CirclarBalloon)
-        ElseIf HoseBalloonStyle = EnumBalloonType.Hexagon Then
-            HoseBalloonControl.StateChanged(EnumBalloonType.Hexagon)
-        ElseIf HoseBalloonStyle = EnumBalloonType.None Then
-            HoseBalloonControl.StateChanged(EnumBalloonType.None)
-        ElseIf HoseBalloonStyle = EnumBalloonType.OvalBalloon Then
-            HoseBalloonControl.StateChanged(EnumBalloonType.OvalBalloon)
-        ElseIf HoseBalloonStyle = EnumBalloonType.RectangularBalloon Then
-            HoseBalloonControl.StateChanged(EnumBalloonType.RectangularBalloon)
-        ElseIf HoseBalloonStyle = EnumBalloonType.RoundRectangle Then
-            HoseBalloonControl.StateChanged(EnumBalloonType.RoundRectangle)
+        If HoseBalloonStyle = EnumBalloonType.kCircle Then
+            HoseBalloonControl.StateChanged(EnumBalloonType.kCircle)
+        ElseIf HoseBalloonStyle = EnumBalloonType.kHexagon Then
+            HoseBalloonControl.StateChanged(EnumBalloonType.kHexagon)
+        ElseIf HoseBalloonStyle = EnumBalloonType.kNone Then
+            HoseBalloonControl.StateChanged(EnumBalloonType.kNone)
+        ElseIf HoseBalloonStyle = EnumBalloonType.kOval Then
+            HoseBalloonControl.StateChanged(EnumBalloonType.kOval)
+        ElseIf HoseBalloonStyle = EnumBalloonType.kRectangle Then
+            HoseBalloonControl.StateChanged(EnumBalloonType.kRectangle)
+        ElseIf HoseBalloonStyle = EnumBalloonType.kRoundedRectangle Then
+            HoseBalloonControl.StateChanged(EnumBalloonType.kRoundedRectangle)
         End If
         HoseBalloonControl.ScaleControls()
     End Sub

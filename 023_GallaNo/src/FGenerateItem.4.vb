@@ -51,7 +51,7 @@ Partial Public Class FGenerateItem
                         Countnumber(i) = 0
                     End If
 
-                    If OnamingStyle = EnumNamingStyle.NoSpecific Then
+                    If OnamingStyle = EnumNamingStyle.kOptionSequential Then
 
                         If ItemIdStartAt <> String.Empty Then
                             ItemIdStartAt = CUtility.GetNewItemID(ItemIdStartAt)
@@ -79,7 +79,7 @@ Partial Public Class FGenerateItem
                             ComponentNumber(i + 1) = NumberStartAt
                             Countnumber(i + 1) = 0
                         End If
-                    ElseIf OnamingStyle = EnumNamingStyle.ComCodePrfxA_1 Then
+                    ElseIf OnamingStyle = EnumNamingStyle.kCustomStyle Then
                         ' For more than one item this style ignores the requested start value and
                         ' restarts at 1. Item 1 is overwritten to 1 and item 2 gets 2.
                         NumberStartAt = 1
@@ -127,7 +127,7 @@ Partial Public Class FGenerateItem
                     'i =1
 
                 Else
-                    If OnamingStyle = EnumNamingStyle.NoSpecific Then
+                    If OnamingStyle = EnumNamingStyle.kOptionSequential Then
 
                         If ItemIdStartAt IsNot String.Empty Then
                             ItemIdStartAt = CUtility.GetNewItemID(ItemIdStartAt)
@@ -150,7 +150,7 @@ Partial Public Class FGenerateItem
                             ComponentNumber(i + 1) = NumberStartAt
                             Countnumber(i + 1) = 0
                         End If
-                    ElseIf OnamingStyle = EnumNamingStyle.ComCodePrfxA_1 Then
+                    ElseIf OnamingStyle = EnumNamingStyle.kCustomStyle Then
                         NumberStartAt = NumberStartAt + 1
                         ComponentNumber(i + 1) = NumberStartAt
                         Countnumber(i + 1) = 0
@@ -199,7 +199,7 @@ Partial Public Class FGenerateItem
 
             ' A single item gets NumberStartAt + 1 in this style, and the start value advances
             ' with it.
-            If OnamingStyle = EnumNamingStyle.ComCodePrfxA_1 Then
+            If OnamingStyle = EnumNamingStyle.kCustomStyle Then
                 ComponentNumber(i + 1) = NumberStartAt + 1
                 NumberStartAt = NumberStartAt + 1
                 Countnumber(i + 1) = 0
@@ -238,7 +238,7 @@ Partial Public Class FGenerateItem
                 oStr = String.Empty
 
                 ' Example: installation "2", medium "H", circuit "3" and number 4 give "2-H3.4".
-                If OnamingStyle = EnumNamingStyle.ComCodePrfxA_1 Then
+                If OnamingStyle = EnumNamingStyle.kCustomStyle Then
 
                     If installationNumber <> "" Then
                         oStr &= installationNumber & "-"
@@ -270,7 +270,7 @@ Partial Public Class FGenerateItem
                     ' style decides how the counter is joined to the number: number 5 and counter
                     ' 2 give "5.2" or "5-2".
                     If Countnumber(i) <> 0 Then
-                        If OnamingStyle = EnumNamingStyle.SpecificNoStartAt Then
+                        If OnamingStyle = EnumNamingStyle.kOption1 Then
                             If oHyDwSetting.GroupByComponentCode = True Then
                                 oStr = ComponentCode(i)
                             End If
@@ -287,7 +287,7 @@ Partial Public Class FGenerateItem
                                 oStr &= ComponentNumber(i) & GetSuffixChar(Countnumber(i))
                             End If
 
-                        ElseIf OnamingStyle = EnumNamingStyle.SpecificNoStartAt_DotNo Then
+                        ElseIf OnamingStyle = EnumNamingStyle.kOption2 Then
                             If oHyDwSetting.GroupByComponentCode = True Then
                                 oStr = ComponentCode(i)
                             End If
@@ -303,7 +303,7 @@ Partial Public Class FGenerateItem
                             End If
 
 
-                        ElseIf OnamingStyle = EnumNamingStyle.SpecificNoStartAt_HypenNo Then
+                        ElseIf OnamingStyle = EnumNamingStyle.kOption3 Then
                             If oHyDwSetting.GroupByComponentCode = True Then
                                 oStr = ComponentCode(i)
                             End If
@@ -319,7 +319,7 @@ Partial Public Class FGenerateItem
                             End If
 
 
-                        ElseIf OnamingStyle = EnumNamingStyle.SpecificNoStartAt_HypenNothing Then
+                        ElseIf OnamingStyle = EnumNamingStyle.kOption0 Then
                             If oHyDwSetting.GroupByComponentCode = True Then
                                 oStr = ComponentCode(i)
                             End If
@@ -327,7 +327,7 @@ Partial Public Class FGenerateItem
                             ' In this style the number is appended only when identical items are
                             ' grouped with a two-part count. Otherwise the identifier is just the
                             ' component code, or empty without grouping by code.
-                            If oHyDwSetting.CompGroupIdenticalItems = True And oHyDwSetting.ComponentItemIDCount = EnumItemIDCount.Two Then
+                            If oHyDwSetting.CompGroupIdenticalItems = True And oHyDwSetting.ComponentItemIDCount = EnumItemIDCount.kNone Then
                                 If oHyDwSetting.DisplayItemIDAsNo1 And IsAccessoryPresent(sym_id) Then
                                     Dim suffix = "1"
                                     If IsAccerySubIDNumeric = False Then
@@ -364,7 +364,7 @@ Partial Public Class FGenerateItem
                 End If
 
                 Dim strTemp As String = "."
-                If oHyDwSetting.ComponentItemIDSeparator = EnumItemIDSeparator.Hypen Then strTemp = "-"
+                If oHyDwSetting.ComponentItemIDSeparator = EnumItemIDSeparator.kDash Then strTemp = "-"
 
                 AddPrefix(sym_id, oStr, ComponentNumber(i), ItemIdSeparator, oHyDwSetting.DisplayItemIDAsNo1, ComponentCode(i))
 

@@ -25,17 +25,17 @@ Partial Public Class FGenerateItem
         Dim str_balloontype As String = resManager.GetString("None")
 
         Select Case balloontype
-            Case EnumBalloonType.None
+            Case EnumBalloonType.kNone
                 str_balloontype = resManager.GetString("None")
-            Case EnumBalloonType.Circle
+            Case EnumBalloonType.kCircle
                 str_balloontype = resManager.GetString("Circle")
-            Case EnumBalloonType.Oval
+            Case EnumBalloonType.kOval
                 str_balloontype = resManager.GetString("Oval")
-            Case EnumBalloonType.Rectangle
+            Case EnumBalloonType.kRectangle
                 str_balloontype = resManager.GetString("Rectangle")
-            Case EnumBalloonType.RoundedRectangle
+            Case EnumBalloonType.kRoundedRectangle
                 str_balloontype = resManager.GetString("RoundedRectangle")
-            Case EnumBalloonType.Hexagon
+            Case EnumBalloonType.kHexagon
                 str_balloontype = resManager.GetString("Hexagon")
         End Select
 
@@ -267,7 +267,7 @@ Partial Public Class FGenerateItem
             For i = 0 To ArrComponentAccessories.Length - 1
                 If ArrComponentAccessories(i).SymbolObjID = SymbolId Then
                     ArrComponentAccessories(i).CompID = CompID
-                    If OnamingStyle = EnumNamingStyle.ModelSeparatedBySequence Then
+                    If OnamingStyle = EnumNamingStyle.kOptionSequential Then
                         If DisplayItemIDAsNo1 Then ArrComponentAccessories(i).Prefix = CompID & ItemIdSeparator & "1" Else ArrComponentAccessories(i).Prefix = CompID
                     Else
                         If DisplayItemIDAsNo1 Then ArrComponentAccessories(i).Prefix = Prefix & ItemIdSeparator & "1" Else ArrComponentAccessories(i).Prefix = Prefix
@@ -289,7 +289,7 @@ Partial Public Class FGenerateItem
             For i = 0 To ArrComponentAccessories.Length - 1
                 If ArrComponentAccessories(i).SymbolObjID = SymbolId Then
                     ArrComponentAccessories(i).CompID = CompID
-                    If OnamingStyle = EnumNamingStyle.ModelSeparatedBySequence Then
+                    If OnamingStyle = EnumNamingStyle.kOptionSequential Then
                         If DisplayItemIDAsNo1 Then ArrComponentAccessories(i).Prefix = CompID & ItemIdSeparator & "1" Else ArrComponentAccessories(i).Prefix = CompID
                     Else
                         If oHyDwSetting.GroupByComponentCode Then

@@ -81,7 +81,7 @@ Partial Public Class FGenerateItem
                         ' a component, but its accessories are still read below.
                         If CompName.ToUpperInvariant.Trim <> "NONE" Then
                             ' Port and connector symbols are also kept out of the component list.
-                            If oSymbolProperty.IsPortSymbol(oJalnoVikEntity) = False And oSymbolProperty.IsJalnoVikConnector(oJalnoVikEntity) = False Then
+                            If oSymbolProperty.IsPortSymbol(oJalnoVikEntity) = False And oSymbolProperty.IsHyDrawConnector(oJalnoVikEntity) = False Then
                                 totalSymbol = totalSymbol + 1
                                 ReDim Preserve ArrComponents(totalSymbol)
                                 ArrComponents(totalSymbol).ModelCode = oSymbolProperty.GetPropertyStoredInXRecord(oBlkRef, "ModelCode")

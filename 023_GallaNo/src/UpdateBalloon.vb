@@ -88,63 +88,63 @@ Public Class UpdateBalloon
         My.Settings.IncludeUpdateChildItems = ChkIncludeChild.Checked
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
 
-        ' The Circle button maps to EnumBalloonType.Cycle. The four blocks have identical branch
+        ' The Circle button maps to EnumBalloonType.kCircle. The four blocks have identical branch
         ' order, so a new shape needs a branch in each block, in LoadControl and in the check box
         ' handler.
         If CompBalloonCtrl.RbtnCircle.Checked = True Then
-            BalloonStyle = EnumBalloonType.Cycle
+            BalloonStyle = EnumBalloonType.kCircle
         ElseIf CompBalloonCtrl.RbtnOval.Checked = True Then
-            BalloonStyle = EnumBalloonType.Ellipse
+            BalloonStyle = EnumBalloonType.kOval
         ElseIf CompBalloonCtrl.RbtnRectangle.Checked = True Then
-            BalloonStyle = EnumBalloonType.Rect
+            BalloonStyle = EnumBalloonType.kRectangle
         ElseIf CompBalloonCtrl.RbtnRoundedRectangle.Checked = True Then
-            BalloonStyle = EnumBalloonType.RoundedRect
+            BalloonStyle = EnumBalloonType.kRoundedRectangle
         ElseIf CompBalloonCtrl.RbtnHexagon.Checked = True Then
-            BalloonStyle = EnumBalloonType.Hexagon
+            BalloonStyle = EnumBalloonType.kHexagon
         ElseIf CompBalloonCtrl.RbtnNone.Checked = True Then
-            BalloonStyle = EnumBalloonType.None
+            BalloonStyle = EnumBalloonType.kNone
         End If
 
         If SubSystemBalloonCtrl.RbtnCircle.Checked = True Then
-            SubsystemBalloonStyle = EnumBalloonType.Cycle
+            SubsystemBalloonStyle = EnumBalloonType.kCircle
         ElseIf SubSystemBalloonCtrl.RbtnOval.Checked = True Then
-            SubsystemBalloonStyle = EnumBalloonType.Ellipse
+            SubsystemBalloonStyle = EnumBalloonType.kOval
         ElseIf SubSystemBalloonCtrl.RbtnRectangle.Checked = True Then
-            SubsystemBalloonStyle = EnumBalloonType.Rect
+            SubsystemBalloonStyle = EnumBalloonType.kRectangle
         ElseIf SubSystemBalloonCtrl.RbtnRoundedRectangle.Checked = True Then
-            SubsystemBalloonStyle = EnumBalloonType.RoundedRect
+            SubsystemBalloonStyle = EnumBalloonType.kRoundedRectangle
         ElseIf SubSystemBalloonCtrl.RbtnHexagon.Checked = True Then
-            SubsystemBalloonStyle = EnumBalloonType.Hexagon
+            SubsystemBalloonStyle = EnumBalloonType.kHexagon
         ElseIf SubSystemBalloonCtrl.RbtnNone.Checked = True Then
-            SubsystemBalloonStyle = EnumBalloonType.None
+            SubsystemBalloonStyle = EnumBalloonType.kNone
         End If
 
         If AccessoryBalloonCtrl.RbtnCircle.Checked = True Then
-            AccessoryBalloonStyle = EnumBalloonType.Cycle
+            AccessoryBalloonStyle = EnumBalloonType.kCircle
         ElseIf AccessoryBalloonCtrl.RbtnOval.Checked = True Then
-            AccessoryBalloonStyle = EnumBalloonType.Ellipse
+            AccessoryBalloonStyle = EnumBalloonType.kOval
         ElseIf AccessoryBalloonCtrl.RbtnRectangle.Checked = True Then
-            AccessoryBalloonStyle = EnumBalloonType.Rect
+            AccessoryBalloonStyle = EnumBalloonType.kRectangle
         ElseIf AccessoryBalloonCtrl.RbtnRoundedRectangle.Checked = True Then
-            AccessoryBalloonStyle = EnumBalloonType.RoundedRect
+            AccessoryBalloonStyle = EnumBalloonType.kRoundedRectangle
         ElseIf AccessoryBalloonCtrl.RbtnHexagon.Checked = True Then
-            AccessoryBalloonStyle = EnumBalloonType.Hexagon
+            AccessoryBalloonStyle = EnumBalloonType.kHexagon
         ElseIf AccessoryBalloonCtrl.RbtnNone.Checked = True Then
-            AccessoryBalloonStyle = EnumBalloonType.None
+            AccessoryBalloonStyle = EnumBalloonType.kNone
         End If
 
         If HoseBalloonCtrl.RbtnCircle.Checked = True Then
-            HoseBalloonStyle = EnumBalloonType.Cycle
+            HoseBalloonStyle = EnumBalloonType.kCircle
         ElseIf HoseBalloonCtrl.RbtnOval.Checked = True Then
-            HoseBalloonStyle = EnumBalloonType.Ellipse
+            HoseBalloonStyle = EnumBalloonType.kOval
         ElseIf HoseBalloonCtrl.RbtnRectangle.Checked = True Then
-            HoseBalloonStyle = EnumBalloonType.Rect
+            HoseBalloonStyle = EnumBalloonType.kRectangle
         ElseIf HoseBalloonCtrl.RbtnRoundedRectangle.Checked = True Then
-            HoseBalloonStyle = EnumBalloonType.RoundedRect
+            HoseBalloonStyle = EnumBalloonType.kRoundedRectangle
         ElseIf HoseBalloonCtrl.RbtnHexagon.Checked = True Then
-            HoseBalloonStyle = EnumBalloonType.Hexagon
+            HoseBalloonStyle = EnumBalloonType.kHexagon
         ElseIf HoseBalloonCtrl.RbtnNone.Checked = True Then
-            HoseBalloonStyle = EnumBalloonType.None
+            HoseBalloonStyle = EnumBalloonType.kNone
         End If
 
         ' Closing raises FormClosed, which disposes the form. Nothing on the form can be used
@@ -175,68 +175,68 @@ Public Class UpdateBalloon
         ' These calls come after the check boxes are set, so their effect wins over whatever the
         ' CheckedChanged handler did during load. Swapping the two steps changes the initial
         ' state. A style outside these six values leaves the control untouched.
-        If BalloonStyle = EnumBalloonType.Cycle Then
-            CompBalloonCtrl.StateChanged(EnumBalloonType.Cycle)
-        ElseIf BalloonStyle = EnumBalloonType.Hexagon Then
-            CompBalloonCtrl.StateChanged(EnumBalloonType.Hexagon)
-        ElseIf BalloonStyle = EnumBalloonType.None Then
-            CompBalloonCtrl.StateChanged(EnumBalloonType.None)
-        ElseIf BalloonStyle = EnumBalloonType.Ellipse Then
-            CompBalloonCtrl.StateChanged(EnumBalloonType.Ellipse)
-        ElseIf BalloonStyle = EnumBalloonType.Rect Then
-            CompBalloonCtrl.StateChanged(EnumBalloonType.Rect)
-        ElseIf BalloonStyle = EnumBalloonType.RoundedRect Then
-            CompBalloonCtrl.StateChanged(EnumBalloonType.RoundedRect)
+        If BalloonStyle = EnumBalloonType.kCircle Then
+            CompBalloonCtrl.StateChanged(EnumBalloonType.kCircle)
+        ElseIf BalloonStyle = EnumBalloonType.kHexagon Then
+            CompBalloonCtrl.StateChanged(EnumBalloonType.kHexagon)
+        ElseIf BalloonStyle = EnumBalloonType.kNone Then
+            CompBalloonCtrl.StateChanged(EnumBalloonType.kNone)
+        ElseIf BalloonStyle = EnumBalloonType.kOval Then
+            CompBalloonCtrl.StateChanged(EnumBalloonType.kOval)
+        ElseIf BalloonStyle = EnumBalloonType.kRectangle Then
+            CompBalloonCtrl.StateChanged(EnumBalloonType.kRectangle)
+        ElseIf BalloonStyle = EnumBalloonType.kRoundedRectangle Then
+            CompBalloonCtrl.StateChanged(EnumBalloonType.kRoundedRectangle)
         End If
 
         CompBalloonCtrl.BringToFront()
         CompBalloonCtrl.ScaleControls()
 
-        If AccessoryBalloonStyle = EnumBalloonType.Cycle Then
-            AccessoryBalloonCtrl.StateChanged(EnumBalloonType.Cycle)
-        ElseIf AccessoryBalloonStyle = EnumBalloonType.Hexagon Then
-            AccessoryBalloonCtrl.StateChanged(EnumBalloonType.Hexagon)
-        ElseIf AccessoryBalloonStyle = EnumBalloonType.None Then
-            AccessoryBalloonCtrl.StateChanged(EnumBalloonType.None)
-        ElseIf AccessoryBalloonStyle = EnumBalloonType.Ellipse Then
-            AccessoryBalloonCtrl.StateChanged(EnumBalloonType.Ellipse)
-        ElseIf AccessoryBalloonStyle = EnumBalloonType.Rect Then
-            AccessoryBalloonCtrl.StateChanged(EnumBalloonType.Rect)
-        ElseIf AccessoryBalloonStyle = EnumBalloonType.RoundedRect Then
-            AccessoryBalloonCtrl.StateChanged(EnumBalloonType.RoundedRect)
+        If AccessoryBalloonStyle = EnumBalloonType.kCircle Then
+            AccessoryBalloonCtrl.StateChanged(EnumBalloonType.kCircle)
+        ElseIf AccessoryBalloonStyle = EnumBalloonType.kHexagon Then
+            AccessoryBalloonCtrl.StateChanged(EnumBalloonType.kHexagon)
+        ElseIf AccessoryBalloonStyle = EnumBalloonType.kNone Then
+            AccessoryBalloonCtrl.StateChanged(EnumBalloonType.kNone)
+        ElseIf AccessoryBalloonStyle = EnumBalloonType.kOval Then
+            AccessoryBalloonCtrl.StateChanged(EnumBalloonType.kOval)
+        ElseIf AccessoryBalloonStyle = EnumBalloonType.kRectangle Then
+            AccessoryBalloonCtrl.StateChanged(EnumBalloonType.kRectangle)
+        ElseIf AccessoryBalloonStyle = EnumBalloonType.kRoundedRectangle Then
+            AccessoryBalloonCtrl.StateChanged(EnumBalloonType.kRoundedRectangle)
         End If
 
         AccessoryBalloonCtrl.BringToFront()
         AccessoryBalloonCtrl.ScaleControls()
 
-        If SubsystemBalloonStyle = EnumBalloonType.Cycle Then
-            SubSystemBalloonCtrl.StateChanged(EnumBalloonType.Cycle)
-        ElseIf SubsystemBalloonStyle = EnumBalloonType.Hexagon Then
-            SubSystemBalloonCtrl.StateChanged(EnumBalloonType.Hexagon)
-        ElseIf SubsystemBalloonStyle = EnumBalloonType.None Then
-            SubSystemBalloonCtrl.StateChanged(EnumBalloonType.None)
-        ElseIf SubsystemBalloonStyle = EnumBalloonType.Ellipse Then
-            SubSystemBalloonCtrl.StateChanged(EnumBalloonType.Ellipse)
-        ElseIf SubsystemBalloonStyle = EnumBalloonType.Rect Then
-            SubSystemBalloonCtrl.StateChanged(EnumBalloonType.Rect)
-        ElseIf SubsystemBalloonStyle = EnumBalloonType.RoundedRect Then
-            SubSystemBalloonCtrl.StateChanged(EnumBalloonType.RoundedRect)
+        If SubsystemBalloonStyle = EnumBalloonType.kCircle Then
+            SubSystemBalloonCtrl.StateChanged(EnumBalloonType.kCircle)
+        ElseIf SubsystemBalloonStyle = EnumBalloonType.kHexagon Then
+            SubSystemBalloonCtrl.StateChanged(EnumBalloonType.kHexagon)
+        ElseIf SubsystemBalloonStyle = EnumBalloonType.kNone Then
+            SubSystemBalloonCtrl.StateChanged(EnumBalloonType.kNone)
+        ElseIf SubsystemBalloonStyle = EnumBalloonType.kOval Then
+            SubSystemBalloonCtrl.StateChanged(EnumBalloonType.kOval)
+        ElseIf SubsystemBalloonStyle = EnumBalloonType.kRectangle Then
+            SubSystemBalloonCtrl.StateChanged(EnumBalloonType.kRectangle)
+        ElseIf SubsystemBalloonStyle = EnumBalloonType.kRoundedRectangle Then
+            SubSystemBalloonCtrl.StateChanged(EnumBalloonType.kRoundedRectangle)
         End If
 
         SubSystemBalloonCtrl.ScaleControls()
 
-        If HoseBalloonStyle = EnumBalloonType.Cycle Then
-            HoseBalloonCtrl.StateChanged(EnumBalloonType.Cycle)
-        ElseIf HoseBalloonStyle = EnumBalloonType.Hexagon Then
-            HoseBalloonCtrl.StateChanged(EnumBalloonType.Hexagon)
-        ElseIf HoseBalloonStyle = EnumBalloonType.None Then
-            HoseBalloonCtrl.StateChanged(EnumBalloonType.None)
-        ElseIf HoseBalloonStyle = EnumBalloonType.Ellipse Then
-            HoseBalloonCtrl.StateChanged(EnumBalloonType.Ellipse)
-        ElseIf HoseBalloonStyle = EnumBalloonType.Rect Then
-            HoseBalloonCtrl.StateChanged(EnumBalloonType.Rect)
-        ElseIf HoseBalloonStyle = EnumBalloonType.RoundedRect Then
-            HoseBalloonCtrl.StateChanged(EnumBalloonType.RoundedRect)
+        If HoseBalloonStyle = EnumBalloonType.kCircle Then
+            HoseBalloonCtrl.StateChanged(EnumBalloonType.kCircle)
+        ElseIf HoseBalloonStyle = EnumBalloonType.kHexagon Then
+            HoseBalloonCtrl.StateChanged(EnumBalloonType.kHexagon)
+        ElseIf HoseBalloonStyle = EnumBalloonType.kNone Then
+            HoseBalloonCtrl.StateChanged(EnumBalloonType.kNone)
+        ElseIf HoseBalloonStyle = EnumBalloonType.kOval Then
+            HoseBalloonCtrl.StateChanged(EnumBalloonType.kOval)
+        ElseIf HoseBalloonStyle = EnumBalloonType.kRectangle Then
+            HoseBalloonCtrl.StateChanged(EnumBalloonType.kRectangle)
+        ElseIf HoseBalloonStyle = EnumBalloonType.kRoundedRectangle Then
+            HoseBalloonCtrl.StateChanged(EnumBalloonType.kRoundedRectangle)
         End If
 
         HoseBalloonCtrl.ScaleControls()
@@ -281,17 +281,17 @@ Public Class UpdateBalloon
             ' refilled from oHyDwSetting, not from this dialog's fields.
             If CompBalloonCtrl.RbtnCircle.Checked = False And CompBalloonCtrl.RbtnOval.Checked = False And CompBalloonCtrl.RbtnRectangle.Checked = False And CompBalloonCtrl.RbtnRoundedRectangle.Checked = False And CompBalloonCtrl.RbtnHexagon.Checked = False And CompBalloonCtrl.RbtnNone.Checked = False Then
                 Select Case oHyDwSetting.BalloonType
-                    Case EnumBalloonType.Cycle
+                    Case EnumBalloonType.kCircle
                         CompBalloonCtrl.RbtnCircle.Checked = True
-                    Case EnumBalloonType.Ellipse
+                    Case EnumBalloonType.kOval
                         CompBalloonCtrl.RbtnOval.Checked = True
-                    Case EnumBalloonType.Rect
+                    Case EnumBalloonType.kRectangle
                         CompBalloonCtrl.RbtnRectangle.Checked = True
-                    Case EnumBalloonType.RoundedRect
+                    Case EnumBalloonType.kRoundedRectangle
                         CompBalloonCtrl.RbtnRoundedRectangle.Checked = True
-                    Case EnumBalloonType.Hexagon
+                    Case EnumBalloonType.kHexagon
                         CompBalloonCtrl.RbtnHexagon.Checked = True
-                    Case EnumBalloonType.None
+                    Case EnumBalloonType.kNone
                         CompBalloonCtrl.RbtnNone.Checked = True
                     ' An enum value not listed above falls back to the circle, so a group never
                     ' stays empty after this branch.
@@ -303,17 +303,17 @@ Public Class UpdateBalloon
 
             If SubSystemBalloonCtrl.RbtnCircle.Checked = False And SubSystemBalloonCtrl.RbtnOval.Checked = False And SubSystemBalloonCtrl.RbtnRectangle.Checked = False And SubSystemBalloonCtrl.RbtnRoundedRectangle.Checked = False And SubSystemBalloonCtrl.RbtnHexagon.Checked = False And SubSystemBalloonCtrl.RbtnNone.Checked = False Then
                 Select Case oHyDwSetting.SubSystemBalloonType
-                    Case EnumBalloonType.Cycle
+                    Case EnumBalloonType.kCircle
                         SubSystemBalloonCtrl.RbtnCircle.Checked = True
-                    Case EnumBalloonType.Ellipse
+                    Case EnumBalloonType.kOval
                         SubSystemBalloonCtrl.RbtnOval.Checked = True
-                    Case EnumBalloonType.Rect
+                    Case EnumBalloonType.kRectangle
                         SubSystemBalloonCtrl.RbtnRectangle.Checked = True
-                    Case EnumBalloonType.RoundedRect
+                    Case EnumBalloonType.kRoundedRectangle
                         SubSystemBalloonCtrl.RbtnRoundedRectangle.Checked = True
-                    Case EnumBalloonType.Hexagon
+                    Case EnumBalloonType.kHexagon
                         SubSystemBalloonCtrl.RbtnHexagon.Checked = True
-                    Case EnumBalloonType.None
+                    Case EnumBalloonType.kNone
                         SubSystemBalloonCtrl.RbtnNone.Checked = True
                     Case Else
                         SubSystemBalloonCtrl.RbtnCircle.Checked = True
@@ -322,17 +322,17 @@ Public Class UpdateBalloon
 
             If AccessoryBalloonCtrl.RbtnCircle.Checked = False And AccessoryBalloonCtrl.RbtnOval.Checked = False And AccessoryBalloonCtrl.RbtnRectangle.Checked = False And AccessoryBalloonCtrl.RbtnRoundedRectangle.Checked = False And AccessoryBalloonCtrl.RbtnHexagon.Checked = False And AccessoryBalloonCtrl.RbtnNone.Checked = False Then
                 Select Case oHyDwSetting.AccessoryBalloonType
-                    Case EnumBalloonType.Cycle
+                    Case EnumBalloonType.kCircle
                         AccessoryBalloonCtrl.RbtnCircle.Checked = True
-                    Case EnumBalloonType.Ellipse
+                    Case EnumBalloonType.kOval
                         AccessoryBalloonCtrl.RbtnOval.Checked = True
-                    Case EnumBalloonType.Rect
+                    Case EnumBalloonType.kRectangle
                         AccessoryBalloonCtrl.RbtnRectangle.Checked = True
-                    Case EnumBalloonType.RoundedRect
+                    Case EnumBalloonType.kRoundedRectangle
                         AccessoryBalloonCtrl.RbtnRoundedRectangle.Checked = True
-                    Case EnumBalloonType.Hexagon
+                    Case EnumBalloonType.kHexagon
                         AccessoryBalloonCtrl.RbtnHexagon.Checked = True
-                    Case EnumBalloonType.None
+                    Case EnumBalloonType.kNone
                         AccessoryBalloonCtrl.RbtnNone.Checked = True
                     Case Else
                         AccessoryBalloonCtrl.RbtnCircle.Checked = True
@@ -342,17 +342,17 @@ Public Class UpdateBalloon
 
             If HoseBalloonCtrl.RbtnCircle.Checked = False And HoseBalloonCtrl.RbtnOval.Checked = False And HoseBalloonCtrl.RbtnRectangle.Checked = False And HoseBalloonCtrl.RbtnRoundedRectangle.Checked = False And HoseBalloonCtrl.RbtnHexagon.Checked = False And HoseBalloonCtrl.RbtnNone.Checked = False Then
                 Select Case oHyDwSetting.HoseBalloonType
-                    Case EnumBalloonType.Cycle
+                    Case EnumBalloonType.kCircle
                         HoseBalloonCtrl.RbtnCircle.Checked = True
-                    Case EnumBalloonType.Ellipse
+                    Case EnumBalloonType.kOval
                         HoseBalloonCtrl.RbtnOval.Checked = True
-                    Case EnumBalloonType.Rect
+                    Case EnumBalloonType.kRectangle
                         HoseBalloonCtrl.RbtnRectangle.Checked = True
-                    Case EnumBalloonType.RoundedRect
+                    Case EnumBalloonType.kRoundedRectangle
                         HoseBalloonCtrl.RbtnRoundedRectangle.Checked = True
-                    Case EnumBalloonType.Hexagon
+                    Case EnumBalloonType.kHexagon
                         HoseBalloonCtrl.RbtnHexagon.Checked = True
-                    Case EnumBalloonType.None
+                    Case EnumBalloonType.kNone
                         HoseBalloonCtrl.RbtnNone.Checked = True
                     Case Else
                         HoseBalloonCtrl.RbtnCircle.Checked = True
