@@ -3,7 +3,8 @@
 // model property it goes with), and whether its data type is the one named Currency. IsDesignProperty
 // (DataService.P008.cs) answers for the component design properties too. Inserting symbols from a parts list:
 // the symbol a model (by code or part number) is linked to and its library, and where a library keeps a
-// symbol (the folder of its drawing, its application and component type; the library's "Symbols" table).
+// symbol (the folder of its drawing, its application and component type: the "Symbols" table of the one symbol
+// library the stand-in keeps, the first that is no sub-system library).
 using System;
 using System.Data;
 using System.Linq;
@@ -46,7 +47,8 @@ namespace HyDrawDataServiceStandIn
         {
             DataTable t = Library.NewTable("Symbols", "SymbolName", "LibraryID:int");
             foreach (DataRow m in Library.Rows("Models", column, value).Where(m => m["SymbolName"].ToString() != ""))
-                t.Rows.Add(m["SymbolName"], Library.Rows("Symbols", "DrawingName", m["SymbolName"]).Select(r => int.Parse(r["LibraryID"].ToString(), Inv)).FirstOrDefault());
+                t.Rows.Add(m["SymbolName"], Library.Rows("Symbols", "DrawingName", m["SymbolName"]).Any()
+                    ? int.Parse(Library.Rows("Libraries", "IsSubSystem", "False").First()["LibraryID"].ToString(), Inv) : 0);
             return t;
         });
 
