@@ -363,7 +363,7 @@ Partial Public Class FGenerateItem
                                 Else
                                     oSymbolProperty.UpdateEnvelopeDisplayText(ISym, oSubSystem(i).NameID, oSubSystem(i).ItemID.Value)
                                 End If
-                                oSymbolProperty.ShowHideEnvelopeDisplayText(ISym, oSubSystem(i).ItemID, isPropVisible)
+                                oSymbolProperty.ShowHideEnvelopeDisplayText(ISym, oSubSystem(i), isPropVisible)
                             Else
                                 Dim TextHandle As String = String.Empty
                                 If ArrComponentAccessories(k).IsSubSystem Then

@@ -46,13 +46,6 @@ Namespace Global.HyDrawCAD_InsertSymbol
                             End Sub)
         End Sub
 
-        Public Sub ShowHideDisplayText(ByVal SymbolID As ObjectId, ByVal NameID As String, ByVal Visible As Boolean)
-            Write(SymbolID, Sub(e, tr)
-                                Dim att As AttributeReference = FindAttribute(e, NameID)
-                                If att IsNot Nothing Then att.UpgradeOpen() : att.Invisible = Not Visible
-                            End Sub)
-        End Sub
-
         ''' <summary>
         ''' The envelope's display text of this name, or Nothing.
         ''' </summary>
@@ -70,10 +63,7 @@ Namespace Global.HyDrawCAD_InsertSymbol
         End Function
 
         Public Sub ShowHideEnvelopeDisplayText(ByVal SymbolID As ObjectId, ByVal oAccessory As HyDrawSystem.Accessory, ByVal Visible As Boolean)
-            Write(SymbolID, Sub(e, tr)
-                                Dim oText As DBText = EnvelopeText(tr, e, oAccessory.NameID)
-                                If oText IsNot Nothing Then oText.UpgradeOpen() : oText.Visible = Visible
-                            End Sub)
+            ShowHideEnvelopeDisplayText(SymbolID, oAccessory.NameID, Visible)
         End Sub
 
         ''' <summary>
@@ -119,6 +109,35 @@ Namespace Global.HyDrawCAD_InsertSymbol
         Public Sub DeleteAllUnUsedBalloonsforSubSystem(ByVal SymbolID As ObjectId)
             DeleteAllUnUsedBalloons()
         End Sub
+
+        Public Sub DeleteAllUnUsedBalloonsforSubSystem(ByVal oSubSystem As Entity)
+            DeleteAllUnUsedBalloons()
+        End Sub
+
+        ''' <summary>
+        ''' The shape of the balloon around the symbol's item ID by its name ("Circle", "Oval", ...),
+        ''' "None" where the symbol has none.
+        ''' </summary>
+        Private Function BalloonTypeName(ByVal oEntity As Entity) As String
+            Dim oType As Settings.EnumBalloonType = Settings.EnumBalloonType.kNone
+            If oEntity.Database Is acDocument.Database AndAlso Not oEntity.ObjectId.IsNull Then
+                Using tr As Transaction = acDocument.Database.TransactionManager.StartTransaction()
+                    For Each b As KeyValuePair(Of ObjectId, String) In BalloonsOf(tr, oEntity.Handle)
+                        If Not b.Value.StartsWith("ACCESSORYID") Then oType = BalloonTypeOf(tr.GetObject(b.Key, OpenMode.ForRead)) : Exit For
+                    Next
+                    tr.Commit()
+                End Using
+            End If
+            Dim oRes As New RenneRo.ResManager
+            Select Case oType
+                Case Settings.EnumBalloonType.kCircle : Return oRes.GetString("Circle")
+                Case Settings.EnumBalloonType.kOval : Return oRes.GetString("Oval")
+                Case Settings.EnumBalloonType.kRectangle : Return oRes.GetString("Rectangle")
+                Case Settings.EnumBalloonType.kRoundedRectangle : Return oRes.GetString("RoundedRectangle")
+                Case Settings.EnumBalloonType.kHexagon : Return oRes.GetString("Hexagon")
+                Case Else : Return oRes.GetString("None")
+            End Select
+        End Function
 
     End Class
 
