@@ -43,10 +43,12 @@ Public Class P023_GallaNo
         Dim oSettings As HyDrawCAD2021_Utility.Settings = HyDrawCAD2021_Utility.CUtility.ReadData(doc)
         oSettings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kOptionSequential
         oSettings.GroupByComponentCode = False
+        oSettings.BalloonType = HyDrawCAD2021_Utility.Settings.EnumBalloonType.kCircle
         GallaNo.FGenerateItem.SetResourceManager(New RenneRo.ResManager)
         Dim dlg As New GallaNo.FGenerateItem(New ObjectIdCollection(ids), oSettings)
         Dim tm As Timer = P003_HyDrawAddNewDisplayFormat.Drive(
             P003_HyDrawAddNewDisplayFormat.Stepping("FGenerateItem", Sub(f)
+                                                                        P003_HyDrawAddNewDisplayFormat.Find(Of CheckBox)(f, "ChkUseCurntBalloonType").Checked = False
                                                                         P003_HyDrawAddNewDisplayFormat.Find(Of TextBox)(f, "txtStartWith").Text = "5"
                                                                         P003_HyDrawAddNewDisplayFormat.Find(Of Button)(f, "CommandGenerateItem").PerformClick()
                                                                         ' Left open (its click failed): closed, so that the test fails, not hangs.
