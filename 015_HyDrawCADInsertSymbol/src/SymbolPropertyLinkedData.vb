@@ -22,6 +22,14 @@ Public Module SymbolPropertyLinkedData
     End Function
 
     ''' <summary>
+    ''' Keeps the documents and geometries that the library links to the model with the symbol.
+    ''' </summary>
+    <Extension()>
+    Public Sub SavelinkedData(ByVal oSymbolProp As SymbolProperty, ByVal oEntity As Autodesk.AutoCAD.DatabaseServices.Entity, ByVal ModelCode As String)
+        oSymbolProp.SavelinkedData(oEntity, GetDataLinkedToModel(oSymbolProp, ModelCode))
+    End Sub
+
+    ''' <summary>
     ''' The linked data as the symbol's component XML holds it.
     ''' </summary>
     <Extension()>

@@ -405,7 +405,7 @@ Partial Public Class PropertyManager
                     oSymbolProperty.UpdateEnvelopeDisplayText(OId, Accessories(nCount).NameID, Accessories(nCount).ItemID.Value)
                 End If
 
-                oSymbolProperty.ShowHideEnvelopeDisplayText(OId, Accessories(nCount).ItemID, bAccessaryIDVisible)
+                oSymbolProperty.ShowHideEnvelopeDisplayText(OId, Accessories(nCount).NameID, bAccessaryIDVisible)
 
                 If bAccessaryIDVisible Then
                     oSymbolProperty.DrawEnvelopeAccssryBalloon(OId, "AccessoryID" & nCount, oSymbolProperty.GetBalloonType(OId))

@@ -3,4 +3,10 @@
 ''' </summary>
 Public Class DesignData
     Inherits Properties
+
+    ''' <summary>
+    ''' The object's design note, kept in the drawing apart from its properties.
+    ''' </summary>
+    Public Property DesignNote As String = String.Empty
+
 End Class

@@ -25,19 +25,21 @@ Namespace Global.HyDrawCAD_InsertSymbol
         End Sub
 
         ''' <summary>
-        ''' Keeps the documents and CAD files in the symbol's component XML; Nothing keeps none.
+        ''' Keeps the documents and CAD files in the symbol's component XML, as the insert writes them
+        ''' (LinkedDocuments and LinkedGeometries of LinkedDocument elements); Nothing keeps none.
         ''' </summary>
         Public Sub SavelinkedData(ByVal oEntity As Entity, ByVal oLinkedData As HyDrawSystem.LinkedData)
             Dim doc As XDocument = ReadComponentXml(oEntity)
             If doc Is Nothing Then Exit Sub
             doc.Root.Elements("LinkedData").Remove()
             Dim el As New XElement("LinkedData")
-            For Each Kind As String In {"Document", "Geometry"}
-                Dim Docs As HyDrawSystem.LinkedDocuments = If(Kind = "Document", oLinkedData.LinkedDocuments, oLinkedData.LinkedGeometries)
-                If Docs Is Nothing Then Continue For
-                For Each d As HyDrawSystem.LinkedDocument In Docs
-                    el.Add(New XElement(Kind, New XAttribute("FileName", If(d.FileName, "")), New XAttribute("Description", If(d.Description, "")), New XAttribute("FolderPath", If(d.FolderPath, ""))))
+            For Each Kind As String In {"LinkedDocuments", "LinkedGeometries"}
+                Dim Docs As HyDrawSystem.LinkedDocuments = If(Kind = "LinkedDocuments", oLinkedData.LinkedDocuments, oLinkedData.LinkedGeometries)
+                Dim List As New XElement(Kind)
+                For Each d As HyDrawSystem.LinkedDocument In If(Docs, New HyDrawSystem.LinkedDocuments)
+                    List.Add(New XElement("LinkedDocument", New XAttribute("FileName", If(d.FileName, "")), New XAttribute("Description", If(d.Description, "")), New XAttribute("FolderPath", If(d.FolderPath, ""))))
                 Next
+                el.Add(List)
             Next
             doc.Root.Add(el)
             SaveComponentXml(oEntity, doc)

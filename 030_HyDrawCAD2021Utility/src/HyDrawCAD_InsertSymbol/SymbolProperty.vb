@@ -221,7 +221,7 @@ Namespace Global.HyDrawCAD_InsertSymbol
 
         ''' <summary>
         ''' Fills a component, port, envelope or connection from the symbol: its handle as ShapeID,
-        ''' component type, property sets, accessories, item and assembly IDs.
+        ''' component type, property sets, accessories, linked files, design note, item and assembly IDs.
         ''' </summary>
         Public Sub ReadData(ByVal oEntity As Entity, ByRef HydrawObject As Object)
             Dim comp As HyDrawSystem.ComponentBase = TryCast(HydrawObject, HyDrawSystem.ComponentBase)
@@ -233,6 +233,8 @@ Namespace Global.HyDrawCAD_InsertSymbol
             comp.ModelData = ReadProperties(doc, "ModelData")
             comp.DesignData = ReadProperties(doc, "DesignData")
             comp.Accessories = ReadAccessories(doc)
+            comp.LinkedData = ReadLinkedData(oEntity)
+            CType(comp.DesignData, HyDrawSystem.DesignData).DesignNote = ReadDesignNote(oEntity)
             comp.Symbol.ItemID = New HyDrawSystem.PropertySpec("ItemID", "Item ID", GetItemID(oEntity))
             comp.Symbol.AssemblyID = New HyDrawSystem.PropertySpec("AssemblyID", "Assembly ID", GetInternalProperty(oEntity, "AssemblyID"))
             comp.Symbol.SymbolType = New HyDrawSystem.PropertySpec("SymbolType", "Symbol Type", GetXDataProperty(oEntity, "SymbolType"))
@@ -552,9 +554,15 @@ Namespace Global.HyDrawCAD_InsertSymbol
             Return ParseXml(GetStrFromBuffer(CType(dict.GetAt(key).GetObject(OpenMode.ForRead), Xrecord).Data))
         End Function
 
+        ''' <summary>
+        ''' Writes the component XML in a transaction of its own (part of the open one, if any), so
+        ''' a symbol read earlier can be written from the palette too.
+        ''' </summary>
         Private Sub SaveComponentXml(ByVal oEntity As Entity, ByVal doc As XDocument)
-            Dim tr As Transaction = acDocument.Database.TransactionManager.TopTransaction
-            AddXRecordData(tr, oEntity, GetBufferFromString(doc.ToString(SaveOptions.DisableFormatting), If(IsEnvelope(oEntity), EnvXDataAppName, XDataAppName)))
+            Using tr As Transaction = acDocument.Database.TransactionManager.StartTransaction()
+                AddXRecordData(tr, oEntity, GetBufferFromString(doc.ToString(SaveOptions.DisableFormatting), If(IsEnvelope(oEntity), EnvXDataAppName, XDataAppName)))
+                tr.Commit()
+            End Using
         End Sub
 
         Private Shared Function ParseXml(ByVal Text As String) As XDocument
