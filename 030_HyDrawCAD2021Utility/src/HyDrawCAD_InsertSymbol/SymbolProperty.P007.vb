@@ -105,17 +105,30 @@ Namespace Global.HyDrawCAD_InsertSymbol
         End Function
 
         ''' <summary>
-        ''' Lists the envelope's display texts as its display properties (the "DisplayProperty"
-        ''' Xrecord, as a connection line keeps them), each shown or not, with the application and
-        ''' component type they were read for.
+        ''' Lists the envelope's display texts, or the symbol's attributes that show a property of its
+        ''' model or design data (shown where the attribute is), as its display properties (the
+        ''' "DisplayProperty" Xrecord, as a connection line keeps them), each shown or not, with the
+        ''' application and component type they were read for.
         ''' </summary>
         Public Sub SaveDisplayProperties(ByVal oEntity As Entity, ByVal AppName As String, ByVal AppID As Integer, ByVal ComponentType As String, ByVal Visible As Integer)
-            Dim dt As XElement = EnvDisplayTextElement(oEntity)
-            If dt Is Nothing Then Exit Sub
             Dim root As New XElement("DisplayProperties", New XAttribute("Application", If(AppName, "")), New XAttribute("ApplicationID", AppID), New XAttribute("ComponentType", If(ComponentType, "")))
-            For Each a As XAttribute In dt.Attributes
-                root.Add(New XElement("DisplayProperty", New XAttribute("InternalName", a.Name.LocalName), New XAttribute("DisplayName", a.Name.LocalName), New XAttribute("Visible", Visible <> 0)))
-            Next
+            Dim br As BlockReference = TryCast(oEntity, BlockReference)
+            If br Is Nothing Then
+                Dim dt As XElement = EnvDisplayTextElement(oEntity)
+                If dt Is Nothing Then Exit Sub
+                For Each a As XAttribute In dt.Attributes
+                    root.Add(New XElement("DisplayProperty", New XAttribute("InternalName", a.Name.LocalName), New XAttribute("DisplayName", a.Name.LocalName), New XAttribute("Visible", Visible <> 0)))
+                Next
+            Else
+                Dim doc As XDocument = ReadComponentXml(br)
+                If doc Is Nothing Then Exit Sub
+                Dim Props As List(Of XElement) = doc.Root.Elements().Where(Function(x) x.Name = "ModelData" OrElse x.Name = "DesignData").Elements("Property").ToList()
+                For Each id As ObjectId In br.AttributeCollection
+                    Dim att As AttributeReference = id.GetObject(OpenMode.ForRead)
+                    Dim p As XElement = Props.FirstOrDefault(Function(x) String.Equals(CStr(x.Attribute("InternalName")), att.Tag, StringComparison.OrdinalIgnoreCase))
+                    If p IsNot Nothing Then root.Add(New XElement("DisplayProperty", New XAttribute("InternalName", CStr(p.Attribute("InternalName"))), New XAttribute("DisplayName", CStr(p.Attribute("DisplayName"))), New XAttribute("Visible", Visible <> 0 AndAlso Not att.Invisible)))
+                Next
+            End If
             Dim tr As Transaction = acDocument.Database.TransactionManager.TopTransaction
             Dim rec As New Xrecord
             rec.Data = GetBufferFromString(root.ToString(SaveOptions.DisableFormatting), "DisplayProperty")

@@ -221,7 +221,8 @@ Namespace Global.HyDrawCAD_InsertSymbol
 
         ''' <summary>
         ''' Fills a component, port, envelope or connection from the symbol: its handle as ShapeID,
-        ''' component type, property sets, accessories, linked files, design note, item and assembly IDs.
+        ''' component type, property sets, accessories, linked files, design note, item and assembly IDs
+        ''' and display properties.
         ''' </summary>
         Public Sub ReadData(ByVal oEntity As Entity, ByRef HydrawObject As Object)
             Dim comp As HyDrawSystem.ComponentBase = TryCast(HydrawObject, HyDrawSystem.ComponentBase)
@@ -238,6 +239,7 @@ Namespace Global.HyDrawCAD_InsertSymbol
             comp.Symbol.ItemID = New HyDrawSystem.PropertySpec("ItemID", "Item ID", GetItemID(oEntity))
             comp.Symbol.AssemblyID = New HyDrawSystem.PropertySpec("AssemblyID", "Assembly ID", GetInternalProperty(oEntity, "AssemblyID"))
             comp.Symbol.SymbolType = New HyDrawSystem.PropertySpec("SymbolType", "Symbol Type", GetXDataProperty(oEntity, "SymbolType"))
+            comp.Symbol.DisplayProperties = ReadDisplayProperties(oEntity)
         End Sub
 
         Public Function ReadAccessory(ByVal oEntity As Entity) As HyDrawSystem.Accessories

@@ -1,0 +1,83 @@
+Imports Autodesk.AutoCAD.StandIn
+Imports GartaLix
+Imports HyDrawCAD_InsertSymbol
+Imports HyDrawSystem
+
+''' <summary>
+''' The property palette (021), opened by its PropertyManager command as 004 starts it: the symbol,
+''' line or envelope that the commands select is shown with its properties, accessories and linked
+''' files, and a value edited in its grid is written back to the drawing.
+''' </summary>
+Public Class P021_GartaLix
+    Implements IClassFixture(Of DataServiceFixture)
+
+    ''' <summary>
+    ''' The objects manager, which keeps each drawing's system, and the palette, as the host loads them.
+    ''' </summary>
+    Public Sub New(ByVal fixture As DataServiceFixture)
+        Host.Load(GetType(HyDrawCAD_ObjectsManager.HyDrawObjectsManager).Assembly.Location)
+        Host.Load(GetType(PropertyPaletteClass).Assembly.Location)
+    End Sub
+
+    ''' <summary>
+    ''' The palette's grid of the selected item, once the PropertyManager command has shown it.
+    ''' </summary>
+    Private Shared Function SelectedItemGrid() As HyDrawPropertyGrid
+        Dim Palette As Form = System.Windows.Forms.Application.OpenForms.Cast(Of Form).Single(Function(f) f.Controls.Find("HyDrawPropertyGrid", True).Any())
+        Assert.True(Palette.Visible)
+        Return P003_HyDrawAddNewDisplayFormat.Find(Of HyDrawPropertyGrid)(Palette, "HyDrawPropertyGrid")
+    End Function
+
+    ''' <summary>
+    ''' The library's 4/3 valve inserted as P015 inserts it, given an accessory and a linked data sheet
+    ''' as the insert keeps them.
+    ''' </summary>
+    Private Shared Function AddValve(ByVal doc As Document) As ObjectId
+        Dim SymbolID As ObjectId
+        Assert.True(P015_HyDrawCADInsertSymbol.InsertValve(SymbolID, "", "100,50"))
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim br As BlockReference = tr.GetObject(SymbolID, OpenMode.ForWrite)
+            Dim oAccessory As New Accessory With {.NameID = "AccessoryID0", .ComponentType = "Filter"}
+            oAccessory.ItemID.Value = "1.1"
+            Dim oAccessories As New Accessories
+            oAccessories.Add(oAccessory)
+            Dim oLinked As New LinkedData
+            oLinked.LinkedDocuments.Add(New LinkedDocument With {.FileName = "FV-43.pdf", .Description = "DataSheet", .FolderPath = "docs"})
+            Dim oSymbolProperty As New SymbolProperty(doc)
+            oSymbolProperty.SaveAccessories(br, oAccessories)
+            oSymbolProperty.SavelinkedData(br, oLinked)
+            tr.Commit()
+        End Using
+        HyDrawCAD_ObjectsManager.HyDrawObjectsManager.UpdateActiveHyDrawSystem(SymbolID)
+        Return SymbolID
+    End Function
+
+    <Fact>
+    Public Sub TheSelectedSymbolIsShownWithItsPropertiesAccessoriesAndLinkedFiles()
+        Dim doc As Document = NewDrawing()
+        Dim SymbolID As ObjectId = AddValve(doc)
+        Run("PROPERTYMANAGER")
+        HyDrawPropertyManager.ShowSymbolProperty(SymbolID)
+        Dim Grid As HyDrawPropertyGrid = SelectedItemGrid()
+        Dim Shown As Component = Assert.IsType(Of Component)(Grid.SelectedObject)
+        Assert.Equal("FV-43-24DC", Shown.ModelData("ModelCode").Value)
+        Assert.Equal(New SymbolProperty(doc).GetItemID(SymbolID), Shown.Symbol.ItemID.Value)
+        Assert.Equal({"1.1"}, P003_HyDrawAddNewDisplayFormat.Find(Of ListBox)(Grid, "AccessoryList").Items.Cast(Of Accessory).Select(Function(a) a.ItemID.Value))
+        Assert.Equal({"FV-43.pdf"}, P003_HyDrawAddNewDisplayFormat.Find(Of ListBox)(Grid, "DocumentList").Items.Cast(Of LinkedDocument).Select(Function(d) d.FileName))
+    End Sub
+
+    <Fact>
+    Public Sub AValueEditedInTheGridIsSavedToTheSymbolAndShownInItsText()
+        Dim doc As Document = NewDrawing()
+        Dim SymbolID As ObjectId = AddValve(doc)
+        Run("PROPERTYMANAGER")
+        HyDrawPropertyManager.ShowSymbolProperty(SymbolID)
+        Dim Rows As PropertyGrid = P003_HyDrawAddNewDisplayFormat.Find(Of PropertyGrid)(SelectedItemGrid(), "Grid")
+        System.ComponentModel.TypeDescriptor.GetProperties(Rows.SelectedObject)("Model Data.Description").SetValue(Rows.SelectedObject, "4/3 valve, closed centre")
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Assert.Equal("4/3 valve, closed centre", New SymbolProperty(doc).ReadModelProperties(tr.GetObject(SymbolID, OpenMode.ForRead))("Description").Value)
+        End Using
+        Assert.Contains("attribute Description = ""4/3 valve, closed centre""", Run("LIST"))
+    End Sub
+
+End Class
