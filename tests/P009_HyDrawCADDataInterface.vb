@@ -249,17 +249,7 @@ Public Class P009_HyDrawCADDataInterface
     ''' A pump symbol to find a model for, with the saved search criteria naming its five properties.
     ''' </summary>
     Private Shared Function PumpToSelect() As Component
-        Dim criteria As New SearchCriteria()
-        criteria.SearchUsing = "MODELCODE"
-        For Each name As String In {"Pressure", "Flow", "Displacement", "Speed", "Power"}
-            criteria.DisplayProperty = If(criteria.DisplayProperty, {}).Concat({New oPropertyy With {.InternalName = name, .DisplayName = name, .Condition = ">="}}).ToArray()
-        Next
-        Dim file As String = New HyDrawCAD2021_Utility.CUtility().SearchCriteriaSettingsFile
-        Directory.CreateDirectory(Path.GetDirectoryName(file))
-        Using writer As New StreamWriter(file)
-            Dim serializer As New Xml.Serialization.XmlSerializer(GetType(SearchCriteria))
-            serializer.Serialize(writer, criteria)
-        End Using
+        SaveSearchCriteria("Pressure", "Flow", "Displacement", "Speed", "Power")
         Dim pump As New Component()
         pump.InternalProperties.AddProperty(New PropertySpec("ComponentType", "Component Type", "Pump"))
         pump.InternalProperties.AddProperty(New PropertySpec("SymbolName", "Symbol", "PUMP_FIXED"))
@@ -272,9 +262,27 @@ Public Class P009_HyDrawCADDataInterface
     End Function
 
     ''' <summary>
+    ''' The search criteria saved in the settings: a search by model code, with these properties
+    ''' (the service searches by five).
+    ''' </summary>
+    Friend Shared Sub SaveSearchCriteria(ParamArray Names() As String)
+        Dim criteria As New SearchCriteria()
+        criteria.SearchUsing = "MODELCODE"
+        For Each name As String In Names
+            criteria.DisplayProperty = If(criteria.DisplayProperty, {}).Concat({New oPropertyy With {.InternalName = name, .DisplayName = name, .Condition = ">="}}).ToArray()
+        Next
+        Dim file As String = New HyDrawCAD2021_Utility.CUtility().SearchCriteriaSettingsFile
+        Directory.CreateDirectory(Path.GetDirectoryName(file))
+        Using writer As New StreamWriter(file)
+            Dim serializer As New Xml.Serialization.XmlSerializer(GetType(SearchCriteria))
+            serializer.Serialize(writer, criteria)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' A left click on a cell of the grid, as the mouse gives it.
     ''' </summary>
-    Private Shared Sub Click(ByVal grid As DataGridView, ByVal column As Integer, ByVal row As Integer)
+    Friend Shared Sub Click(ByVal grid As DataGridView, ByVal column As Integer, ByVal row As Integer)
         Dim args As New DataGridViewCellMouseEventArgs(column, row, 1, 1, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
         GetType(DataGridView).GetMethod("OnCellMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, {args})
     End Sub
@@ -287,8 +295,8 @@ Public Class P009_HyDrawCADDataInterface
     ''' Runs show, which opens a dialog as the code does, and hands each window that comes on top
     ''' (the dialog, a message box) once to answer, on the UI thread.
     ''' </summary>
-    Private Shared Sub Answer(ByVal show As Action, ByVal answerForm As Action(Of Form))
-        Dim seen As New HashSet(Of Form)
+    Friend Shared Sub Answer(ByVal show As Action, ByVal answerForm As Action(Of Form))
+        Dim seen As New HashSet(Of Form)(System.Windows.Forms.Application.OpenForms.Cast(Of Form))
         Dim failure As Exception = Nothing
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick, Sub()

@@ -80,4 +80,37 @@ Public Class P021_GartaLix
         Assert.Contains("attribute Description = ""4/3 valve, closed centre""", Run("LIST"))
     End Sub
 
+    ''' <summary>
+    ''' EDITCONPROP (its command object made once the palette has loaded, as at start-up) opens the
+    ''' library's model selection for the selected symbol; the model chosen there gives the symbol
+    ''' its values again.
+    ''' </summary>
+    <Fact>
+    Public Sub EditConPropFetchesTheModelChosenInTheLibraryIntoTheSymbol()
+        Dim doc As Document = NewDrawing()
+        Dim SymbolID As ObjectId = AddValve(doc)
+        Run("PROPERTYMANAGER")
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim oModelData As Properties = New SymbolProperty(doc).ReadModelProperties(tr.GetObject(SymbolID, OpenMode.ForRead))
+            oModelData("Description").Value = "changed"
+            Call New SymbolProperty(doc).SaveModelProperties(tr.GetObject(SymbolID, OpenMode.ForWrite), oModelData)
+            tr.Commit()
+        End Using
+        HyDrawCAD_ObjectsManager.HyDrawObjectsManager.UpdateActiveHyDrawSystem(SymbolID)
+        P009_HyDrawCADDataInterface.SaveSearchCriteria("Pressure", "Flow", "Voltage", "PortSize", "Description")
+        P009_HyDrawCADDataInterface.Answer(Sub() Run("EDITCONPROP", SymbolID.Handle.ToString()),
+               Sub(f)
+                   P003_HyDrawAddNewDisplayFormat.Find(Of RadioButton)(f, "rbLocalComponentData").PerformClick()
+                   P003_HyDrawAddNewDisplayFormat.Find(Of TextBox)(f, "TxtModelCode").Text = "FV"
+                   P003_HyDrawAddNewDisplayFormat.Find(Of Button)(f, "ButtSearch").PerformClick()
+                   Dim grid As DataGridView = P003_HyDrawAddNewDisplayFormat.Find(Of DataGridView)(f, "DGVModelProperties")
+                   grid.CurrentCell = grid.Rows(0).Cells(1)
+                   P009_HyDrawCADDataInterface.Click(grid, 1, 0)
+                   P003_HyDrawAddNewDisplayFormat.Find(Of Button)(f, "ButtOK").PerformClick()
+               End Sub)
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Assert.Equal("4/3 valve", New SymbolProperty(doc).ReadModelProperties(tr.GetObject(SymbolID, OpenMode.ForRead))("Description").Value)
+        End Using
+    End Sub
+
 End Class

@@ -3099,6 +3099,7 @@ Public Class ComponentData
     End Function
 
     Public Function GetPropertyDetailsByID(ByVal PropertyID As Integer) As Data.DataTable
+        If UseWCFService() Then Return RowsWhere(GetProperties(), "PropertyID", PropertyID)
         Return oDataComponent.GetPropertyDetailsByID(PropertyID)
     End Function
 
@@ -3117,7 +3118,20 @@ Public Class ComponentData
     End Function
 
     Public Function GetDesignProperties(ByVal InternalName As String) As Data.DataTable
+        If UseWCFService() Then Return RowsWhere(GetDesignProperties(), "InternalName", InternalName)
         Return oDataComponent.GetDesignProperties(InternalName)
+    End Function
+
+    ''' <summary>
+    ''' The rows of a table that the service sends whose column holds the value: in service mode, what
+    ''' the local data's query by that column gives.
+    ''' </summary>
+    Private Function RowsWhere(ByVal oTable As DataTable, ByVal Column As String, ByVal Value As Object) As DataTable
+        Dim oRows As DataTable = oTable.Clone()
+        For Each oRow As DataRow In oTable.Rows
+            If String.Equals(oRow(Column).ToString(), Value.ToString(), StringComparison.OrdinalIgnoreCase) Then oRows.ImportRow(oRow)
+        Next
+        Return oRows
     End Function
     Public Function GetTableData(ByVal TableName As String) As DataTable
         Return oDataComponent.GetTableData(TableName)

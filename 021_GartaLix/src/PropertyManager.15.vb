@@ -89,13 +89,12 @@ Partial Public Class PropertyManager
                         Dim typeOfcomp As String = oSymbolProperty.GetComponentType(ment)
                         Dim ApplicationTypeID As Integer = oSymbolProperty.GetApplicationTypeID(ment)
                         Dim Display As Boolean = False
-                        ' Any selected object that is not a Component is cast to Port; another
-                        ' type throws, and the empty Catch ends the update with no message.
-                        If TypeOf (HyDrawPropertyGrid.SelectedObject) Is Component Then
-                            Dim oComponet As Component = CType(HyDrawPropertyGrid.SelectedObject, Component)
+                        ' The changed object that is not a Component is a Port.
+                        If TypeOf (e.ObjectChanged) Is Component Then
+                            Dim oComponet As Component = CType(e.ObjectChanged, Component)
                             Display = oComponet.Symbol.DisplayProperties.PropertyVisible(e.PropertyChanged.InternalName)
                         Else
-                            Dim oPort As HyDrawSystem.Port = CType(HyDrawPropertyGrid.SelectedObject, HyDrawSystem.Port)
+                            Dim oPort As HyDrawSystem.Port = CType(e.ObjectChanged, HyDrawSystem.Port)
                             Display = oPort.Symbol.DisplayProperties.PropertyVisible(e.PropertyChanged.InternalName)
                         End If
                         oSymbolProperty.AddDisplayProperties(dbobject.Id, e.PropertyChanged.InternalName, ApplicationTypeID, typeOfcomp, textsize, lineLen, Display, Displayunit, False, False, False)
