@@ -36,17 +36,6 @@ Namespace Global.HyDrawCAD_InsertSymbol
         End Sub
 
         ''' <summary>
-        ''' Sets an accessory's item ID, its text keeping its height and whether it is shown.
-        ''' </summary>
-        Public Sub UpdateAccessoryItemID(ByVal SymbolID As ObjectId, ByVal NameID As String, ByVal ItemID As String)
-            Write(SymbolID, Sub(e, tr)
-                                SetAccessoryItemIDInXml(e, NameID, ItemID, -1)
-                                Dim att As AttributeReference = FindAttribute(e, NameID)
-                                If att IsNot Nothing Then SetAttribute(e, NameID, ItemID, att.Height, Not att.Invisible)
-                            End Sub)
-        End Sub
-
-        ''' <summary>
         ''' The envelope's display text of this name, or Nothing.
         ''' </summary>
         Private Function EnvelopeText(ByVal tr As Transaction, ByVal oEnvelope As Entity, ByVal InternalName As String) As DBText
@@ -55,11 +44,6 @@ Namespace Global.HyDrawCAD_InsertSymbol
             Dim id As ObjectId = acDocument.Database.GetObjectId(False, New Handle(CLng(TextHandle)), 0)
             If id.IsNull OrElse id.IsErased Then Return Nothing
             Return TryCast(tr.GetObject(id, OpenMode.ForRead), DBText)
-        End Function
-
-        Public Function IsEnvelopePropertyVisible(ByVal oEnvelope As Entity, ByVal InternalName As String) As Boolean
-            Dim oText As DBText = EnvelopeText(acDocument.Database.TransactionManager.TopTransaction, oEnvelope, InternalName)
-            Return oText IsNot Nothing AndAlso oText.Visible
         End Function
 
         Public Sub ShowHideEnvelopeDisplayText(ByVal SymbolID As ObjectId, ByVal oAccessory As HyDrawSystem.Accessory, ByVal Visible As Boolean)

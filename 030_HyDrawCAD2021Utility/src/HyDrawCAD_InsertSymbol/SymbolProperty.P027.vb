@@ -11,11 +11,14 @@ Namespace Global.HyDrawCAD_InsertSymbol
     Partial Public Class SymbolProperty
 
         ''' <summary>
-        ''' Shows or hides the symbol's attribute tagged InternalName; False when it has none.
+        ''' Shows or hides the symbol's attribute tagged InternalName, or the text an envelope or a line
+        ''' lists for it; False when it has neither.
         ''' </summary>
         Public Function ShowHideDisplayText(ByVal SymbolID As ObjectId, ByVal InternalName As String, ByVal Visible As Boolean) As Boolean
             Dim Found As Boolean = False
             Write(SymbolID, Sub(e, tr)
+                                Dim Text As Entity = LineText(tr, e, InternalName)
+                                If Text IsNot Nothing Then Text.UpgradeOpen() : Text.Visible = Visible : Found = True
                                 Dim att As AttributeReference = FindAttribute(e, InternalName)
                                 If att Is Nothing Then Exit Sub
                                 att.UpgradeOpen()
