@@ -30,10 +30,6 @@ Namespace Global.HyDrawCAD_InsertSymbol
             End If
         End Sub
 
-        Public Sub DrawEnvelopeAccssryBalloon(ByVal acTrans As Transaction, ByVal oEnvelope As Polyline, ByVal NameID As String, ByVal BalloonType As Settings.EnumBalloonType)
-            DrawEnvelopeAccssryBalloon(oEnvelope.ObjectId, NameID, BalloonType)
-        End Sub
-
         Public Sub DrawEnvelopeAccssryBalloonForChild(ByVal acTrans As Transaction, ByVal oEnvelope As Polyline, ByVal NameID As String, ByVal BalloonType As Settings.EnumBalloonType)
             DrawEnvelopeAccssryBalloonForChild(oEnvelope.ObjectId, NameID, BalloonType)
         End Sub

@@ -203,11 +203,6 @@ Namespace Global.HyDrawCAD_InsertSymbol
             End If
         End Sub
 
-        Public Sub AddDisplayProperty(ByVal oBlkRef As BlockReference, ByVal Value As String, ByVal InternalName As String, ByVal Visible As Boolean)
-            Dim TextHeight As Double = CUtility.ReadData(acDocument).DisplayTextSize
-            AddDisplayPropertyTextEntity(oBlkRef.ObjectId, InternalName, Value, TextHeight, TextHeight, Visible, False, False)
-        End Sub
-
         ''' <summary>
         ''' The app whose XData lists the texts of an envelope ("VESTHyDrawEnv") or a line ("VESTHyDraw").
         ''' </summary>
