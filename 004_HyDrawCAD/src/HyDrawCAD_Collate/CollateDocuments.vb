@@ -8,7 +8,7 @@ Namespace Global.HyDrawCAD_Collate
     ''' <summary>
     ''' Collates the files that the library links to the models of the selected symbols into one
     ''' folder: their documents (CollateDocs) or their CAD files (CollateCADFiles), as the insert keeps
-    ''' them with each symbol (its linked data: the file's path and name).
+    ''' them with each symbol (its linked data: each file's name and folder).
     ''' </summary>
     Public Class CollateDocuments
 
@@ -38,8 +38,8 @@ Namespace Global.HyDrawCAD_Collate
         End Sub
 
         ''' <summary>
-        ''' Copies each linked file of the symbols once into the folder, under its own file name, and
-        ''' names the files that are not where the symbol says. Returns the files copied.
+        ''' Copies each linked file of the symbols once into the folder, and names the files that are
+        ''' not where the symbol says. Returns the files copied.
         ''' </summary>
         Public Function CollateFiles(ByVal acDoc As Document, ByVal SymbolIDs As ObjectIdCollection, ByVal CADFiles As Boolean, ByVal Folder As String) As List(Of String)
             Dim Copied As New List(Of String)
@@ -50,13 +50,13 @@ Namespace Global.HyDrawCAD_Collate
                 For Each SymbolID As ObjectId In SymbolIDs
                     Dim oLinkedData As HyDrawSystem.LinkedData = oSymbolProperty.ReadLinkedData(acTrans.GetObject(SymbolID, OpenMode.ForRead))
                     For Each oLinkedDoc As HyDrawSystem.LinkedDocument In If(CADFiles, oLinkedData.LinkedGeometries, oLinkedData.LinkedDocuments)
-                        Dim FileName As String = oLinkedDoc.FolderPath.Substring(oLinkedDoc.FolderPath.LastIndexOfAny({"\"c, "/"c}) + 1)
-                        If Copied.Contains(FileName, StringComparer.OrdinalIgnoreCase) Then Continue For
-                        If IO.File.Exists(oLinkedDoc.FolderPath) Then
-                            IO.File.Copy(oLinkedDoc.FolderPath, Folder & "\" & FileName, True)
-                            Copied.Add(FileName)
-                        ElseIf Not Missing.Contains(oLinkedDoc.FolderPath) Then
-                            Missing.Add(oLinkedDoc.FolderPath)
+                        Dim LinkedFile As String = oLinkedDoc.FolderPath & "\" & oLinkedDoc.FileName
+                        If Copied.Contains(oLinkedDoc.FileName, StringComparer.OrdinalIgnoreCase) Then Continue For
+                        If IO.File.Exists(LinkedFile) Then
+                            IO.File.Copy(LinkedFile, Folder & "\" & oLinkedDoc.FileName, True)
+                            Copied.Add(oLinkedDoc.FileName)
+                        ElseIf Not Missing.Contains(LinkedFile) Then
+                            Missing.Add(LinkedFile)
                         End If
                     Next
                 Next

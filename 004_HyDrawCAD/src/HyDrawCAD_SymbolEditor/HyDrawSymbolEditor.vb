@@ -17,10 +17,10 @@ Namespace Global.HyDrawCAD_SymbolEditor
         Public Shared Sub LoadSymbolEditor(ByVal BlockName As String, ByVal AddEditType As Integer, ByVal FilePath As String, ByVal blockCount As Integer)
             Dim oResManager As New RenneRo.ResManager
             If EditorPalette Is Nothing Then
-                EditorPalette = New PaletteSet(oResManager.GetString("OpenLibraryEditor"))
+                EditorPalette = New PaletteSet(oResManager.GetString("EditSymbol"))
                 SymbolInfo = New Label
                 SymbolInfo.Name = "LblSymbolInfo"
-                EditorPalette.Add(oResManager.GetString("OpenLibraryEditor"), SymbolInfo)
+                EditorPalette.Add(oResManager.GetString("EditSymbol"), SymbolInfo)
             End If
             Dim EditModes As String() = {"", "EditMasterSymbol", "AddNewMasterSymbol", "EditSymbol", "BuildSymbol"}
             SymbolInfo.Text = oResManager.GetString("Symbol") & ": " & BlockName & vbLf &
