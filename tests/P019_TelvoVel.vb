@@ -1,0 +1,145 @@
+Imports System.IO
+Imports Autodesk.AutoCAD.StandIn
+Imports HyDrawCAD_InsertSymbol
+Imports OfficeOpenXml
+Imports DatabaseServices = Autodesk.AutoCAD.DatabaseServices
+
+''' <summary>
+''' The parts list (019): started as 004's PartsList command starts it (behind its licence check,
+''' which refuses here), the parts of the selected symbols listed, exported to Excel and inserted as
+''' a table; symbols inserted from a parts list read back from Excel; IUU's block.
+''' </summary>
+Public Class P019_TelvoVel
+    Implements IClassFixture(Of DataServiceFixture)
+
+    Public Sub New(ByVal fixture As DataServiceFixture)
+        Host.Load(GetType(HyDrawCAD_ObjectsManager.HyDrawObjectsManager).Assembly.Location)
+        Host.Load(GetType(TelvoVel.PartsList).Assembly.Location)
+    End Sub
+
+    Private Shared Function Find(Of T As Control)(ByVal parent As Control, ByVal Name As String) As T
+        Return CType(parent.Controls.Find(Name, True)(0), T)
+    End Function
+
+    ''' <summary>Two identical valves and a third, the parts list of all three opened as CreatePartList opens it.</summary>
+    Private Shared Function OpenList(ByRef ids() As ObjectId) As TelvoVel.FPartsList
+        Dim doc As Document = NewDrawing()
+        ' Identical items share their item ID, which the list groups by (no count, no separator).
+        Dim oSettings As HyDrawCAD2021_Utility.Settings = HyDrawCAD2021_Utility.CUtility.ReadData(doc)
+        oSettings.ComponentItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kNone
+        oSettings.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kNone
+        HyDrawCAD2021_Utility.CUtility.SaveData(oSettings, doc)
+        ReDim ids(2)
+        For i As Integer = 0 To 2
+            Assert.True(P015_HyDrawCADInsertSymbol.InsertValve(ids(i), "", (i * 40) & ",0"))
+        Next
+        TelvoVel.FPartsList.SetResourceManager(New RenneRo.ResManager)
+        Dim list As TelvoVel.FPartsList = TelvoVel.FPartsList.GetInstance(New ObjectIdCollection(ids))
+        Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(list)
+        Return list
+    End Function
+
+    <Fact>
+    Public Sub ListCommandsAreRefusedWithoutALicence()
+        NewDrawing()
+        Run("HyDrawPartsList")
+        Run("HyDrawInsertSymbolPartsList")
+        Assert.Empty(System.Windows.Forms.Application.OpenForms.OfType(Of TelvoVel.FPartsList))
+        Assert.Empty(System.Windows.Forms.Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType().Name = "fInsertfromBOM"))
+    End Sub
+
+    <Fact>
+    Public Sub IUUInsertsTheUpdateTableBlockAtTheOriginOnce()
+        Dim doc As Document = NewDrawing()
+        Run("IUU")
+        Run("IUU")
+        Dim refs As List(Of BlockReference) = CType(doc.Database.CurrentSpaceId.GetObject(OpenMode.ForRead), BlockTableRecord).Cast(Of ObjectId).
+            Select(Function(id) TryCast(id.GetObject(OpenMode.ForRead), BlockReference)).Where(Function(b) b IsNot Nothing).ToList()
+        Assert.Equal(2, refs.Count)
+        Assert.Equal(refs(0).BlockTableRecord, refs(1).BlockTableRecord)
+        Assert.Equal("UpdateTable", refs(0).Name)
+        Assert.Equal(Point3d.Origin, refs(1).Position)
+    End Sub
+
+    <Fact>
+    Public Sub PartsAreListedGroupedExportedAndInsertedAsATable()
+        Dim ids() As ObjectId = Nothing
+        Dim list As TelvoVel.FPartsList = OpenList(ids)
+        Try
+            Find(Of Button)(list, "ButtNext").PerformClick()
+            Dim grid As DataGridView = Find(Of DataGridView)(list, "DataGridPartsList")
+            ' The three valves share item ID and model: one row of quantity 3, its symbols' keys joined.
+            Assert.Equal(1, grid.RowCount)
+            Assert.Equal({"1", "3", "FV-43-24DC", "Fabrikam Valves"}, {"ItemID", "Quantity", "ModelCode", "Manufacturer"}.Select(Function(c) CStr(grid.Rows(0).Cells(c).Value)))
+            Assert.Equal(3, CStr(grid.Rows(0).Cells("Name").Value).Split(";"c).Length)
+
+            Dim xlsx As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xlsx")
+            P011_PeldeZo.AnswerSaveDialog(xlsx)
+            Find(Of Button)(list, "ButtExporttoExcel").PerformClick()
+            Using p As New ExcelPackage(New FileInfo(xlsx))
+                Dim sheet As ExcelWorksheet = p.Workbook.Worksheets(1)
+                Assert.Equal({"Item", "Qty", "Model Code"}, {sheet.Cells(1, 1).Text, sheet.Cells(1, 2).Text, sheet.Cells(1, 3).Text})
+                Assert.Equal({"1", "3", "FV-43-24DC"}, {sheet.Cells(2, 1).Text, sheet.Cells(2, 2).Text, sheet.Cells(2, 3).Text})
+                Assert.Equal(2, sheet.Dimension.End.Row)
+            End Using
+            File.Delete(xlsx)
+
+            HostIO.In = New StringReader("100,50" & vbLf & "300,0" & vbLf)
+            Find(Of Button)(list, "ButtInsert").PerformClick()
+            Dim doc As Document = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument
+            Dim table As DatabaseServices.Table = CType(doc.Database.CurrentSpaceId.GetObject(OpenMode.ForRead), BlockTableRecord).Cast(Of ObjectId).
+                Select(Function(id) TryCast(id.GetObject(OpenMode.ForRead), DatabaseServices.Table)).Single(Function(t) t IsNot Nothing)
+            Assert.Equal(New Point3d(100, 50, 0), table.Position)
+            Assert.Equal({"Item", "1"}, {table.Cells(0, 0).TextString, table.Cells(1, 0).TextString})
+            Assert.Equal("FV-43-24DC", table.Cells(1, 2).TextString)
+            Assert.NotNull(table.GetXDataForApplication("VESTHyDrawPartsList"))
+        Finally
+            list.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SymbolsAreInsertedFromAPartsListReadFromExcel()
+        Dim doc As Document = NewDrawing()
+        Dim oUtility As New HyDrawCAD2021_Utility.CUtility
+        oUtility.SymbolLibraryPath = Path.Combine(Path.GetDirectoryName(GetType(CInsertSymbol).Assembly.Location), "Symbol Library")
+        Dim xlsx As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xlsx")
+        Using p As New ExcelPackage(New FileInfo(xlsx))
+            Dim sheet As ExcelWorksheet = p.Workbook.Worksheets.Add("Parts")
+            sheet.Cells("A1:B3").Value = {{"Model Code", "Qty"}, {"FV-43-24DC", "2"}, {"NO-SUCH-MODEL", "1"}}
+            p.Save()
+        End Using
+        ' The dialog is a Friend class of 019, opened as InsertFromPartList opens it once the licence is granted.
+        Dim form As Type = GetType(TelvoVel.PartsList).Assembly.GetType("TelvoVel.fInsertfromBOM")
+        form.GetMethod("SetResourceManager").Invoke(Nothing, {New RenneRo.ResManager})
+        Dim dlg As Form = form.GetMethod("GetInstance").Invoke(Nothing, Nothing)
+        Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(dlg)
+        Try
+            P011_PeldeZo.AnswerSaveDialog(xlsx, "Open")
+            Find(Of Button)(dlg, "ButtBrowse").PerformClick()
+            Dim rows As ListView = Find(Of ListView)(dlg, "LVBOM")
+            Assert.Equal({"FV-43-24DC", "NO-SUCH-MODEL"}, rows.Items.Cast(Of ListViewItem).Select(Function(r) r.Text))
+            Assert.Equal("A", Find(Of TextBox)(dlg, "TxtModelCode").Text)
+            ' The first row's quantity of 2 asks for two insertion points.
+            rows.Items(0).Selected = True
+            HostIO.In = New StringReader("10,10" & vbLf & "60,10" & vbLf)
+            HostIO.Out = New StringWriter()
+            Find(Of Button)(dlg, "ButtInsert").PerformClick()
+            Assert.Equal(System.Drawing.Color.PaleGreen, rows.Items(0).BackColor)
+            Dim valves As List(Of BlockReference) = CType(doc.Database.CurrentSpaceId.GetObject(OpenMode.ForRead), BlockTableRecord).Cast(Of ObjectId).
+                Select(Function(id) TryCast(id.GetObject(OpenMode.ForRead), BlockReference)).Where(Function(b) b IsNot Nothing).ToList()
+            Assert.Equal({New Point3d(10, 10, 0), New Point3d(60, 10, 0)}, valves.Select(Function(b) b.Position))
+            Assert.Equal("FV-43-24DC", New SymbolProperty(doc).ReadSymbolProperties(valves(1), "ModelData")("ModelCode").Value)
+            ' A model the library does not hold is marked red and logged.
+            rows.Items(0).Selected = False
+            rows.Items(1).Selected = True
+            Find(Of Button)(dlg, "ButtInsert").PerformClick()
+            Assert.Equal(System.Drawing.Color.Red, rows.Items(1).BackColor)
+            Assert.Contains("NO-SUCH-MODEL", TelvoVel.Log.LogText)
+        Finally
+            dlg.Close()
+            File.Delete(xlsx)
+        End Try
+    End Sub
+
+End Class
