@@ -61,7 +61,7 @@ namespace HyDrawDataServiceStandIn
         static DataRow First(string table, string column, object value) => Library.Rows(table, column, value).FirstOrDefault();
 
         public DataTable GetApplications() => Library.Use(d =>
-            Library.Copy("Applications", "Applications", Library.Table("Applications").Rows.Cast<DataRow>(), "ApplicationID:int", "Application"));
+            Library.Copy("Applications", "Applications", Library.Table("Applications").Rows.Cast<DataRow>(), "Application", "ApplicationID:int"));
 
         public string[] GetApplicationList() => Library.Use(d => Library.Table("Applications").Rows.Cast<DataRow>().Select(r => r["Application"].ToString()).ToArray());
 

@@ -10,24 +10,12 @@ namespace HyDrawDataServiceStandIn
 {
     public partial interface IHyDrawCAD80032BitDataService
     {
-        [OperationContract] DataTable GetApplications();
-        [OperationContract] int GetApplicationID(string application);
-        [OperationContract] DataTable GetLibraryDetail(int LibraryID);
         [OperationContract] bool AddNewSymbolData(string DrawingName, int NodeID, string path, string compType, string symbolType, bool IsStackable);
         [OperationContract] bool UpdateDateModified(string SymbolName);
     }
 
     public partial class ComponentDataService
     {
-        public DataTable GetApplications() => Library.Use(d =>
-            Library.Copy("Applications", "Applications", Library.Table("Applications").Rows.Cast<DataRow>(), "Application", "ApplicationID:int"));
-
-        public int GetApplicationID(string application) => Library.Use(d =>
-            Library.Rows("Applications", "Application", application).Select(r => int.Parse(r["ApplicationID"].ToString(), Inv)).FirstOrDefault());
-
-        public DataTable GetLibraryDetail(int LibraryID) => Library.Use(d =>
-            Library.Copy("SymbolLibraries", "SymbolLibraries", Library.Rows("SymbolLibraries", "LibraryID", LibraryID), "LibraryID:int", "LibraryName", "SymbolLibraryPath", "DataBaseName"));
-
         /// <summary>A new symbol of the library's folder NodeID, last in its order; its type and application by name.</summary>
         public bool AddNewSymbolData(string DrawingName, int NodeID, string path, string compType, string symbolType, bool IsStackable) => Library.Change(d =>
         {

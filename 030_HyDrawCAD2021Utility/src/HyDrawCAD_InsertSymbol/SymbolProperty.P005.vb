@@ -11,13 +11,6 @@ Namespace Global.HyDrawCAD_InsertSymbol
             Return Read(SymbolID, Function(e) IsValidSymbol(e))
         End Function
 
-        ''' <summary>
-        ''' The component type of the symbol, read in the caller's transaction.
-        ''' </summary>
-        Public Function GetComponentType(ByVal acTrans As Transaction, ByVal SymbolID As ObjectId) As String
-            Return GetComponentType(CType(acTrans.GetObject(SymbolID, OpenMode.ForRead), Entity))
-        End Function
-
     End Class
 
 End Namespace

@@ -18,10 +18,6 @@ Namespace Global.HyDrawCAD_InsertSymbol
             UpadatePropertyValueByInternalName(oEntity, oProp, "ModelData")
         End Sub
 
-        Public Sub UpadateDesignPropertyValue(ByVal oEntity As Entity, ByVal oProp As HyDrawSystem.PropertySpec)
-            UpadatePropertyValueByInternalName(oEntity, oProp, "DesignData")
-        End Sub
-
         ''' <summary>
         ''' Sets a model property of the symbol's accessory named "ACCESSORYID" and its place (0 for the first).
         ''' </summary>
