@@ -28,6 +28,8 @@ Public Class P019_TelvoVel
         Dim oSettings As HyDrawCAD2021_Utility.Settings = HyDrawCAD2021_Utility.CUtility.ReadData(doc)
         oSettings.ComponentItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kNone
         oSettings.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kNone
+        oSettings.CompGroupIdenticalItems = True
+        oSettings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kOption0
         HyDrawCAD2021_Utility.CUtility.SaveData(oSettings, doc)
         ReDim ids(2)
         For i As Integer = 0 To 2
