@@ -10,7 +10,7 @@ Partial Public Class FLicenseDetails
     Private oLicenseCheck As New RenneRen.CLicenseCheck
     Private ActivationUtilityInst As RenneRen.FlexNet.ActivationUtility
     Private BorrowedFULID As String = String.Empty
-    Private SelectedActivity As RenneRen.MLicenseCheck.ActivityModes = RenneRen.MLicenseCheck.ActivityModes.None
+    Private SelectedActivity As RenneRen.MLicenseCheck.ActivityModes = RenneRen.MLicenseCheck.ActivityModes.Activation
     ''' <summary>
     ''' The number of days ahead of today that a network licence can be borrowed.
     ''' </summary>
@@ -76,7 +76,7 @@ Partial Public Class FLicenseDetails
             ' The server string is port, "@", then host, for example "27000@srv01". The raw port
             ' is used here, including "0".
             ActivationUtilityInst.ActivationServer = oUtility.LockServerPort & "@" & oUtility.LockComputerName
-            ActivationUtilityInst.CommunicationType = CommunicationTypes.TCP_IP
+            ActivationUtilityInst.CommunicationType = CommunicationTypes.licenseServer
 
             DateTimePickerBorrow.MinDate = DateTime.Today
             ' Borrowing is limited to today through MaxBorrowPeriod days ahead; opened on 1 March,
@@ -214,7 +214,7 @@ Partial Public Class FLicenseDetails
                     BtnActivate.Enabled = True
                 End If
 
-                If SelectedActivity = MLicenseCheck.ActivityModes.None Then
+                If SelectedActivity = MLicenseCheck.ActivityModes.Activation Then
                     If StrTSData = "" Then
                         TxtLicenseStatus.Text = resManager.GetString("ReturnAction")
                         BtnActivate.Enabled = False
@@ -360,11 +360,11 @@ Partial Public Class FLicenseDetails
                 TxtLineType.Text = resManager.GetString("TrialMsg")
                 BtnActivate.Enabled = False
                 BtnRenew.Enabled = False
-                SelectedActivity = MLicenseCheck.ActivityModes.None
+                SelectedActivity = MLicenseCheck.ActivityModes.Activation
             Else
                 TxtLineType.Text = resManager.GetString("TermLicense")
                 BtnRenew.Enabled = True
-                SelectedActivity = MLicenseCheck.ActivityModes.StandaloneUpdate
+                SelectedActivity = MLicenseCheck.ActivityModes.Upgrade
                 If OLicenseTransfer = True Then
                     BtnActivate.Enabled = False
                 Else
@@ -382,23 +382,23 @@ Partial Public Class FLicenseDetails
             ' Repair is checked before activation, so a licence that needs repair never gets the
             ' StandaloneUpdate mode.
             If ActivationUtilityInst.IsRepairNeeded() = True Then
-                SelectedActivity = MLicenseCheck.ActivityModes.RepairNeeded
+                SelectedActivity = MLicenseCheck.ActivityModes.Repair
                 TxtLineType.Text = resManager.GetString("RepairNeeded")
                 BtnActivate.Enabled = False
 
             ElseIf ActivationUtilityInst.IsProductActivated Then
-                SelectedActivity = MLicenseCheck.ActivityModes.StandaloneUpdate
+                SelectedActivity = MLicenseCheck.ActivityModes.Upgrade
                 TxtLineType.Text = resManager.GetString("Standalone")
             Else    'Product not yet activated
                 If FulfillmentID.ToUpperInvariant.EndsWith("_TRIAL") Then
                     TxtLineType.Text = resManager.GetString("TrialMsg")
                     BtnActivate.Enabled = False
                     BtnRenew.Enabled = False
-                    SelectedActivity = MLicenseCheck.ActivityModes.None
+                    SelectedActivity = MLicenseCheck.ActivityModes.Activation
                 Else
                     TxtLineType.Text = resManager.GetString("TermLicense")
                     BtnRenew.Enabled = True
-                    SelectedActivity = MLicenseCheck.ActivityModes.StandaloneUpdate
+                    SelectedActivity = MLicenseCheck.ActivityModes.Upgrade
                     If OLicenseTransfer = True Then
                         BtnActivate.Enabled = False
                     Else
@@ -518,19 +518,19 @@ Partial Public Class FLicenseDetails
     Private Sub BtnActivate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnActivate.Click
         Dim OLicenseTransferred As Boolean = False
         Select Case SelectedActivity
-            Case MLicenseCheck.ActivityModes.None
+            Case MLicenseCheck.ActivityModes.Activation
                 LicenseAuthorization.SetResourceManager(resManager)
-                Dim NewLicAuth As New LicenseAuthorization(MLicenseCheck.ActivityModes.None, True)
+                Dim NewLicAuth As New LicenseAuthorization(MLicenseCheck.ActivityModes.Activation, True)
                 NewLicAuth.ShowDialog()
                 NewLicAuth = Nothing
-            Case MLicenseCheck.ActivityModes.RepairNeeded
+            Case MLicenseCheck.ActivityModes.Repair
                 LicenseAuthorization.SetResourceManager(resManager)
-                Dim NewLicAuth As New LicenseAuthorization(MLicenseCheck.ActivityModes.RepairNeeded, True)
+                Dim NewLicAuth As New LicenseAuthorization(MLicenseCheck.ActivityModes.Repair, True)
                 NewLicAuth.ShowDialog()
                 NewLicAuth = Nothing
-            Case MLicenseCheck.ActivityModes.StandaloneUpdate
+            Case MLicenseCheck.ActivityModes.Upgrade
                 LicenseAuthorization.SetResourceManager(resManager)
-                Dim NewLicAuth As New LicenseAuthorization(MLicenseCheck.ActivityModes.StandaloneUpdate, True)
+                Dim NewLicAuth As New LicenseAuthorization(MLicenseCheck.ActivityModes.Upgrade, True)
                 NewLicAuth.LicenseKey = TxtLicenseKey.Text
                 NewLicAuth.ShowDialog()
                 If NewLicAuth.LicenseTransferred Then
@@ -559,7 +559,7 @@ Partial Public Class FLicenseDetails
     Private Sub BtnRenew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnRenew.Click
 
         LicenseAuthorization.SetResourceManager(resManager)
-        Dim NewLicAuth As New LicenseAuthorization(MLicenseCheck.ActivityModes.LicenseRenewal, True)
+        Dim NewLicAuth As New LicenseAuthorization(MLicenseCheck.ActivityModes.Renew, True)
         ' The key text may be the localized "None" when no serial was found.
         NewLicAuth.LicenseKey = TxtLicenseKey.Text
         NewLicAuth.ShowDialog()

@@ -31,7 +31,8 @@ Public Class HyDrawCommands
     Const HyDrawMsgCaption As String = "HyDraw CAD 2021"
 
     ' Make an instance of LicenseCheck
-    Dim oConn As New OleDbConnection
+    ' Declared, not made: nothing uses it, and under Mono (no OleDb) making one stops the program.
+    Dim oConn As OleDbConnection
     Dim oLicense As New RenneRen.CLicenseCheck
 
 #Region "Custom Commands..."
@@ -795,7 +796,7 @@ Public Class HyDrawCommands
 #Region "Purge Pricedata"
     <CommandMethod("PurgePrice")> Public Sub PurgePriceData()
         Dim alterprice As New HyDrawCAD_RemovePrice.RemovePriceInfo
-        alterprice.RemovePriceInfo()
+        alterprice.RemovePrice()
         alterprice = Nothing
     End Sub
 #End Region
@@ -817,7 +818,7 @@ Public Class HyDrawCommands
 #Region "Change TextHeight"
     <CommandMethod("ChangeTextHeight", CommandFlags.UsePickSet)> Public Sub ChangeTextHeight()
         Dim objChangeTextHeight As New HyDrawCAD_ChangeTextHeight.ChangeTextHeight
-        objChangeTextHeight.ChangeTextHeight()
+        objChangeTextHeight.ChangeSymbolTextHeight()
         objChangeTextHeight = Nothing
     End Sub
 #End Region

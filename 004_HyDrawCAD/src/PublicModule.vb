@@ -519,7 +519,7 @@ Module PublicModule
         Dim Sett As HyDrawCAD2021_Utility.Settings = HyDrawCAD2021_Utility.CUtility.ReadData(odoc)
 
 
-        If (Sett.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.Metric_mm) Then
+        If (Sett.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kMetric) Then
             Dim FirstTime As Boolean = True
             '------------Getting Size to Zoom in After being Imported
             Dim minBoundryExt(1) As Double
@@ -1086,7 +1086,7 @@ Module PublicModule
                     ' In this branch the LTS argument is replaced by the value derived from
                     ' DASHED.
                     LTS = GetLTS(oDoc)
-                    If (Sett.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.Metric_mm) Then
+                    If (Sett.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kMetric) Then
                         ' Millimetre drawings divide by 25.4. For example, grid 10 becomes about
                         ' 0.3937 and snap 5 about 0.1969.
                         grid = New Point2d(grid.X / 25.4, grid.Y / 25.4)

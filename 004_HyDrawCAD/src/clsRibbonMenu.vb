@@ -145,11 +145,11 @@ Public Class clsRibbonMenu
         Dim NewTemplateFolder As String = oUtil.TitleBlockPath
 
 
-        If oUtil.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.MetricUnit Then
+        If oUtil.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kMetric Then
             If ExistTemplatePath.Equals("") Or ExistTemplatePath.Contains("HyDraw Metric") Then
                 Application.Preferences.Files.QNewTemplateFile = NewTemplateFolder + "\HyDraw Imperial.dwt"
             End If
-        ElseIf oUtil.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.ImperialUnit Then
+        ElseIf oUtil.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kImperial Then
             If ExistTemplatePath.Equals("") Or ExistTemplatePath.Contains("HyDraw Imperial") Then
                 Application.Preferences.Files.QNewTemplateFile = NewTemplateFolder + "\HyDraw Metric.dwt"
             End If
@@ -467,7 +467,8 @@ Public Class clsRibbonMenu
         log("CreateRibbon 1")
         ChangeRibbonAtRuntime()
         log("CreateRibbon 2")
-        ChangeImageOnQAT()
+        ' The quick access toolbar's images are WPF's, which Mono lacks: there they are left out.
+        If IsWPFAvailable Then ChangeImageOnQAT()
         log("CreateRibbon 3")
         RearrangeRibbonTabs()
         log("CreateRibbon 4")
@@ -2331,7 +2332,7 @@ Public Class clsRibbonMenu
         ElseIf imageName = "QMHome" Then
             Return My.Resources.Go_to_16_n_i32
         ElseIf imageName = "eFASTHome" Then
-            Return My.Resources.Goto_eFASTManifolds_b
+            Return My.Resources.Goto_ralvoVikManifolds_b
         ElseIf imageName = "QMConnectionSettings" Then
             Return My.Resources.Internet_Settings_32_n_i32
         ElseIf imageName = "QMConnectionSettings_16" Then

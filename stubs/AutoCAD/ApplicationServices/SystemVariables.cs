@@ -21,7 +21,7 @@ namespace Autodesk.AutoCAD.ApplicationServices
             ["USERS1"] = "", ["USERS2"] = "", ["USERI1"] = (short)0, ["USERR1"] = 0.0, ["MENUNAME"] = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + "/acad", ["DBMOD"] = (short)0,
             ["INSUNITS"] = (short)4, ["BLOCKEDITOR"] = (short)0, ["LINESMOOTHING"] = 0, ["HQGEOM"] = 0, ["CELTYPE"] = "ByLayer",
             ["SNAPUNIT"] = new Geometry.Point2d(10, 10), ["GRIDUNIT"] = new Geometry.Point2d(10, 10), ["COLORTHEME"] = 0, ["VPCONTROL"] = 1,
-            ["PICKADD"] = (short)2, ["NAVVCUBEDISPLAY"] = (short)3, ["MIRRTEXT"] = (short)0, ["GRIDDISPLAY"] = (short)2, ["ACTRECPATH"] = "", ["ORTHOMODE"] = (short)0, ["PDMODE"] = 0, ["PDSIZE"] = 0.0, ["TEXTSIZE"] = 2.5, ["LTSCALE"] = 1.0,
+            ["PICKADD"] = (short)2, ["NAVVCUBEDISPLAY"] = (short)3, ["MIRRTEXT"] = (short)0, ["GRIDDISPLAY"] = (short)2, ["ACTRECPATH"] = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + "/Actions", ["ORTHOMODE"] = (short)0, ["PDMODE"] = 0, ["PDSIZE"] = 0.0, ["TEXTSIZE"] = 2.5, ["LTSCALE"] = 1.0,
         };
         public static object Get(string name)
         {

@@ -35,6 +35,7 @@ namespace Autodesk.AutoCAD.Customization
                 };
                 action.DoubleClickCmd = new DoubleClickCmd(action) { MacroID = (string)d.Attribute("MacroID") ?? "" };
             }
+            foreach (var f in XElement.Parse(saved).Elements("PartialCuiFile")) PartialCuiFiles.Add(f.Attribute("Name").Value);
             saved = ToXml();
         }
 
@@ -58,6 +59,7 @@ namespace Autodesk.AutoCAD.Customization
                         new XAttribute("ElementID", x.ElementID), new XAttribute("Command", x.macro.Command))))),
                 MenuGroup.DoubleClickActions.Select(d => new XElement("DoubleClickAction", new XAttribute("Name", d.Name),
                     new XAttribute("Description", d.Description), new XAttribute("ElementID", d.ElementID),
-                    new XAttribute("DxfName", d.DxfName), new XAttribute("MacroID", d.DoubleClickCmd?.MacroID ?? ""))))).ToString();
+                    new XAttribute("DxfName", d.DxfName), new XAttribute("MacroID", d.DoubleClickCmd?.MacroID ?? "")))),
+            PartialCuiFiles.Select(f => new XElement("PartialCuiFile", new XAttribute("Name", f)))).ToString();
     }
 }

@@ -5,6 +5,6 @@ namespace Autodesk.Windows
     public partial class RibbonPanelSource
     {
         public string Id { get; set; }
-        public Collection<RibbonItem> Items { get; } = new Collection<RibbonItem>();
+        public RibbonItemCollection Items { get; } = new RibbonItemCollection();
     }
 }

@@ -56,8 +56,13 @@ namespace Autodesk.AutoCAD.StandIn
             catch (ReflectionTypeLoadException e) { types = e.Types.Where(t => t != null).ToArray(); }
             foreach (var t in types)
                 foreach (var m in t.GetMethods(BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.Instance | BindingFlags.Static | BindingFlags.DeclaredOnly))
-                    foreach (CommandMethodAttribute a in m.GetCustomAttributes(typeof(CommandMethodAttribute), false))
-                        commands[Clean(a.GlobalName)] = m;
+                {
+                    // A method whose signature names a type that this runtime lacks (WPF's, under Mono) is no command.
+                    object[] attributes;
+                    try { attributes = m.GetCustomAttributes(typeof(CommandMethodAttribute), false); }
+                    catch (FileNotFoundException) { continue; }
+                    foreach (CommandMethodAttribute a in attributes) commands[Clean(a.GlobalName)] = m;
+                }
             foreach (var t in types.Where(t => typeof(IExtensionApplication).IsAssignableFrom(t) && !t.IsAbstract && !t.IsInterface))
             {
                 try { ((IExtensionApplication)Activator.CreateInstance(t, true)).Initialize(); }

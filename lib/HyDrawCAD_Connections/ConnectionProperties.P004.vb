@@ -1,0 +1,20 @@
+''' <summary>
+''' What 004's context menu asks of a connection line: that it become a line of another connection
+''' type.
+''' </summary>
+Partial Public Class ConnectionProperties
+
+    ''' <summary>
+    ''' Stores the connection type as the line's "Connection" internal property.
+    ''' </summary>
+    Public Sub UpadateConnectionType(ByVal LineID As ObjectId, ByVal ConnectionType As String)
+        Using acTrans As Transaction = acDoc.Database.TransactionManager.StartTransaction()
+            Dim oLine As Entity = acTrans.GetObject(LineID, OpenMode.ForRead)
+            If IsValidConnectionLine(oLine) Then
+                UpadateInternalPropertyValue(oLine, New HyDrawSystem.PropertySpec("Connection", "Connection", ConnectionType))
+            End If
+            acTrans.Commit()
+        End Using
+    End Sub
+
+End Class
