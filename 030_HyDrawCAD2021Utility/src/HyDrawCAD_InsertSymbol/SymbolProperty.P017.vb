@@ -25,17 +25,6 @@ Namespace Global.HyDrawCAD_InsertSymbol
             Return ReadSymbolProperties(oEntity, "DesignData")
         End Function
 
-        ''' <summary>
-        ''' Sets one design property of the symbol or line (added when it has none), in the open
-        ''' transaction.
-        ''' </summary>
-        Public Sub UpadateDesignPropertyValue(ByVal oEntity As Entity, ByVal Prop As HyDrawSystem.PropertySpec)
-            Dim doc As XDocument = ReadComponentXml(oEntity)
-            If doc Is Nothing Then Exit Sub
-            SetXmlProperty(doc, "DesignData", Prop.InternalName, Prop.Value)
-            SaveComponentXml(oEntity, doc)
-        End Sub
-
     End Class
 
 End Namespace
