@@ -10,7 +10,12 @@ Public Class P004_Modules
     Implements IClassFixture(Of DataServiceFixture)
 
     Public Sub New(ByVal fixture As DataServiceFixture)
+        NewDrawing()
         Host.Load(GetType(HyDrawCAD_ObjectsManager.HyDrawObjectsManager).Assembly.Location)
+        Dim AddIn As String = GetType(HyDrawCAD.HyDrawCommands).Assembly.Location
+        Dim Menus As String = Path.GetDirectoryName(CStr(Core.Application.GetSystemVariable("MENUNAME")))
+        File.Copy(Path.Combine(Path.GetDirectoryName(AddIn), "HyDrawCAD.cuix"), Path.Combine(Menus, "HyDrawCAD.cuix"), True)
+        Host.Load(AddIn)
     End Sub
 
     Private Shared ReadOnly Property AddInFolder As String
@@ -60,20 +65,23 @@ Public Class P004_Modules
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The modules' commands as a user starts them: each licensed one refused with the licence's message,
+    ''' the drawing unchanged; the palettes that are no longer used are not made.
+    ''' </summary>
     <Fact>
-    Public Sub EveryModuleIsRefusedWithoutALicence()
+    Public Sub EveryModulesCommandIsRefusedWithoutALicence()
         Dim doc As Document = NewDrawing()
         Valve(doc)
         Dim Before As String = Run("LIST")
-        Dim Output As StringWriter = Answer("A", "all", "/tmp", "Pump")
-        Call New HyDrawCAD_TitleBlock.ClsHyDrawTitleBlock().ClsInsertTitleBlock()
-        Call New HyDrawCAD_TitleBlock.ClsHyDrawTitleBlock().ClsEditTitleBlock()
-        Call New HyDrawCAD_Collate.CollateDocuments().CollateDocuments()
-        Call New HyDrawCAD_Collate.CollateDocuments().CollateCADFiles()
-        Call New HyDrawCAD_ERPInterface.clsERPInterface().RefreshERPproperties()
-        Call New HyDrawCAD_ConvertToHydraw.ClsConvertToHydraw().ConvertToHydraw()
-        Call New HyDrawCAD_UpdateDrawing.ClsUpdateDrawing().UpdateDrawingPorts()
-        Assert.Equal("", Output.ToString())
+        Dim Refused As String = New RenneRo.ResManager().GetString("LicenseCheckoutFailed")
+        For Each Command As String In {"InsertTitleBlock", "EditTitleBlock", "CollateDocs", "CollateCADFiles", "UpdateFromExcel", "ConvertToHydraw", "HyDrawUpdateDrawing"}
+            Assert.Contains(Refused, Run(Command, "A", "all", "/tmp", "Pump"))
+        Next
+        For Each Command As String In {"ManageComponents", "ManagePorts", "ManageSubSystems"}
+            Assert.Equal("", Run(Command))
+        Next
+        Assert.Null(HyDrawCAD_ManageSymbols.VESTCommands.mypalete)
         Assert.Equal(Before, Run("LIST"))
     End Sub
 
@@ -326,19 +334,20 @@ Public Class P004_Modules
     End Sub
 
     ''' <summary>
-    ''' ISOBuildingBlocks: the palette lists the library's element drawings; a double-click inserts
-    ''' one at the point given. The symbol editor's palette (shown in the block editor) brings the
-    ''' palette when the settings say so, and hides both.
+    ''' ISOBuildingBlocks (no licence asked): the palette lists the library's element drawings; a
+    ''' double-click inserts one at the point given. The symbol editor's palette (shown in the block
+    ''' editor) hides itself and the building blocks.
     ''' </summary>
     <Fact>
     Public Sub TheISOBuildingBlocksAreListedAndOneIsInsertedAtThePointGiven()
         Dim doc As Document = NewDrawing()
-        HyDrawCAD_SymbolEditor.HyDrawSymbolEditor.LoadSymbolEditor("VALVE_43", 3, "Hydraulic Symbols", 2)
-        Dim Palettes As List(Of Form) = System.Windows.Forms.Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible).ToList()
-        Dim Editor As Form = Palettes.Single(Function(f) f.Name = "Edit symbol")
-        Assert.Contains("VALVE_43", Editor.Controls.Find("LblSymbolInfo", True)(0).Text)
-        Dim Elements As ListBox = Palettes.Single(Function(f) f.Name = "ISO building blocks").Controls.Find("LstISOElements", True)(0)
+        Assert.Equal("", Run("ISOBuildingBlocks"))
+        Dim Visible As Func(Of String, Form) = Function(Name) System.Windows.Forms.Application.OpenForms.Cast(Of Form).Single(Function(f) f.Visible AndAlso f.Name = Name)
+        Dim Elements As ListBox = Visible("ISO building blocks").Controls.Find("LstISOElements", True)(0)
         Assert.Equal({"Flow Arrow", "Spring"}, Elements.Items.Cast(Of String).ToArray())
+        HyDrawCAD_SymbolEditor.HyDrawSymbolEditor.LoadSymbolEditor("VALVE_43", 3, "Hydraulic Symbols", 2)
+        Dim Editor As Form = Visible("Edit symbol")
+        Assert.Contains("VALVE_43", Editor.Controls.Find("LblSymbolInfo", True)(0).Text)
         Answer("20,30")
         Dim SpringID As ObjectId = HyDrawCAD_ISOBuidingBlocks.VESTCommands.InsertElement("Spring")
         Dim Spring As BlockReference = ModelSpace(Of BlockReference)(doc).Single()

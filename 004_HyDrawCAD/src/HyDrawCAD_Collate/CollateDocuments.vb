@@ -23,11 +23,9 @@ Namespace Global.HyDrawCAD_Collate
         End Sub
 
         Private Sub Collate(ByVal CADFiles As Boolean)
-            Dim strMsg As String = String.Empty
-            Dim oLicense As New RenneRen.CLicenseCheck
-            If oLicense.CheckLicenseOnCommandRun(strMsg) = False Then Exit Sub
             Dim acDoc As Document = Core.Application.DocumentManager.MdiActiveDocument
             If acDoc Is Nothing Then Exit Sub
+            If Not CheckLicense(acDoc) Then Exit Sub
             Dim SymbolIDs As ObjectIdCollection = HyDrawCAD_CommonFunction.CCommand.SelectSymbolsPortConnectionLinesWithActiveSelection(acDoc, True, True, False, False, False)
             If SymbolIDs Is Nothing OrElse SymbolIDs.Count = 0 Then Exit Sub
             Dim oOptions As New PromptStringOptions(vbLf & oResManager.GetString("SelectFolderToSaveFiles"))

@@ -15,10 +15,8 @@ Namespace Global.HyDrawCAD_ConvertToHydraw
         Private oResManager As New RenneRo.ResManager
 
         Public Sub ConvertToHydraw()
-            Dim strMsg As String = String.Empty
-            Dim oLicense As New RenneRen.CLicenseCheck
-            If oLicense.CheckLicenseOnCommandRun(strMsg) = False Then Exit Sub
             Dim acDoc As Document = Core.Application.DocumentManager.MdiActiveDocument
+            If Not CheckLicense(acDoc) Then Exit Sub
             Dim oSelection As PromptSelectionResult = acDoc.Editor.SelectImplied()
             If oSelection.Status <> PromptStatus.OK Then
                 Dim oSelOptions As New PromptSelectionOptions

@@ -16,11 +16,9 @@ Namespace Global.HyDrawCAD_ERPInterface
         Private oResManager As New RenneRo.ResManager
 
         Public Sub RefreshERPproperties()
-            Dim strMsg As String = String.Empty
-            Dim oLicense As New RenneRen.CLicenseCheck
-            If oLicense.CheckLicenseOnCommandRun(strMsg) = False Then Exit Sub
             Dim acDoc As Document = Core.Application.DocumentManager.MdiActiveDocument
             If acDoc Is Nothing Then Exit Sub
+            If Not CheckLicense(acDoc) Then Exit Sub
             RefreshERPproperties(acDoc)
         End Sub
 

@@ -19,17 +19,15 @@ Namespace Global.HyDrawCAD_TitleBlock
         Private oResManager As New RenneRo.ResManager
 
         Public Sub ClsInsertTitleBlock()
-            Dim strMsg As String = String.Empty
-            Dim oLicense As New RenneRen.CLicenseCheck
-            If oLicense.CheckLicenseOnCommandRun(strMsg) = False Then Exit Sub
-            InsertTitleBlock(Core.Application.DocumentManager.MdiActiveDocument)
+            Dim acDoc As Document = Core.Application.DocumentManager.MdiActiveDocument
+            If Not CheckLicense(acDoc) Then Exit Sub
+            InsertTitleBlock(acDoc)
         End Sub
 
         Public Sub ClsEditTitleBlock()
-            Dim strMsg As String = String.Empty
-            Dim oLicense As New RenneRen.CLicenseCheck
-            If oLicense.CheckLicenseOnCommandRun(strMsg) = False Then Exit Sub
-            EditTitleBlock(Core.Application.DocumentManager.MdiActiveDocument)
+            Dim acDoc As Document = Core.Application.DocumentManager.MdiActiveDocument
+            If Not CheckLicense(acDoc) Then Exit Sub
+            EditTitleBlock(acDoc)
         End Sub
 
         ''' <summary>

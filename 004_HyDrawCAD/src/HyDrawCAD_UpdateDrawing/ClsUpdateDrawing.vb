@@ -20,11 +20,9 @@ Namespace Global.HyDrawCAD_UpdateDrawing
         End Function
 
         Public Sub UpdateDrawingPorts()
-            Dim strMsg As String = String.Empty
-            Dim oLicense As New RenneRen.CLicenseCheck
-            If oLicense.CheckLicenseOnCommandRun(strMsg) = False Then Exit Sub
             Dim acDoc As Document = Core.Application.DocumentManager.MdiActiveDocument
             If acDoc Is Nothing Then Exit Sub
+            If Not CheckLicense(acDoc) Then Exit Sub
             UpdateDrawingPorts(acDoc)
         End Sub
 
