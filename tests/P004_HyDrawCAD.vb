@@ -20,6 +20,8 @@ Public Class P004_HyDrawCAD
         Dim Menus As String = Path.GetDirectoryName(CStr(Core.Application.GetSystemVariable("MENUNAME")))
         File.Copy(Path.Combine(Path.GetDirectoryName(AddIn), "HyDrawCAD.cuix"), Path.Combine(Menus, "HyDrawCAD.cuix"), True)
         Host.Load(AddIn)
+        Dim oUtility As New HyDrawCAD2021_Utility.CUtility
+        oUtility.SymbolLibraryPath = Path.Combine(Path.GetDirectoryName(AddIn), "Symbol Library")
     End Sub
 
     Private Shared Function Symbol(ByVal doc As Document, ByVal X As Double, ByVal Y As Double, Optional ByVal ComponentType As String = "Valve") As ObjectId
@@ -144,7 +146,8 @@ Public Class P004_HyDrawCAD
         Assert.Equal(New Object() {CShort(2), "Vertical"}, XData(doc, ids(0), "StacKData").Skip(1))
         Dim side As New ObjectIdCollection({Symbol(doc, 100, 0), Symbol(doc, 130, 7)})
         Call New HyDrawCAD_AutoStack.AutoStack().StackSymbols(side, False)
-        AssertNear(New Point3d(110, 0, 0), Position(doc, side(1)))
+        ' Side by side the port circles (radius 0.5, on the left and right edges) touch.
+        AssertNear(New Point3d(111, 0, 0), Position(doc, side(1)))
         Assert.Equal(3, New HyDrawCAD_AutoStack.AutoStack().ClearStack(ids(2)))
         Assert.Empty(XData(doc, ids(0), "StacKData"))
         Assert.NotEmpty(XData(doc, side(0), "StacKData"))

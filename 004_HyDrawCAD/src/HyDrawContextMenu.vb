@@ -702,7 +702,7 @@ Public Class HyDrawContextMenu
         Dim bounds As New Rectangle()
         FromImage = Nothing
         Dim SymbolManager As String = My.Application.Info.DirectoryPath
-        Dim IconPath As String = SymbolManager & "\Line-Dash.ico"
+        Dim IconPath As String = IO.Path.Combine(SymbolManager, "Line-Dash.ico")
         FromImage = System.Drawing.Image.FromFile(IconPath)
         FromImage.HorizontalResolution.Equals(256)
         FromImage.VerticalResolution.Equals(256)
@@ -719,7 +719,7 @@ Public Class HyDrawContextMenu
         Dim bounds As New Rectangle()
         FromImage = Nothing
         Dim SymbolManager As String = My.Application.Info.DirectoryPath
-        Dim IconPath As String = SymbolManager & "\Line.ico"
+        Dim IconPath As String = IO.Path.Combine(SymbolManager, "Line.ico")
         FromImage = System.Drawing.Image.FromFile(IconPath)
         FromImage.HorizontalResolution.Equals(256)
         FromImage.VerticalResolution.Equals(256)
@@ -775,7 +775,7 @@ Public Class HyDrawContextMenu
         Dim FromImage As Image
         FromImage = Nothing
         Dim SymbolManager As String = My.Application.Info.DirectoryPath
-        Dim IconPath As String = SymbolManager & "\Line.ico"
+        Dim IconPath As String = IO.Path.Combine(SymbolManager, "Line.ico")
         FromImage = System.Drawing.Image.FromFile(IconPath)
         FromImage.HorizontalResolution.Equals(256)
         FromImage.VerticalResolution.Equals(256)
@@ -793,7 +793,7 @@ Public Class HyDrawContextMenu
         Dim FromImage As Image
         FromImage = Nothing
         Dim SymbolManager As String = My.Application.Info.DirectoryPath
-        Dim IconPath As String = SymbolManager & "\Line-Dash.ico"
+        Dim IconPath As String = IO.Path.Combine(SymbolManager, "Line-Dash.ico")
         FromImage = System.Drawing.Image.FromFile(IconPath)
         FromImage.HorizontalResolution.Equals(256)
         FromImage.VerticalResolution.Equals(256)
