@@ -166,8 +166,8 @@ Public Class P005_ZalbeVan
         Dim doc As Document = NewDrawing()
         AddGeometry(doc)
         Dim library As String = UseLibraryCopy()
-        ' The library explorer names the library (3, its hydraulic symbols) and the folder (4, Valves).
-        Dim oLibraryFolder As New ZalbeVan.CAddSymbol(3, 4)
+        ' The library explorer names the library (1, its hydraulic symbols) and the folder (4, Valves).
+        Dim oLibraryFolder As New ZalbeVan.CAddSymbol(1, 4)
         HostIO.In = New StringReader("all" & vbLf & "10,10" & vbLf)
         HostIO.Out = New StringWriter()
         Dim applications As New List(Of String)
