@@ -83,6 +83,33 @@ Public Class P004_HyDrawCAD
         Assert.Empty(XData(doc, b, "StacKData"))
     End Sub
 
+    ''' <summary>LicenseInfo as a user starts it: the failed licence start's message is closed, then the one details window shows.</summary>
+    Private Shared Function ShowLicenceDetails() As System.Windows.Forms.Form
+        Dim tm As New System.Windows.Forms.Timer() With {.Interval = 100}
+        AddHandler tm.Tick, Sub()
+                                Dim box As System.Windows.Forms.Form = System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form).
+                                    FirstOrDefault(Function(f) f.Visible AndAlso f.GetType().Name = "MessageBoxForm")
+                                If box IsNot Nothing Then tm.Stop() : box.Close()
+                            End Sub
+        tm.Start()
+        Run("LicenseInfo")
+        tm.Stop()
+        Return System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form).Single(Function(f) f.Name = "FLicenseDetails")
+    End Function
+
+    <Fact>
+    Public Sub TheLicenceDetailsOpenOnceAndOKClosesThem()
+        NewDrawing()
+        Dim details As System.Windows.Forms.Form = ShowLicenceDetails()
+        Assert.True(details.Visible)
+        Assert.Same(details, ShowLicenceDetails())
+        CType(details.Controls.Find("ButtonOk", True)(0), System.Windows.Forms.Button).PerformClick()
+        Assert.True(details.IsDisposed)
+        Dim fresh As System.Windows.Forms.Form = ShowLicenceDetails()
+        Assert.NotSame(details, fresh)
+        fresh.Close()
+    End Sub
+
     <Fact>
     Public Sub TheUnitConverterRunsWithoutALicence()
         NewDrawing()
