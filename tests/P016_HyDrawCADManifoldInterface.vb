@@ -31,7 +31,7 @@ Public Class P016_HyDrawCADManifoldInterface
     ''' <summary>
     ''' Pump P1 (cavity "PUMP-1") and valve V1 (cavity "CV10-2") joined by two lines in an envelope.
     ''' </summary>
-    Private Shared Function Manifold(ByVal doc As Document, Optional ByVal ValveCavity As String = "CV10-2") As ObjectId
+    Friend Shared Function Manifold(ByVal doc As Document, Optional ByVal ValveCavity As String = "CV10-2") As ObjectId
         P017_SelsaRen.AddSymbol(doc, 0, 0, "P1", "Pump", "Pumps", Cavity("PUMP-1") & P017_SelsaRen.Prop("ModelCode", "PF-10"))
         P017_SelsaRen.AddSymbol(doc, 30, 0, "V1", "Valve", "Valves", Cavity(ValveCavity) & P017_SelsaRen.Prop("ModelCode", "CV-10"))
         P017_SelsaRen.AddLine(doc, New Point2d(10, 5), New Point2d(30, 5))

@@ -74,7 +74,7 @@ Namespace VESTManifoldObject
         Public ComponentID As String = String.Empty
         Public FootPrintID As String = String.Empty
         Public PortApplicationName As String = String.Empty
-        Public FacePreference As String = String.Empty
+        Public FacePreference As Integer
         Public IsFootPrint As Boolean
         Public IsOrifice As Boolean
         Public IsSinkable As Boolean = True
