@@ -21,54 +21,7 @@ Public Class P007_HyDrawCADCommonFunction
     ''' extents, about whose centre it turns and flips, are the outline's.
     ''' </summary>
     Friend Shared Function AddSymbol(ByVal doc As Document, ByVal X As Double, ByVal Y As Double, Optional ByVal ComponentType As String = "Valve", Optional ByVal ItemID As String = "V1", Optional ByVal Group As String = "Valves") As ObjectId
-        Using tr As Transaction = doc.TransactionManager.StartTransaction()
-            Dim bt As BlockTable = tr.GetObject(doc.Database.BlockTableId, OpenMode.ForWrite)
-            If Not bt.Has("PORT") Then
-                Dim port As New BlockTableRecord With {.Name = "PORT"}
-                bt.Add(port)
-                tr.AddNewlyCreatedDBObject(port, True)
-                For Each e As Entity In New Entity() {New Circle(Point3d.Origin, Vector3d.ZAxis, 0.5), New AttributeDefinition With {.Tag = "PORT_NAME"}}
-                    port.AppendEntity(e)
-                    tr.AddNewlyCreatedDBObject(e, True)
-                Next
-            End If
-            Dim def As New BlockTableRecord With {.Name = "SYM" & bt.Cast(Of ObjectId).Count()}
-            bt.Add(def)
-            tr.AddNewlyCreatedDBObject(def, True)
-            Dim outline As New Polyline
-            For Each p As Point2d In {New Point2d(0, 0), New Point2d(10, 0), New Point2d(10, 10), New Point2d(0, 10)}
-                outline.AddVertexAt(outline.NumberOfVertices, p, 0, 0, 0)
-            Next
-            outline.Closed = True
-            def.AppendEntity(outline)
-            tr.AddNewlyCreatedDBObject(outline, True)
-            For Each port As KeyValuePair(Of String, Point3d) In {New KeyValuePair(Of String, Point3d)("A", New Point3d(0, 5, 0)), New KeyValuePair(Of String, Point3d)("B", New Point3d(10, 5, 0))}
-                Dim pr As New BlockReference(port.Value, bt("PORT"))
-                def.AppendEntity(pr)
-                tr.AddNewlyCreatedDBObject(pr, True)
-                Dim name As New AttributeReference(port.Value, port.Key, "PORT_NAME", doc.Database.Textstyle) With {.Invisible = True}
-                pr.AttributeCollection.AppendAttribute(name)
-                tr.AddNewlyCreatedDBObject(name, True)
-            Next
-            Dim ms As BlockTableRecord = tr.GetObject(bt(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
-            Dim br As New BlockReference(New Point3d(X, Y, 0), def.ObjectId)
-            ms.AppendEntity(br)
-            tr.AddNewlyCreatedDBObject(br, True)
-            Dim xml As String = "<Component><InternalProperties>" & Prop("ComponentType", ComponentType) & Prop("ComponentGroup", Group) &
-                                "</InternalProperties><ModelData></ModelData><DesignData></DesignData></Component>"
-            SymbolProperty.AddXRecordData(tr, br, SymbolProperty.GetBufferFromString(xml, "VESTHyDraw"))
-            Dim summary As String = "<SymbolProperties>" & Prop("ComponentType", ComponentType) & Prop("ComponentTypeGroup", Group) & Prop("IsSubSystem", "False") & "</SymbolProperties>"
-            SymbolProperty.AddXDataToEntity(doc, tr, br, SymbolProperty.GetBufferFromString(summary, "VESTHyDraw"), "VESTHyDraw")
-            Dim att As New AttributeReference(New Point3d(X + 11, Y + 11, 0), ItemID, "ITEM#", doc.Database.Textstyle) With {.Invisible = True}
-            br.AttributeCollection.AppendAttribute(att)
-            tr.AddNewlyCreatedDBObject(att, True)
-            tr.Commit()
-            Return br.ObjectId
-        End Using
-    End Function
-
-    Private Shared Function Prop(ByVal Name As String, ByVal Value As String) As String
-        Return String.Format("<Property InternalName=""{0}"" DisplayName=""{0}"" Value=""{1}""></Property>", Name, Value)
+        Return P017_SelsaRen.AddSymbol(doc, X, Y, ItemID, ComponentType, Group)
     End Function
 
     ''' <summary>
@@ -221,8 +174,8 @@ Public Class P007_HyDrawCADCommonFunction
             ms.AppendEntity(line)
             tr.AddNewlyCreatedDBObject(line, True)
             SymbolProperty.AddXDataToEntity(doc, tr, line, SymbolProperty.GetBufferFromString("<HyDrawConnection><DisplayText /></HyDrawConnection>", "VESTHyDraw"), "VESTHyDraw")
-            SymbolProperty.AddXRecordData(tr, line, SymbolProperty.GetBufferFromString("<HyDrawConnection><InternalProperties>" & Prop("ItemID", "L1") & Prop("Connection", "Pressure Line") &
-                                                                                      Prop("ConnectionType", "Hose") & "</InternalProperties><ModelData></ModelData><DesignData></DesignData></HyDrawConnection>", "VESTHyDraw"))
+            SymbolProperty.AddXRecordData(tr, line, SymbolProperty.GetBufferFromString("<HyDrawConnection><InternalProperties>" & P017_SelsaRen.Prop("ItemID", "L1") & P017_SelsaRen.Prop("Connection", "Pressure Line") &
+                                                                                      P017_SelsaRen.Prop("ConnectionType", "Hose") & "</InternalProperties><ModelData></ModelData><DesignData></DesignData></HyDrawConnection>", "VESTHyDraw"))
             tr.Commit()
             Return line.ObjectId
         End Using

@@ -17,7 +17,8 @@ Public Class P017_SelsaRen
     ''' <summary>
     ''' A symbol as the insert writes one: a 10 x 10 block with PORT blocks "A" at (0,5) and "B" at
     ''' (10,5), placed at X,Y, its short XML in "VESTHyDraw" XData, its component XML (internal
-    ''' properties, ModelData) in its Xrecord and its ITEM# attribute.
+    ''' properties, ModelData) in its Xrecord and its ITEM# attribute. Its texts are hidden, so that
+    ''' its extents, about whose centre it turns and flips, are the outline's.
     ''' </summary>
     Friend Shared Function AddSymbol(ByVal doc As Document, ByVal X As Double, ByVal Y As Double, ByVal ItemID As String,
                                      Optional ByVal ComponentType As String = "Valve", Optional ByVal Group As String = "Valves",
@@ -28,9 +29,10 @@ Public Class P017_SelsaRen
                 Dim port As New BlockTableRecord With {.Name = "PORT"}
                 bt.Add(port)
                 tr.AddNewlyCreatedDBObject(port, True)
-                Dim c As New Circle(Point3d.Origin, Vector3d.ZAxis, 0.5)
-                port.AppendEntity(c)
-                tr.AddNewlyCreatedDBObject(c, True)
+                For Each e As Entity In New Entity() {New Circle(Point3d.Origin, Vector3d.ZAxis, 0.5), New AttributeDefinition With {.Tag = "PORT_NAME"}}
+                    port.AppendEntity(e)
+                    tr.AddNewlyCreatedDBObject(e, True)
+                Next
             End If
             Dim def As New BlockTableRecord With {.Name = "SYM" & bt.Cast(Of ObjectId).Count()}
             bt.Add(def)

@@ -318,7 +318,7 @@ Partial Public Class ComponentData
     Public Function GetModelPropertiesForApplication(ByVal CompleteModelcode As String, ByVal UnitType As EnumUnitType) As Properties
         Dim oFilter As New ModelFilter
         oFilter.Add("ComponentModel.ModelCode = ?", CompleteModelcode)
-        Return GetTypePropertiesWithValues(GetIntegerValueUsingCommandExecuteScalar("Select ComponentTypeID From ComponentModel Where ModelCode = ?", CompleteModelcode), oFilter)
+        Return GetTypePropertiesWithValues(GetIntegerValue(oConn, "Select ComponentTypeID From ComponentModel Where ModelCode = ?", CompleteModelcode), oFilter)
     End Function
 
     Private Function GetTypePropertiesWithValues(ByVal ComponentTypeID As Integer, ByVal oModelFilter As ModelFilter) As Properties
@@ -350,7 +350,7 @@ Partial Public Class ComponentData
     ''' 0 when no model has that code.
     ''' </summary>
     Public Function getModelCodeIDbyModelCode(ByVal ModelCode As String) As Integer
-        Return GetIntegerValueUsingCommandExecuteScalar("Select ModelCodeID From ComponentModel Where ModelCode = ?", ModelCode)
+        Return GetIntegerValue(oConn, "Select ModelCodeID From ComponentModel Where ModelCode = ?", ModelCode)
     End Function
 
     ''' <summary>
@@ -396,9 +396,9 @@ Partial Public Class ComponentData
     ''' The ID of the manufacturer of that name, added to the library when it is not there.
     ''' </summary>
     Private Function GetManufacturerID(ByVal Manufacturer As String) As Integer
-        Dim iID As Integer = GetIntegerValueUsingCommandExecuteScalar("Select ManufacturerID From Manufacturer Where Manufacturer = ?", Manufacturer)
+        Dim iID As Integer = GetIntegerValue(oConn, "Select ManufacturerID From Manufacturer Where Manufacturer = ?", Manufacturer)
         If iID = 0 AndAlso Manufacturer <> String.Empty AndAlso TransactedCommandExicuteNonQuery("Insert Into Manufacturer (Manufacturer) Values (?)", Manufacturer) Then
-            iID = GetIntegerValueUsingCommandExecuteScalar("Select ManufacturerID From Manufacturer Where Manufacturer = ?", Manufacturer)
+            iID = GetIntegerValue(oConn, "Select ManufacturerID From Manufacturer Where Manufacturer = ?", Manufacturer)
         End If
         Return iID
     End Function
@@ -411,7 +411,7 @@ Partial Public Class ComponentData
         Dim oFailed As New List(Of String)
         For Each oSpec As PropertySpec In oCompData
             If Array.IndexOf(ModelColumns, oSpec.InternalName) >= 0 Then Continue For
-            Dim iPropertyID As Integer = GetIntegerValueUsingCommandExecuteScalar("Select PropertyID From ComponentProperty Where InternalName = ?", oSpec.InternalName)
+            Dim iPropertyID As Integer = GetIntegerValue(oConn, "Select PropertyID From ComponentProperty Where InternalName = ?", oSpec.InternalName)
             If iPropertyID = 0 Then Continue For
             TransactedCommandExicuteNonQuery("Delete From ModelPropertyValue Where ModelCodeID = ? and PropertyID = ?", ModelCodeID, iPropertyID)
             If Not TransactedCommandExicuteNonQuery("Insert Into ModelPropertyValue (ModelCodeID, PropertyID, PropertyValue) Values (?, ?, ?)", ModelCodeID, iPropertyID, oSpec.Value) Then oFailed.Add(oSpec.Name)
@@ -453,7 +453,7 @@ Partial Public Class ComponentData
     ''' Links the model to the symbol of the library, once.
     ''' </summary>
     Public Sub LinkComponentToSymbol(ByVal SymbolName As String, ByVal ModelCodeID As Integer, ByVal LibraryID As Integer)
-        If GetIntegerValueUsingCommandExecuteScalar("Select Count(*) From LinkedSymbols Where SymbolName = ? and ModelCodeID = ? and LibraryID = ?", SymbolName, ModelCodeID, LibraryID) > 0 Then Exit Sub
+        If GetIntegerValue(oConn, "Select Count(*) From LinkedSymbols Where SymbolName = ? and ModelCodeID = ? and LibraryID = ?", SymbolName, ModelCodeID, LibraryID) > 0 Then Exit Sub
         TransactedCommandExicuteNonQuery("Insert Into LinkedSymbols (ModelCodeID, SymbolName, LibraryID) Values (?, ?, ?)", ModelCodeID, SymbolName, LibraryID)
     End Sub
 

@@ -103,7 +103,7 @@ Partial Public Class ComponentData
     End Function
 
     Public Function IsPropertyLinkedToComponentType(ByVal ComponentType As String, ByVal PropertyID As Integer, ByVal ApplicationID As Integer) As Boolean
-        Return GetIntegerValueUsingCommandExecuteScalar("Select Count(*) From LinkComponentProperty Where PropertyID = ? and ComponentTypeID =" &
+        Return GetIntegerValue(oConn, "Select Count(*) From LinkComponentProperty Where PropertyID = ? and ComponentTypeID =" &
             " (Select ComponentTypeID From ComponentType Where ComponentType = ? and ApplicationID = ?)", PropertyID, ComponentType, ApplicationID) > 0
     End Function
 
@@ -139,7 +139,7 @@ Partial Public Class ComponentData
     End Function
 
     Public Function GetPropertyDisplayname(ByVal InternalName As String) As String
-        Return GetStringValueUsingCommandExecuteScalar("Select DisplayName From ComponentProperty Where InternalName = ?", InternalName)
+        Return GetStringValue(oConn, "Select DisplayName From ComponentProperty Where InternalName = ?", InternalName)
     End Function
 
     ''' <summary>
@@ -151,7 +151,7 @@ Partial Public Class ComponentData
     End Function
 
     Public Function GetPropertyDisplayname(ByVal PropertyID As Integer, ByVal UnitType As EnumUnitType) As String
-        Return WithUnit(GetStringValueUsingCommandExecuteScalar("Select DisplayName From ComponentProperty Where PropertyID = ?", PropertyID), GetPropertyUnitCategoryID(PropertyID), UnitType)
+        Return WithUnit(GetStringValue(oConn, "Select DisplayName From ComponentProperty Where PropertyID = ?", PropertyID), GetPropertyUnitCategoryID(PropertyID), UnitType)
     End Function
 
     Private Function WithUnit(ByVal DisplayName As String, ByVal UnitCategoryID As Integer, ByVal UnitType As EnumUnitType) As String
@@ -162,23 +162,23 @@ Partial Public Class ComponentData
     End Function
 
     Public Function GetPropertyID(ByVal DisplayName As String) As Integer
-        Return GetIntegerValueUsingCommandExecuteScalar("Select PropertyID From ComponentProperty Where DisplayName = ?", DisplayName)
+        Return GetIntegerValue(oConn, "Select PropertyID From ComponentProperty Where DisplayName = ?", DisplayName)
     End Function
 
     Public Function GetPropertyInternalName(ByVal PropertyID As Integer) As String
-        Return GetStringValueUsingCommandExecuteScalar("Select InternalName From ComponentProperty Where PropertyID = ?", PropertyID)
+        Return GetStringValue(oConn, "Select InternalName From ComponentProperty Where PropertyID = ?", PropertyID)
     End Function
 
     Public Function GetPropertyDataTypeID(ByVal InternalName As String) As Integer
-        Return GetIntegerValueUsingCommandExecuteScalar("Select PropertyDataType From ComponentProperty Where InternalName = ?", InternalName)
+        Return GetIntegerValue(oConn, "Select PropertyDataType From ComponentProperty Where InternalName = ?", InternalName)
     End Function
 
     Public Function GetPropertyUnitCategoryID(ByVal InternalName As String) As Integer
-        Return GetIntegerValueUsingCommandExecuteScalar("Select UnitCategory From ComponentProperty Where InternalName = ?", InternalName)
+        Return GetIntegerValue(oConn, "Select UnitCategory From ComponentProperty Where InternalName = ?", InternalName)
     End Function
 
     Public Function GetPropertyUnitCategoryID(ByVal PropertyID As Integer) As Integer
-        Return GetIntegerValueUsingCommandExecuteScalar("Select UnitCategory From ComponentProperty Where PropertyID = ?", PropertyID)
+        Return GetIntegerValue(oConn, "Select UnitCategory From ComponentProperty Where PropertyID = ?", PropertyID)
     End Function
 
     ''' <summary>
@@ -212,7 +212,7 @@ Partial Public Class ComponentData
     End Function
 
     Public Function IsNumericProperty(ByVal PropID As Integer) As Boolean
-        Return mvarHyDrawGenData.GetPropertyTypeByID(GetIntegerValueUsingCommandExecuteScalar("Select PropertyDataType From ComponentProperty Where PropertyID = ?", PropID)).ToLower() = "number"
+        Return mvarHyDrawGenData.GetPropertyTypeByID(GetIntegerValue(oConn, "Select PropertyDataType From ComponentProperty Where PropertyID = ?", PropID)).ToLower() = "number"
     End Function
 
     Public Function IsPropertyCurencyType(ByVal InternalName As String) As Boolean
@@ -243,31 +243,31 @@ Partial Public Class ComponentData
     End Function
 
     Public Function isDesignProperty(ByVal InternalName As String) As Boolean
-        Return GetIntegerValueUsingCommandExecuteScalar("Select Count(*) From ComponentDesignProperty Where InternalName = ?", InternalName) > 0
+        Return GetIntegerValue(oConn, "Select Count(*) From ComponentDesignProperty Where InternalName = ?", InternalName) > 0
     End Function
 
     Public Function GetDesignPropertyDataTypeID(ByVal InternalName As String) As Integer
-        Return GetIntegerValueUsingCommandExecuteScalar("Select PropertyDataType From ComponentDesignProperty Where InternalName = ?", InternalName)
+        Return GetIntegerValue(oConn, "Select PropertyDataType From ComponentDesignProperty Where InternalName = ?", InternalName)
     End Function
 
     Public Function GetDesignPropertyDisplayName(ByVal PropID As Integer) As String
-        Return GetStringValueUsingCommandExecuteScalar("Select DisplayName From ComponentDesignProperty Where PropertyID = ?", PropID)
+        Return GetStringValue(oConn, "Select DisplayName From ComponentDesignProperty Where PropertyID = ?", PropID)
     End Function
 
     Public Function GetDesignPropertyDisplayName(ByVal InternalName As String) As String
-        Return GetStringValueUsingCommandExecuteScalar("Select DisplayName From ComponentDesignProperty Where InternalName = ?", InternalName)
+        Return GetStringValue(oConn, "Select DisplayName From ComponentDesignProperty Where InternalName = ?", InternalName)
     End Function
 
     Public Function GetDesignPropertyInternalName(ByVal DisplayName As String) As String
-        Return GetStringValueUsingCommandExecuteScalar("Select InternalName From ComponentDesignProperty Where DisplayName = ?", DisplayName)
+        Return GetStringValue(oConn, "Select InternalName From ComponentDesignProperty Where DisplayName = ?", DisplayName)
     End Function
 
     Public Function GetDesignPropertyInternalName(ByVal PropID As Integer) As String
-        Return GetStringValueUsingCommandExecuteScalar("Select InternalName From ComponentDesignProperty Where PropertyID = ?", PropID)
+        Return GetStringValue(oConn, "Select InternalName From ComponentDesignProperty Where PropertyID = ?", PropID)
     End Function
 
     Public Function GetDesignPropertyUnitCategoryID(ByVal InternalName As String) As Integer
-        Return GetIntegerValueUsingCommandExecuteScalar("Select UnitCategory From ComponentDesignProperty Where InternalName = ?", InternalName)
+        Return GetIntegerValue(oConn, "Select UnitCategory From ComponentDesignProperty Where InternalName = ?", InternalName)
     End Function
 
     Public Function GetDesignPropertyUnits(ByVal InternalName As String, ByVal UnitType As EnumUnitType) As String
@@ -278,7 +278,7 @@ Partial Public Class ComponentData
     ''' The comparison (such as &gt;=) that a search on the design property's value uses.
     ''' </summary>
     Public Function GetDesignPropSearchOperator(ByVal DesignPropInternalName As String) As String
-        Return GetStringValueUsingCommandExecuteScalar("Select SearchOperator From ComponentDesignProperty Where InternalName = ?", DesignPropInternalName)
+        Return GetStringValue(oConn, "Select SearchOperator From ComponentDesignProperty Where InternalName = ?", DesignPropInternalName)
     End Function
 
     ''' <summary>
@@ -294,7 +294,7 @@ Partial Public Class ComponentData
     ''' The model property that a search on the design property compares with.
     ''' </summary>
     Public Function GetDesignPropLinkedModelPropertyID(ByVal DesignPropInternalName As String) As Integer
-        Return GetIntegerValueUsingCommandExecuteScalar("Select ModelPropertyID From ComponentDesignProperty Where InternalName = ?", DesignPropInternalName)
+        Return GetIntegerValue(oConn, "Select ModelPropertyID From ComponentDesignProperty Where InternalName = ?", DesignPropInternalName)
     End Function
 
     Public Function GetDisplayableDesignProperties(ByVal ComponentTypeID As Integer) As DataTable
@@ -354,19 +354,19 @@ Partial Public Class ComponentData
     End Function
 
     Public Function GetDisplayPropertyID(ByVal DisplayName As String) As Integer
-        Return GetIntegerValueUsingCommandExecuteScalar("Select PropertyID From ComponentDisplayProperties Where DisplayName = ?", DisplayName)
+        Return GetIntegerValue(oConn, "Select PropertyID From ComponentDisplayProperties Where DisplayName = ?", DisplayName)
     End Function
 
     Public Function GetDisplayPropertyIDByInternalName(ByVal InternalName As String) As Integer
-        Return GetIntegerValueUsingCommandExecuteScalar("Select PropertyID From ComponentDisplayProperties Where InternalName = ?", InternalName)
+        Return GetIntegerValue(oConn, "Select PropertyID From ComponentDisplayProperties Where InternalName = ?", InternalName)
     End Function
 
     Public Function GetDisplayPropertyInternalName(ByVal DisplayName As String) As String
-        Return GetStringValueUsingCommandExecuteScalar("Select InternalName From ComponentDisplayProperties Where DisplayName = ?", DisplayName)
+        Return GetStringValue(oConn, "Select InternalName From ComponentDisplayProperties Where DisplayName = ?", DisplayName)
     End Function
 
     Public Function GetDisplayPropertyDisplayName(ByVal InternalName As String) As String
-        Return GetStringValueUsingCommandExecuteScalar("Select DisplayName From ComponentDisplayProperties Where InternalName = ?", InternalName)
+        Return GetStringValue(oConn, "Select DisplayName From ComponentDisplayProperties Where InternalName = ?", InternalName)
     End Function
 
     ''' <summary>
@@ -418,7 +418,7 @@ Partial Public Class ComponentData
     End Function
 
     Public Function DisplayPropertyInfoExist(ByVal DisplayPropID As Integer, ByVal PropertyIndex As Integer) As Boolean
-        Return GetIntegerValueUsingCommandExecuteScalar("Select Count(*) From ComponentDisplayPropertyInfo Where DisplayPropID = ? and PropIndex = ?", DisplayPropID, PropertyIndex) > 0
+        Return GetIntegerValue(oConn, "Select Count(*) From ComponentDisplayPropertyInfo Where DisplayPropID = ? and PropIndex = ?", DisplayPropID, PropertyIndex) > 0
     End Function
 
     ''' <summary>
@@ -441,7 +441,7 @@ Partial Public Class ComponentData
     End Function
 
     Public Function IsDisplayPropertyLinkedToComponentType(ByVal ComptypeID As Integer, ByVal PropertyID As Integer) As Boolean
-        Return GetIntegerValueUsingCommandExecuteScalar("Select Count(*) From LinkComponentDisplayProperty Where ComponentTypeID = ? and PropertyID = ?", ComptypeID, PropertyID) > 0
+        Return GetIntegerValue(oConn, "Select Count(*) From LinkComponentDisplayProperty Where ComponentTypeID = ? and PropertyID = ?", ComptypeID, PropertyID) > 0
     End Function
 
 #End Region

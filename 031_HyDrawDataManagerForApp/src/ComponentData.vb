@@ -70,18 +70,6 @@ Partial Public Class ComponentData
         Return ExecuteNonQuery(oConn, sSql, Values)
     End Function
 
-    Private Function GetIntegerValueUsingCommandExecuteScalar(ByVal sSql As String, ByVal ParamArray Values() As Object) As Integer
-        Dim oValue As Object = ExecuteScalar(oConn, sSql, Values)
-        If oValue Is Nothing OrElse IsDBNull(oValue) Then Return 0
-        Return CInt(oValue)
-    End Function
-
-    Private Function GetStringValueUsingCommandExecuteScalar(ByVal sSql As String, ByVal ParamArray Values() As Object) As String
-        Dim oValue As Object = ExecuteScalar(oConn, sSql, Values)
-        If oValue Is Nothing OrElse IsDBNull(oValue) Then Return String.Empty
-        Return CStr(oValue)
-    End Function
-
     Private Function GetBooleanValueUsingCommandExecuteScalar(ByVal sSql As String, ByVal ParamArray Values() As Object) As Boolean
         Dim oValue As Object = ExecuteScalar(oConn, sSql, Values)
         If oValue Is Nothing OrElse IsDBNull(oValue) Then Return False
@@ -151,7 +139,7 @@ Partial Public Class ComponentData
     ''' 0 when the application has no type of that name.
     ''' </summary>
     Public Function GetCompTypeIDFromCompType(ByVal CompType As String, ByVal ApplicationID As Integer) As Integer
-        Return GetIntegerValueUsingCommandExecuteScalar("Select ComponentTypeID From ComponentType Where ComponentType = ? and ApplicationID = ?", CompType, ApplicationID)
+        Return GetIntegerValue(oConn, "Select ComponentTypeID From ComponentType Where ComponentType = ? and ApplicationID = ?", CompType, ApplicationID)
     End Function
 
     ''' <summary>
@@ -166,19 +154,19 @@ Partial Public Class ComponentData
     End Function
 
     Public Function GetCompTypeFromCompTypeID(ByVal CompID As Integer) As String
-        Return GetStringValueUsingCommandExecuteScalar("Select ComponentType From ComponentType Where ComponentTypeID = ?", CompID)
+        Return GetStringValue(oConn, "Select ComponentType From ComponentType Where ComponentTypeID = ?", CompID)
     End Function
 
     Public Function GetCompTypeIdByModelCodeID(ByVal ModelCodeID As String) As Integer
-        Return GetIntegerValueUsingCommandExecuteScalar("Select ComponentTypeID From ComponentModel Where ModelCodeID = ?", CInt(ModelCodeID))
+        Return GetIntegerValue(oConn, "Select ComponentTypeID From ComponentModel Where ModelCodeID = ?", CInt(ModelCodeID))
     End Function
 
     Public Function GetComponentCode(ByVal ComponentTypeID As Integer) As String
-        Return GetStringValueUsingCommandExecuteScalar("Select ComponentCode From ComponentType Where ComponentTypeID = ?", ComponentTypeID)
+        Return GetStringValue(oConn, "Select ComponentCode From ComponentType Where ComponentTypeID = ?", ComponentTypeID)
     End Function
 
     Public Function GetComponentCodeFromComponentType(ByVal ComponentType As String) As String
-        Return GetStringValueUsingCommandExecuteScalar("Select ComponentCode From ComponentType Where ComponentType = ?", ComponentType)
+        Return GetStringValue(oConn, "Select ComponentCode From ComponentType Where ComponentType = ?", ComponentType)
     End Function
 
     Public Function GetComponentCategories() As DataTable
@@ -202,12 +190,12 @@ Partial Public Class ComponentData
     ''' The name of the group that the component type belongs to.
     ''' </summary>
     Public Function GetComponentTypeGroupName(ByVal CompType As String) As String
-        Return GetStringValueUsingCommandExecuteScalar("Select ComponentTypeGroup.ComponentTypeGroup From ComponentTypeGroup, ComponentType" &
+        Return GetStringValue(oConn, "Select ComponentTypeGroup.ComponentTypeGroup From ComponentTypeGroup, ComponentType" &
             " Where ComponentTypeGroup.ComponentTypeGroupID = ComponentType.ComponentTypeGroupID and ComponentType.ComponentType = ?", CompType)
     End Function
 
     Public Function GetComponentTypeGroupInternalName(ByVal CompType As String) As String
-        Return GetStringValueUsingCommandExecuteScalar("Select ComponentTypeGroup.InternalName From ComponentTypeGroup, ComponentType" &
+        Return GetStringValue(oConn, "Select ComponentTypeGroup.InternalName From ComponentTypeGroup, ComponentType" &
             " Where ComponentTypeGroup.ComponentTypeGroupID = ComponentType.ComponentTypeGroupID and ComponentType.ComponentType = ?", CompType)
     End Function
 
@@ -215,14 +203,14 @@ Partial Public Class ComponentData
     ''' The internal name of the group of that name.
     ''' </summary>
     Public Function GetComponentTypeGroupFromCompGroupInternalName(ByVal CompGroupName As String) As String
-        Return GetStringValueUsingCommandExecuteScalar("Select InternalName From ComponentTypeGroup Where ComponentTypeGroup = ?", CompGroupName)
+        Return GetStringValue(oConn, "Select InternalName From ComponentTypeGroup Where ComponentTypeGroup = ?", CompGroupName)
     End Function
 
     ''' <summary>
     ''' The ID, as text, of the group of that internal name.
     ''' </summary>
     Public Function GetIdByComponentTypeGroupInternalName(ByVal CompType As String) As String
-        Return CStr(GetIntegerValueUsingCommandExecuteScalar("Select ComponentTypeGroupID From ComponentTypeGroup Where InternalName = ?", CompType))
+        Return CStr(GetIntegerValue(oConn, "Select ComponentTypeGroupID From ComponentTypeGroup Where InternalName = ?", CompType))
     End Function
 
     Public Function GetCompTypeIdByCompTypeGroupId(ByVal CompGrpId As Integer) As DataTable
@@ -249,7 +237,7 @@ Partial Public Class ComponentData
     ''' name.
     ''' </summary>
     Public Function GetMediumCode(ByVal ComponentGroup As String) As String
-        Return GetStringValueUsingCommandExecuteScalar("Select MediumCode From ComponentTypeGroup Where InternalName = ?", ComponentGroup)
+        Return GetStringValue(oConn, "Select MediumCode From ComponentTypeGroup Where InternalName = ?", ComponentGroup)
     End Function
 
 #End Region

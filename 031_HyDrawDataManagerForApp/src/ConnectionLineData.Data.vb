@@ -46,9 +46,7 @@ Partial Public Class ConnectionLineData
     ''' 0 when the query gives no value.
     ''' </summary>
     Private Function GetIntegerValueUsingCommandExecuteScalar(ByVal sSql As String, ByVal ParamArray Values() As Object) As Integer
-        Dim oValue As Object = ExecuteScalar(oConn, sSql, Values)
-        If oValue Is Nothing OrElse IsDBNull(oValue) Then Return 0
-        Return CInt(oValue)
+        Return GetIntegerValue(oConn, sSql, Values)
     End Function
 
     ''' <summary>
@@ -61,9 +59,7 @@ Partial Public Class ConnectionLineData
     End Function
 
     Private Function GetStringValueUsingCommandExecuteScalar(ByVal sSql As String, ByVal ParamArray Values() As Object) As String
-        Dim oValue As Object = ExecuteScalar(oConn, sSql, Values)
-        If oValue Is Nothing OrElse IsDBNull(oValue) Then Return String.Empty
-        Return CStr(oValue)
+        Return GetStringValue(oConn, sSql, Values)
     End Function
 
     Public Function GetConnectionTypeID(ByVal ConnectionTypeIntName As String) As Integer

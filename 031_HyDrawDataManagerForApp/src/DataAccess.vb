@@ -65,6 +65,24 @@ Friend Module DataAccess
     End Function
 
     ''' <summary>
+    ''' The query's value as a number; 0 when it gives none.
+    ''' </summary>
+    Friend Function GetIntegerValue(ByVal oConn As OleDbConnection, ByVal sSql As String, ByVal ParamArray Values() As Object) As Integer
+        Dim oValue As Object = ExecuteScalar(oConn, sSql, Values)
+        If oValue Is Nothing OrElse IsDBNull(oValue) Then Return 0
+        Return CInt(oValue)
+    End Function
+
+    ''' <summary>
+    ''' The query's value as text; "" when it gives none.
+    ''' </summary>
+    Friend Function GetStringValue(ByVal oConn As OleDbConnection, ByVal sSql As String, ByVal ParamArray Values() As Object) As String
+        Dim oValue As Object = ExecuteScalar(oConn, sSql, Values)
+        If oValue Is Nothing OrElse IsDBNull(oValue) Then Return String.Empty
+        Return CStr(oValue)
+    End Function
+
+    ''' <summary>
     ''' Runs the statement in a transaction of its own: committed when it succeeds, rolled back
     ''' when it fails.
     ''' </summary>

@@ -37,18 +37,6 @@ Public Class ExternalPortData
         End If
     End Sub
 
-    Private Function GetIntegerValue(ByVal sSql As String, ByVal ParamArray Values() As Object) As Integer
-        Dim oValue As Object = ExecuteScalar(oConn, sSql, Values)
-        If oValue Is Nothing OrElse IsDBNull(oValue) Then Return 0
-        Return CInt(oValue)
-    End Function
-
-    Private Function GetStringValue(ByVal sSql As String, ByVal ParamArray Values() As Object) As String
-        Dim oValue As Object = ExecuteScalar(oConn, sSql, Values)
-        If oValue Is Nothing OrElse IsDBNull(oValue) Then Return String.Empty
-        Return CStr(oValue)
-    End Function
-
     Private Shared Function ToNumber(ByVal Value As String) As Double
         Dim dValue As Double
         Double.TryParse(Value, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, dValue)
@@ -84,7 +72,7 @@ Public Class ExternalPortData
     End Function
 
     Public Function isPortExists(ByVal PortSize As String) As Boolean
-        Return GetIntegerValue("Select Count(*) From PortSize Where PortSize = ?", PortSize) > 0
+        Return GetIntegerValue(oConn, "Select Count(*) From PortSize Where PortSize = ?", PortSize) > 0
     End Function
 
     ''' <summary>
@@ -149,7 +137,7 @@ Public Class ExternalPortData
     End Function
 
     Public Function GetPropertyID(ByVal DisplayName As String) As Integer
-        Return GetIntegerValue("Select PropertyID From PortProperty Where DisplayName = ?", DisplayName)
+        Return GetIntegerValue(oConn, "Select PropertyID From PortProperty Where DisplayName = ?", DisplayName)
     End Function
 
     Public Function GetPortPropertyDisplayName(ByVal InternalName As String) As String
@@ -157,27 +145,27 @@ Public Class ExternalPortData
     End Function
 
     Public Function GetPropertyDisplayName(ByVal PropertyID As Integer) As String
-        Return GetStringValue("Select DisplayName From PortProperty Where PropertyID = ?", PropertyID)
+        Return GetStringValue(oConn, "Select DisplayName From PortProperty Where PropertyID = ?", PropertyID)
     End Function
 
     Public Function GetPropertyDisplayName(ByVal InternalName As String) As String
-        Return GetStringValue("Select DisplayName From PortProperty Where InternalName = ?", InternalName)
+        Return GetStringValue(oConn, "Select DisplayName From PortProperty Where InternalName = ?", InternalName)
     End Function
 
     Public Function GetPropertyInternalName(ByVal DisplayName As String) As String
-        Return GetStringValue("Select InternalName From PortProperty Where DisplayName = ?", DisplayName)
+        Return GetStringValue(oConn, "Select InternalName From PortProperty Where DisplayName = ?", DisplayName)
     End Function
 
     Public Function GetPropertyInternalName(ByVal DispID As Integer) As String
-        Return GetStringValue("Select InternalName From PortProperty Where PropertyID = ?", DispID)
+        Return GetStringValue(oConn, "Select InternalName From PortProperty Where PropertyID = ?", DispID)
     End Function
 
     Public Function GetPropertyDataTypeID(ByVal InternalName As String) As Integer
-        Return GetIntegerValue("Select PropertyDataType From PortProperty Where InternalName = ?", InternalName)
+        Return GetIntegerValue(oConn, "Select PropertyDataType From PortProperty Where InternalName = ?", InternalName)
     End Function
 
     Public Function GetPropertyUnitCategoryID(ByVal InternalName As String) As Integer
-        Return GetIntegerValue("Select UnitCategory From PortProperty Where InternalName = ?", InternalName)
+        Return GetIntegerValue(oConn, "Select UnitCategory From PortProperty Where InternalName = ?", InternalName)
     End Function
 
     ''' <summary>
@@ -214,23 +202,23 @@ Public Class ExternalPortData
     End Function
 
     Public Function GetDesignPropertyDisplayName(ByVal PropertyID As Integer) As String
-        Return GetStringValue("Select DisplayName From PortDesignProperty Where PropertyID = ?", PropertyID)
+        Return GetStringValue(oConn, "Select DisplayName From PortDesignProperty Where PropertyID = ?", PropertyID)
     End Function
 
     Public Function GetDesignPropertyDisplayName(ByVal InternalName As String) As String
-        Return GetStringValue("Select DisplayName From PortDesignProperty Where InternalName = ?", InternalName)
+        Return GetStringValue(oConn, "Select DisplayName From PortDesignProperty Where InternalName = ?", InternalName)
     End Function
 
     Public Function GetDesignPropertyInternalName(ByVal DisplayName As String) As String
-        Return GetStringValue("Select InternalName From PortDesignProperty Where DisplayName = ?", DisplayName)
+        Return GetStringValue(oConn, "Select InternalName From PortDesignProperty Where DisplayName = ?", DisplayName)
     End Function
 
     Public Function GetDesignPropertyInternalName(ByVal PropID As Integer) As String
-        Return GetStringValue("Select InternalName From PortDesignProperty Where PropertyID = ?", PropID)
+        Return GetStringValue(oConn, "Select InternalName From PortDesignProperty Where PropertyID = ?", PropID)
     End Function
 
     Public Function GetDesignPropertyUnitCategoryID(ByVal InternalName As String) As Integer
-        Return GetIntegerValue("Select UnitCategory From PortDesignProperty Where InternalName = ?", InternalName)
+        Return GetIntegerValue(oConn, "Select UnitCategory From PortDesignProperty Where InternalName = ?", InternalName)
     End Function
 
     Public Function GetDesignPropertyUnits(ByVal InternalName As String, ByVal UnitType As EnumUnitType) As String
@@ -246,7 +234,7 @@ Public Class ExternalPortData
     End Function
 
     Public Function GetDisplayPropertyIDByInternalName(ByVal InternalName As String) As Integer
-        Return GetIntegerValue("Select PropertyID From PortDisplayProperties Where InternalName = ?", InternalName)
+        Return GetIntegerValue(oConn, "Select PropertyID From PortDisplayProperties Where InternalName = ?", InternalName)
     End Function
 
     Public Function GetDisplayPropertyInfo(ByVal DisplayPropID As Integer) As DataTable

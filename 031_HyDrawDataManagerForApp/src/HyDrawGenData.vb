@@ -27,18 +27,6 @@ Public Class HyDrawGenData
         End If
     End Sub
 
-    Private Function GetIntegerValue(ByVal sSql As String, ByVal ParamArray Values() As Object) As Integer
-        Dim oValue As Object = ExecuteScalar(oConn, sSql, Values)
-        If oValue Is Nothing OrElse IsDBNull(oValue) Then Return 0
-        Return CInt(oValue)
-    End Function
-
-    Private Function GetStringValue(ByVal sSql As String, ByVal ParamArray Values() As Object) As String
-        Dim oValue As Object = ExecuteScalar(oConn, sSql, Values)
-        If oValue Is Nothing OrElse IsDBNull(oValue) Then Return String.Empty
-        Return CStr(oValue)
-    End Function
-
 #Region "Applications and libraries"
 
     Public Function GetApplications() As DataTable
@@ -55,11 +43,11 @@ Public Class HyDrawGenData
     End Function
 
     Public Function GetApplicationID(ByVal Application As String) As Integer
-        Return GetIntegerValue("Select ApplicationID From Application Where Application = ?", Application)
+        Return GetIntegerValue(oConn, "Select ApplicationID From Application Where Application = ?", Application)
     End Function
 
     Public Function GetApplicationName(ByVal ApplicationID As Integer) As String
-        Return GetStringValue("Select Application From Application Where ApplicationID = ?", ApplicationID)
+        Return GetStringValue(oConn, "Select Application From Application Where ApplicationID = ?", ApplicationID)
     End Function
 
     Public Function GetLibraryDetailsList() As DataTable
@@ -75,11 +63,11 @@ Public Class HyDrawGenData
     End Function
 
     Public Function GetLibraryID(ByVal LibraryName As String) As Integer
-        Return GetIntegerValue("Select LibraryID From SymbolLibraries Where LibraryName = ?", LibraryName)
+        Return GetIntegerValue(oConn, "Select LibraryID From SymbolLibraries Where LibraryName = ?", LibraryName)
     End Function
 
     Public Function GetLibraryName(ByVal LibraryID As Integer) As String
-        Return GetStringValue("Select LibraryName From SymbolLibraries Where LibraryID = ?", LibraryID)
+        Return GetStringValue(oConn, "Select LibraryName From SymbolLibraries Where LibraryID = ?", LibraryID)
     End Function
 
     ''' <summary>
@@ -165,7 +153,7 @@ Public Class HyDrawGenData
     ''' The name of a property data type, such as Number, Yes/No or Currency.
     ''' </summary>
     Public Function GetPropertyTypeByID(ByVal PropertyDataTypeID As Integer) As String
-        Return GetStringValue("Select PropertyType From PropertyDataType Where PropertyDataTypeID = ?", PropertyDataTypeID)
+        Return GetStringValue(oConn, "Select PropertyType From PropertyDataType Where PropertyDataTypeID = ?", PropertyDataTypeID)
     End Function
 
     ''' <summary>
@@ -204,15 +192,15 @@ Public Class HyDrawGenData
     End Function
 
     Public Function GetUnitCategoryIDByInterName(ByVal InternalName As String) As Integer
-        Return GetIntegerValue("Select UnitCategoryID From UnitCategory Where InternalName = ?", InternalName)
+        Return GetIntegerValue(oConn, "Select UnitCategoryID From UnitCategory Where InternalName = ?", InternalName)
     End Function
 
     Public Function isUnitCategoryExists(ByVal CategoryName As String) As Boolean
-        Return GetIntegerValue("Select Count(*) From UnitCategory Where UnitCategory = ?", CategoryName) > 0
+        Return GetIntegerValue(oConn, "Select Count(*) From UnitCategory Where UnitCategory = ?", CategoryName) > 0
     End Function
 
     Public Function isUnitCategoryExists(ByVal CategoryID As Integer) As Boolean
-        Return GetIntegerValue("Select Count(*) From UnitCategory Where UnitCategoryID = ?", CategoryID) > 0
+        Return GetIntegerValue(oConn, "Select Count(*) From UnitCategory Where UnitCategoryID = ?", CategoryID) > 0
     End Function
 
     ''' <summary>
@@ -234,7 +222,7 @@ Public Class HyDrawGenData
     End Function
 
     Public Function GetDefaultUnit(ByVal CategoryName As String, ByVal UnitType As EnumUnitType) As String
-        Return GetDefaultUnit(GetIntegerValue("Select UnitCategoryID From UnitCategory Where UnitCategory = ?", CategoryName), UnitType)
+        Return GetDefaultUnit(GetIntegerValue(oConn, "Select UnitCategoryID From UnitCategory Where UnitCategory = ?", CategoryName), UnitType)
     End Function
 
     Public Function SetDefaultUnit(ByVal CategoryID As Integer, ByVal ImperialUnitID As Integer, ByVal MetricUnitID As Integer) As Boolean
@@ -277,39 +265,39 @@ Public Class HyDrawGenData
     ''' The number of decimals that values in this unit are rounded to.
     ''' </summary>
     Public Function GetUnitPrecision(ByVal UnitID As Integer) As Integer
-        Return GetIntegerValue("Select UnitPrecision From Units Where UnitID = ?", UnitID)
+        Return GetIntegerValue(oConn, "Select UnitPrecision From Units Where UnitID = ?", UnitID)
     End Function
 
     Public Function GetUnitID(ByVal UnitStr As String) As Integer
-        Return GetIntegerValue("Select UnitID From Units Where DisplayName = ?", UnitStr)
+        Return GetIntegerValue(oConn, "Select UnitID From Units Where DisplayName = ?", UnitStr)
     End Function
 
     Public Function GetUnitIDByInternalName(ByVal InternalName As String) As Integer
-        Return GetIntegerValue("Select UnitID From Units Where InternalName = ?", InternalName)
+        Return GetIntegerValue(oConn, "Select UnitID From Units Where InternalName = ?", InternalName)
     End Function
 
     Public Function GetUnitStr(ByVal UnitID As Integer) As String
-        Return GetStringValue("Select DisplayName From Units Where UnitID = ?", UnitID)
+        Return GetStringValue(oConn, "Select DisplayName From Units Where UnitID = ?", UnitID)
     End Function
 
     Public Function GetUnitDisplayName(ByVal InternalName As String) As String
-        Return GetStringValue("Select DisplayName From Units Where InternalName = ?", InternalName)
+        Return GetStringValue(oConn, "Select DisplayName From Units Where InternalName = ?", InternalName)
     End Function
 
     Public Function GetUnitInternalName(ByVal UnitStr As String) As String
-        Return GetStringValue("Select InternalName From Units Where DisplayName = ?", UnitStr)
+        Return GetStringValue(oConn, "Select InternalName From Units Where DisplayName = ?", UnitStr)
     End Function
 
     Public Function GetUnitInternalName(ByVal UnitID As Integer) As String
-        Return GetStringValue("Select InternalName From Units Where UnitID = ?", UnitID)
+        Return GetStringValue(oConn, "Select InternalName From Units Where UnitID = ?", UnitID)
     End Function
 
     Public Function GetUnitCatIDByUnitID(ByVal UnitID As Integer) As Integer
-        Return GetIntegerValue("Select UnitCategoryID From Units Where UnitID = ?", UnitID)
+        Return GetIntegerValue(oConn, "Select UnitCategoryID From Units Where UnitID = ?", UnitID)
     End Function
 
     Public Function GetUnitCatInternalNameByUnitID(ByVal UnitID As Integer) As String
-        Return GetStringValue("Select UnitCategory.InternalName From UnitCategory, Units Where UnitCategory.UnitCategoryID = Units.UnitCategoryID and Units.UnitID = ?", UnitID)
+        Return GetStringValue(oConn, "Select UnitCategory.InternalName From UnitCategory, Units Where UnitCategory.UnitCategoryID = Units.UnitCategoryID and Units.UnitID = ?", UnitID)
     End Function
 
 #End Region

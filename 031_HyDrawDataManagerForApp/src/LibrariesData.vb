@@ -40,12 +40,6 @@ Public Class LibrariesData
         End If
     End Sub
 
-    Private Function GetIntegerValue(ByVal sSql As String, ByVal ParamArray Values() As Object) As Integer
-        Dim oValue As Object = ExecuteScalar(oConn, sSql, Values)
-        If oValue Is Nothing OrElse IsDBNull(oValue) Then Return 0
-        Return CInt(oValue)
-    End Function
-
 #Region "Folders"
 
     ''' <summary>
@@ -75,18 +69,18 @@ Public Class LibrariesData
     End Function
 
     Public Function GetMenuItemID(ByVal ParentNodeID As Integer, ByVal NodeName As String) As Integer
-        Return GetIntegerValue("Select NodeID From Menu Where ParentNodeID = ? and NodeName = ?", ParentNodeID, NodeName)
+        Return GetIntegerValue(oConn, "Select NodeID From Menu Where ParentNodeID = ? and NodeName = ?", ParentNodeID, NodeName)
     End Function
 
     Public Function IsMenuItemExist(ByVal ParentNodeID As Integer, ByVal NodeName As String) As Boolean
-        Return GetIntegerValue("Select Count(*) From Menu Where ParentNodeID = ? and NodeName = ?", ParentNodeID, NodeName) > 0
+        Return GetIntegerValue(oConn, "Select Count(*) From Menu Where ParentNodeID = ? and NodeName = ?", ParentNodeID, NodeName) > 0
     End Function
 
     ''' <summary>
     ''' True when another folder than NodeID under the parent has the name.
     ''' </summary>
     Public Function IsMenuItemExist(ByVal ParentNodeID As Integer, ByVal NodeID As Integer, ByVal NodeName As String) As Boolean
-        Return GetIntegerValue("Select Count(*) From Menu Where ParentNodeID = ? and NodeName = ? and NodeID <> ?", ParentNodeID, NodeName, NodeID) > 0
+        Return GetIntegerValue(oConn, "Select Count(*) From Menu Where ParentNodeID = ? and NodeName = ? and NodeID <> ?", ParentNodeID, NodeName, NodeID) > 0
     End Function
 
     ''' <summary>
@@ -94,7 +88,7 @@ Public Class LibrariesData
     ''' </summary>
     Public Function AddMenuItem(ByVal ParentNodeID As Integer, ByVal NodeName As String) As Boolean
         If IsMenuItemExist(ParentNodeID, NodeName) Then Return False
-        Dim iOrder As Integer = GetIntegerValue("Select Max(DisplayOrder) From Menu Where ParentNodeID = ?", ParentNodeID) + 1
+        Dim iOrder As Integer = GetIntegerValue(oConn, "Select Max(DisplayOrder) From Menu Where ParentNodeID = ?", ParentNodeID) + 1
         Return ExecuteNonQuery(oConn, "Insert Into Menu (ParentNodeID, NodeName, DisplayOrder) Values (?, ?, ?)", ParentNodeID, NodeName, iOrder)
     End Function
 
@@ -110,8 +104,8 @@ Public Class LibrariesData
     ''' Swaps the places of two folders in their parent's order.
     ''' </summary>
     Public Sub ChangeNodeOrder(ByVal FirstNodeID As Integer, ByVal SecondNodeID As Integer)
-        Dim iFirstOrder As Integer = GetIntegerValue("Select DisplayOrder From Menu Where NodeID = ?", FirstNodeID)
-        Dim iSecondOrder As Integer = GetIntegerValue("Select DisplayOrder From Menu Where NodeID = ?", SecondNodeID)
+        Dim iFirstOrder As Integer = GetIntegerValue(oConn, "Select DisplayOrder From Menu Where NodeID = ?", FirstNodeID)
+        Dim iSecondOrder As Integer = GetIntegerValue(oConn, "Select DisplayOrder From Menu Where NodeID = ?", SecondNodeID)
         ExecuteNonQuery(oConn, "Update Menu Set DisplayOrder = ? Where NodeID = ?", iSecondOrder, FirstNodeID)
         ExecuteNonQuery(oConn, "Update Menu Set DisplayOrder = ? Where NodeID = ?", iFirstOrder, SecondNodeID)
     End Sub
@@ -163,7 +157,7 @@ Public Class LibrariesData
     End Function
 
     Public Function GetSymbolNodeID(ByVal DrawingName As String) As Integer
-        Return GetIntegerValue("Select NodeID From Symbols Where DrawingName = ?", DrawingName)
+        Return GetIntegerValue(oConn, "Select NodeID From Symbols Where DrawingName = ?", DrawingName)
     End Function
 
     ''' <summary>
@@ -172,7 +166,7 @@ Public Class LibrariesData
     ''' </summary>
     Public Function AddNewSymbolData(ByVal DrawingName As String, ByVal NodeID As Integer, ByVal Path As String, ByVal CompType As String, ByVal SymbolType As String, ByVal IsStackable As Boolean) As Boolean
         Dim iApplicationID As Integer = mvarHyDrawGenData.GetApplicationID(SymbolType)
-        Dim iOrder As Integer = GetIntegerValue("Select Max(DisplayOrder) From Symbols Where NodeID = ?", NodeID) + 1
+        Dim iOrder As Integer = GetIntegerValue(oConn, "Select Max(DisplayOrder) From Symbols Where NodeID = ?", NodeID) + 1
         Return ExecuteNonQuery(oConn, "Insert Into Symbols (DrawingName, NodeID, Path, ComponentTypeID, ApplicationID, IsStackable, DateModified, DisplayOrder) Values (?, ?, ?, ?, ?, ?, ?, ?)",
                                DrawingName, NodeID, Path, oComponentData.GetCompTypeIDFromCompType(CompType, iApplicationID), iApplicationID, IsStackable, Now, iOrder)
     End Function

@@ -41,18 +41,6 @@ Public Class SubSystemsData
         End If
     End Sub
 
-    Private Function GetIntegerValue(ByVal sSql As String, ByVal ParamArray Values() As Object) As Integer
-        Dim oValue As Object = ExecuteScalar(oConn, sSql, Values)
-        If oValue Is Nothing OrElse IsDBNull(oValue) Then Return 0
-        Return CInt(oValue)
-    End Function
-
-    Private Function GetStringValue(ByVal sSql As String, ByVal ParamArray Values() As Object) As String
-        Dim oValue As Object = ExecuteScalar(oConn, sSql, Values)
-        If oValue Is Nothing OrElse IsDBNull(oValue) Then Return String.Empty
-        Return CStr(oValue)
-    End Function
-
     Private Shared Function Bracket(ByVal Name As String) As String
         Return ConnectionLineData.BracketName(Name)
     End Function
@@ -257,11 +245,11 @@ Public Class SubSystemsData
     ''' 0 when no subsystem has the model code.
     ''' </summary>
     Public Function GetSubsystemID(ByVal ModelCode As String) As Integer
-        Return GetIntegerValue("Select SubSystemID From SubSystem Where ModelCode = ?", ModelCode)
+        Return GetIntegerValue(oConn, "Select SubSystemID From SubSystem Where ModelCode = ?", ModelCode)
     End Function
 
     Public Function GetDrawingName(ByVal SubSystemID As Integer) As String
-        Return GetStringValue("Select DrawingName From SubSystem Where SubSystemID = ?", SubSystemID)
+        Return GetStringValue(oConn, "Select DrawingName From SubSystem Where SubSystemID = ?", SubSystemID)
     End Function
 
     Public Function IsModelCodeExist(ByVal ModelCode As String) As Boolean
@@ -272,7 +260,7 @@ Public Class SubSystemsData
     ''' The subsystem's application ID as text.
     ''' </summary>
     Public Function GetApplicationID(ByVal SubsystemID As Integer) As String
-        Return CStr(GetIntegerValue("Select ApplicationID From SubSystem Where SubSystemID = ?", SubsystemID))
+        Return CStr(GetIntegerValue(oConn, "Select ApplicationID From SubSystem Where SubSystemID = ?", SubsystemID))
     End Function
 
     Public Function GetApplicationName(ByVal ApplicationID As Integer) As String
@@ -280,7 +268,7 @@ Public Class SubSystemsData
     End Function
 
     Public Function GetCurrentDataUnitType() As EnumUnitType
-        Return CType(GetIntegerValue("Select CurrentUnitType From SubSystemInfo"), EnumUnitType)
+        Return CType(GetIntegerValue(oConn, "Select CurrentUnitType From SubSystemInfo"), EnumUnitType)
     End Function
 
     Public Function SetCurrentUnit(ByVal UnitType As EnumUnitType) As Boolean
@@ -296,7 +284,7 @@ Public Class SubSystemsData
     End Function
 
     Public Function GetCategoryID(ByVal CategoryName As String) As Integer
-        Return GetIntegerValue("Select CategoryID From SubSystemCategory Where Category = ?", CategoryName)
+        Return GetIntegerValue(oConn, "Select CategoryID From SubSystemCategory Where Category = ?", CategoryName)
     End Function
 
     Public Function IsCategoryExist(ByVal CategoryName As String) As Boolean
@@ -307,7 +295,7 @@ Public Class SubSystemsData
     ''' True when a subsystem is in the category.
     ''' </summary>
     Public Function IsCategoryUsed(ByVal CategoryName As String) As Boolean
-        Return GetIntegerValue("Select Count(*) From SubSystem Where CategoryID = ?", GetCategoryID(CategoryName)) > 0
+        Return GetIntegerValue(oConn, "Select Count(*) From SubSystem Where CategoryID = ?", GetCategoryID(CategoryName)) > 0
     End Function
 
     Public Function AddCategory(ByVal CategoryName As String) As Boolean
@@ -349,15 +337,15 @@ Public Class SubSystemsData
     End Function
 
     Public Function GetInternalName(ByVal PropertyID As Integer) As String
-        Return GetStringValue("Select InternalName From SubSystemProperty Where PropertyID = ?", PropertyID)
+        Return GetStringValue(oConn, "Select InternalName From SubSystemProperty Where PropertyID = ?", PropertyID)
     End Function
 
     Public Function GetInternalName(ByVal DisplayName As String) As String
-        Return GetStringValue("Select InternalName From SubSystemProperty Where DisplayName = ?", DisplayName)
+        Return GetStringValue(oConn, "Select InternalName From SubSystemProperty Where DisplayName = ?", DisplayName)
     End Function
 
     Public Function GetPropertyDisplayName(ByVal InternalName As String) As String
-        Return GetStringValue("Select DisplayName From SubSystemProperty Where InternalName = ?", InternalName)
+        Return GetStringValue(oConn, "Select DisplayName From SubSystemProperty Where InternalName = ?", InternalName)
     End Function
 
     ''' <summary>
@@ -368,11 +356,11 @@ Public Class SubSystemsData
     End Function
 
     Public Function GetPropertyUnitCategoryID(ByVal InternalName As String) As Integer
-        Return GetIntegerValue("Select UnitCategory From SubSystemProperty Where InternalName = ?", InternalName)
+        Return GetIntegerValue(oConn, "Select UnitCategory From SubSystemProperty Where InternalName = ?", InternalName)
     End Function
 
     Public Function GetPropertyDataTypeID(ByVal InternalName As String) As Integer
-        Return GetIntegerValue("Select PropertyDataType From SubSystemProperty Where InternalName = ?", InternalName)
+        Return GetIntegerValue(oConn, "Select PropertyDataType From SubSystemProperty Where InternalName = ?", InternalName)
     End Function
 
     Public Function GetPropertyUnits(ByVal InternalName As String, ByVal UnitType As EnumUnitType) As String
@@ -395,22 +383,22 @@ Public Class SubSystemsData
     End Function
 
     Public Function IsPropertyExist(ByVal DisplayName As String) As Boolean
-        Return GetIntegerValue("Select Count(*) From SubSystemProperty Where DisplayName = ?", DisplayName) > 0
+        Return GetIntegerValue(oConn, "Select Count(*) From SubSystemProperty Where DisplayName = ?", DisplayName) > 0
     End Function
 
     Public Function IsSubSysPropertyExist(ByVal InternalName As String) As Boolean
-        Return GetIntegerValue("Select Count(*) From SubSystemProperty Where InternalName = ?", InternalName) > 0
+        Return GetIntegerValue(oConn, "Select Count(*) From SubSystemProperty Where InternalName = ?", InternalName) > 0
     End Function
 
     Public Function IsMandatoryProperty(ByVal PropInternalName As String) As Boolean
-        Return GetIntegerValue("Select Count(*) From SubSystemProperty Where InternalName = ? and IsMandatory <> 0", PropInternalName) > 0
+        Return GetIntegerValue(oConn, "Select Count(*) From SubSystemProperty Where InternalName = ? and IsMandatory <> 0", PropInternalName) > 0
     End Function
 
     ''' <summary>
     ''' True when a subsystem of the application has a value of the property.
     ''' </summary>
     Public Function IsPropertyUsed(ByVal PropInternalName As String, ByVal AppID As Integer) As Boolean
-        Return GetIntegerValue("Select Count(*) From SubSystemPropertyValue Inner Join SubSystem On SubSystemPropertyValue.SubSystemID = SubSystem.SubSystemID" &
+        Return GetIntegerValue(oConn, "Select Count(*) From SubSystemPropertyValue Inner Join SubSystem On SubSystemPropertyValue.SubSystemID = SubSystem.SubSystemID" &
             " Where SubSystem.ApplicationID = ? and SubSystemPropertyValue.PropertyID = (Select PropertyID From SubSystemProperty Where InternalName = ?)", AppID, PropInternalName) > 0
     End Function
 
@@ -469,20 +457,20 @@ Public Class SubSystemsData
     ''' </summary>
     Public Function IsMasterPropValueUsed(ByVal PropertyName As String, ByVal Value As String) As Boolean
         If IsMandatoryProperty(PropertyName) Then
-            Return GetIntegerValue("Select Count(*) From SubSystem Where " & Bracket(PropertyName) & " = ?", Value) > 0
+            Return GetIntegerValue(oConn, "Select Count(*) From SubSystem Where " & Bracket(PropertyName) & " = ?", Value) > 0
         End If
-        Return GetIntegerValue("Select Count(*) From SubSystemPropertyValue Where PropertyValue = ? and PropertyID = (Select PropertyID From SubSystemProperty Where InternalName = ?)", Value, PropertyName) > 0
+        Return GetIntegerValue(oConn, "Select Count(*) From SubSystemPropertyValue Where PropertyValue = ? and PropertyID = (Select PropertyID From SubSystemProperty Where InternalName = ?)", Value, PropertyName) > 0
     End Function
 
     Public Function IsMasterPropertyValueExists(ByVal TableName As String, ByVal FiledName As String, ByVal Value As String) As Boolean
-        Return GetIntegerValue("Select Count(*) From " & Bracket(TableName) & " Where " & Bracket(FiledName) & " = ?", Value) > 0
+        Return GetIntegerValue(oConn, "Select Count(*) From " & Bracket(TableName) & " Where " & Bracket(FiledName) & " = ?", Value) > 0
     End Function
 
     ''' <summary>
     ''' The ID (column NameID) of the value in the master table.
     ''' </summary>
     Public Function GetMasterPropertyID(ByVal PropertyTableName As String, ByVal ColumnName As String, ByVal PropertyData As String) As Integer
-        Return GetIntegerValue("Select " & Bracket(ColumnName & "ID") & " From " & Bracket(PropertyTableName) & " Where " & Bracket(ColumnName) & " = ?", PropertyData)
+        Return GetIntegerValue(oConn, "Select " & Bracket(ColumnName & "ID") & " From " & Bracket(PropertyTableName) & " Where " & Bracket(ColumnName) & " = ?", PropertyData)
     End Function
 
 #End Region
