@@ -6,7 +6,7 @@ Imports UnitType = HyDrawSystem.Utilities.EnumUnitType
 
 ''' <summary>
 ''' Starts the data services' stand-in once, in this process, at the addresses of
-''' HyDrawCADDataInterface.dll.config, over a fresh copy of its library. Dialogs get no
+''' HyDrawCAD DataInterface.dll.config, over a fresh copy of its library. Dialogs get no
 ''' synchronization context, as in the host.
 ''' </summary>
 Public Class DataServiceFixture
@@ -19,7 +19,7 @@ Public Class DataServiceFixture
         Dim folder As String = Path.GetDirectoryName(GetType(ComponentData).Assembly.Location)
         Dim library As String = Path.Combine(Path.GetTempPath(), "HyDrawDataService" & Guid.NewGuid().ToString("N") & ".xml")
         File.Copy(Path.Combine(folder, "DataService.xml"), library)
-        hosts = HyDrawDataServiceStandIn.Program.Start(Path.Combine(folder, "HyDrawCADDataInterface.dll.config"), library)
+        hosts = HyDrawDataServiceStandIn.Program.Start(Path.Combine(folder, "HyDrawCAD DataInterface.dll.config"), library)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

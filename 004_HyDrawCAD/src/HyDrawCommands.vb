@@ -1716,7 +1716,7 @@ Public Class HyDrawCommands
         Dim sDllLocation As String
         Dim sPath As String = String.Empty
         sDllLocation = Reflection.Assembly.GetExecutingAssembly.CodeBase
-        sDllLocation = sDllLocation.Remove(0, 8)
+        sDllLocation = New Uri(sDllLocation).LocalPath
 
         ' The user manual setting is read from the config file of the sibling DataInterface
         ' assembly, not from this assembly's own config. The path must keep the file name

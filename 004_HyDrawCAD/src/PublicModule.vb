@@ -393,7 +393,7 @@ Module PublicModule
     Public Function GetProductDetails(ByRef BuildVersion As String, ByRef Copyright As String, ByRef ProductVersion As String) As Boolean
         Dim ConfigFilePath As String = String.Empty
         Dim OpenExecutablePath As String = Assembly.GetExecutingAssembly().CodeBase
-        OpenExecutablePath = OpenExecutablePath.Remove(0, 8)
+        OpenExecutablePath = New Uri(OpenExecutablePath).LocalPath
         OpenExecutablePath = OpenExecutablePath.Replace("HyDrawCAD.dll", "HyDrawCAD DataInterface.dll")
         Dim config As System.Configuration.Configuration = System.Configuration.ConfigurationManager.OpenExeConfiguration(OpenExecutablePath)
         ConfigFilePath = OpenExecutablePath & ".config"

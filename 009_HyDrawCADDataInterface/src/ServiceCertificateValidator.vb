@@ -2,7 +2,7 @@ Imports System.IdentityModel.Selectors
 Imports System.Security.Cryptography.X509Certificates
 
 ''' <summary>
-''' The certificate validator that HyDrawCADDataInterface.dll.config names for the data services'
+''' The certificate validator that HyDrawCAD DataInterface.dll.config names for the data services'
 ''' certificate (HyDrawDataServiceClientConfigurator loads it by that name): a certificate is taken
 ''' while it is within its dates.
 ''' </summary>

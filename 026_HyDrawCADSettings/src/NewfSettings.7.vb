@@ -143,7 +143,7 @@ Partial Public Class NewfSettings
 
         Dim strAppConfigFile As String = String.Empty
         Dim strAppPath As String = System.Reflection.Assembly.GetExecutingAssembly.CodeBase()
-        strAppPath = strAppPath.Remove(0, 8)
+        strAppPath = New Uri(strAppPath).LocalPath
         ' The whole path is lowercased so the Replace below matches the settings DLL name whatever
         ' its casing on disk.
         strAppPath = strAppPath.ToString.ToLowerInvariant()

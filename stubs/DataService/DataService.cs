@@ -1,7 +1,7 @@
 // Stand-in for the maker's two data services that HyDrawCADDataInterface (part 009) talks to over WCF:
 // the 32-bit component data service (IHyDrawCAD80032BitDataService, Access data bases behind it) and
 // the online data service (IHyDrawDataService). Neither can be had here. This program hosts both, at the
-// addresses and with the bindings of HyDrawCADDataInterface.dll.config, over a small component library
+// addresses and with the bindings of HyDrawCAD DataInterface.dll.config, over a small component library
 // kept in an XML file (DataService.xml: manufacturers, component types, models and their properties,
 // units, pipes and tubes, ports, subsystems, symbol library menus, linked documents). It does the real
 // look-ups, inserts, updates and deletes on that file. Only the operations that part 009 calls are here;
@@ -549,7 +549,7 @@ namespace HyDrawDataServiceStandIn
         public static int Main(string[] args)
         {
             string folder = AppDomain.CurrentDomain.BaseDirectory;
-            string config = Path.Combine(folder, "HyDrawCADDataInterface.dll.config"), data = null;
+            string config = Path.Combine(folder, "HyDrawCAD DataInterface.dll.config"), data = null;
             for (int i = 0; i + 1 < args.Length; i += 2)
             {
                 if (args[i] == "--config") config = args[i + 1];
