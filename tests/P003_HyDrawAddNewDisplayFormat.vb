@@ -127,29 +127,35 @@ Public Class P003_HyDrawAddNewDisplayFormat
     End Sub
 
     ''' <summary>
-    ''' The symbol editor's ribbon tab as the menu and 004 make it: the Type panel with the application
-    ''' and component type chosen.
+    ''' A library symbol being edited, its AddEditType record as the library explorer writes it (symbol, edit mode,
+    ''' library, kind), with the add-in started; on the symbol editor's tab that 004's start makes of its menu's,
+    ''' the application is chosen anew, which lists its component types, and the component type is picked.
     ''' </summary>
-    Private Shared Sub RibbonShows(ByVal Application As String, ByVal ComponentType As String)
-        Dim ribbon As Autodesk.Windows.RibbonControl = Autodesk.Windows.ComponentManager.Ribbon
-        ribbon.Tabs.Clear()
-        Dim source As New Autodesk.Windows.RibbonPanelSource With {.Id = "ID_Type"}
-        For Each item As String() In {({"ID_Application", Application}), ({"ID_ComponentType", ComponentType})}
-            Dim combo As New Autodesk.Windows.RibbonCombo With {.Id = item(0)}
-            combo.Items.Add(New Autodesk.Windows.RibbonItem With {.Text = item(1)})
-            combo.Current = combo.Items(0)
-            source.Items.Add(combo)
-        Next
-        Dim tab As New Autodesk.Windows.RibbonTab With {.Id = "HYDRAWCAD.RBNU_240_62CB5"}
-        tab.Panels.Add(New Autodesk.Windows.RibbonPanel With {.Source = source})
-        ribbon.Tabs.Add(tab)
-    End Sub
+    Private Shared Function EditSymbol(ByVal ComponentType As String) As Document
+        Dim doc As Document = NewDrawing()
+        P004_HyDrawCAD.StartAddIn()
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim NOD As DBObject = tr.GetObject(doc.Database.NamedObjectsDictionaryId, OpenMode.ForWrite)
+            NOD.CreateExtensionDictionary()
+            Dim Record As New Xrecord With {.Data = New ResultBuffer(New TypedValue(DxfCode.Text, "VALVE_43"), New TypedValue(DxfCode.Int32, 3),
+                                                                      New TypedValue(DxfCode.Text, ""), New TypedValue(DxfCode.Text, "COMPONENT"))}
+            CType(tr.GetObject(NOD.ExtensionDictionary, OpenMode.ForWrite), DBDictionary).SetAt("AddEditType", Record)
+            tr.AddNewlyCreatedDBObject(Record, True)
+            tr.Commit()
+        End Using
+        Dim TypePanel As Autodesk.Windows.RibbonPanel = Autodesk.Windows.ComponentManager.Ribbon.FindTab("HYDRAWCAD.RBNU_240_62CB5").FindPanel("ID_Type")
+        Dim Applications As Autodesk.Windows.RibbonCombo = TypePanel.FindItem("ID_Application")
+        Applications.Current = Applications.Items(1)
+        Applications.Current = Applications.Items(0)
+        Dim Types As Autodesk.Windows.RibbonCombo = TypePanel.FindItem("ID_ComponentType")
+        Types.Current = Types.Items.First(Function(i) i.Text = ComponentType)
+        Return doc
+    End Function
 
     <Fact>
     Public Sub TheLibraryFormatIsPutAtThePickedPointTurnedAsAnswered()
-        Dim doc As Document = NewDrawing()
-        RibbonShows("Hydraulic", "Directional Valve")
-        Call New ClsAddProperty().LibraryAddDisplayFormat("Directional Valve", ItemCheckedEnum.Component)
+        Dim doc As Document = EditSymbol("Directional Valve")
+        Run("HyDrawLibraryAddDisplayFormat")
         Dim dlg As Form = System.Windows.Forms.Application.OpenForms.Cast(Of Form).Single(Function(f) f.Name = "FDisplayFormat_Library" AndAlso Not f.IsDisposed)
         Dim list As ListBox = Find(Of ListBox)(dlg, "DisplayFormatList")
         Assert.Equal({"Model Code", "Manufacturer", "Description"}, list.Items.Cast(Of String))
@@ -170,13 +176,13 @@ Public Class P003_HyDrawAddNewDisplayFormat
 
     <Fact>
     Public Sub ATypeWithoutFormatsIsNamedAndTheDialogCloses()
-        NewDrawing()
-        RibbonShows("Hydraulic", "Nothing Like It")
+        ' The editor's first entry, None, until a component type is picked.
+        EditSymbol("None")
         Dim tm As Timer = Drive()
-        Call New ClsAddProperty().LibraryAddDisplayFormat("Nothing Like It", ItemCheckedEnum.Component)
+        Run("HyDrawLibraryAddDisplayFormat")
         System.Windows.Forms.Application.DoEvents()
         tm.Stop()
-        Assert.Equal({"No display format found for component type Nothing Like It"}, Messages)
+        Assert.Equal({"No display format found for component type None"}, Messages)
         ' Closed while loading: Mono keeps the disposed form listed.
         Assert.True(System.Windows.Forms.Application.OpenForms.Cast(Of Form).Single(Function(f) f.Name = "FDisplayFormat_Library").IsDisposed)
     End Sub

@@ -15,6 +15,11 @@ Public Class P004_HyDrawCAD
 
     Public Sub New(ByVal fixture As DataServiceFixture)
         NewDrawing()
+        StartAddIn()
+    End Sub
+
+    ''' <summary>The add-in loaded as the host loads it, its menu customization beside the main one.</summary>
+    Friend Shared Sub StartAddIn()
         Host.Load(GetType(HyDrawCAD_ObjectsManager.HyDrawObjectsManager).Assembly.Location)
         Dim AddIn As String = GetType(HyDrawCAD.HyDrawCommands).Assembly.Location
         Dim Menus As String = Path.GetDirectoryName(CStr(Core.Application.GetSystemVariable("MENUNAME")))
@@ -108,6 +113,22 @@ Public Class P004_HyDrawCAD
         Dim fresh As System.Windows.Forms.Form = ShowLicenceDetails()
         Assert.NotSame(details, fresh)
         fresh.Close()
+    End Sub
+
+    ''' <summary>
+    ''' The ribbon after the add-in's start: the tabs of its menu, the settings' dialog launchers on the home and
+    ''' system tabs' panels, and on the symbol editor's tab the panel where the application and component type are chosen.
+    ''' </summary>
+    <Fact>
+    Public Sub TheRibbonHoldsTheMenusTabsAfterStart()
+        Dim ribbon As Autodesk.Windows.RibbonControl = Autodesk.Windows.ComponentManager.Ribbon
+        Assert.Equal({"HyDrawHome", "HyDrawSystem"}, ribbon.Tabs.Take(2).Select(Function(t) t.Name))
+        Dim Home As Autodesk.Windows.RibbonTab = ribbon.FindTab("HYDRAWCAD.tabCircuit")
+        Assert.Equal({"ConfigCon", "ConfigERP"}, {0, 4}.Select(Function(i) Home.Panels(i).Source.DialogLauncher.Id))
+        Assert.Equal({"ConfigShowHide", "ConfigID", "ConfigLists", "ConfigTitle"}, {1, 2, 3, 8}.Select(Function(i) ribbon.Tabs(1).Panels(i).Source.DialogLauncher.Id))
+        Dim TypePanel As Autodesk.Windows.RibbonPanel = ribbon.FindTab("HYDRAWCAD.RBNU_240_62CB5").FindPanel("ID_Type")
+        Assert.Equal({"Hydraulic", "Pneumatic", "Electrical"}, CType(TypePanel.FindItem("ID_Application"), Autodesk.Windows.RibbonCombo).Items.Select(Function(i) i.Text))
+        Assert.IsType(Of Autodesk.Windows.RibbonCombo)(TypePanel.FindItem("ID_ComponentType"))
     End Sub
 
     <Fact>

@@ -571,7 +571,8 @@ Public Class clsRibbonMenu
                         AddCircuitTabDialogLaunchers(ribTab)
                         log("ChangeRibbonAtRuntime PanelCount " & ribTab.Panels.Count)
                         Dim ribpanel As RibbonPanel = ribTab.Panels(0)
-                        RefreshConnectionIcons(ribpanel)
+                        ' The connection buttons' icons are WPF's, which Mono lacks: there they are left out.
+                        If IsWPFAvailable Then RefreshConnectionIcons(ribpanel)
                     ElseIf ribTab.Name.ToUpperInvariant = "HyDrawSystem".ToUpperInvariant Then
                         If Not ribTab.IsActive Then
                             ribTab.IsActive = True
@@ -582,11 +583,14 @@ Public Class clsRibbonMenu
                         ' Each Add* method returns early when its panel ID is already present,
                         ' so rebuilding the ribbon does not duplicate symbol editor panels.
                         AddComboBoxInRibbonMenu(ribTab)
-                        AddISOGroup(ribTab)
-                        addDrawPanel(ribTab)
-                        AddAnnotationGroup(ribTab)
-                        AddPropertiesGroup(ribTab)
-                        AddModifySymbolGroup(ribTab)
+                        ' The other panels' buttons carry WPF images and layout, which Mono lacks: there they are left out.
+                        If IsWPFAvailable Then
+                            AddISOGroup(ribTab)
+                            addDrawPanel(ribTab)
+                            AddAnnotationGroup(ribTab)
+                            AddPropertiesGroup(ribTab)
+                            AddModifySymbolGroup(ribTab)
+                        End If
                     End If
                 End If
             Next

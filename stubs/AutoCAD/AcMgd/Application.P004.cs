@@ -25,11 +25,12 @@ namespace Autodesk.AutoCAD.ApplicationServices
         public static IEnumerable<MenuItem> ContextMenuItems(RXClass runtimeClass) =>
             contextMenus.Where(p => runtimeClass.IsDerivedFrom(p.Key)).SelectMany(p => p.Value).SelectMany(e => e.MenuItems);
 
-        /// <summary>Adds the file to the main customization's partial files (LoadPartialMenu).</summary>
+        /// <summary>Adds the file to the main customization's partial files, and its ribbon tabs to the ribbon (LoadPartialMenu).</summary>
         public static void LoadPartialMenu(string fileName)
         {
             var main = new Customization.CustomizationSection(GetSystemVariable("MENUNAME") + ".cuix");
             if (!main.PartialCuiFiles.Contains(fileName)) { main.PartialCuiFiles.Add(fileName); main.Save(); }
+            Customization.CustomizationSection.LoadRibbonTabs(fileName, Autodesk.Windows.ComponentManager.Ribbon);
         }
 
         public static void ReloadAllMenus() { }
