@@ -115,6 +115,55 @@ Public Class P004_HyDrawCAD
         fresh.Close()
     End Sub
 
+    <Fact>
+    Public Sub TheLicenceDetailsShowTheProductFromTheDataInterfacesConfigAndTheAgreement()
+        NewDrawing()
+        Dim details As System.Windows.Forms.Form = ShowLicenceDetails()
+        Assert.Equal("HyDraw CAD 2021 " & If(Environment.Is64BitOperatingSystem, "64-bit", "32-bit"), details.Controls.Find("TxtProductName", True)(0).Text)
+        Assert.Equal("2021.0.0.1", details.Controls.Find("TxtProductVersion", True)(0).Text)
+        Dim Agreement As String = Nothing
+        Dim tm As New System.Windows.Forms.Timer() With {.Interval = 100}
+        AddHandler tm.Tick, Sub()
+                                Dim shown As System.Windows.Forms.Form = System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form).
+                                    FirstOrDefault(Function(f) f.Visible AndAlso TypeOf f Is RenneRen.LicenseAgreement)
+                                If shown Is Nothing Then Return
+                                tm.Stop()
+                                Agreement = shown.Controls.Find("TxtAgreement", True)(0).Text
+                                shown.Close()
+                            End Sub
+        tm.Start()
+        CType(details.Controls.Find("BtnLicenseAgreement", True)(0), System.Windows.Forms.Button).PerformClick()
+        tm.Stop()
+        details.Close()
+        Assert.StartsWith("HyDraw CAD 2021 - End User License Agreement", Agreement)
+    End Sub
+
+    ''' <summary>
+    ''' UserManual hands the manual's link, read from the data interface's config, to the system; where the system
+    ''' cannot open it (no browser here) the command says so in its own message and the host goes on.
+    ''' </summary>
+    <Fact>
+    Public Sub TheUserManualsLinkIsReadFromTheDataInterfacesConfigAndHandedOn()
+        NewDrawing()
+        Dim Read As Object() = {String.Empty}
+        Assert.True(CBool(GetType(HyDrawCAD.HyDrawCommands).GetMethod("GetUserManualFromConfigurationFile", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(New HyDrawCAD.HyDrawCommands(), Read)))
+        Assert.Equal("http://www.hydraulic-data.example/User-Manual.htm", Read(0))
+        Dim Shown As New List(Of String)
+        Dim tm As New System.Windows.Forms.Timer() With {.Interval = 100}
+        AddHandler tm.Tick, Sub()
+                                Dim box As System.Windows.Forms.Form = System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form).
+                                    FirstOrDefault(Function(f) f.Visible AndAlso f.GetType().Name = "MessageBoxForm")
+                                If box Is Nothing Then Return
+                                Shown.Add(CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(box)))
+                                box.Close()
+                            End Sub
+        tm.Start()
+        Dim Output As String = Run("UserManual")
+        tm.Stop()
+        Assert.DoesNotContain("error", Output)
+        Assert.All(Shown, Sub(m) Assert.StartsWith(New RenneRo.ResManager().GetString("FollowingErrorInUserManual"), m))
+    End Sub
+
     ''' <summary>
     ''' The ribbon after the add-in's start: the tabs of its menu, the settings' dialog launchers on the home and
     ''' system tabs' panels, and on the symbol editor's tab the panel where the application and component type are chosen.

@@ -465,7 +465,7 @@ Public Class HyDrawCommands
             Dim psHelpLink As String = String.Empty
             Call GetUserManualFromConfigurationFile(psHelpLink)
             Process.Start(psHelpLink)
-        Catch e As Autodesk.AutoCAD.Runtime.Exception
+        Catch e As System.Exception
             MsgBox(MyResManager.GetString("FollowingErrorInUserManual") & Environment.NewLine & e.Message, MsgBoxStyle.OkOnly, HyDrawMsgCaption)
         Finally
             MyResManager = Nothing
