@@ -18,12 +18,6 @@ Public Class P004_Modules
         Host.Load(AddIn)
     End Sub
 
-    Private Shared ReadOnly Property AddInFolder As String
-        Get
-            Return Path.GetDirectoryName(GetType(HyDrawCAD_TitleBlock.ClsHyDrawTitleBlock).Assembly.Location)
-        End Get
-    End Property
-
     Private Shared Function Answer(ParamArray Answers() As String) As StringWriter
         HostIO.In = New StringReader(String.Join(vbLf, Answers) & vbLf)
         Dim Output As New StringWriter()
@@ -93,27 +87,20 @@ Public Class P004_Modules
     <Fact>
     Public Sub TheTitleBlockOfTheChosenSizeIsInsertedOnceAndItsValuesEdited()
         Dim doc As Document = NewDrawing()
-        WithSettings(doc, Sub(s)
-                              s.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kImperial
-                              s.TitleBlockPath = Path.Combine(AddInFolder, "Template")
-                              s.TitleInchSize = "A@HyDraw Title Block A.dwt;B@"
-                          End Sub,
-                     Sub()
-                         Dim oTitleBlock As New HyDrawCAD_TitleBlock.ClsHyDrawTitleBlock
-                         Dim Output As StringWriter = Answer("B", "A", "Lift circuit", "D-100", "", "", "")
-                         Assert.True(oTitleBlock.InsertTitleBlock(doc))
-                         Assert.Contains("Invalid option keyword", Output.ToString())
-                         Answer("A", "Press circuit", "", "", "", "")
-                         Assert.True(oTitleBlock.InsertTitleBlock(doc))
-                         Dim Blocks As List(Of BlockReference) = ModelSpace(Of BlockReference)(doc)
-                         Assert.Equal({"HyDraw Border", "HyDraw Title Block"}, Blocks.Select(Function(b) b.Name).OrderBy(Function(n) n).ToArray())
-                         Dim TitleBlock As BlockReference = Blocks.First(Function(b) b.Name = "HyDraw Title Block")
-                         Assert.Equal("Press circuit", Attribute(TitleBlock, "TITLE"))
-                         Answer("", "D-200", "", "", "")
-                         Assert.True(oTitleBlock.EditTitleBlock(doc))
-                         Assert.Equal("Press circuit", Attribute(TitleBlock, "TITLE"))
-                         Assert.Equal("D-200", Attribute(TitleBlock, "DRAWING_NO"))
-                     End Sub)
+        Dim oTitleBlock As New HyDrawCAD_TitleBlock.ClsHyDrawTitleBlock
+        Dim Output As StringWriter = Answer("B", "A", "Lift circuit", "D-100", "", "", "")
+        Assert.True(oTitleBlock.InsertTitleBlock(doc))
+        Assert.Contains("Invalid option keyword", Output.ToString())
+        Answer("A", "Press circuit", "", "", "", "")
+        Assert.True(oTitleBlock.InsertTitleBlock(doc))
+        Dim Blocks As List(Of BlockReference) = ModelSpace(Of BlockReference)(doc)
+        Assert.Equal({"HyDraw Border", "HyDraw Title Block"}, Blocks.Select(Function(b) b.Name).OrderBy(Function(n) n).ToArray())
+        Dim TitleBlock As BlockReference = Blocks.First(Function(b) b.Name = "HyDraw Title Block")
+        Assert.Equal("Press circuit", Attribute(TitleBlock, "TITLE"))
+        Answer("", "D-200", "", "", "")
+        Assert.True(oTitleBlock.EditTitleBlock(doc))
+        Assert.Equal("Press circuit", Attribute(TitleBlock, "TITLE"))
+        Assert.Equal("D-200", Attribute(TitleBlock, "DRAWING_NO"))
     End Sub
 
     <Fact>

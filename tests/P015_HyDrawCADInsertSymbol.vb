@@ -22,7 +22,6 @@ Public Class P015_HyDrawCADInsertSymbol
     ''' </summary>
     Friend Shared Function InsertValve(ByRef SymbolID As ObjectId, ByVal ItemID As String, ParamArray Answers() As String) As Boolean
         Dim oUtility As New HyDrawCAD2021_Utility.CUtility
-        oUtility.SymbolLibraryPath = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(CInsertSymbol).Assembly.Location), "Symbol Library")
         Dim oInsert As New CInsertSymbol
         oInsert.DrawingFolderPath = oUtility.SymbolLibraryPath & "\Hydraulic Symbols\Symbols\Valves\Valvesdwg"
         oInsert.DrawingName = "VALVE_43.dwg"

@@ -108,8 +108,6 @@ Public Class P019_TelvoVel
     <Fact>
     Public Sub SymbolsAreInsertedFromAPartsListReadFromExcel()
         Dim doc As Document = NewDrawing()
-        Dim oUtility As New HyDrawCAD2021_Utility.CUtility
-        oUtility.SymbolLibraryPath = Path.Combine(Path.GetDirectoryName(GetType(CInsertSymbol).Assembly.Location), "Symbol Library")
         Dim xlsx As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xlsx")
         Using p As New ExcelPackage(New FileInfo(xlsx))
             Dim sheet As ExcelWorksheet = p.Workbook.Worksheets.Add("Parts")

@@ -16,17 +16,6 @@ Public Class P026_HyDrawCADSettings
 
     Public Sub New(ByVal fixture As DataServiceFixture)
         doc = NewDrawing()
-        ' A library folder that the data path page accepts.
-        Dim library As String = Path.Combine(Path.GetTempPath(), "HyDrawLibrary" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(Path.Combine(library, "Miscellaneous Symbols"))
-        Directory.CreateDirectory(Path.Combine(library, "MenuData"))
-        File.WriteAllText(Path.Combine(library, "HyDrawData.mdb"), "")
-        File.WriteAllText(Path.Combine(library, "MenuData", "SubsystemData.mdb"), "")
-        Dim util As New CUtility()
-        util.IsLocalData = True
-        util.LocalDataPath = library
-        util.LocalSymbolLibraryPath = library
-        util.LocalSubSystemDataPath = library
     End Sub
 
     Private Shared Function Member(ByVal owner As Object, ByVal name As String) As Object
@@ -133,6 +122,25 @@ Public Class P026_HyDrawCADSettings
         Assert.Equal(Settings.EnumUnitType.kImperial, saved.DrawingUnit)
         Assert.Equal(CDec(saved.ItemNoTextSizeIN), shown)
         Assert.Equal("inch", unit)
+    End Sub
+
+    ''' <summary>
+    ''' The drawing template page lists the templates installed in the settings' template folder, the sheet
+    ''' size's template chosen as the settings name it; OK keeps it.
+    ''' </summary>
+    <Fact>
+    Public Sub TheDrawingTemplatePageListsTheInstalledTemplates()
+        Dim listed As String() = Nothing
+        Dim result As DialogResult = Options(1, "DrawingTemplate",
+            Stepping("NewfSettings", Sub(f)
+                                         Dim page As Control = Find(Of Control)(f, "DrawingTemplateCtl1")
+                                         listed = CType(Member(page, "ColumnFileName"), DataGridViewComboBoxColumn).Items.Cast(Of String).ToArray()
+                                         Click(f, "BtnOK")
+                                     End Sub))
+        Assert.Equal(DialogResult.OK, result)
+        Assert.Empty(messages)
+        Assert.Equal({"HyDraw Imperial.dwt", "HyDraw Metric.dwt", "HyDraw Title Block A.dwt"}, listed.OrderBy(Function(n) n).ToArray())
+        Assert.Equal("A@HyDraw Title Block A.dwt", CUtility.ReadData(doc).TitleInchSize)
     End Sub
 
     <Fact>
