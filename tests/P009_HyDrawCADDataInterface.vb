@@ -246,10 +246,9 @@ Public Class P009_HyDrawCADDataInterface
     End Sub
 
     ''' <summary>
-    ''' A pump symbol to find a model for, with the saved search criteria naming its five properties.
+    ''' A pump symbol to find a model for, its five properties among the shipped search criteria.
     ''' </summary>
     Private Shared Function PumpToSelect() As Component
-        SaveSearchCriteria("Pressure", "Flow", "Displacement", "Speed", "Power")
         Dim pump As New Component()
         pump.InternalProperties.AddProperty(New PropertySpec("ComponentType", "Component Type", "Pump"))
         pump.InternalProperties.AddProperty(New PropertySpec("SymbolName", "Symbol", "PUMP_FIXED"))
@@ -260,24 +259,6 @@ Public Class P009_HyDrawCADDataInterface
         FComponentSelect.SetResourceManager(New RenneRo.ResManager())
         Return pump
     End Function
-
-    ''' <summary>
-    ''' The search criteria saved in the settings: a search by model code, with these properties
-    ''' (the service searches by five).
-    ''' </summary>
-    Friend Shared Sub SaveSearchCriteria(ParamArray Names() As String)
-        Dim criteria As New SearchCriteria()
-        criteria.SearchUsing = "MODELCODE"
-        For Each name As String In Names
-            criteria.DisplayProperty = If(criteria.DisplayProperty, {}).Concat({New oPropertyy With {.InternalName = name, .DisplayName = name, .Condition = ">="}}).ToArray()
-        Next
-        Dim file As String = New HyDrawCAD2021_Utility.CUtility().SearchCriteriaSettingsFile
-        Directory.CreateDirectory(Path.GetDirectoryName(file))
-        Using writer As New StreamWriter(file)
-            Dim serializer As New Xml.Serialization.XmlSerializer(GetType(SearchCriteria))
-            serializer.Serialize(writer, criteria)
-        End Using
-    End Sub
 
     ''' <summary>
     ''' A left click on a cell of the grid, as the mouse gives it.

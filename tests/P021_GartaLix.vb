@@ -97,7 +97,6 @@ Public Class P021_GartaLix
             tr.Commit()
         End Using
         HyDrawCAD_ObjectsManager.HyDrawObjectsManager.UpdateActiveHyDrawSystem(SymbolID)
-        P009_HyDrawCADDataInterface.SaveSearchCriteria("Pressure", "Flow", "Voltage", "PortSize", "Description")
         P009_HyDrawCADDataInterface.Answer(Sub() Run("EDITCONPROP", SymbolID.Handle.ToString()),
                Sub(f)
                    P003_HyDrawAddNewDisplayFormat.Find(Of RadioButton)(f, "rbLocalComponentData").PerformClick()
