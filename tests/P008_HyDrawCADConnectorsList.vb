@@ -115,6 +115,24 @@ Public Class P008_HyDrawCADConnectorsList
         End Try
     End Sub
 
+    ''' <summary>The Hose option lists the hose lines, by the shipped hose format, and leaves the pipes out.</summary>
+    <Fact>
+    Public Sub HoseLinesAreListedByTheHoseFormat()
+        Dim doc As Document = Nothing
+        Dim PipeID As ObjectId = Drawing(doc)
+        Dim HoseID As ObjectId = AddLine(doc, "Hose", "H1", New Point2d(10, 5), New Point2d(30, 25))
+        Dim list As FConnectorList = OpenList(PipeID, HoseID)
+        Try
+            P003_HyDrawAddNewDisplayFormat.Find(Of RadioButton)(list, "RbtnHose").Checked = True
+            P003_HyDrawAddNewDisplayFormat.Find(Of Button)(list, "ButtNext").PerformClick()
+            Dim grid As DataGridView = P003_HyDrawAddNewDisplayFormat.Find(Of DataGridView)(list, "DataGridConnectorList")
+            Assert.Equal(1, grid.RowCount)
+            Assert.Equal({"H1", "V1-B", "V2-A"}, Cells(grid).Take(3))
+        Finally
+            If Not list.IsDisposed Then list.Close()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub PipesWithoutALineIDAreNamedAndNotListed()
         Dim doc As Document = NewDrawing()
