@@ -20,8 +20,6 @@ Public Class P004_HyDrawCAD
         Dim Menus As String = Path.GetDirectoryName(CStr(Core.Application.GetSystemVariable("MENUNAME")))
         File.Copy(Path.Combine(Path.GetDirectoryName(AddIn), "HyDrawCAD.cuix"), Path.Combine(Menus, "HyDrawCAD.cuix"), True)
         Host.Load(AddIn)
-        Dim oUtility As New HyDrawCAD2021_Utility.CUtility
-        oUtility.SymbolLibraryPath = Path.Combine(Path.GetDirectoryName(AddIn), "Symbol Library")
     End Sub
 
     Private Shared Function Symbol(ByVal doc As Document, ByVal X As Double, ByVal Y As Double, Optional ByVal ComponentType As String = "Valve") As ObjectId
@@ -114,6 +112,22 @@ Public Class P004_HyDrawCAD
     Public Sub TheUnitConverterRunsWithoutALicence()
         NewDrawing()
         Assert.Contains("10 bar = 145.038 psi", Run("HyDrawUnit", "10", "bar", "psi"))
+    End Sub
+
+    ''' <summary>
+    ''' The line commands (no licence asked) draw from point to point on the layers that a new drawing has
+    ''' from the add-in's drawing template.
+    ''' </summary>
+    <Fact>
+    Public Sub TheLineCommandsDrawOnTheLayersOfTheNewDrawing()
+        NewDrawing()
+        Run("FluidLine", "0,0", "10,0", "")
+        Run("DashedFluidLine", "0,10", "10,10", "")
+        Run("UniversalLine", "0,20", "10,20", "")
+        Dim List As String = Run("LIST")
+        Assert.Contains("layer ""ISO_LIN_FLU"" from (0,0,0) to (10,0,0)", List)
+        Assert.Contains("layer ""ISO_LIN_FLU"" from (0,10,0) to (10,10,0)", List)
+        Assert.Contains("layer ""ISO_LIN_UNI"" from (0,20,0) to (10,20,0)", List)
     End Sub
 
     <Fact>

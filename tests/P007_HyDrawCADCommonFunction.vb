@@ -62,14 +62,6 @@ Public Class P007_HyDrawCADCommonFunction
         Assert.True(Expected.DistanceTo(Actual) < 0.000001, "expected " & Expected.ToString() & ", got " & Actual.ToString())
     End Sub
 
-    ''' <summary>
-    ''' The terminator library drawing where the settings' symbol library path points.
-    ''' </summary>
-    Private Shared Sub UseSymbolLibrary()
-        Dim oUtility As New HyDrawCAD2021_Utility.CUtility
-        oUtility.SymbolLibraryPath = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(CCommand).Assembly.Location), "..", "015_HyDrawCADInsertSymbol", "src", "Symbol Library")
-    End Sub
-
     <Fact>
     Public Sub MoveTakesTheSymbolFromTheBasePointToTheSecondPoint()
         LoadPlugIn()
@@ -109,7 +101,6 @@ Public Class P007_HyDrawCADCommonFunction
     Public Sub DeleteSymbolErasesTheSymbolAndItsTerminator()
         LoadPlugIn()
         Dim doc As Document = NewDrawing()
-        UseSymbolLibrary()
         Dim sym As ObjectId = AddSymbol(doc, 0, 0)
         Run("Ter", PortPick(sym, "B"), "*Cancel*")
         Run("DeleteSymbol", sym.Handle.ToString())
@@ -121,7 +112,6 @@ Public Class P007_HyDrawCADCommonFunction
     Public Sub TerPutsATerminatorOnThePortThatFollowsTheSymbol()
         LoadPlugIn()
         Dim doc As Document = NewDrawing()
-        UseSymbolLibrary()
         Dim sym As ObjectId = AddSymbol(doc, 0, 0)
         Run("Ter", PortPick(sym, "B"), "*Cancel*")
         Dim list As String = Run("LIST")
@@ -141,13 +131,6 @@ Public Class P007_HyDrawCADCommonFunction
         Dim doc As Document = NewDrawing()
         Dim pump As ObjectId = AddSymbol(doc, 0, 0)
         Dim valve As ObjectId = AddSymbol(doc, 30, 0)
-        Using tr As Transaction = doc.TransactionManager.StartTransaction()
-            Dim lt As LayerTable = tr.GetObject(doc.Database.LayerTableId, OpenMode.ForWrite)
-            Dim layer As New LayerTableRecord With {.Name = "ISO_LIN_FLU"}
-            lt.Add(layer)
-            tr.AddNewlyCreatedDBObject(layer, True)
-            tr.Commit()
-        End Using
         Dim from As Point3d = PortPosition(pump, "B"), [to] As Point3d = PortPosition(valve, "A")
         HostIO.In = New IO.StringReader(String.Join(vbLf, "10,5", "30,5", "") & vbLf)
         CCommand.DrawFluidLine(False)

@@ -88,13 +88,11 @@ Public Class P030_HyDrawCAD2021Utility
             Dim lines As ConnectionConfig.Connections = config.ConnectionLines
             lines.ConnectionType("Pressure").Layer = "ISO_LIN_CON"
             config.ConnectionLines = lines
-            AddLayer(doc, "ISO_LIN_FLU", 70)
-            AddLayer(doc, "ISO_LIN_CON", 1)
             Dim layers As New LayerSettings
             layers.ChangeSymbolToNonColor(doc)
-            Assert.Equal({7S, 1S}, {LayerColour(doc, "ISO_LIN_FLU"), LayerColour(doc, "ISO_LIN_CON")})
+            Assert.Equal({7S, 30S}, {LayerColour(doc, "ISO_LIN_FLU"), LayerColour(doc, "ISO_LIN_CON")})
             layers.ChangeSymbolTOColor(doc)
-            Assert.Equal({70S, 1S}, {LayerColour(doc, "ISO_LIN_FLU"), LayerColour(doc, "ISO_LIN_CON")})
+            Assert.Equal({70S, 30S}, {LayerColour(doc, "ISO_LIN_FLU"), LayerColour(doc, "ISO_LIN_CON")})
         Finally
             IO.File.Delete(file)
         End Try

@@ -40,7 +40,7 @@ namespace Autodesk.AutoCAD.StandIn
 
         /// <summary>A new drawing (or the given file) becomes the active document.</summary>
         public static Document Open(string drawing = null) =>
-            string.IsNullOrEmpty(drawing) ? App.DocumentManager.Add("") : App.DocumentManager.Open(drawing, false);
+            string.IsNullOrEmpty(drawing) ? App.DocumentManager.Add(QNewTemplateFile) : App.DocumentManager.Open(drawing, false);
 
         /// <summary>NETLOAD: loads the assembly, starts its IExtensionApplication classes, registers its commands.</summary>
         public static void Load(string path)
