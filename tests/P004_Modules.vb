@@ -12,10 +12,7 @@ Public Class P004_Modules
     Public Sub New(ByVal fixture As DataServiceFixture)
         NewDrawing()
         Host.Load(GetType(HyDrawCAD_ObjectsManager.HyDrawObjectsManager).Assembly.Location)
-        Dim AddIn As String = GetType(HyDrawCAD.HyDrawCommands).Assembly.Location
-        Dim Menus As String = Path.GetDirectoryName(CStr(Core.Application.GetSystemVariable("MENUNAME")))
-        File.Copy(Path.Combine(Path.GetDirectoryName(AddIn), "HyDrawCAD.cuix"), Path.Combine(Menus, "HyDrawCAD.cuix"), True)
-        Host.Load(AddIn)
+        Host.Load(GetType(HyDrawCAD.HyDrawCommands).Assembly.Location)
     End Sub
 
     Private Shared Function Answer(ParamArray Answers() As String) As StringWriter
