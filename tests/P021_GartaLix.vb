@@ -56,7 +56,12 @@ Public Class P021_GartaLix
     Public Sub TheSelectedSymbolIsShownWithItsPropertiesAccessoriesAndLinkedFiles()
         Dim doc As Document = NewDrawing()
         Dim SymbolID As ObjectId = AddValve(doc)
-        Run("PROPERTYMANAGER")
+        ' Opened as 004 opens it when a drawing opens, past its licence check: the command line it sends runs
+        ' once the host is idle.
+        HyDrawPropertyManager.PalleteHide()
+        doc.SendStringToExecute(ChrW(3) & ChrW(3) & "_PropertyManager ", True, False, False)
+        Run("")
+        Assert.NotNull(SelectedItemGrid())
         HyDrawPropertyManager.ShowSymbolProperty(SymbolID)
         Dim Grid As HyDrawPropertyGrid = SelectedItemGrid()
         Dim Shown As Component = Assert.IsType(Of Component)(Grid.SelectedObject)

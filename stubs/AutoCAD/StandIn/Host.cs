@@ -72,25 +72,41 @@ namespace Autodesk.AutoCAD.StandIn
 
         private static string Clean(string name) => name.Trim().TrimStart('_', '.').TrimStart('_', '.');
 
+        /// <summary>Input sent to the command line as if typed: a space or a return ends each word (a command name or
+        /// an answer), a ^C (character 3) cancels; a word left without an ending is entered too.</summary>
         internal static void Queue(string text)
         {
-            foreach (var l in text.Replace("\r", "").Split('\n'))
-                foreach (var t in l.Split(' ')) queued.Add(t);
-            if (queued.Count > 0 && queued[queued.Count - 1] == "") queued.RemoveAt(queued.Count - 1);
+            var word = new System.Text.StringBuilder();
+            foreach (var c in text)
+            {
+                if (c == ' ' || c == '\r' || c == '\n') { queued.Add(word.ToString()); word.Clear(); }
+                else if (c == '\u0003') { if (word.Length > 0) queued.Add(word.ToString()); word.Clear(); queued.Add(Cancel); }
+                else word.Append(c);
+            }
+            if (word.Length > 0) queued.Add(word.ToString());
         }
+        private const string Cancel = "*Cancel*";
 
         /// <summary>Runs one command line; false for an unknown command. Queued input runs after it.</summary>
         public static bool Run(string line)
         {
             var ok = RunOne(line);
-            while (queued.Count > 0)
-            {
-                var q = queued.ToList(); queued.Clear();
-                HostIO.Prepend(q.Skip(1));
-                if (q[0] != "") RunOne(q[0]);
-            }
+            RunQueued();
             App.RaiseIdle();
             return ok;
+        }
+
+        /// <summary>What was sent to the command line runs as typed input: each word left after a command has read
+        /// its answers names the next command.</summary>
+        private static void RunQueued()
+        {
+            while (true)
+            {
+                HostIO.Prepend(queued); queued.Clear();
+                var next = HostIO.TakePending();
+                if (next == null) return;
+                RunOne(next);
+            }
         }
 
         private static bool RunOne(string line)
@@ -102,6 +118,7 @@ namespace Autodesk.AutoCAD.StandIn
             if (name == "") return true;
             switch (name.ToUpperInvariant())
             {
+                case "*CANCEL*": HostIO.WriteLine(Cancel); return true;
                 case "LIST": List(doc); return true;
                 case "SAVE": case "SAVEAS": case "QSAVE":
                     var file = arg;
@@ -165,6 +182,7 @@ namespace Autodesk.AutoCAD.StandIn
         {
             while (true)
             {
+                RunQueued();
                 HostIO.Write("\nCommand: ");
                 var line = HostIO.ReadLine();
                 if (line == null || line.Trim().Equals("QUIT", StringComparison.OrdinalIgnoreCase)) break;

@@ -18,6 +18,13 @@ namespace Autodesk.AutoCAD.StandIn
             var node = pending.First;
             foreach (var l in lines) { if (node == null) pending.AddLast(l); else pending.AddBefore(node, l); }
         }
+        /// <summary>The next line that was put before the input, or null.</summary>
+        internal static string TakePending()
+        {
+            if (pending.Count == 0) return null;
+            var line = pending.First.Value; pending.RemoveFirst();
+            return line;
+        }
         public static string ReadLine()
         {
             string line;
