@@ -161,6 +161,37 @@ Public Class P007_HyDrawCADCommonFunction
         End Using
     End Sub
 
+    <Fact>
+    Public Sub EnvelopeLineDrawsAClosedRectangleAndHyDrawTextATextEachOnItsLayer()
+        LoadPlugIn()
+        Dim doc As Document = NewDrawing()
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim lt As LayerTable = tr.GetObject(doc.Database.LayerTableId, OpenMode.ForWrite)
+            For Each Name As String In {"ISO_LIN_ASS", "ISO_TEX_DES"}
+                Dim layer As New LayerTableRecord With {.Name = Name}
+                lt.Add(layer)
+                tr.AddNewlyCreatedDBObject(layer, True)
+            Next
+            tr.Commit()
+        End Using
+        HostIO.In = New IO.StringReader(String.Join(vbLf, "0,0", "10,5", "1,1", "", "", "P1") & vbLf)
+        CCommand.DrawEnvelopeLine()
+        CCommand.DrawText()
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim ms As BlockTableRecord = tr.GetObject(CType(tr.GetObject(doc.Database.BlockTableId, OpenMode.ForRead), BlockTable)(BlockTableRecord.ModelSpace), OpenMode.ForRead)
+            Dim Entities As List(Of Entity) = ms.Cast(Of ObjectId).Select(Function(id) CType(tr.GetObject(id, OpenMode.ForRead), Entity)).ToList()
+            Dim Rectangle As Polyline = Entities.OfType(Of Polyline).Single()
+            Assert.Equal("ISO_LIN_ASS", Rectangle.Layer)
+            Assert.True(Rectangle.Closed)
+            Assert.Equal({"(0,0)", "(10,0)", "(10,5)", "(0,5)"}, Enumerable.Range(0, Rectangle.NumberOfVertices).Select(Function(i) Rectangle.GetPoint2dAt(i).ToString()))
+            Dim Text As DBText = Entities.OfType(Of DBText).Single()
+            Assert.Equal("ISO_TEX_DES", Text.Layer)
+            Assert.Equal("P1", Text.TextString)
+            AssertNear(New Point3d(1, 1, 0), Text.Position)
+            Assert.Equal("0", CType(tr.GetObject(doc.Database.Clayer, OpenMode.ForRead), LayerTableRecord).Name)
+        End Using
+    End Sub
+
     ''' <summary>
     ''' A connection line as the connection command draws one: a polyline from point to point marked
     ''' by "VESTHyDraw" XData, its properties in the Xrecord of that name.
