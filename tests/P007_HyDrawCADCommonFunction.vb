@@ -219,8 +219,8 @@ Public Class P007_HyDrawCADCommonFunction
         Dim doc As Document = NewDrawing()
         Dim Inside, Outside As ObjectId
         Assert.True(P015_HyDrawCADInsertSymbol.InsertValve(Inside, "", "100,50"))
-        Assert.True(P015_HyDrawCADInsertSymbol.InsertValve(Outside, "", "100,60"))
-        Dim Line As ObjectId = AddConnectionLine(doc, PortPosition(Inside, "A"), PortPosition(Outside, "P"))
+        Assert.True(P015_HyDrawCADInsertSymbol.InsertValve(Outside, "", "104,60"))
+        Dim Line As ObjectId = AddConnectionLine(doc, PortPosition(Outside, "P"), PortPosition(Inside, "A"))
         Run("Env", "98,48", "103,52")
         Using tr As Transaction = doc.TransactionManager.StartTransaction()
             Dim ms As BlockTableRecord = tr.GetObject(CType(tr.GetObject(doc.Database.BlockTableId, OpenMode.ForRead), BlockTable)(BlockTableRecord.ModelSpace), OpenMode.ForRead)
@@ -237,15 +237,24 @@ Public Class P007_HyDrawCADCommonFunction
                 PortEnds(PortType.TextString) = p.Position.TransformBy(Port.BlockTransform)
             Next
             Assert.True(PortEnds("EXT").Y > 52 AndAlso PortEnds("INT").Y < 52)
-            ' The line runs from the inside valve to the inner port, a new line from the outer port on.
+            ' The line runs from the outside valve to the outer port, a new line from the inner port on.
             Dim Lines As List(Of Polyline) = Entities.OfType(Of Polyline).Where(Function(p) p.GetXDataForApplication("VESTHyDraw") IsNot Nothing).ToList()
             Assert.Equal(2, Lines.Count)
-            Dim InsideLine As Polyline = tr.GetObject(Line, OpenMode.ForRead)
-            AssertNear(PortPosition(Inside, "A"), InsideLine.StartPoint)
-            AssertNear(PortEnds("INT"), InsideLine.EndPoint)
-            Dim OutsideLine As Polyline = Lines.Single(Function(p) p.ObjectId <> Line)
-            AssertNear(PortEnds("EXT"), OutsideLine.StartPoint)
-            AssertNear(PortPosition(Outside, "P"), OutsideLine.EndPoint)
+            Dim OutsideLine As Polyline = tr.GetObject(Line, OpenMode.ForRead)
+            AssertNear(PortPosition(Outside, "P"), OutsideLine.StartPoint)
+            AssertNear(PortEnds("EXT"), OutsideLine.EndPoint)
+            Dim InsideLine As Polyline = Lines.Single(Function(p) p.ObjectId <> Line)
+            AssertNear(PortEnds("INT"), InsideLine.StartPoint)
+            AssertNear(PortPosition(Inside, "A"), InsideLine.EndPoint)
+        End Using
+        ' A second envelope, across the part of the line that the first one left, puts its port on that part too.
+        Run("Env", "102,58", "107,62")
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim ms As BlockTableRecord = tr.GetObject(CType(tr.GetObject(doc.Database.BlockTableId, OpenMode.ForRead), BlockTable)(BlockTableRecord.ModelSpace), OpenMode.ForRead)
+            Dim Entities As List(Of Entity) = ms.Cast(Of ObjectId).Select(Function(id) CType(tr.GetObject(id, OpenMode.ForRead), Entity)).ToList()
+            Assert.Equal(2, Entities.OfType(Of BlockReference).Count(Function(b) b.GetXDataForApplication("EnvelopeData") IsNot Nothing))
+            Assert.Equal(3, Entities.OfType(Of Polyline).Count(Function(p) p.GetXDataForApplication("VESTHyDraw") IsNot Nothing))
+            AssertNear(PortPosition(Outside, "P"), CType(tr.GetObject(Line, OpenMode.ForRead), Polyline).StartPoint)
         End Using
     End Sub
 

@@ -14,16 +14,18 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public int NumberOfVertices => V.Count;
         public void AddVertexAt(int index, Point2d pt, double bulge, double startWidth, double endWidth) =>
             Edit(l => l.Insert(Math.Min(index, l.Count), new PolylineVertex(pt, bulge, startWidth, endWidth)));
-        public void RemoveVertexAt(int index) => Edit(l => l.RemoveAt(index));
-        public Point2d GetPoint2dAt(int index) => V[index].Point;
-        public Point3d GetPoint3dAt(int index) { var p = V[index].Point; return new Point3d(p.X, p.Y, Elevation); }
-        public void SetPointAt(int index, Point2d pt) => Edit(l => { var v = l[index]; v.Point = pt; l[index] = v; });
-        public double GetBulgeAt(int index) => V[index].Bulge;
-        public void SetBulgeAt(int index, double bulge) => Edit(l => { var v = l[index]; v.Bulge = bulge; l[index] = v; });
-        public double GetStartWidthAt(int index) => V[index].StartWidth;
-        public double GetEndWidthAt(int index) => V[index].EndWidth;
-        public void SetStartWidthAt(int index, double w) => Edit(l => { var v = l[index]; v.StartWidth = w; l[index] = v; });
-        public void SetEndWidthAt(int index, double w) => Edit(l => { var v = l[index]; v.EndWidth = w; l[index] = v; });
+        /// <summary>A vertex index past the ends is AutoCAD's eInvalidIndex.</summary>
+        private int Checked(int index) => index >= 0 && index < V.Count ? index : throw new Runtime.Exception(Runtime.ErrorStatus.InvalidIndex);
+        public void RemoveVertexAt(int index) => Edit(l => l.RemoveAt(Checked(index)));
+        public Point2d GetPoint2dAt(int index) => V[Checked(index)].Point;
+        public Point3d GetPoint3dAt(int index) { var p = V[Checked(index)].Point; return new Point3d(p.X, p.Y, Elevation); }
+        public void SetPointAt(int index, Point2d pt) => Edit(l => { var v = l[Checked(index)]; v.Point = pt; l[index] = v; });
+        public double GetBulgeAt(int index) => V[Checked(index)].Bulge;
+        public void SetBulgeAt(int index, double bulge) => Edit(l => { var v = l[Checked(index)]; v.Bulge = bulge; l[index] = v; });
+        public double GetStartWidthAt(int index) => V[Checked(index)].StartWidth;
+        public double GetEndWidthAt(int index) => V[Checked(index)].EndWidth;
+        public void SetStartWidthAt(int index, double w) => Edit(l => { var v = l[Checked(index)]; v.StartWidth = w; l[index] = v; });
+        public void SetEndWidthAt(int index, double w) => Edit(l => { var v = l[Checked(index)]; v.EndWidth = w; l[index] = v; });
         public override bool Closed { get => Get<bool>("Closed"); set => Set("Closed", value); }
         public double Elevation { get => Get("Elevation", 0.0); set => Set("Elevation", value); }
         public double ConstantWidth
