@@ -168,6 +168,18 @@ Public Class P003_HyDrawAddNewDisplayFormat
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The form's own command, loaded as the host loads the part: its form has no constructor without
+    ''' arguments, so the command cannot start; the error is told and the next command runs.
+    ''' </summary>
+    <Fact>
+    Public Sub AddDisplayFormat1CannotBeMadeAndTheNextCommandRuns()
+        NewDrawing()
+        Host.Load(GetType(FDisplayFormat).Assembly.Location)
+        Assert.Contains("; error: MissingMethodException", Run("AddDisplayFormat1"))
+        Assert.Contains("0 entities in model space", Run("LIST"))
+    End Sub
+
     <Fact>
     Public Sub ATypeWithoutFormatsIsNamedAndTheDialogCloses()
         NewDrawing()

@@ -153,9 +153,11 @@ namespace Autodesk.AutoCAD.StandIn
                 m.Invoke(target, null);
                 doc?.RaiseEnded(global);
             }
-            catch (TargetInvocationException e)
+            catch (System.Exception e) when (e is TargetInvocationException || e is MissingMethodException)
             {
-                HostIO.WriteLine("\n; error: " + e.InnerException?.GetType().Name + ": " + e.InnerException?.Message);
+                // An error in the command, or its class that cannot be made: reported, and the command line goes on.
+                var error = e.InnerException ?? e;
+                HostIO.WriteLine("\n; error: " + error.GetType().Name + ": " + error.Message);
                 doc?.RaiseFailed(global);
             }
             return true;
