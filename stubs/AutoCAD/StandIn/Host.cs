@@ -1,7 +1,7 @@
 // Part of the AutoCAD stand-in: what AutoCAD itself does for a plug-in. It opens drawings, NETLOADs plug-in
 // assemblies (calling each IExtensionApplication.Initialize and registering every CommandMethod), and runs
 // command lines: a line names a command (case-insensitive, a leading "_" or "." ignored) and the command's
-// prompts read the next lines. Built-in commands: LIST, SAVE file, ERASE, QUIT.
+// prompts read the next lines. Built-in commands: LIST, SAVE file, ERASE, LINE, RECTANG, TEXT, QUIT.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -72,25 +72,41 @@ namespace Autodesk.AutoCAD.StandIn
 
         private static string Clean(string name) => name.Trim().TrimStart('_', '.').TrimStart('_', '.');
 
+        /// <summary>Input sent to the command line as if typed: a space or a return ends each word (a command name or
+        /// an answer), a ^C (character 3) cancels; a word left without an ending is entered too.</summary>
         internal static void Queue(string text)
         {
-            foreach (var l in text.Replace("\r", "").Split('\n'))
-                foreach (var t in l.Split(' ')) queued.Add(t);
-            if (queued.Count > 0 && queued[queued.Count - 1] == "") queued.RemoveAt(queued.Count - 1);
+            var word = new System.Text.StringBuilder();
+            foreach (var c in text)
+            {
+                if (c == ' ' || c == '\r' || c == '\n') { queued.Add(word.ToString()); word.Clear(); }
+                else if (c == '\u0003') { if (word.Length > 0) queued.Add(word.ToString()); word.Clear(); queued.Add(Cancel); }
+                else word.Append(c);
+            }
+            if (word.Length > 0) queued.Add(word.ToString());
         }
+        private const string Cancel = "*Cancel*";
 
         /// <summary>Runs one command line; false for an unknown command. Queued input runs after it.</summary>
         public static bool Run(string line)
         {
             var ok = RunOne(line);
-            while (queued.Count > 0)
-            {
-                var q = queued.ToList(); queued.Clear();
-                HostIO.Prepend(q.Skip(1));
-                if (q[0] != "") RunOne(q[0]);
-            }
+            RunQueued();
             App.RaiseIdle();
             return ok;
+        }
+
+        /// <summary>What was sent to the command line runs as typed input: each word left after a command has read
+        /// its answers names the next command.</summary>
+        private static void RunQueued()
+        {
+            while (true)
+            {
+                HostIO.Prepend(queued); queued.Clear();
+                var next = HostIO.TakePending();
+                if (next == null) return;
+                RunOne(next);
+            }
         }
 
         private static bool RunOne(string line)
@@ -102,6 +118,7 @@ namespace Autodesk.AutoCAD.StandIn
             if (name == "") return true;
             switch (name.ToUpperInvariant())
             {
+                case "*CANCEL*": HostIO.WriteLine(Cancel); return true;
                 case "LIST": List(doc); return true;
                 case "SAVE": case "SAVEAS": case "QSAVE":
                     var file = arg;
@@ -114,6 +131,8 @@ namespace Autodesk.AutoCAD.StandIn
                 case "REGEN": case "REDRAW": case "QUIT": return true;
                 case "ZOOM": HostIO.Write("\n[All/Extents/Window/Previous] <real time>: "); HostIO.ReadLine(); return true;
                 case "DBLCLICK": DoubleClick(doc, arg); return true;
+                case "RECTANG": case "RECTANGLE": Rectang(doc); return true;
+                case "TEXT": case "DTEXT": Text(doc); return true;
             }
             if (!commands.TryGetValue(name, out var m))
             {
@@ -134,9 +153,11 @@ namespace Autodesk.AutoCAD.StandIn
                 m.Invoke(target, null);
                 doc?.RaiseEnded(global);
             }
-            catch (TargetInvocationException e)
+            catch (System.Exception e) when (e is TargetInvocationException || e is MissingMethodException)
             {
-                HostIO.WriteLine("\n; error: " + e.InnerException?.GetType().Name + ": " + e.InnerException?.Message);
+                // An error in the command, or its class that cannot be made: reported, and the command line goes on.
+                var error = e.InnerException ?? e;
+                HostIO.WriteLine("\n; error: " + error.GetType().Name + ": " + error.Message);
                 doc?.RaiseFailed(global);
             }
             return true;
@@ -165,6 +186,7 @@ namespace Autodesk.AutoCAD.StandIn
         {
             while (true)
             {
+                RunQueued();
                 HostIO.Write("\nCommand: ");
                 var line = HostIO.ReadLine();
                 if (line == null || line.Trim().Equals("QUIT", StringComparison.OrdinalIgnoreCase)) break;
