@@ -91,10 +91,39 @@ Public Class P007_HyDrawCADCommonFunction
         Dim sym As ObjectId = AddSymbol(doc, 0, 0)
         Dim cmd As New CCommand(doc)
         cmd.MirrorSymbols(New ObjectIdCollection({sym}), True)
-        AssertNear(New Point3d(10, 5, 0), PortPosition(sym, "A"))
-        Run("RotateLeft", sym.Handle.ToString())
+        AssertNear(New Point3d(-10, 5, 0), PortPosition(sym, "B"))
         cmd.MirrorSymbols(New ObjectIdCollection({sym}), False)
-        AssertNear(New Point3d(5, 0, 0), PortPosition(sym, "A"))
+        AssertNear(New Point3d(0, -5, 0), PortPosition(sym, "A"))
+    End Sub
+
+    ''' <summary>
+    ''' The library's valve at (100,50), flipped both ways: its texts and balloon stay beside it, and
+    ''' turned afterwards it stays in place.
+    ''' </summary>
+    <Fact>
+    Public Sub AFlippedValveKeepsItsTextsAndBalloonBesideItAndTurnsInPlace()
+        LoadPlugIn()
+        Host.Load(GetType(HyDrawCAD_ObjectsManager.HyDrawObjectsManager).Assembly.Location)
+        Dim doc As Document = NewDrawing()
+        Dim sym As ObjectId
+        Assert.True(P015_HyDrawCADInsertSymbol.InsertValve(sym, "", "100,50"))
+        Dim cmd As New CCommand(doc)
+        cmd.MirrorSymbols(New ObjectIdCollection({sym}), True)
+        cmd.MirrorSymbols(New ObjectIdCollection({sym}), False)
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim br As BlockReference = tr.GetObject(sym, OpenMode.ForRead)
+            Dim Texts As List(Of Entity) = br.AttributeCollection.Cast(Of ObjectId).Select(Function(id) CType(tr.GetObject(id, OpenMode.ForRead), Entity)).ToList()
+            Texts.AddRange(New SymbolProperty(doc).GetSymbolBalloonIDs(tr, sym.Handle).Cast(Of ObjectId).Select(Function(id) CType(tr.GetObject(id, OpenMode.ForRead), Entity)))
+            Assert.True(Texts.Count > 3)
+            For Each Text As Entity In Texts
+                Assert.True(Text.GeometricExtents.MinPoint.DistanceTo(New Point3d(100, 50, 0)) < 5, Text.GeometricExtents.MinPoint.ToString())
+            Next
+        End Using
+        Run("RotateLeft", sym.Handle.ToString())
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Assert.False(sym.IsErased)
+            Assert.True(CType(tr.GetObject(sym, OpenMode.ForRead), BlockReference).Position.DistanceTo(New Point3d(100, 50, 0)) < 5)
+        End Using
     End Sub
 
     <Fact>
@@ -148,15 +177,6 @@ Public Class P007_HyDrawCADCommonFunction
     Public Sub EnvelopeLineDrawsAClosedRectangleAndHyDrawTextATextEachOnItsLayer()
         LoadPlugIn()
         Dim doc As Document = NewDrawing()
-        Using tr As Transaction = doc.TransactionManager.StartTransaction()
-            Dim lt As LayerTable = tr.GetObject(doc.Database.LayerTableId, OpenMode.ForWrite)
-            For Each Name As String In {"ISO_LIN_ASS", "ISO_TEX_DES"}
-                Dim layer As New LayerTableRecord With {.Name = Name}
-                lt.Add(layer)
-                tr.AddNewlyCreatedDBObject(layer, True)
-            Next
-            tr.Commit()
-        End Using
         HostIO.In = New IO.StringReader(String.Join(vbLf, "0,0", "10,5", "1,1", "", "", "P1") & vbLf)
         CCommand.DrawEnvelopeLine()
         CCommand.DrawText()

@@ -322,7 +322,7 @@ Partial Public Class CCommand
                 If IsStack Then
                     MyMirrorstackedSymbol(ParentBlkRef.ObjectId, FlipHorizontal)
                 Else
-                    MyMirrorSymbol(ParentBlkRef.ObjectId, FlipHorizontal)
+                    Activator.CreateInstance(Type.GetType("HyDrawCAD_InsertSymbol.CInsertSymbol, HyDrawCADInsertSymbol", True)).MyMirrorSymbol(ParentBlkRef.ObjectId, FlipHorizontal)
                 End If
             End If
             ' Balloons and terminators are relocated after mirroring in every branch, so they

@@ -17,7 +17,7 @@ Partial Public Class CCommand
     ''' Mirrors the contents of the symbol's block definition in place. Pumpsymbol is only ever set
     ''' to True here and never reset, so the caller's value carries in.
     ''' </summary>
-    Public Sub MyMirrorSymbol(ByVal SymbolObjID As ObjectId, ByVal FlipHorizontal As Boolean, Optional ByRef Pumpsymbol As Boolean = False)
+    Public Sub MyMirrorSymbol(ByVal SymbolObjID As ObjectId, ByVal FlipHorizontal As Boolean, ByRef Pumpsymbol As Boolean)
         Dim MirErr As Exception
         Dim acTransMirror = acDoc.Database.TransactionManager.StartTransaction
         ' Writing to the drawing needs the document lock. It is released in Finally, after the
