@@ -6,13 +6,14 @@ Imports DatabaseServices = Autodesk.AutoCAD.DatabaseServices
 
 ''' <summary>
 ''' The hose assembly list (014): its command behind the licence check, which refuses here; the list of
-''' the selected hoses opened as the command opens it once the licence is granted, identical hoses
-''' counted, inserted as a table and exported to Excel.
+''' the selected hoses (the library's) opened as the command opens it once the licence is granted,
+''' identical hoses counted, inserted as a table and exported to Excel.
 ''' </summary>
 Public Class P014_HyDrawCADHoseList
     Implements IClassFixture(Of DataServiceFixture)
 
     Public Sub New(ByVal fixture As DataServiceFixture)
+        Host.Load(GetType(HyDrawCAD_ObjectsManager.HyDrawObjectsManager).Assembly.Location)
         Host.Load(GetType(HyDrawCAD_HoseList.HoseList).Assembly.Location)
     End Sub
 
@@ -60,15 +61,15 @@ Public Class P014_HyDrawCADHoseList
     End Function
 
     ''' <summary>
-    ''' Hoses with these IDs and descriptions (cut length 500), listed as HoseList lists them once the
-    ''' licence is granted: the dialog opened, its first page passed with identical hoses grouped or not.
+    ''' The library's hoses of these models, inserted 40 units apart as the insert's callers insert them and
+    ''' numbered by HyDrawAssignHoseID from the start number, listed as HoseList lists them once the licence
+    ''' is granted: the dialog opened, its first page passed with identical hoses grouped or not.
     ''' </summary>
-    Private Shared Function OpenList(ByVal doc As Document, ByVal Group As Boolean, ByVal ParamArray Hoses()() As String) As HyDrawCAD_HoseList.FHoseList
-        Dim ids() As ObjectId = NewSymbols(doc, "<SymbolProperties><Property InternalName=""ComponentType"" Value=""Hose""/><Property InternalName=""ComponentTypeGroup"" Value=""Hoses""/></SymbolProperties>",
-                                           Hoses.Select(Function(h) "<Property InternalName=""Description"" Value=""" & h(1) & """/><Property InternalName=""CutLength"" Value=""500""/>").ToArray(),
-                                           Hoses.Select(Function(h) h(0)).ToArray())
+    Private Shared Function OpenList(ByVal doc As Document, ByVal Group As Boolean, ByVal StartWith As String, ParamArray Models() As String) As HyDrawCAD_HoseList.FHoseList
+        Dim ids() As ObjectId = Models.Select(Function(m, i) P015_HyDrawCADInsertSymbol.InsertHose(m, "", (i * 40) & ",0")).ToArray()
+        P022_HyDrawCADReAssignHoseID.NumberHoses(doc, StartWith, Group, ids)
         HyDrawCAD_HoseList.FHoseList.SetResourceManager(New RenneRo.ResManager)
-        Dim list As HyDrawCAD_HoseList.FHoseList = HyDrawCAD_HoseList.FHoseList.GetInstance(New ObjectIdCollection(ids))
+        Dim list As HyDrawCAD_HoseList.FHoseList = HyDrawCAD_HoseList.FHoseList.GetInstance(New ObjectIdCollection(ids.Reverse().ToArray()))
         Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(list)
         If Find(Of CheckBox)(list, "ChkGroupIdentical").Enabled Then Find(Of CheckBox)(list, "ChkGroupIdentical").Checked = Group
         Find(Of Button)(list, "ButtNext").PerformClick()
@@ -88,53 +89,47 @@ Public Class P014_HyDrawCADHoseList
     End Sub
 
     ''' <summary>
-    ''' Identical hoses (equal in every column of the format) numbered with the dash, as the item IDs of
-    ''' grouped hoses are, make one row that counts them under their common ID.
+    ''' Two identical hoses (the same model, equal in every column of the format), numbered with the dash as
+    ''' grouped hoses are, make one row that counts them under their common ID; the cut length is shown in
+    ''' the drawing's unit (inches).
     ''' </summary>
     <Fact>
     Public Sub IdenticalHosesAreCountedUnderTheirCommonID()
-        Dim doc As Document = NewDrawing()
-        Dim settings As HyDrawCAD2021_Utility.Settings = HyDrawCAD2021_Utility.CUtility.ReadData(doc)
-        settings.HoseGroupIdenticalItems = True
-        settings.HoseItemIDSameAsComponent = False
-        settings.HoseItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kNumeric
-        settings.HoseItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash
-        HyDrawCAD2021_Utility.CUtility.SaveData(settings, doc)
-        Dim list As HyDrawCAD_HoseList.FHoseList = OpenList(doc, True, {"H1-1", "Hose 1/2in"}, {"H2", "Hose 3/4in"}, {"H1-2", "Hose 1/2in"})
+        Dim list As HyDrawCAD_HoseList.FHoseList = OpenList(NewDrawing(), True, "1", "HA-08-500", "HA-12-800", "HA-08-500")
         Dim listed() As String = Rows(list)
         list.Close()
-        Assert.Equal({"H1|2|Hose 1/2in|500", "H2|1|Hose 3/4in|500"}, listed)
+        Assert.Equal({"H1|2|Hose 1/2in|19.7", "H2|1|Hose 3/4in|31.5"}, listed)
     End Sub
 
     ''' <summary>
-    ''' The list, ordered by hose ID as numbers count (H2 before H10), drawn as a table from the corner
-    ''' picked at the prompt, its heading above.
+    ''' The list, ordered by hose ID as numbers count (H9 before H10), drawn as a table from the corner
+    ''' picked at the prompt, its heading above (with the unit of a column that has one).
     ''' </summary>
     <Fact>
     Public Sub ListIsInsertedAsATableAtThePickedCorner()
         Dim doc As Document = NewDrawing()
-        Dim list As HyDrawCAD_HoseList.FHoseList = OpenList(doc, False, {"H10", "Hose 1/2in"}, {"H2", "Hose 3/4in"})
+        Dim list As HyDrawCAD_HoseList.FHoseList = OpenList(doc, False, "9", "HA-08-500", "HA-12-800")
         HostIO.In = New StringReader("100,50" & vbLf & "300,0" & vbLf)
         Find(Of Button)(list, "ButtInsert").PerformClick()
         Dim table As DatabaseServices.Table = Assert.Single(Tables(doc))
         Assert.Equal(New Point3d(100, 50, 0), table.Position)
-        Assert.Equal({"Hose", "Qty", "Description", "Cut Length"}, Enumerable.Range(0, 4).Select(Function(c) table.Cells(0, c).TextString))
-        Assert.Equal({"H2", "H10"}, {table.Cells(1, 0).TextString, table.Cells(2, 0).TextString})
-        Assert.Equal("Hose 1/2in", table.Cells(2, 2).TextString)
+        Assert.Equal({"Hose", "Qty", "Description", "Cut Length(in)"}, Enumerable.Range(0, 4).Select(Function(c) table.Cells(0, c).TextString))
+        Assert.Equal({"H9", "H10"}, {table.Cells(1, 0).TextString, table.Cells(2, 0).TextString})
+        Assert.Equal("Hose 3/4in", table.Cells(2, 2).TextString)
     End Sub
 
     <Fact>
     Public Sub ListIsExportedToExcelWithItsHeading()
-        Dim list As HyDrawCAD_HoseList.FHoseList = OpenList(NewDrawing(), False, {"H1", "Hose 1/2in"})
+        Dim list As HyDrawCAD_HoseList.FHoseList = OpenList(NewDrawing(), False, "1", "HA-08-500")
         Dim xlsx As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xlsx")
         P011_PeldeZo.AnswerSaveDialog(xlsx)
         Find(Of Button)(list, "ButtExporttoExcel").PerformClick()
         list.Close()
         Using p As New ExcelPackage(New FileInfo(xlsx))
             Dim sheet As ExcelWorksheet = p.Workbook.Worksheets(1)
-            Assert.Equal({"Hose", "Qty", "Description", "Cut Length"}, Enumerable.Range(1, 4).Select(Function(c) sheet.Cells(1, c).Text))
+            Assert.Equal({"Hose", "Qty", "Description", "Cut Length(in)"}, Enumerable.Range(1, 4).Select(Function(c) sheet.Cells(1, c).Text))
             Assert.True(sheet.Cells(1, 1).Style.Font.Bold)
-            Assert.Equal({"H1", "1", "Hose 1/2in", "500"}, Enumerable.Range(1, 4).Select(Function(c) sheet.Cells(2, c).Text))
+            Assert.Equal({"H1", "1", "Hose 1/2in", "19.7"}, Enumerable.Range(1, 4).Select(Function(c) sheet.Cells(2, c).Text))
             Assert.Equal(2, sheet.Dimension.End.Row)
         End Using
         File.Delete(xlsx)

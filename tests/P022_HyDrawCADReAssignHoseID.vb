@@ -16,45 +16,64 @@ Public Class P022_HyDrawCADReAssignHoseID
         Host.Load(Part.Location)
     End Sub
 
-    Private Shared Function ItemID(ByVal doc As Document, ByVal SymbolID As ObjectId) As String
+    Friend Shared Function ItemID(ByVal doc As Document, ByVal SymbolID As ObjectId) As String
         Using tr As Transaction = doc.TransactionManager.StartTransaction()
             Return CType(tr.GetObject(SymbolID, OpenMode.ForRead), BlockReference).AttributeCollection.Cast(Of ObjectId).
                 Select(Function(id) CType(tr.GetObject(id, OpenMode.ForRead), AttributeReference)).First(Function(a) a.Tag = "ITEM#").TextString
         End Using
     End Function
 
-    <Fact>
-    Public Sub TheCommandIsRefusedWithoutALicence()
-        Dim doc As Document = NewDrawing()
-        Dim hose As ObjectId = P007_HyDrawCADCommonFunction.AddSymbol(doc, 0, 0, "Hose", "H1", "Hoses")
-        Run("HyDrawAssignHoseID", hose.Handle.ToString(), "")
-        Assert.Empty(System.Windows.Forms.Application.OpenForms.Cast(Of Form).Where(Function(f) f.Name = "FHoseID" AndAlso Not f.IsDisposed))
-        Assert.Equal("H1", ItemID(doc, hose))
-    End Sub
-
-    <Fact>
-    Public Sub TheHosesAreNumberedFromTheStartNumberLeftToRight()
-        Dim doc As Document = NewDrawing()
-        Dim right As ObjectId = P007_HyDrawCADCommonFunction.AddSymbol(doc, 40, 0, "Hose", "H1", "Hoses")
-        Dim left As ObjectId = P007_HyDrawCADCommonFunction.AddSymbol(doc, 0, 0, "Hose", "H2", "Hoses")
+    ''' <summary>
+    ''' The hoses numbered as HyDrawAssignHoseID numbers them once the licence is granted: its dialog opened on
+    ''' them and run from the start number, in sequence after the prefix "H", identical hoses grouped or not
+    ''' (the other tests may change the user's settings).
+    ''' </summary>
+    Friend Shared Sub NumberHoses(ByVal doc As Document, ByVal StartWith As String, ByVal Group As Boolean, ParamArray Hoses() As ObjectId)
         Dim form As Type = Part.GetType("HyDrawCAD_ReAssignHoseID.FHoseID")
         form.GetMethod("SetResourceManager").Invoke(Nothing, {New RenneRo.ResManager})
-        ' Numbered in sequence after a prefix, each hose on its own (the other tests may change the user's settings).
         Dim oSettings As HyDrawCAD2021_Utility.Settings = HyDrawCAD2021_Utility.CUtility.ReadData(doc)
         oSettings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kOption0
         oSettings.HoseItemIDSameAsComponent = False
         oSettings.GroupByComponentCode = False
-        oSettings.HoseGroupIdenticalItems = False
+        oSettings.HoseGroupIdenticalItems = Group
         oSettings.HoseItemIDPrefix = "H"
-        Dim dlg As Form = Activator.CreateInstance(form, New ObjectIdCollection({right, left}), oSettings)
+        oSettings.HoseItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kNumeric
+        oSettings.HoseItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash
+        HyDrawCAD2021_Utility.CUtility.SaveData(oSettings, doc)
+        Dim dlg As Form = Activator.CreateInstance(form, New ObjectIdCollection(Hoses), oSettings)
         Dim tm As Timer = P003_HyDrawAddNewDisplayFormat.Drive(
             P003_HyDrawAddNewDisplayFormat.Stepping("FHoseID", Sub(f)
-                                                                  P003_HyDrawAddNewDisplayFormat.Find(Of TextBox)(f, "txtStartWith").Text = "80"
+                                                                  P003_HyDrawAddNewDisplayFormat.Find(Of TextBox)(f, "txtStartWith").Text = StartWith
                                                                   P003_HyDrawAddNewDisplayFormat.Find(Of Button)(f, "CommandGenerateItem").PerformClick()
                                                               End Sub))
         Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(dlg)
         tm.Stop()
-        Assert.Equal({"H80", "H81"}, {ItemID(doc, left), ItemID(doc, right)})
+    End Sub
+
+    <Fact>
+    Public Sub TheCommandIsRefusedWithoutALicence()
+        Dim doc As Document = NewDrawing()
+        Dim hose As ObjectId = P015_HyDrawCADInsertSymbol.InsertHose("HA-08-500", "", "0,0")
+        Dim Before As String = ItemID(doc, hose)
+        Run("HyDrawAssignHoseID", hose.Handle.ToString(), "")
+        Assert.Empty(System.Windows.Forms.Application.OpenForms.Cast(Of Form).Where(Function(f) f.Name = "FHoseID" AndAlso Not f.IsDisposed))
+        Assert.Equal(Before, ItemID(doc, hose))
+    End Sub
+
+    ''' <summary>
+    ''' The library's hoses numbered left to right from the start number, two identical hoses (the same
+    ''' model) one after the other; they share their number when identical ones are grouped.
+    ''' </summary>
+    <Fact>
+    Public Sub TheHosesAreNumberedFromTheStartNumberLeftToRight()
+        Dim doc As Document = NewDrawing()
+        Dim right As ObjectId = P015_HyDrawCADInsertSymbol.InsertHose("HA-08-500", "", "80,0")
+        Dim left As ObjectId = P015_HyDrawCADInsertSymbol.InsertHose("HA-08-500", "", "0,0")
+        Dim other As ObjectId = P015_HyDrawCADInsertSymbol.InsertHose("HA-12-800", "", "40,0")
+        NumberHoses(doc, "80", False, right, left, other)
+        Assert.Equal({"H80", "H81", "H82"}, {ItemID(doc, left), ItemID(doc, right), ItemID(doc, other)})
+        NumberHoses(doc, "80", True, right, left, other)
+        Assert.Equal({"H80-1", "H80-2", "H81"}, {ItemID(doc, left), ItemID(doc, right), ItemID(doc, other)})
     End Sub
 
 End Class
