@@ -17,24 +17,41 @@ Public Class P015_HyDrawCADInsertSymbol
     End Sub
 
     ''' <summary>
-    ''' The 4/3 valve of the library, set up as the library's callers set up an insert; the answers
-    ''' go to the insertion point prompt.
+    ''' A symbol of the library (its folder under the library, drawing, component type and model), set
+    ''' up as the library's callers set up an insert; the answers go to the insertion point prompt.
     ''' </summary>
-    Friend Shared Function InsertValve(ByRef SymbolID As ObjectId, ByVal ItemID As String, ParamArray Answers() As String) As Boolean
+    Friend Shared Function Insert(ByRef SymbolID As ObjectId, ByVal Folder As String, ByVal DrawingName As String, ByVal ComponentType As String,
+                                  ByVal ModelCode As String, ByVal ItemID As String, ParamArray Answers() As String) As Boolean
         Dim oUtility As New HyDrawCAD2021_Utility.CUtility
         oUtility.SymbolLibraryPath = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(CInsertSymbol).Assembly.Location), "Symbol Library")
         Dim oInsert As New CInsertSymbol
-        oInsert.DrawingFolderPath = oUtility.SymbolLibraryPath & "\Hydraulic Symbols\Symbols\Valves\Valvesdwg"
-        oInsert.DrawingName = "VALVE_43.dwg"
+        oInsert.DrawingFolderPath = oUtility.SymbolLibraryPath & "\" & Folder
+        oInsert.DrawingName = DrawingName
         oInsert.DataLibrary = "Hydraulic Symbols"
         oInsert.SymbolType = "Hydraulic"
-        oInsert.ComponentType = "Directional Valve"
-        oInsert.ModelCode = "FV-43-24DC"
+        oInsert.ComponentType = ComponentType
+        oInsert.ModelCode = ModelCode
         oInsert.ItemID = ItemID
         HostIO.In = New IO.StringReader(String.Join(vbLf, Answers) & vbLf)
         HostIO.Out = New IO.StringWriter()
         Dim Message As String = ""
         Return oInsert.InsertSymbol(SymbolID, Message, False)
+    End Function
+
+    ''' <summary>
+    ''' The 4/3 valve of the library.
+    ''' </summary>
+    Friend Shared Function InsertValve(ByRef SymbolID As ObjectId, ByVal ItemID As String, ParamArray Answers() As String) As Boolean
+        Return Insert(SymbolID, "Hydraulic Symbols\Symbols\Valves\Valvesdwg", "VALVE_43.dwg", "Directional Valve", "FV-43-24DC", ItemID, Answers)
+    End Function
+
+    ''' <summary>
+    ''' The hose of the library, of this model, at the point given.
+    ''' </summary>
+    Friend Shared Function InsertHose(ByVal ModelCode As String, ByVal ItemID As String, ByVal At As String) As ObjectId
+        Dim SymbolID As ObjectId
+        Assert.True(Insert(SymbolID, "Hydraulic Symbols\Symbols\Hoses\Hosesdwg", "HOSE.dwg", "Hose", ModelCode, ItemID, At))
+        Return SymbolID
     End Function
 
     Private Shared Function Attributes(ByVal tr As Transaction, ByVal br As BlockReference) As Dictionary(Of String, AttributeReference)
@@ -44,7 +61,7 @@ Public Class P015_HyDrawCADInsertSymbol
     ''' <summary>
     ''' Where the symbol's port with this name lies in the drawing.
     ''' </summary>
-    Private Shared Function PortPosition(ByVal tr As Transaction, ByVal br As BlockReference, ByVal Name As String) As Point3d
+    Friend Shared Function PortPosition(ByVal tr As Transaction, ByVal br As BlockReference, ByVal Name As String) As Point3d
         For Each id As ObjectId In CType(tr.GetObject(br.BlockTableRecord, OpenMode.ForRead), BlockTableRecord)
             Dim port As BlockReference = TryCast(tr.GetObject(id, OpenMode.ForRead), BlockReference)
             If port IsNot Nothing AndAlso Attributes(tr, port)("PORT_NAME").TextString = Name Then Return port.Position.TransformBy(br.BlockTransform)
@@ -98,27 +115,41 @@ Public Class P015_HyDrawCADInsertSymbol
         End Using
     End Sub
 
-    <Fact>
-    Public Sub WithoutAutomaticNumberingTheSymbolTakesTheItemIDGivenAndItsSolenoidIDs()
-        Dim doc As Document = NewDrawing()
+    ''' <summary>
+    ''' Runs the work with the drawing's automatic numbering off, so that each symbol inserted keeps the
+    ''' item ID given; the user's settings as they were afterwards.
+    ''' </summary>
+    Friend Shared Sub WithoutNumbering(ByVal doc As Document, ByVal Work As Action)
         Dim SettingsFile As String = New HyDrawCAD2021_Utility.CUtility().SettingsFile
         Dim Saved As Byte() = IO.File.ReadAllBytes(SettingsFile)
         Try
             Dim oSettings As HyDrawCAD2021_Utility.Settings = HyDrawCAD2021_Utility.CUtility.ReadData(doc)
             oSettings.AutomaticNumbering = False
             HyDrawCAD2021_Utility.CUtility.SaveData(oSettings, doc)
-            Dim SymbolID As ObjectId
-            Assert.True(InsertValve(SymbolID, "V7", "100,50"))
-            Using tr As Transaction = doc.TransactionManager.StartTransaction()
-                Dim att As Dictionary(Of String, AttributeReference) = Attributes(tr, tr.GetObject(SymbolID, OpenMode.ForRead))
-                Assert.Equal("V7", att("ITEM#").TextString)
-                Assert.Equal("Y1", att("SOLENOID1ID").TextString)
-                Assert.Equal("Y2", att("SOLENOID2ID").TextString)
-                Assert.Equal({"Y1", "a"}, att("SOLENOID1ID").GetXDataForApplication("Solenoid1ID").AsArray().Where(Function(v) v.TypeCode = 1000).Select(Function(v) CStr(v.Value)).ToArray())
-            End Using
+            Work()
         Finally
             IO.File.WriteAllBytes(SettingsFile, Saved)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' The library drawing's solenoid texts become the symbol's attributes: each ID with its text, each
+    ''' function empty (for the user to fill), keeping its value under its own application name.
+    ''' </summary>
+    <Fact>
+    Public Sub WithoutAutomaticNumberingTheSymbolTakesTheItemIDGivenAndItsSolenoidIDs()
+        Dim doc As Document = NewDrawing()
+        Dim SymbolID As ObjectId
+        WithoutNumbering(doc, Sub() Assert.True(InsertValve(SymbolID, "V7", "100,50")))
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim att As Dictionary(Of String, AttributeReference) = Attributes(tr, tr.GetObject(SymbolID, OpenMode.ForRead))
+            Assert.Equal("V7", att("ITEM#").TextString)
+            Assert.Equal("Y1", att("SOLENOID1ID").TextString)
+            Assert.Equal("Y2", att("SOLENOID2ID").TextString)
+            Assert.Equal({"Y1", "a"}, att("SOLENOID1ID").GetXDataForApplication("Solenoid1ID").AsArray().Where(Function(v) v.TypeCode = 1000).Select(Function(v) CStr(v.Value)).ToArray())
+            Assert.Equal({"", ""}, {att("SOLENOID1FUNCTION").TextString, att("SOLENOID2FUNCTION").TextString})
+            Assert.NotNull(att("SOLENOID2FUNCTION").GetXDataForApplication("Solenoid2Function"))
+        End Using
     End Sub
 
     <Fact>

@@ -10,23 +10,32 @@ Imports DatabaseServices = Autodesk.AutoCAD.DatabaseServices
 ''' solenoid IDs as on/off columns, inserted as a table, exported to Excel, a function renamed.
 ''' </summary>
 Public Class P028_BrasaNo
+    Implements IClassFixture(Of DataServiceFixture)
+
+    Public Sub New(ByVal fixture As DataServiceFixture)
+        Host.Load(GetType(HyDrawCAD_ObjectsManager.HyDrawObjectsManager).Assembly.Location)
+    End Sub
 
     ''' <summary>
-    ''' A valve with this item ID and solenoids as the insert writes them: per solenoid an ID attribute
-    ''' and a function attribute whose XData (under its tag's name) keeps the functions one a line.
+    ''' The library's 4/3 valve (solenoids Y1 and Y2, no functions) inserted with this item ID as the
+    ''' insert's callers insert it, its solenoids' IDs and functions then typed as 004's SolenoidInfo
+    ''' writes them past its check: an ID attribute's text, a function attribute's text and its list of
+    ''' functions (one a line) in its XData. Solenoids not given keep the library's.
     ''' </summary>
     Private Shared Function NewValve(ByVal doc As Document, ByVal ItemID As String, ByVal ParamArray Solenoids()() As String) As ObjectId
-        Dim id As ObjectId = P014_HyDrawCADHoseList.NewSymbols(doc, "<SymbolProperties><Property InternalName=""ComponentType"" Value=""Valve""/></SymbolProperties>", {""}, ItemID)(0)
+        Dim id As ObjectId
+        P015_HyDrawCADInsertSymbol.WithoutNumbering(doc, Sub() Assert.True(P015_HyDrawCADInsertSymbol.InsertValve(id, ItemID, "0,0")))
         Using t As Transaction = doc.Database.TransactionManager.StartTransaction()
-            Dim br As BlockReference = t.GetObject(id, OpenMode.ForWrite)
-            For i As Integer = 1 To Solenoids.Length
-                Dim sol As New AttributeReference() With {.Tag = "Solenoid" & i & "ID", .TextString = Solenoids(i - 1)(0)}
-                br.AttributeCollection.AppendAttribute(sol)
-                t.AddNewlyCreatedDBObject(sol, True)
-                Dim func As New AttributeReference() With {.Tag = "Solenoid" & i & "Function", .TextString = Solenoids(i - 1)(1).Replace(vbCrLf, " ")}
-                br.AttributeCollection.AppendAttribute(func)
-                t.AddNewlyCreatedDBObject(func, True)
-                SymbolProperty.AddXDataToEntity(doc, t, func, New ResultBuffer(New TypedValue(1001, func.Tag), New TypedValue(1000, Solenoids(i - 1)(1))), func.Tag)
+            Dim br As BlockReference = t.GetObject(id, OpenMode.ForRead)
+            For Each aid As ObjectId In br.AttributeCollection
+                Dim att As AttributeReference = t.GetObject(aid, OpenMode.ForWrite)
+                For i As Integer = 1 To Solenoids.Length
+                    If att.Tag.ToUpperInvariant = "SOLENOID" & i & "ID" Then att.TextString = Solenoids(i - 1)(0)
+                    If att.Tag.ToUpperInvariant = "SOLENOID" & i & "FUNCTION" Then
+                        att.TextString = Solenoids(i - 1)(1).Replace(vbCrLf, " ")
+                        att.XData = New ResultBuffer(New TypedValue(1001, att.Tag), New TypedValue(1000, Solenoids(i - 1)(1)))
+                    End If
+                Next
             Next
             t.Commit()
         End Using
@@ -34,11 +43,11 @@ Public Class P028_BrasaNo
     End Function
 
     ''' <summary>
-    ''' V1 (Y1: Extend and Clamp, Y2: Retract) and V2 (Y3: Extend), or the symbols given, charted as
-    ''' ActuationChart charts them once the licence is granted.
+    ''' V1 (Y1: Extend and Clamp, Y2: Retract) and V2 (Y3: Extend, Y4 with no function), or the symbols
+    ''' given, charted as ActuationChart charts them once the licence is granted.
     ''' </summary>
     Private Shared Function OpenChart(ByVal doc As Document, ByVal UseItemID As Boolean, ByVal ParamArray ids() As ObjectId) As BrasaNo.FActuationChart
-        If ids.Length = 0 Then ids = {NewValve(doc, "V1", {"Y1", "Extend" & vbCrLf & "Clamp"}, {"Y2", "Retract"}), NewValve(doc, "V2", {"Y3", "Extend"})}
+        If ids.Length = 0 Then ids = {NewValve(doc, "V1", {"Y1", "Extend" & vbCrLf & "Clamp"}, {"Y2", "Retract"}), NewValve(doc, "V2", {"Y3", "Extend"}, {"Y4", ""})}
         BrasaNo.FActuationChart.SetResourceManager(New RenneRo.ResManager)
         Dim chart As BrasaNo.FActuationChart = BrasaNo.FActuationChart.GetInstance(New ObjectIdCollection(ids), UseItemID)
         Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(chart)
@@ -87,7 +96,7 @@ Public Class P028_BrasaNo
         Dim form As BrasaNo.FActuationChart = OpenChart(NewDrawing(), False)
         Dim rows() As String = Chart(form)
         form.Close()
-        Assert.Equal({"Function|Y1|Y2|Y3", "Clamp|x|-|-", "Extend|x|-|x", "Retract|-|x|-"}, rows)
+        Assert.Equal({"Function|Y1|Y2|Y3|Y4", "Clamp|x|-|-|-", "Extend|x|-|x|-", "Retract|-|x|-|-"}, rows)
     End Sub
 
     ''' <summary>
@@ -105,7 +114,7 @@ Public Class P028_BrasaNo
         Dim form As BrasaNo.FActuationChart = OpenChart(doc, True, ids)
         Dim rows() As String = Chart(form)
         form.Close()
-        Assert.Equal({"Function|V1-Y1|V2-Y1", "Extend|x|-", "Retract|-|x"}, rows)
+        Assert.Equal({"Function|V1-Y1|V1-Y2|V2-Y1|V2-Y2", "Extend|x|-|-|-", "Retract|-|-|x|-"}, rows)
     End Sub
 
     ''' <summary>
@@ -121,7 +130,7 @@ Public Class P028_BrasaNo
         P014_HyDrawCADHoseList.Find(Of Button)(form, "ButtInsert").PerformClick()
         Dim table As DatabaseServices.Table = Assert.Single(P014_HyDrawCADHoseList.Tables(doc))
         Assert.Equal(New Point3d(100, 50, 0), table.Position)
-        Assert.Equal({"Function", "Y1", "Y2", "Y3"}, Enumerable.Range(0, 4).Select(Function(c) table.Cells(0, c).TextString))
+        Assert.Equal({"Function", "Y1", "Y2", "Y3", "Y4"}, Enumerable.Range(0, 5).Select(Function(c) table.Cells(0, c).TextString))
         Assert.Equal({"Clamp", "Extend", "Retract"}, Enumerable.Range(1, 3).Select(Function(r) table.Cells(r, 0).TextString))
         Dim mark = Function(r As Integer, c As Integer) CType(table.Cells(r, c).Contents(0).BlockTableRecordId.GetObject(OpenMode.ForRead), BlockTableRecord).Name
         Assert.Equal({"SolEnergized", "SolDeEnergized", "SolEnergized"}, {mark(2, 1), mark(2, 2), mark(2, 3)})
@@ -137,9 +146,9 @@ Public Class P028_BrasaNo
         form.Close()
         Using p As New ExcelPackage(New FileInfo(xlsx))
             Dim sheet As ExcelWorksheet = p.Workbook.Worksheets(1)
-            Assert.Equal({"Function", "Y1", "Y2", "Y3"}, Enumerable.Range(1, 4).Select(Function(c) sheet.Cells(1, c).Text))
+            Assert.Equal({"Function", "Y1", "Y2", "Y3", "Y4"}, Enumerable.Range(1, 5).Select(Function(c) sheet.Cells(1, c).Text))
             Assert.True(sheet.Cells(1, 1).Style.Font.Bold)
-            Assert.Equal({"Extend", "ON", "OFF", "ON"}, Enumerable.Range(1, 4).Select(Function(c) sheet.Cells(3, c).Text))
+            Assert.Equal({"Extend", "ON", "OFF", "ON", "OFF"}, Enumerable.Range(1, 5).Select(Function(c) sheet.Cells(3, c).Text))
             Assert.Equal(4, sheet.Dimension.End.Row)
         End Using
         File.Delete(xlsx)
@@ -153,7 +162,7 @@ Public Class P028_BrasaNo
     Public Sub RenamedFunctionIsRenamedInTheSymbolsAndTheChart()
         Dim doc As Document = NewDrawing()
         Dim v1 As ObjectId = NewValve(doc, "V1", {"Y1", "Extend" & vbCrLf & "Clamp"}, {"Y2", "Retract"})
-        Dim v2 As ObjectId = NewValve(doc, "V2", {"Y3", "Extend"})
+        Dim v2 As ObjectId = NewValve(doc, "V2", {"Y3", "Extend"}, {"Y4", ""})
         Dim form As BrasaNo.FActuationChart = OpenChart(doc, False, v1, v2)
         Dim tm As New Timer() With {.Interval = 100}
         AddHandler tm.Tick, Sub()
@@ -170,7 +179,7 @@ Public Class P028_BrasaNo
         P014_HyDrawCADHoseList.Find(Of Button)(form, "BtnUpdateFunction").PerformClick()
         Dim rows() As String = Chart(form)
         form.Close()
-        Assert.Equal("Lift Up|x|-|x", rows(2))
+        Assert.Equal("Lift Up|x|-|x|-", rows(2))
         Using t As Transaction = doc.Database.TransactionManager.StartTransaction()
             For Each v As ObjectId In {v1, v2}
                 Dim func As AttributeReference = CType(t.GetObject(v, OpenMode.ForRead), BlockReference).AttributeCollection.Cast(Of ObjectId).
