@@ -23,7 +23,6 @@ Public Class P015_HyDrawCADInsertSymbol
     Friend Shared Function Insert(ByRef SymbolID As ObjectId, ByVal Folder As String, ByVal DrawingName As String, ByVal ComponentType As String,
                                   ByVal ModelCode As String, ByVal ItemID As String, ParamArray Answers() As String) As Boolean
         Dim oUtility As New HyDrawCAD2021_Utility.CUtility
-        oUtility.SymbolLibraryPath = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(CInsertSymbol).Assembly.Location), "Symbol Library")
         Dim oInsert As New CInsertSymbol
         oInsert.DrawingFolderPath = oUtility.SymbolLibraryPath & "\" & Folder
         oInsert.DrawingName = DrawingName
