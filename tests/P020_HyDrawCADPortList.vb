@@ -12,17 +12,39 @@ Public Class P020_HyDrawCADPortList
     Implements IClassFixture(Of DataServiceFixture)
 
     Public Sub New(ByVal fixture As DataServiceFixture)
+        Host.Load(GetType(HyDrawCAD_ObjectsManager.HyDrawObjectsManager).Assembly.Location)
     End Sub
 
     ''' <summary>
-    ''' Ports with these item IDs, types, sizes and flows, and a valve, listed as PortList lists them once the
-    ''' licence is granted: the dialog opened, its first page passed with identical ports joined or not.
+    ''' Ports of the library (the envelope port that 007 puts on an envelope, inserted as it inserts one) with
+    ''' these item IDs, their type, size and flow as a user types them into their properties, and the
+    ''' library's valve, listed as PortList lists them once the licence is granted: the dialog opened, its
+    ''' first page passed with identical ports joined or not.
     ''' </summary>
     Private Shared Function OpenList(ByVal doc As Document, ByVal Group As Boolean, ByVal ParamArray Ports()() As String) As HyDrawCAD_PortList.FPortList
-        Dim ids As New List(Of ObjectId)(P014_HyDrawCADHoseList.NewSymbols(doc, "<SymbolProperties><Property InternalName=""ComponentType"" Value=""Port""/></SymbolProperties>",
-                                           Ports.Select(Function(p) "<Property InternalName=""PortType"" Value=""" & p(1) & """/><Property InternalName=""NominalSize"" Value=""" & p(2) & """/><Property InternalName=""PortFlow"" Value=""" & p(3) & """/>").ToArray(),
-                                           Ports.Select(Function(p) p(0)).ToArray()))
-        ids.AddRange(P014_HyDrawCADHoseList.NewSymbols(doc, "<SymbolProperties><Property InternalName=""ComponentType"" Value=""Valve""/></SymbolProperties>", {""}, "V1"))
+        Dim ids As New List(Of ObjectId)
+        P015_HyDrawCADInsertSymbol.WithoutNumbering(doc, Sub()
+                                                             For i As Integer = 0 To Ports.Length - 1
+                                                                 Dim PortID As ObjectId
+                                                                 Assert.True(P015_HyDrawCADInsertSymbol.Insert(PortID, "Miscellaneous Symbols\dwg", "00148Circle.dwg", "Port", "", Ports(i)(0), (i * 20) & ",0"))
+                                                                 ids.Add(PortID)
+                                                             Next
+                                                             Dim ValveID As ObjectId
+                                                             Assert.True(P015_HyDrawCADInsertSymbol.InsertValve(ValveID, "V1", "0,40"))
+                                                             ids.Add(ValveID)
+                                                         End Sub)
+        Dim oSymbolProperty As New HyDrawCAD_InsertSymbol.SymbolProperty(doc)
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            For i As Integer = 0 To Ports.Length - 1
+                Dim Port As Entity = tr.GetObject(ids(i), OpenMode.ForWrite)
+                Dim oModelData As HyDrawSystem.Properties = oSymbolProperty.ReadModelProperties(Port)
+                oModelData("PortType").Value = Ports(i)(1)
+                oModelData("NominalSize").Value = Ports(i)(2)
+                oModelData("PortFlow").Value = Ports(i)(3)
+                oSymbolProperty.SaveModelProperties(Port, oModelData)
+            Next
+            tr.Commit()
+        End Using
         HyDrawCAD_PortList.FPortList.SetResourceManager(New RenneRo.ResManager)
         Dim list As HyDrawCAD_PortList.FPortList = HyDrawCAD_PortList.FPortList.GetInstance(New ObjectIdCollection(ids.ToArray()))
         Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(list)
@@ -38,7 +60,9 @@ Public Class P020_HyDrawCADPortList
 
     <Fact>
     Public Sub PortsListIsRefusedWithoutALicence()
-        P014_HyDrawCADHoseList.NewSymbols(NewDrawing(), "<SymbolProperties><Property InternalName=""ComponentType"" Value=""Port""/></SymbolProperties>", {""}, "P1")
+        Dim doc As Document = NewDrawing()
+        Dim PortID As ObjectId
+        Assert.True(P015_HyDrawCADInsertSymbol.Insert(PortID, "Miscellaneous Symbols\dwg", "00148Circle.dwg", "Port", "", "?", "0,0"))
         Call New HyDrawCAD_PortList.PortList().CreatePortList()
         Assert.Empty(System.Windows.Forms.Application.OpenForms.OfType(Of HyDrawCAD_PortList.FPortList))
     End Sub
@@ -67,7 +91,7 @@ Public Class P020_HyDrawCADPortList
         P014_HyDrawCADHoseList.Find(Of Button)(list, "ButtInsert").PerformClick()
         Dim table As DatabaseServices.Table = Assert.Single(P014_HyDrawCADHoseList.Tables(doc))
         Assert.Equal(New Point3d(100, 50, 0), table.Position)
-        Assert.Equal({"Item", "Port Type", "Size", "Flow"}, Enumerable.Range(0, 4).Select(Function(c) table.Cells(0, c).TextString))
+        Assert.Equal({"Item", "Port Type", "Size", "Flow(gpm)"}, Enumerable.Range(0, 4).Select(Function(c) table.Cells(0, c).TextString))
         Assert.Equal({"P1", "SAE", "1/2", "20"}, Enumerable.Range(0, 4).Select(Function(c) table.Cells(1, c).TextString))
         Assert.Equal("P2", table.Cells(2, 0).TextString)
     End Sub
@@ -81,7 +105,7 @@ Public Class P020_HyDrawCADPortList
         list.Close()
         Using p As New ExcelPackage(New FileInfo(xlsx))
             Dim sheet As ExcelWorksheet = p.Workbook.Worksheets(1)
-            Assert.Equal({"Item", "Port Type", "Size", "Flow"}, Enumerable.Range(1, 4).Select(Function(c) sheet.Cells(1, c).Text))
+            Assert.Equal({"Item", "Port Type", "Size", "Flow(gpm)"}, Enumerable.Range(1, 4).Select(Function(c) sheet.Cells(1, c).Text))
             Assert.True(sheet.Cells(1, 1).Style.Font.Bold)
             Assert.Equal({"P1", "SAE", "1/2", "20"}, Enumerable.Range(1, 4).Select(Function(c) sheet.Cells(2, c).Text))
             Assert.Equal(2, sheet.Dimension.End.Row)
