@@ -34,8 +34,8 @@ Public Class P013_HyDrawCADExportToMDTools
                                                     End Sub
         walk(tree.Nodes)
         Assert.Empty(messages)
-        ' The manifold's components with their cavities' ports; it has no external ports.
-        Assert.Equal({"Components", "P1", "A", "B", "V1", "A", "B", "Ports"}, nodes.Select(Function(n) n.Trim()))
+        ' The manifold's valves with their cavities' ports; it has no external ports.
+        Assert.Equal({"Components", "V1", "A", "B", "P", "T", "V2", "A", "B", "P", "T", "Ports"}, nodes.Select(Function(n) n.Trim()))
     End Sub
 
 End Class

@@ -9,12 +9,12 @@ Imports HyDrawCAD_ManifoldInterface
 ''' the save dialog; the checks that stop an export.
 ''' </summary>
 Public Class P016_HyDrawCADManifoldInterface
-    Implements IDisposable
+    Implements IDisposable, IClassFixture(Of DataServiceFixture)
 
     Private ReadOnly messages As New List(Of String)
     Private ReadOnly closer As Timer
 
-    Public Sub New()
+    Public Sub New(ByVal fixture As DataServiceFixture)
         Host.Load(GetType(HyDrawCAD_ObjectsManager.HyDrawObjectsManager).Assembly.Location)
         Host.Load(GetType(ManifoldInterface).Assembly.Location)
         closer = P017_SelsaRen.CloseMessages(messages)
@@ -24,20 +24,31 @@ Public Class P016_HyDrawCADManifoldInterface
         closer.Stop()
     End Sub
 
-    Private Shared Function Cavity(ByVal Name As String) As String
-        Return P017_SelsaRen.Prop("CavityName", Name)
+    ''' <summary>
+    ''' Two of the library's 4/3 valves (model FV-43-24DC, whose cavity is D03), V1 at (0,0) and V2 at
+    ''' (3,0), inserted as the insert's callers insert them (V2 of the model given); lines from V1's A to
+    ''' V2's P, V2's A to V1's P, V1's B to V2's T and V2's B to V1's T; an envelope round them.
+    ''' </summary>
+    Friend Shared Function Manifold(ByVal doc As Document, Optional ByVal SecondModel As String = "FV-43-24DC") As ObjectId
+        Dim V1, V2 As ObjectId
+        P015_HyDrawCADInsertSymbol.WithoutNumbering(doc, Sub()
+                                                             Assert.True(P015_HyDrawCADInsertSymbol.Insert(V1, Valves, "VALVE_43.dwg", "Directional Valve", "FV-43-24DC", "V1", "0,0"))
+                                                             Assert.True(P015_HyDrawCADInsertSymbol.Insert(V2, Valves, "VALVE_43.dwg", "Directional Valve", SecondModel, "V2", "3,0"))
+                                                         End Sub)
+        Dim Ports As New Dictionary(Of String, Point2d)
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            For Each Port As String In {"V1 A", "V1 B", "V1 P", "V1 T", "V2 A", "V2 B", "V2 P", "V2 T"}
+                Ports(Port) = P015_HyDrawCADInsertSymbol.PortPosition(tr, tr.GetObject(If(Port.StartsWith("V1"), V1, V2), OpenMode.ForRead), Port.Substring(3)).Convert2d(New Plane())
+            Next
+        End Using
+        P017_SelsaRen.AddLine(doc, Ports("V1 A"), Ports("V2 P"))
+        P017_SelsaRen.AddLine(doc, Ports("V2 A"), Ports("V1 P"))
+        P017_SelsaRen.AddLine(doc, Ports("V1 B"), Ports("V2 T"))
+        P017_SelsaRen.AddLine(doc, Ports("V2 B"), Ports("V1 T"))
+        Return P017_SelsaRen.AddEnvelope(doc, -1, -1, 5, 2)
     End Function
 
-    ''' <summary>
-    ''' Pump P1 (cavity "PUMP-1") and valve V1 (cavity "CV10-2") joined by two lines in an envelope.
-    ''' </summary>
-    Friend Shared Function Manifold(ByVal doc As Document, Optional ByVal ValveCavity As String = "CV10-2") As ObjectId
-        P017_SelsaRen.AddSymbol(doc, 0, 0, "P1", "Pump", "Pumps", Cavity("PUMP-1") & P017_SelsaRen.Prop("ModelCode", "PF-10"))
-        P017_SelsaRen.AddSymbol(doc, 30, 0, "V1", "Valve", "Valves", Cavity(ValveCavity) & P017_SelsaRen.Prop("ModelCode", "CV-10"))
-        P017_SelsaRen.AddLine(doc, New Point2d(10, 5), New Point2d(30, 5))
-        P017_SelsaRen.AddLine(doc, New Point2d(40, 5), New Point2d(0, 5))
-        Return P017_SelsaRen.AddEnvelope(doc, -5, -5, 45, 15)
-    End Function
+    Private Const Valves As String = "Hydraulic Symbols\Symbols\Valves\Valvesdwg"
 
     ''' <summary>
     ''' Each cavity of the file: component, cavity name, port application name, the net of its port 1
@@ -56,9 +67,10 @@ Public Class P016_HyDrawCADManifoldInterface
         P011_PeldeZo.AnswerSaveDialog(xml)
         Run("EXpManifold", env.Handle.ToString())
         Assert.Empty(messages)
-        Assert.Equal({"P1 PUMP-1 B NET-1", "P1 PUMP-1 A NET-2 head", "V1 CV10-2 B NET-2", "V1 CV10-2 A NET-1 head"}, Cavities(xml))
+        Assert.Equal({"V1 D03 T NET-4", "V1 D03 A NET-1", "V1 D03 B NET-3", "V1 D03 P NET-2 head",
+                      "V2 D03 T NET-3", "V2 D03 A NET-2", "V2 D03 B NET-4", "V2 D03 P NET-1 head"}, Cavities(xml))
         Dim root As XElement = XElement.Load(xml)
-        Assert.Equal({"NET-1", "NET-2"}, root.Element("Nets").Elements().Select(Function(n) n.Element("NetName").Value))
+        Assert.Equal({"NET-1", "NET-2", "NET-3", "NET-4"}, root.Element("Nets").Elements().Select(Function(n) n.Element("NetName").Value))
         Assert.Equal("Inch", root.Element("LengthUnit").Value)
         File.Delete(xml)
     End Sub
@@ -67,7 +79,7 @@ Public Class P016_HyDrawCADManifoldInterface
     Public Sub AComponentWithoutACavityNameStopsTheExportWithItsMessage()
         Dim env As ObjectId = Manifold(NewDrawing(), "")
         Run("EXpManifold", env.Handle.ToString())
-        Assert.Equal({"Cavity footprint name missing in" & Environment.NewLine & "Components colon V1."}, messages)
+        Assert.Equal({"Cavity footprint name missing in" & Environment.NewLine & "Components colon V2."}, messages)
     End Sub
 
 End Class
