@@ -118,18 +118,22 @@ Public Class P004_Modules
     End Sub
 
     ''' <summary>
-    ''' CollateDocs and CollateCADFiles past their check: the files linked to the valve (as the insert
+    ''' CollateDocs and CollateCADFiles past their check: the files linked to the symbols (as the insert
     ''' keeps them: name and folder) are copied once into the folder; a file that is not there is named.
+    ''' The pump's data sheet is the document that the library links to its model; the valve's files are
+    ''' linked by hand (the library links no CAD files).
     ''' </summary>
     <Fact>
     Public Sub TheLinkedDocumentsOrCADFilesOfTheSelectedSymbolsAreCopiedIntoOneFolder()
         Dim doc As Document = NewDrawing()
+        Dim Pump As ObjectId
+        ' The pump's model has linked accessories: the insert asks for them, and they are kept.
+        P009_HyDrawCADDataInterface.Answer(Sub() Assert.True(P015_HyDrawCADInsertSymbol.Insert(Pump, "Hydraulic Symbols\Symbols\Pumps\Pumpsdwg", "PUMP_FIXED.dwg", "Pump", "NWP-16-210", "", "0,0")),
+                                           Sub(f) P003_HyDrawAddNewDisplayFormat.Find(Of Button)(f, "ButSave").PerformClick())
         Dim SymbolID As ObjectId = Valve(doc)
         Dim Source As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "P004Linked" & Guid.NewGuid().ToString("N"))).FullName
-        File.WriteAllText(Path.Combine(Source, "valve.pdf"), "data sheet")
         File.WriteAllText(Path.Combine(Source, "valve.step"), "solid")
-        Dim Linked As String = "<LinkedData><LinkedDocuments><LinkedDocument FolderPath=""" & Source & """ FileName=""valve.pdf""/>" &
-            "<LinkedDocument FolderPath=""" & Source & """ FileName=""gone.pdf""/></LinkedDocuments>" &
+        Dim Linked As String = "<LinkedData><LinkedDocuments><LinkedDocument FolderPath=""" & Source & """ FileName=""gone.pdf""/></LinkedDocuments>" &
             "<LinkedGeometries><LinkedDocument FolderPath=""" & Source & """ FileName=""valve.step""/></LinkedGeometries></LinkedData>"
         Using tr As Transaction = doc.TransactionManager.StartTransaction()
             Dim br As Entity = tr.GetObject(SymbolID, OpenMode.ForWrite)
@@ -141,12 +145,12 @@ Public Class P004_Modules
         End Using
         Dim Folder As String = Path.Combine(Source, "collated")
         Dim Output As StringWriter = Answer()
-        Dim Symbols As New ObjectIdCollection({SymbolID, SymbolID})
-        Assert.Equal({"valve.pdf"}, New HyDrawCAD_Collate.CollateDocuments().CollateFiles(doc, Symbols, False, Folder).ToArray())
+        Dim Symbols As New ObjectIdCollection({Pump, SymbolID, Pump})
+        Assert.Equal({"NWP-16.pdf"}, New HyDrawCAD_Collate.CollateDocuments().CollateFiles(doc, Symbols, False, Folder).ToArray())
         Assert.Contains(Path.Combine(Source, "gone.pdf").Replace("/", "\"), Output.ToString().Replace("/", "\"))
         Assert.Equal({"valve.step"}, New HyDrawCAD_Collate.CollateDocuments().CollateFiles(doc, Symbols, True, Folder).ToArray())
-        Assert.Equal({"valve.pdf", "valve.step"}, Directory.GetFiles(Folder).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray())
-        Assert.Equal("data sheet", File.ReadAllText(Path.Combine(Folder, "valve.pdf")))
+        Assert.Equal({"NWP-16.pdf", "valve.step"}, Directory.GetFiles(Folder).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray())
+        Assert.Equal(File.ReadAllText(Path.Combine(Path.GetDirectoryName(GetType(HyDrawDataServiceStandIn.Library).Assembly.Location), "Documents", "docs", "NWP-16.pdf")), File.ReadAllText(Path.Combine(Folder, "NWP-16.pdf")))
     End Sub
 
     ''' <summary>

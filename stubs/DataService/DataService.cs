@@ -333,12 +333,15 @@ namespace HyDrawDataServiceStandIn
             return t;
         });
 
-        /// <summary>As 009 reads them: ID, file name, document type, its folder, the folder that holds that, and whether it is a link.</summary>
+        /// <summary>As 009 reads them: ID, file name, document type, its folder, the folder that holds that (the library's
+        /// documents folder, a relative one taken from this program's folder, where it is installed), and whether it is a link.</summary>
         public DataTable GetLinkDocs(int modelCodeID) => Library.Use(d =>
         {
             DataTable t = Library.NewTable("LinkedDocuments", "DocumentID:int", "FileName", "Description", "SubFolder", "Folder", "IsLink");
+            DataRow folder = Library.Table("DocumentFolders").Rows[0];
+            string root = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, folder["FolderPath"].ToString());
             foreach (DataRow r in Library.Rows("LinkedDocuments", "ModelCodeID", modelCodeID))
-                t.Rows.Add(int.Parse(r["DocumentID"].ToString(), Inv), Path.GetFileName(r["Path"].ToString()), r["Description"], Path.GetDirectoryName(r["Path"].ToString()), "", "False");
+                t.Rows.Add(int.Parse(r["DocumentID"].ToString(), Inv), Path.GetFileName(r["Path"].ToString()), r["Description"], Path.GetDirectoryName(r["Path"].ToString()), root, folder["IsWebFolder"]);
             return t;
         });
 
