@@ -146,6 +146,37 @@ Public Class P005_ZalbeVan
         Assert.Equal(2.0, xdata.First(Function(v) v.TypeCode = 1040).Value)
     End Sub
 
+    ''' <summary>
+    ''' The sub-system editor as EditSubSystem opens it past its check, for the library explorer's pick of
+    ''' the sub-systems' library (2, its Power Units folder 6): the power unit's drawing (a copy, in the
+    ''' sub-system data folder's layout) opened, its external ports listed, the display properties of its
+    ''' symbol record's component type offered (each port's name as read is kept in its cell's tag).
+    ''' </summary>
+    <Fact>
+    Public Sub TheSubSystemEditorOpensOnTheLibrarysSubSystem()
+        NewDrawing()
+        Dim Shipped As String = Path.Combine(New HyDrawCAD2021_Utility.CUtility().SubSystemDataPath, "Symbols", "001", "001dwg", "PowerUnit01.dwg")
+        Dim Copy As String = Path.Combine(Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName, "PowerUnit01.dwg")
+        File.Copy(Shipped, Copy)
+        Dim Pick As New ZalbeVan.CAddSymbol(2, 6)
+        Dim Selection As Type = GetType(ZalbeVan.CAddSymbol).Assembly.GetType("ZalbeVan.MModifySymbol")
+        Selection.GetField("mvrDwgPath").SetValue(Nothing, Copy)
+        Selection.GetField("strSymbolName").SetValue(Nothing, "PowerUnit01")
+        Dim Editor As Form = NewDialog("FModifyMasterSubSys")
+        ' Mono's grid, editing the first cell on entry, may empty it and say so: that message is answered.
+        Dim Closer As Timer = P017_SelsaRen.CloseMessages(New List(Of String))
+        Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(Editor)
+        Closer.Stop()
+        Try
+            Assert.True(Editor.Visible)
+            Assert.Equal(Copy, Core.Application.DocumentManager.MdiActiveDocument.Name)
+            Assert.Equal({"P", "T"}, Find(Of DataGridView)(Editor, "DataGridViewPorts").Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Tag)))
+            Assert.Equal({"Model Code", "Manufacturer", "Description"}, Find(Of ListBox)(Editor, "listProps").Items.Cast(Of Object).Select(Function(o) CStr(o)))
+        Finally
+            Editor.Close()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub ASelectionIsWrittenAsAPortDrawingAroundThePickedPoint()
         Dim doc As Document = NewDrawing()
