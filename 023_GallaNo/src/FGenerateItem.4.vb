@@ -79,7 +79,7 @@ Partial Public Class FGenerateItem
                             ComponentNumber(i + 1) = NumberStartAt
                             Countnumber(i + 1) = 0
                         End If
-                    ElseIf OnamingStyle = EnumNamingStyle.kCustomStyle Then
+                    ElseIf OnamingStyle = EnumNamingStyle.kISOStyle Then
                         ' For more than one item this style ignores the requested start value and
                         ' restarts at 1. Item 1 is overwritten to 1 and item 2 gets 2.
                         NumberStartAt = 1
@@ -150,7 +150,7 @@ Partial Public Class FGenerateItem
                             ComponentNumber(i + 1) = NumberStartAt
                             Countnumber(i + 1) = 0
                         End If
-                    ElseIf OnamingStyle = EnumNamingStyle.kCustomStyle Then
+                    ElseIf OnamingStyle = EnumNamingStyle.kISOStyle Then
                         NumberStartAt = NumberStartAt + 1
                         ComponentNumber(i + 1) = NumberStartAt
                         Countnumber(i + 1) = 0
@@ -199,7 +199,7 @@ Partial Public Class FGenerateItem
 
             ' A single item gets NumberStartAt + 1 in this style, and the start value advances
             ' with it.
-            If OnamingStyle = EnumNamingStyle.kCustomStyle Then
+            If OnamingStyle = EnumNamingStyle.kISOStyle Then
                 ComponentNumber(i + 1) = NumberStartAt + 1
                 NumberStartAt = NumberStartAt + 1
                 Countnumber(i + 1) = 0
@@ -238,7 +238,7 @@ Partial Public Class FGenerateItem
                 oStr = String.Empty
 
                 ' Example: installation "2", medium "H", circuit "3" and number 4 give "2-H3.4".
-                If OnamingStyle = EnumNamingStyle.kCustomStyle Then
+                If OnamingStyle = EnumNamingStyle.kISOStyle Then
 
                     If installationNumber <> "" Then
                         oStr &= installationNumber & "-"
