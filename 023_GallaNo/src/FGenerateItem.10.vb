@@ -65,7 +65,7 @@ Partial Public Class FGenerateItem
             ' with a Nothing key are skipped. If none match, arrAccessories stays Nothing, the
             ' Length access below throws, and the method ends through the outer Catch with nothing
             ' written.
-            If OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.kOptionSequential Or OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.kOption0 Then
+            If OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.kOptionSequential Or OnamingStyle = ZalviNex2021_Utility.Settings.EnumNamingStyle.kISOStyle Then
                 For iComp = 0 To ArrComponentAccessories.Length - 1
                     If ArrComponentAccessories(iComp).CompID IsNot Nothing Then
                         If ArrComponentAccessories(iComp).CompID = InputPrifix Then

@@ -120,7 +120,7 @@ Partial Public Class FGenerateItem
         Dim LastUsedPrifix(ArrComponentAccessories.Length) As String
         ' These two styles number accessories per component ID. Every other style numbers them per
         ' prefix.
-        If OnamingStyle = Settings.EnumNamingStyle.kOptionSequential Or OnamingStyle = Settings.EnumNamingStyle.kOption0 Then
+        If OnamingStyle = Settings.EnumNamingStyle.kOptionSequential Or OnamingStyle = Settings.EnumNamingStyle.kISOStyle Then
             For i As Integer = 1 To ArrComponentAccessories.Length - 1
                 If IsPrefixUsed(ArrComponentAccessories(i).CompID, LastUsedPrifix) = False Then
                     AssignAccessoryID(ItemIdSeparator, IsAccerySubIDNumeric, ArrComponentAccessories(i).CompID)
