@@ -617,7 +617,7 @@ Friend Class FHoseID
                     ' CompGroupIdenticalItems) or DIN_2. In those styles identical hoses are not
                     ' grouped; numbers follow sort order, per component code when
                     ' GroupByComponentCode is set.
-                    If OnamingStyle = Settings.EnumNamingStyle.kOptionSequential And Not oHyDwSetting.CompGroupIdenticalItems Or OnamingStyle = Settings.EnumNamingStyle.kOption0 Then
+                    If OnamingStyle = Settings.EnumNamingStyle.kOption0 And Not oHyDwSetting.CompGroupIdenticalItems Or OnamingStyle = Settings.EnumNamingStyle.kOptionSequential Then
                         If oHyDwSetting.GroupByComponentCode Then
                             If UCase(ArrComponents(I).ComponentType) = UCase(ArrComponents(I + 1).ComponentType) And ArrComponents(I).ComponentType.Trim <> "" And ArrComponents(I + 1).ComponentType.Trim <> "" Then
                                 CompTypeArray(I + 1) = CompTypeArray(I)
@@ -663,7 +663,7 @@ Friend Class FHoseID
                 Else
                     ' Same precedence as the first step: (GIS_3P without CompGroupIdenticalItems)
                     ' or DIN_2.
-                    If OnamingStyle = Settings.EnumNamingStyle.kOptionSequential And Not oHyDwSetting.CompGroupIdenticalItems Or OnamingStyle = Settings.EnumNamingStyle.kOption0 Then
+                    If OnamingStyle = Settings.EnumNamingStyle.kOption0 And Not oHyDwSetting.CompGroupIdenticalItems Or OnamingStyle = Settings.EnumNamingStyle.kOptionSequential Then
                         If oHyDwSetting.GroupByComponentCode Then
                             If UCase(ArrComponents(I).ComponentType) = UCase(ArrComponents(I + 1).ComponentType) And ArrComponents(I).ComponentType.Trim <> "" And ArrComponents(I + 1).ComponentType.Trim <> "" Then
                                 CompTypeArray(I + 1) = CompTypeArray(I)
@@ -799,7 +799,7 @@ Friend Class FHoseID
                             Else
                                 strChildItemID += ReferCount(I) + "-" + CheckIdenticalCount(I)
                             End If
-                        ElseIf OnamingStyle = Settings.EnumNamingStyle.kOptionSequential Then
+                        ElseIf OnamingStyle = Settings.EnumNamingStyle.kOption0 Then
                             If oHyDwSetting.CompGroupIdenticalItems And oHyDwSetting.ComponentItemIDCount = Settings.EnumItemIDCount.kAlphabetic Then
                                 If oHyDwSetting.GroupByComponentCode = True Then
                                     strChildItemID = CompTypeArray(I)
