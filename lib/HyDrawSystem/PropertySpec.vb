@@ -70,6 +70,13 @@ Public Class PropertySpec
         End Set
     End Property
 
+    ''' <summary>
+    ''' What a list of properties (024's purge and refresh lists) shows for the property: its name.
+    ''' </summary>
+    Public Overrides Function ToString() As String
+        Return Name
+    End Function
+
 End Class
 
 ''' <summary>
