@@ -1424,6 +1424,10 @@ Friend Class ItemIDUtility
                 ElseIf DRGSettings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kOption2 Or DRGSettings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kOption3 Then
                     ItemIDCount = "2"
                     IdenticalItemDetails.ItemID = CompCodeOrISOPrefix + ItemIDSeqNum + separator + "1"
+                Else
+                    ' kOption0 counts nothing: the existing item keeps the number it shares with
+                    ' the new one ("5, 5"), as identical accessories do.
+                    IdenticalItemDetails.ItemID = CompCodeOrISOPrefix + ItemIDSeqNum
                 End If
                 ItemCountList.Add(1, 1)
                 ItemCountList.Add(2, 2)
