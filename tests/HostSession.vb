@@ -13,6 +13,14 @@ Public Module HostSession
         Return Host.Open()
     End Function
 
+    ''' <summary>
+    ''' The settings of a user who has just installed the add-in: the user's settings file, which other
+    ''' tests save, is removed, and the add-in writes the shipped one again when it next reads it.
+    ''' </summary>
+    Public Sub ShippedSettings()
+        File.Delete(New HyDrawCAD2021_Utility.CUtility().SettingsFile)
+    End Sub
+
     Public Function Run(ByVal command As String, ParamArray answers() As String) As String
         Dim output As New StringWriter()
         HostIO.In = New StringReader(String.Join(vbLf, answers) & vbLf)

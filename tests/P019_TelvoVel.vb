@@ -23,19 +23,9 @@ Public Class P019_TelvoVel
 
     ''' <summary>Two identical valves and a third, the parts list of all three opened as CreatePartList opens it.</summary>
     Private Shared Function OpenList(ByRef ids() As ObjectId) As TelvoVel.FPartsList
-        Dim doc As Document = NewDrawing()
-        ' Identical items share their item ID, which the list groups by (no count, no separator); the
-        ' numbering settings that other tests change (018's) are set as this test needs them.
-        Dim oSettings As HyDrawCAD2021_Utility.Settings = HyDrawCAD2021_Utility.CUtility.ReadData(doc)
-        oSettings.AutomaticNumbering = True
-        oSettings.CompGroupIdenticalItems = True
-        oSettings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kOption0
-        oSettings.GroupByComponentCode = False
-        oSettings.ComponentItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kNone
-        oSettings.ComponentItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kNone
-        oSettings.CompGroupIdenticalItems = True
-        oSettings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kOption0
-        HyDrawCAD2021_Utility.CUtility.SaveData(oSettings, doc)
+        ' Identical items share their item ID in the shipped style, which the list groups by.
+        ShippedSettings()
+        NewDrawing()
         ReDim ids(2)
         For i As Integer = 0 To 2
             Assert.True(P015_HyDrawCADInsertSymbol.InsertValve(ids(i), "", (i * 40) & ",0"))
