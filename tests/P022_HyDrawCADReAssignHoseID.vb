@@ -76,4 +76,27 @@ Public Class P022_HyDrawCADReAssignHoseID
         Assert.Equal({"H80-1", "H80-2", "H81"}, {ItemID(doc, left), ItemID(doc, right), ItemID(doc, other)})
     End Sub
 
+    ''' <summary>
+    ''' With the shipped settings (hose IDs as the components', the default style, whose identical items
+    ''' share their number) the two identical hoses take one number, the other hose the next.
+    ''' </summary>
+    <Fact>
+    Public Sub IdenticalHosesShareTheirNumberInTheShippedStyle()
+        ShippedSettings()
+        Dim doc As Document = NewDrawing()
+        Dim hoses() As ObjectId = {P015_HyDrawCADInsertSymbol.InsertHose("HA-08-500", "", "0,0"), P015_HyDrawCADInsertSymbol.InsertHose("HA-08-500", "", "40,0"),
+                                   P015_HyDrawCADInsertSymbol.InsertHose("HA-12-800", "", "80,0")}
+        Dim form As Type = Part.GetType("HyDrawCAD_ReAssignHoseID.FHoseID")
+        form.GetMethod("SetResourceManager").Invoke(Nothing, {New RenneRo.ResManager})
+        Dim dlg As Form = Activator.CreateInstance(form, New ObjectIdCollection(hoses), HyDrawCAD2021_Utility.CUtility.ReadData(doc))
+        Dim tm As Timer = P003_HyDrawAddNewDisplayFormat.Drive(
+            P003_HyDrawAddNewDisplayFormat.Stepping("FHoseID", Sub(f)
+                                                                  P003_HyDrawAddNewDisplayFormat.Find(Of TextBox)(f, "txtStartWith").Text = "80"
+                                                                  P003_HyDrawAddNewDisplayFormat.Find(Of Button)(f, "CommandGenerateItem").PerformClick()
+                                                              End Sub))
+        Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(dlg)
+        tm.Stop()
+        Assert.Equal({"H80", "H80", "H81"}, hoses.Select(Function(h) ItemID(doc, h)))
+    End Sub
+
 End Class
