@@ -40,14 +40,16 @@ Public Class P024_HyDrawCADRefreshProperties
         End Using
     End Sub
 
-    ''' <summary>Checks the named property in the dialog's checked list and clicks OK.</summary>
-    Private Shared Function CheckAndOK(ByVal FormName As String, ByVal ListName As String, ByVal InternalName As String) As KeyValuePair(Of String, Action(Of Form))
+    ''' <summary>Checks the property that the dialog's checked list shows by this name, and clicks OK.</summary>
+    Private Shared Function CheckAndOK(ByVal FormName As String, ByVal ListName As String, ByVal Name As String) As KeyValuePair(Of String, Action(Of Form))
         Return Stepping.Stepping(FormName, Sub(f)
                                                Dim list As CheckedListBox = Stepping.Find(Of CheckedListBox)(f, ListName)
                                                For i As Integer = 0 To list.Items.Count - 1
-                                                   If CType(list.Items(i), HyDrawSystem.PropertySpec).InternalName = InternalName Then list.SetItemChecked(i, True)
+                                                   If list.GetItemText(list.Items(i)) = Name Then list.SetItemChecked(i, True)
                                                Next
                                                Stepping.Find(Of Button)(f, "ButtOK").PerformClick()
+                                               ' Left open (nothing was checked): closed, so that the test fails, not hangs.
+                                               If Not f.IsDisposed AndAlso f.Visible Then f.Close()
                                            End Sub)
     End Function
 
@@ -94,7 +96,7 @@ Public Class P024_HyDrawCADRefreshProperties
                                          md("Pressure").Value = "1"
                                          md("Flow").Value = "2"
                                      End Sub)
-        Dim tm As Timer = Stepping.Drive(ClickNext("frmRereshProperties"), CheckAndOK("frmRereshProperties", "ChkProperties", "Pressure"))
+        Dim tm As Timer = Stepping.Drive(ClickNext("frmRereshProperties"), CheckAndOK("frmRereshProperties", "ChkProperties", "Pressure {psi}"))
         frmRereshProperties.SetResourceManager(New RenneRo.ResManager)
         Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(New frmRereshProperties(False, New ObjectIdCollection({SymbolID})))
         tm.Stop()
@@ -108,7 +110,7 @@ Public Class P024_HyDrawCADRefreshProperties
         Dim doc As Document = NewDrawing()
         Dim SymbolID As ObjectId = Valve(doc)
         ' The dialog's pages as the user goes through them, and its warning answered OK.
-        Dim Pages As New Queue(Of KeyValuePair(Of String, Action(Of Form)))({ClickNext("frmPurgeProperties"), CheckAndOK("frmPurgeProperties", "ChkBoxModelData", "Flow")})
+        Dim Pages As New Queue(Of KeyValuePair(Of String, Action(Of Form)))({ClickNext("frmPurgeProperties"), CheckAndOK("frmPurgeProperties", "ChkBoxModelData", "Flow {gpm}")})
         Dim tm As New Timer() With {.Interval = 150}
         AddHandler tm.Tick, Sub()
                                 Dim top As Form = System.Windows.Forms.Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Visible)
