@@ -143,6 +143,31 @@ Public Class P026_HyDrawCADSettings
         Assert.Equal("A@HyDraw Title Block A.dwt", CUtility.ReadData(doc).TitleInchSize)
     End Sub
 
+    ''' <summary>
+    ''' The Item ID page shows the shipped style by its example (identical items share their number); a
+    ''' separator chosen for identical items shows its style's example, and OK saves that style.
+    ''' </summary>
+    <Fact>
+    Public Sub TheItemIDPageSavesTheStyleThatItsExampleShows()
+        ShippedSettings()
+        Dim drawing As Document = NewDrawing()
+        Dim shown As New List(Of String)
+        Dim result As DialogResult = Options(0, "ItemId",
+            Stepping("NewfSettings", Sub(f)
+                                         shown.Add(Find(Of Label)(f, "lblCompIDExample").Text)
+                                         Find(Of ComboBox)(f, "CmbComponentSeparator").SelectedItem = "Dash"
+                                         shown.Add(Find(Of Label)(f, "lblCompIDExample").Text)
+                                         Click(f, "BtnOK")
+                                     End Sub))
+        Assert.Equal(DialogResult.OK, result)
+        Assert.Equal({"1, 1, 2, 2 ...", "1-1, 1-2, 2-1, 2-2 ..."}, shown)
+        Dim saved As Settings = CUtility.ReadData(drawing)
+        Assert.Equal(Settings.EnumNamingStyle.kOption3, saved.NamingStyle)
+        Assert.True(saved.CompGroupIdenticalItems)
+        Assert.Equal(Settings.EnumItemIDSeparator.kDash, saved.ComponentItemIDSeparator)
+        Assert.Equal(Settings.EnumItemIDCount.kNumeric, saved.ComponentItemIDCount)
+    End Sub
+
     <Fact>
     Public Sub AListFormatIsAddedRenamedAndGivenItsColumns()
         Dim lists As Object = Nothing
