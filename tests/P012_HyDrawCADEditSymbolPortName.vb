@@ -8,8 +8,14 @@ Imports HyDrawCAD_InsertSymbol
 ''' PORT blocks in the symbol's block listed, edited and shown as the boxes ask.
 ''' </summary>
 Public Class P012_HyDrawCADEditSymbolPortName
+    Implements IClassFixture(Of DataServiceFixture)
 
     Private Shared messages As New List(Of String)
+
+    ''' <summary>The objects manager, which numbers an inserted symbol, as the host loads it.</summary>
+    Public Sub New(ByVal fixture As DataServiceFixture)
+        Host.Load(GetType(HyDrawCAD_ObjectsManager.HyDrawObjectsManager).Assembly.Location)
+    End Sub
 
     ''' <summary>
     ''' Two symbols V1 and V2 of the block VALVE, which holds PORT blocks named as given (PORT_NAME).
@@ -71,9 +77,6 @@ Public Class P012_HyDrawCADEditSymbolPortName
         tm.Start()
         HyDrawCAD_EditSymbolPortName.frmEditPortName.SetResourceManager(New RenneRo.ResManager)
         Dim dialog As New HyDrawCAD_EditSymbolPortName.frmEditPortName(SymbolID)
-        ' Mono's grid starts editing its first cell as the first row is added (Windows waits until
-        ' the grid has the focus) and writes the editor's empty text over the name loaded into it.
-        CType(dialog.Controls.Find("DataGridViewPorts", True)(0), DataGridView).EditMode = DataGridViewEditMode.EditOnKeystrokeOrF2
         Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(dialog)
         tm.Stop()
         Return shown
@@ -91,17 +94,44 @@ Public Class P012_HyDrawCADEditSymbolPortName
                End Sub
     End Function
 
-    ''' <summary>The port texts of the symbol's block, each shown or not.</summary>
+    ''' <summary>The port names of the symbol's block, each shown or not.</summary>
     Private Shared Function PortTexts(ByVal SymbolID As ObjectId) As List(Of String)
         Dim texts As New List(Of String)
         For Each id As ObjectId In CType(CType(SymbolID.GetObject(OpenMode.ForRead), BlockReference).BlockTableRecord.GetObject(OpenMode.ForRead), BlockTableRecord)
-            For Each a As ObjectId In CType(id.GetObject(OpenMode.ForRead), BlockReference).AttributeCollection
+            Dim port As BlockReference = TryCast(id.GetObject(OpenMode.ForRead), BlockReference)
+            If port Is Nothing Then Continue For
+            For Each a As ObjectId In port.AttributeCollection
                 Dim att As AttributeReference = a.GetObject(OpenMode.ForRead)
-                texts.Add(If(att.Visible, att.TextString, "(hidden)"))
+                If att.Tag = "PORT_NAME" Then texts.Add(If(att.Visible, att.TextString, "(hidden)"))
             Next
         Next
         Return texts
     End Function
+
+    ''' <summary>Puts the grid's cell into editing, as a click on it does, and types the text into its editor.</summary>
+    Friend Shared Sub TypeInto(ByVal grid As DataGridView, ByVal row As Integer, ByVal column As Integer, ByVal text As String)
+        grid.Focus()
+        grid.CurrentCell = grid.Rows(row).Cells(column)
+        grid.BeginEdit(True)
+        grid.EditingControl.Text = text
+    End Sub
+
+    <Fact>
+    Public Sub TwoPortsOfAValveTypedIntoTheGridAreRenamedAndTheOthersKept()
+        NewDrawing()
+        Dim SymbolID As ObjectId
+        Assert.True(P015_HyDrawCADInsertSymbol.InsertValve(SymbolID, "", "100,50"))
+        Dim shown As List(Of String()) = EditPorts(SymbolID, Sub(f)
+                                                                 Dim grid As DataGridView = f.Controls.Find("DataGridViewPorts", True)(0)
+                                                                 TypeInto(grid, 0, 1, "A1")
+                                                                 TypeInto(grid, 2, 1, "P1")
+                                                                 Dim ok As Button = f.Controls.Find("OK_Button", True)(0)
+                                                                 ok.Select()
+                                                                 ok.PerformClick()
+                                                             End Sub)
+        Assert.Equal({"A", "B", "P", "T"}, shown.Select(Function(r) r(0)))
+        Assert.Equal({"P1", "T", "A1", "B"}, PortTexts(SymbolID))
+    End Sub
 
     <Fact>
     Public Sub EditPortNameIsRefusedWithoutALicence()

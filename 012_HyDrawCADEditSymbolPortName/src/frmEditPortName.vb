@@ -222,6 +222,10 @@ Public Class frmEditPortName
             ' Set only after the grid is filled, so the initial load can be told apart from later
             ' changes.
             PageLoad = True
+            ' Mono's grid, in EditOnEnter, begins editing the first row's cell as that row is added
+            ' (Windows waits for the focus), before its name is loaded; the sort would commit that
+            ' empty editor over the name, so the edit is dropped first.
+            Me.DataGridViewPorts.CancelEdit()
             ' The rows are sorted by the name column. Row order and cell 0 therefore no longer
             ' match the order in the block definition.
             Me.DataGridViewPorts.Sort(DataGridViewPorts.Columns("CurrName"), System.ComponentModel.ListSortDirection.Ascending)
