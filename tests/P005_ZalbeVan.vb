@@ -124,26 +124,83 @@ Public Class P005_ZalbeVan
     <Fact>
     Public Sub PortsOfTheSymbolBeingEditedAreRenamedWithTheirOtherNames()
         Dim doc As Document = OpenValve()
-        Assert.Contains("P", PortNames(doc).Keys)
+        Dim shown As New List(Of String)
         WhenShown("LibraryEditPort", Sub(f)
                                          Dim grid As DataGridView = Find(Of DataGridView)(f, "DGVPorts")
-                                         ' The name as read is kept in its cell's tag too (Mono's grid, editing the
-                                         ' first cell on entry, may have emptied the cell).
-                                         grid.EndEdit()
-                                         Dim row As DataGridViewRow = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(1).Tag) = "P")
-                                         row.Cells(1).Value = "P1"
-                                         row.Cells(2).Value = "PUMP"
+                                         shown.AddRange(grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value)))
                                          Find(Of CheckBox)(f, "ChkOtherName").Checked = True
+                                         ' Rows by name: A, B, P, T.
+                                         P012_HyDrawCADEditSymbolPortName.TypeInto(grid, 2, 1, "P1")
+                                         P012_HyDrawCADEditSymbolPortName.TypeInto(grid, 2, 2, "PUMP")
+                                         P012_HyDrawCADEditSymbolPortName.TypeInto(grid, 0, 2, "WORK")
+                                         Find(Of Button)(f, "cmdSave").Select()
                                          Find(Of Button)(f, "cmdSave").PerformClick()
                                      End Sub)
         ZalbeVan.LibraryEditPort.SetResourceManager(New RenneRo.ResManager)
         Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(New ZalbeVan.LibraryEditPort(True, New Collection))
+        Assert.Equal({"A", "B", "P", "T"}, shown)
         Dim names As Dictionary(Of String, AttributeReference) = PortNames(doc)
-        Assert.Contains("P1(PUMP)", names.Keys)
-        Assert.Contains("T", names.Keys)
+        Assert.Equal({"A(WORK)", "B", "P1(PUMP)", "T"}, names.Keys.OrderBy(Function(n) n))
         Dim xdata As TypedValue() = names("P1(PUMP)").GetXDataForApplication("DualPortName").AsArray()
         Assert.Equal({"P1", "PUMP"}, xdata.Where(Function(v) v.TypeCode = 1000).Select(Function(v) CStr(v.Value)))
         Assert.Equal(2.0, xdata.First(Function(v) v.TypeCode = 1040).Value)
+    End Sub
+
+    <Fact>
+    Public Sub TwoPickedPortBlocksAreSavedAsTyped()
+        Dim doc As Document = OpenValve()
+        ' The PORT blocks picked at CAddSymbol's prompt, as it hands them on.
+        Dim picked As New Collection
+        For Each name As String In {"T", "P"}
+            picked.Add(PortNames(doc)(name).OwnerId.GetObject(OpenMode.ForRead))
+        Next
+        Dim shown As New List(Of String)
+        WhenShown("LibraryEditPort", Sub(f)
+                                         Dim grid As DataGridView = Find(Of DataGridView)(f, "DGVPorts")
+                                         shown.AddRange(grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value)))
+                                         Find(Of CheckBox)(f, "ChkOtherName").Checked = True
+                                         P012_HyDrawCADEditSymbolPortName.TypeInto(grid, 0, 1, "P2")
+                                         P012_HyDrawCADEditSymbolPortName.TypeInto(grid, 1, 2, "TANK")
+                                         Find(Of Button)(f, "cmdSave").Select()
+                                         Find(Of Button)(f, "cmdSave").PerformClick()
+                                     End Sub)
+        ZalbeVan.LibraryEditPort.SetResourceManager(New RenneRo.ResManager)
+        Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(New ZalbeVan.LibraryEditPort(False, picked))
+        Assert.Equal({"P", "T"}, shown)
+        Assert.Equal({"A", "B", "P2", "T(TANK)"}, PortNames(doc).Keys.OrderBy(Function(n) n))
+    End Sub
+
+    <Fact>
+    Public Sub TheSymbolEditorListsTheValvesPortsAndKeepsTheirNames()
+        NewDrawing()
+        Dim valve As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".dwg")
+        File.Copy(Path.Combine(SymbolLibrary, "Hydraulic Symbols", "Symbols", "Valves", "Valvesdwg", "VALVE_43.dwg"), valve)
+        ' The library explorer names the library (1, its hydraulic symbols); CAddSymbol.EditSymbol
+        ' sets the drawing and symbol name past its check.
+        Dim oLibraryFolder As New ZalbeVan.CAddSymbol(1, 4)
+        Dim m As Type = GetType(ZalbeVan.CAddSymbol).Assembly.GetType("ZalbeVan.MModifySymbol")
+        m.GetField("mvrDwgPath").SetValue(Nothing, valve)
+        m.GetField("strSymbolName").SetValue(Nothing, "VALVE_43")
+        Dim messages As New List(Of String)
+        Dim tm As New Timer() With {.Interval = 100}
+        AddHandler tm.Tick, Sub()
+                                For Each f As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form).ToList()
+                                    If f.Visible AndAlso f.GetType().Name = "MessageBoxForm" Then
+                                        messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)))
+                                        f.Close()
+                                    End If
+                                Next
+                            End Sub
+        tm.Start()
+        Dim editor As Form = NewDialog("FModifyMaster")
+        Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(editor)
+        tm.Stop()
+        Dim shown As String() = Find(Of DataGridView)(editor, "DataGridViewPorts").Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value)).ToArray()
+        Dim kept As String() = PortNames(Core.Application.DocumentManager.MdiActiveDocument).Keys.OrderBy(Function(n) n).ToArray()
+        editor.Close()
+        Assert.Empty(messages)
+        Assert.Equal({"A", "B", "P", "T"}, shown)
+        Assert.Equal({"A", "B", "P", "T"}, kept)
     End Sub
 
     <Fact>

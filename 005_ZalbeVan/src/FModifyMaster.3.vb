@@ -218,6 +218,10 @@ Partial Friend Class FModifyMaster
             End If
 
 
+            ' Mono's grid, in EditOnEnter, begins editing the first row's cell as that row is added (Windows
+            ' waits for the focus), before its name is loaded; the sort would commit that empty editor over
+            ' the name, so the edit is dropped first.
+            DataGridViewPorts.CancelEdit()
             DataGridViewPorts.Sort(DataGridViewPorts.Columns.Item("NewName"), ListSortDirection.Ascending)
 
             PageLoad = True

@@ -208,6 +208,10 @@ Partial Friend Class FModifyMasterSubSys
                 Me.DataGridViewPorts.Enabled = False
             End If
 
+            ' Mono's grid, in EditOnEnter, begins editing the first row's cell as that row is added (Windows
+            ' waits for the focus), before its name is loaded; the sort would commit that empty editor over
+            ' the name, so the edit is dropped first.
+            Me.DataGridViewPorts.CancelEdit()
             ' Rows are sorted by NewName before PageLoad is set, so handlers that check PageLoad
             ' skip this initial fill.
             Me.DataGridViewPorts.Sort(Me.DataGridViewPorts.Columns("NewName"), System.ComponentModel.ListSortDirection.Ascending)

@@ -436,6 +436,10 @@ Friend Class FModifyPort
             Readports()
             If DataGridViewPorts.Rows.Count = 0 Then DataGridViewPorts.Enabled = False
 
+            ' Mono's grid, in EditOnEnter, begins editing the first row's cell as that row is added (Windows
+            ' waits for the focus), before its name is loaded; the sort would commit that empty editor over
+            ' the name, so the edit is dropped first.
+            DataGridViewPorts.CancelEdit()
             ' Sorting by name leaves the ID column in drawing order. Rows stay linked to their
             ' block references through Row.Tag, not through their position.
             DataGridViewPorts.Sort(DataGridViewPorts.Columns("NewName"), System.ComponentModel.ListSortDirection.Ascending)

@@ -72,6 +72,10 @@ Public Class LibraryEditPort
             DGVPorts.Enabled = False
         End If
 
+        ' Mono's grid, in EditOnEnter, begins editing the first row's cell as that row is added (Windows
+        ' waits for the focus), before its name is loaded; the sort would commit that empty editor over
+        ' the name, so the edit is dropped first.
+        DGVPorts.CancelEdit()
         ' Rows are sorted after loading, so a row's position no longer matches the index stored in
         ' cell 0. Save and delete find the port through the row's Tag (an ObjectId), never by
         ' position.
