@@ -136,6 +136,31 @@ Public Class P026_HyDrawCADSettings
     End Sub
 
     <Fact>
+    Public Sub AColourPickedForAConnectionTypeIsSavedAndShownOnReopening()
+        Dim Pressure As Func(Of Form, DataGridViewRow) = Function(f) Find(Of DataGridView)(f, "DGVConnections").Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("InternalName").Value) = "Pressure")
+        Dim result As DialogResult = Options(1, "Connections",
+            Stepping("NewfSettings", Sub(f)
+                                         ' A click on the cell opens its colour picker, where Blue is chosen.
+                                         Dim grid As DataGridView = Find(Of DataGridView)(f, "DGVConnections")
+                                         grid.Focus()
+                                         grid.CurrentCell = Pressure(f).Cells("Color")
+                                         grid.BeginEdit(True)
+                                         Dim picker As ComboBox = CType(grid.EditingControl, ComboBox)
+                                         picker.SelectedIndex = picker.Items.IndexOf("Blue")
+                                         Find(Of Button)(f, "BtnOK").Select()
+                                         Click(f, "BtnOK")
+                                     End Sub))
+        Assert.Equal(DialogResult.OK, result)
+        Assert.Empty(messages)
+        Dim shown As Object = Nothing
+        Options(1, "Connections", Stepping("NewfSettings", Sub(f)
+                                                               shown = Pressure(f).Cells("Color").Value
+                                                               Click(f, "BtnCancel")
+                                                           End Sub))
+        Assert.Equal(Color.Blue.ToArgb(), CType(shown, Color).ToArgb())
+    End Sub
+
+    <Fact>
     Public Sub AListFormatIsAddedRenamedAndGivenItsColumns()
         Dim lists As Object = Nothing
         Dim result As DialogResult = Options(1, "ListsANDCharts",

@@ -26,7 +26,9 @@ Public Class ColorPickerCell
 
     Public Overrides Sub InitializeEditingControl(ByVal rowIndex As Integer, ByVal initialFormattedValue As Object, ByVal dataGridViewCellStyle As System.Windows.Forms.DataGridViewCellStyle)
 
-        MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
+        ' Mono's text box cell puts a text box of its own in place of the editor that the grid made
+        ' from EditType, which would leave ctl below Nothing; its DataGridViewCell step only checks.
+        If Type.GetType("Mono.Runtime") Is Nothing Then MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
         ' The grid creates its editing control from EditType, so this cast yields a
         ' ColorPickerControl.
         Dim ctl As ColorPickerControl = TryCast(Me.DataGridView.EditingControl, ColorPickerControl)
