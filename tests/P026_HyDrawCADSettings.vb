@@ -173,8 +173,10 @@ Public Class P026_HyDrawCADSettings
         Dim Pressure As Func(Of Form, DataGridViewRow) = Function(f) Find(Of DataGridView)(f, "DGVConnections").Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("InternalName").Value) = "Pressure")
         Dim result As DialogResult = Options(1, "Connections",
             Stepping("NewfSettings", Sub(f)
-                                         ' A click on the cell opens its colour picker, where Blue is chosen.
+                                         ' The ISO box is cleared, which unlocks the row; a click on its colour cell opens
+                                         ' the colour picker, where Blue is chosen.
                                          Dim grid As DataGridView = Find(Of DataGridView)(f, "DGVConnections")
+                                         Pressure(f).Cells("ISO").Value = False
                                          grid.Focus()
                                          grid.CurrentCell = Pressure(f).Cells("Color")
                                          grid.BeginEdit(True)

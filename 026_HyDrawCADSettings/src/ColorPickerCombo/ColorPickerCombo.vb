@@ -194,6 +194,9 @@ Public Class ColorPickerCell
     Public Overrides Function ParseFormattedValue(ByVal formattedValue As Object, ByVal cellStyle As DataGridViewCellStyle, ByVal formattedValueTypeConverter As System.ComponentModel.TypeConverter, ByVal valueTypeConverter As System.ComponentModel.TypeConverter) As Object
 
         Dim str As String = "0x" + formattedValue.ToString()
+        ' Windows converts with ValueType's converter; Mono's grid passes none and takes the
+        ' converter of the cell's old value, a string after "BYLAYER", which would keep the text.
+        If valueTypeConverter Is Nothing Then valueTypeConverter = System.ComponentModel.TypeDescriptor.GetConverter(ValueType)
 
         Dim result As Integer
         If Int32.TryParse(formattedValue.ToString(), Globalization.NumberStyles.HexNumber, Nothing, result) Then
@@ -253,8 +256,9 @@ Class ColorPickerControl
             Return Me
         End Get
         Set(value As Object)
-            ' The value must be a Color; anything else throws InvalidCastException.
-            Color = CType(value, Color)
+            ' A Color is taken. The cell's formatted text, which Mono's grid hands in as an edit
+            ' begins, is left as InitializeEditingControl has shown it.
+            If TypeOf value Is Color Then Color = CType(value, Color)
         End Set
     End Property
 
