@@ -10,6 +10,12 @@ Imports Autodesk.AutoCAD.StandIn
 Public Module HostSession
 
     Public Function NewDrawing() As Document
+        ' What an earlier test's dialog sent to the command line runs first, as it would when the
+        ' application goes idle, in the drawing it was sent to.
+        Dim Input As TextReader = HostIO.In, Output As TextWriter = HostIO.Out
+        Run("")
+        HostIO.In = Input
+        HostIO.Out = Output
         Return Host.Open()
     End Function
 

@@ -116,6 +116,7 @@ Public Class P004_HyDrawCAD
         Dim details As System.Windows.Forms.Form = ShowLicenceDetails()
         Assert.Equal("HyDraw CAD 2021 " & If(Environment.Is64BitOperatingSystem, "64-bit", "32-bit"), details.Controls.Find("TxtProductName", True)(0).Text)
         Assert.Equal("2021.0.0.1", details.Controls.Find("TxtProductVersion", True)(0).Text)
+        Assert.Equal("2020 Fluidco, Inc.", details.Controls.Find("Label2", True)(0).Text)
         Dim Agreement As String = Nothing
         Dim tm As New System.Windows.Forms.Timer() With {.Interval = 100}
         AddHandler tm.Tick, Sub()
@@ -203,6 +204,8 @@ Public Class P004_HyDrawCAD
         Dim valve As ObjectId = Symbol(doc, 0, 0)
         Dim line As ObjectId = P017_SelsaRen.AddLine(doc, New Point2d(10, 5), New Point2d(30, 5))
         Dim reference As ObjectId = New HyDrawCAD_JumpingReferance.ClsJumpingReferance().InsertJumpingReference(line, "A", "2", "")
+        ' The menu's double-click action as the add-in's start leaves it (010's RegisterDCA, run by a user or an earlier test, puts its own in).
+        HyDrawCAD.HyDrawCommands.RegisterDoubleClickActionMethodForJumpingReference()
         Assert.Contains(New RenneRo.ResManager().GetString("LicenseCheckoutFailed"), Run("DBLCLICK " & reference.Handle.ToString()))
         Assert.Contains("Unknown command ""EATTEDIT""", Run("DBLCLICK " & valve.Handle.ToString()))
         Assert.Null(HyDrawCAD_AutoCADAddin.VariablesNFunctions.ImpliedSelectedObjIDs)

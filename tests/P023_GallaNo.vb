@@ -68,7 +68,7 @@ Public Class P023_GallaNo
     ''' (ISO: circuit 3) by the item ID dialog with their balloons, and the identical valves listed by
     ''' the parts list in one row where the style groups identical items.
     ''' </summary>
-    <Theory(Skip:="Passes alone and after the host run with the classes before it, but in the whole run after the host (.ci/run) the pump's identical accessories keep their numbers (9 4 4); the state that one of the earlier tests leaves is not found yet")>
+    <Theory>
     <InlineData("", "1 1 2(3 4 4) 5 5", "5 5 6(9 8 8) 7 7", "5 2")>
     <InlineData("kOptionSequential", "1 2 3(4 5 6) 7 8", "5 6 7(12 10 11) 8 9", "5 1")>
     <InlineData("kOption1", "1A 1B 2(3 4A 4B) 5A 5B", "5A 5B 6(9 8A 8B) 7A 7B", "5 2")>

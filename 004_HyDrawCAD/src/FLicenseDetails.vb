@@ -115,6 +115,7 @@ Partial Public Class FLicenseDetails
             Dim ProductID As String = ""
             Dim ProductName As String = ""
             Call GetProductDetails(BuildVersion, ProductID, ProductName)
+            Label2.Text = ProductID
             TxtProductName.Text = ProductName
             ' This reports the bitness of the operating system, not of the running process.
             If System.Environment.Is64BitOperatingSystem Then
