@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Reflection
 Imports Autodesk.AutoCAD.StandIn
 Imports OpenMode = Autodesk.AutoCAD.DatabaseServices.OpenMode
 
@@ -212,24 +211,14 @@ Public Class P005_ZalbeVan
         Dim m As Type = GetType(ZalbeVan.CAddSymbol).Assembly.GetType("ZalbeVan.MModifySymbol")
         m.GetField("mvrDwgPath").SetValue(Nothing, valve)
         m.GetField("strSymbolName").SetValue(Nothing, "VALVE_43")
-        Dim messages As New List(Of String)
-        Dim tm As New Timer() With {.Interval = 100}
-        AddHandler tm.Tick, Sub()
-                                For Each f As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form).ToList()
-                                    If f.Visible AndAlso f.GetType().Name = "MessageBoxForm" Then
-                                        messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)))
-                                        f.Close()
-                                    End If
-                                Next
-                            End Sub
-        tm.Start()
+        Dim tm As Timer = P003_HyDrawAddNewDisplayFormat.Drive()
         Dim editor As Form = NewDialog("FModifyMaster")
         Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(editor)
         tm.Stop()
         Dim shown As String() = Find(Of DataGridView)(editor, "DataGridViewPorts").Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value)).ToArray()
         Dim kept As String() = PortNames(Core.Application.DocumentManager.MdiActiveDocument).Keys.OrderBy(Function(n) n).ToArray()
         editor.Close()
-        Assert.Empty(messages)
+        Assert.Empty(P003_HyDrawAddNewDisplayFormat.Messages)
         Assert.Equal({"A", "B", "P", "T"}, shown)
         Assert.Equal({"A", "B", "P", "T"}, kept)
     End Sub

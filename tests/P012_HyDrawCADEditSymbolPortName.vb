@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports Autodesk.AutoCAD.StandIn
 Imports HyDrawCAD_InsertSymbol
 
@@ -9,8 +8,6 @@ Imports HyDrawCAD_InsertSymbol
 ''' </summary>
 Public Class P012_HyDrawCADEditSymbolPortName
     Implements IClassFixture(Of DataServiceFixture)
-
-    Private Shared messages As New List(Of String)
 
     ''' <summary>The objects manager, which numbers an inserted symbol, as the host loads it.</summary>
     Public Sub New(ByVal fixture As DataServiceFixture)
@@ -53,28 +50,18 @@ Public Class P012_HyDrawCADEditSymbolPortName
     End Function
 
     ''' <summary>
-    ''' Opens the dialog as EditPortName(SymbolID) does past its check, runs the step on it (a message
-    ''' box is noted and closed) and returns the grid as it was shown: each row's name and other name.
+    ''' Opens the dialog as EditPortName(SymbolID) does past its check, runs the step on it through
+    ''' P003's Drive and returns the grid as it was shown: each row's name and other name.
     ''' </summary>
     Private Shared Function EditPorts(ByVal SymbolID As ObjectId, ByVal EditStep As Action(Of Form)) As List(Of String())
         Dim shown As New List(Of String())
-        messages.Clear()
-        Dim tm As New Timer() With {.Interval = 100}
-        AddHandler tm.Tick, Sub()
-                                For Each f As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form).ToList()
-                                    If f.Visible AndAlso f.GetType().Name = "MessageBoxForm" Then
-                                        messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)))
-                                        f.Close()
-                                    ElseIf f.Visible AndAlso f.Name = "frmEditPortName" Then
-                                        tm.Stop()
-                                        For Each row As DataGridViewRow In CType(f.Controls.Find("DataGridViewPorts", True)(0), DataGridView).Rows
-                                            shown.Add({CStr(row.Cells(1).Value), CStr(row.Cells(2).Value)})
-                                        Next
-                                        EditStep(f)
-                                    End If
-                                Next
-                            End Sub
-        tm.Start()
+        Dim tm As Timer = P003_HyDrawAddNewDisplayFormat.Drive(
+            P003_HyDrawAddNewDisplayFormat.Stepping("frmEditPortName", Sub(f)
+                                                                          For Each row As DataGridViewRow In CType(f.Controls.Find("DataGridViewPorts", True)(0), DataGridView).Rows
+                                                                              shown.Add({CStr(row.Cells(1).Value), CStr(row.Cells(2).Value)})
+                                                                          Next
+                                                                          EditStep(f)
+                                                                      End Sub))
         HyDrawCAD_EditSymbolPortName.frmEditPortName.SetResourceManager(New RenneRo.ResManager)
         Dim dialog As New HyDrawCAD_EditSymbolPortName.frmEditPortName(SymbolID)
         Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(dialog)
@@ -168,7 +155,7 @@ Public Class P012_HyDrawCADEditSymbolPortName
     Public Sub SymbolWithoutPortsIsToldSoAndTheDialogCloses()
         Dim ids() As ObjectId = NewSymbols()
         Assert.Empty(EditPorts(ids(0), Sub(f) f.Close()))
-        Assert.Equal({"There is no port in selected symbol"}, messages)
+        Assert.Equal({"There is no port in selected symbol"}, P003_HyDrawAddNewDisplayFormat.Messages)
     End Sub
 
 End Class

@@ -12,7 +12,6 @@ Public Class P026_HyDrawCADSettings
     Implements IClassFixture(Of DataServiceFixture)
 
     Private ReadOnly doc As Document
-    Private ReadOnly messages As New List(Of String)
 
     Public Sub New(ByVal fixture As DataServiceFixture)
         doc = NewDrawing()
@@ -28,34 +27,10 @@ Public Class P026_HyDrawCADSettings
 
     ''' <summary>
     ''' Opens the dialog on a page and runs each step on the form it names when that form is showing (the
-    ''' dialog, or one that it opens). A message box is noted and closed. Returns the dialog's result.
+    ''' dialog, or one that it opens). P003's Drive runs them. Returns the dialog's result.
     ''' </summary>
     Private Function Options(ByVal tab As Integer, ByVal page As String, ParamArray steps() As KeyValuePair(Of String, Action(Of Form))) As DialogResult
-        Dim nextStep As Integer = 0
-        Dim busy As Boolean = False
-        Dim tm As New Timer() With {.Interval = 200}
-        AddHandler tm.Tick, Sub()
-                                For Each f As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form).ToList()
-                                    If f.Visible AndAlso f.GetType().Name = "MessageBoxForm" Then
-                                        messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)))
-                                        f.Close()
-                                        Return
-                                    End If
-                                Next
-                                If busy OrElse nextStep >= steps.Length Then Return
-                                ' The step's form must be the one on top: the last visible form opened.
-                                Dim top As Form = System.Windows.Forms.Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Visible)
-                                If top IsNot Nothing AndAlso top.Name = steps(nextStep).Key Then
-                                    Dim run As Action(Of Form) = steps(nextStep).Value
-                                    nextStep += 1
-                                    busy = True
-                                    top.BeginInvoke(New Action(Sub()
-                                                                   busy = False
-                                                                   run(top)
-                                                               End Sub))
-                                End If
-                            End Sub
-        tm.Start()
+        Dim tm As Timer = P003_HyDrawAddNewDisplayFormat.Drive(steps)
         NewfSettings.SetResourceManager(New RenneRo.ResManager)
         Dim dlg As New NewfSettings(tab, page)
         dlg.ShowInTaskbar = False
@@ -88,7 +63,7 @@ Public Class P026_HyDrawCADSettings
                                          Click(f, "BtnOK")
                                      End Sub))
         Assert.Equal(DialogResult.OK, result)
-        Assert.Empty(messages)
+        Assert.Empty(P003_HyDrawAddNewDisplayFormat.Messages)
         Assert.Equal(Settings.EnumBalloonType.kHexagon, CUtility.ReadData(doc).BalloonType)
     End Sub
 
@@ -138,7 +113,7 @@ Public Class P026_HyDrawCADSettings
                                          Click(f, "BtnOK")
                                      End Sub))
         Assert.Equal(DialogResult.OK, result)
-        Assert.Empty(messages)
+        Assert.Empty(P003_HyDrawAddNewDisplayFormat.Messages)
         Assert.Equal({"HyDraw Imperial.dwt", "HyDraw Metric.dwt", "HyDraw Title Block A.dwt"}, listed.OrderBy(Function(n) n).ToArray())
         Assert.Equal("A@HyDraw Title Block A.dwt", CUtility.ReadData(doc).TitleInchSize)
     End Sub
@@ -186,7 +161,7 @@ Public Class P026_HyDrawCADSettings
                                          Click(f, "BtnOK")
                                      End Sub))
         Assert.Equal(DialogResult.OK, result)
-        Assert.Empty(messages)
+        Assert.Empty(P003_HyDrawAddNewDisplayFormat.Messages)
         Dim shown As Object = Nothing
         Options(1, "Connections", Stepping("NewfSettings", Sub(f)
                                                                shown = Pressure(f).Cells("Color").Value
@@ -232,7 +207,7 @@ Public Class P026_HyDrawCADSettings
                                            End Sub),
             Stepping("NewfSettings", Sub(f) Click(f, "BtnOK")))
         Assert.Equal(DialogResult.OK, result)
-        Assert.Empty(messages)
+        Assert.Empty(P003_HyDrawAddNewDisplayFormat.Messages)
         Dim saved As ListSettings
         Using reader As New StreamReader(New CUtility().ListsSettingsFile)
             saved = CType(New Xml.Serialization.XmlSerializer(GetType(ListSettings)).Deserialize(reader), ListSettings)

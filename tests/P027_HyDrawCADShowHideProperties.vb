@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Reflection
 Imports Autodesk.AutoCAD.StandIn
 Imports HyDrawCAD_InsertSymbol
 
@@ -9,8 +8,6 @@ Imports HyDrawCAD_InsertSymbol
 ''' the selected components, envelopes, ports and lines listed by kind, and shown or hidden with OK.
 ''' </summary>
 Public Class P027_HyDrawCADShowHideProperties
-
-    Private Shared messages As New List(Of String)
 
     Private Shared Sub AddRecord(ByVal t As Transaction, ByVal e As Entity, ByVal Name As String, ByVal Xml As String)
         If e.ExtensionDictionary.IsNull Then e.CreateExtensionDictionary()
@@ -94,32 +91,22 @@ Public Class P027_HyDrawCADShowHideProperties
     End Function
 
     ''' <summary>
-    ''' Opens the dialog as the command does past its check; the step runs on it (a message box is noted
-    ''' and closed). Returns each grid's rows as "name=state" (state 0, 1, or "mixed").
+    ''' Opens the dialog as the command does past its check; the step runs on it through P003's
+    ''' Drive. Returns each grid's rows as "name=state" (state 0, 1, or "mixed").
     ''' </summary>
     Private Shared Function ShowHide(ByVal Ids As ObjectIdCollection, ByVal EditStep As Action(Of Form)) As Dictionary(Of String, String())
         Dim grids As New Dictionary(Of String, String())
-        messages.Clear()
-        Dim tm As New Timer() With {.Interval = 100}
-        AddHandler tm.Tick, Sub()
-                                For Each f As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form).ToList()
-                                    If f.Visible AndAlso f.GetType().Name = "MessageBoxForm" Then
-                                        messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)))
-                                        f.Close()
-                                    ElseIf f.Visible AndAlso f.Name = "frmPopulateProperty" Then
-                                        tm.Stop()
-                                        For Each name As String In {"CompDataGridView", "PortDataGridView", "ConnDataGridView"}
-                                            Dim rows As New List(Of String)
-                                            For Each r As DataGridViewRow In CType(f.Controls.Find(name, True)(0), DataGridView).Rows
-                                                rows.Add(CStr(r.Cells(0).Value) & "=" & If(r.Cells(1).Value Is Nothing, "mixed", CStr(r.Cells(1).Value)))
-                                            Next
-                                            grids(name) = rows.ToArray()
-                                        Next
-                                        EditStep(f)
-                                    End If
-                                Next
-                            End Sub
-        tm.Start()
+        Dim tm As Timer = P003_HyDrawAddNewDisplayFormat.Drive(
+            P003_HyDrawAddNewDisplayFormat.Stepping("frmPopulateProperty", Sub(f)
+                                                                              For Each name As String In {"CompDataGridView", "PortDataGridView", "ConnDataGridView"}
+                                                                                  Dim rows As New List(Of String)
+                                                                                  For Each r As DataGridViewRow In CType(f.Controls.Find(name, True)(0), DataGridView).Rows
+                                                                                      rows.Add(CStr(r.Cells(0).Value) & "=" & If(r.Cells(1).Value Is Nothing, "mixed", CStr(r.Cells(1).Value)))
+                                                                                  Next
+                                                                                  grids(name) = rows.ToArray()
+                                                                              Next
+                                                                              EditStep(f)
+                                                                          End Sub))
         HyDrawCAD_ShowHideProperties.frmPopulateProperty.SetResourceManager(New RenneRo.ResManager)
         Try
             Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(New HyDrawCAD_ShowHideProperties.frmPopulateProperty(Ids))
@@ -191,7 +178,7 @@ Public Class P027_HyDrawCADShowHideProperties
     Public Sub ASelectionWithOnlyAccessoryIDsIsToldSoAndTheDialogCloses()
         Dim ids As Dictionary(Of String, ObjectId) = OpenDrawing()
         ShowHide(New ObjectIdCollection({ids("V3")}), Sub(f) f.Close())
-        Assert.Equal({"There is no displayable property"}, messages)
+        Assert.Equal({"There is no displayable property"}, P003_HyDrawAddNewDisplayFormat.Messages)
     End Sub
 
 End Class
