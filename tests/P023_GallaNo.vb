@@ -105,7 +105,11 @@ Public Class P023_GallaNo
                                                                         ' Left open (its click failed): closed, so that the test fails, not hangs.
                                                                         If Not f.IsDisposed AndAlso f.Visible Then f.Close()
                                                                     End Sub))
+        ' The dialog runs inside 004's AssignItemID command, which the property manager (021) leaves to it.
+        Dim Command As PropertyInfo = GetType(Document).GetProperty("CommandInProgress")
+        Command.SetValue(doc, "AssignItemID")
         Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(dlg)
+        Command.SetValue(doc, "")
         tm.Stop()
         Assert.Equal(Assigned, ItemIDs(doc, ids))
         Dim svc As New SymbolProperty(doc)
