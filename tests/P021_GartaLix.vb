@@ -117,4 +117,36 @@ Public Class P021_GartaLix
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A pump given its model by EDITCONPROP with the model's accessories (the selection's default):
+    ''' the accessories are numbered (the parts-list flag tested as the Boolean it is) and the model's
+    ''' linked data sheet is saved.
+    ''' </summary>
+    <Fact>
+    Public Sub EditConPropAppliesAModelWithItsAccessoriesAndLinkedData()
+        Dim doc As Document = NewDrawing()
+        Dim Pump As ObjectId
+        Assert.True(P015_HyDrawCADInsertSymbol.Insert(Pump, "Hydraulic Symbols\Symbols\Pumps\Pumpsdwg", "PUMP_FIXED.dwg", "Pump", "", "", "0,0"))
+        Run("PROPERTYMANAGER")
+        HyDrawCAD_ObjectsManager.HyDrawObjectsManager.UpdateActiveHyDrawSystem(Pump)
+        Dim Output As String = ""
+        P009_HyDrawCADDataInterface.Answer(Sub() Output = Run("EDITCONPROP", Pump.Handle.ToString()),
+               Sub(f)
+                   If f.Name = "FLinkedAccessories" Then P003_HyDrawAddNewDisplayFormat.Find(Of Button)(f, "ButSave").PerformClick() : Return
+                   P003_HyDrawAddNewDisplayFormat.Find(Of RadioButton)(f, "rbLocalComponentData").PerformClick()
+                   P003_HyDrawAddNewDisplayFormat.Find(Of TextBox)(f, "TxtModelCode").Text = "NWP-16"
+                   P003_HyDrawAddNewDisplayFormat.Find(Of Button)(f, "ButtSearch").PerformClick()
+                   Dim grid As DataGridView = P003_HyDrawAddNewDisplayFormat.Find(Of DataGridView)(f, "DGVModelProperties")
+                   grid.CurrentCell = grid.Rows(0).Cells(1)
+                   P009_HyDrawCADDataInterface.Click(grid, 1, 0)
+                   P003_HyDrawAddNewDisplayFormat.Find(Of Button)(f, "ButtOK").PerformClick()
+               End Sub)
+        Assert.False(Output.Contains("Exception"), Output)
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim br As Entity = tr.GetObject(Pump, OpenMode.ForRead)
+            Assert.Equal({"NWF-10 numbered", "CPG-400 numbered", "CPG-400 numbered"}, New SymbolProperty(doc).ReadAccessory(br).Cast(Of Accessory).Select(Function(a) a.ModelData("ModelCode").Value & If(a.ItemID.Value <> "", " numbered", "")))
+            Assert.Equal({"NWP-16.pdf"}, New SymbolProperty(doc).ReadLinkedData(br).LinkedDocuments.Cast(Of LinkedDocument).Select(Function(d) d.FileName))
+        End Using
+    End Sub
+
 End Class

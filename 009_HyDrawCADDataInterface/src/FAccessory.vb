@@ -457,7 +457,7 @@ Public Class FAccessory
                     End If
                 Next
                 If Not exist Then
-                    itm = New ListViewItem(.ModelData.Item("ModelCode").Value)
+                    itm = New ListViewItem(CStr(.ModelData.Item("ModelCode").Value))
                     itm.SubItems.Add(.ModelData.Item("Manufacturer").Value)
                     itm.SubItems.Add(.ModelData.Item("Description").Value)
                     itm.SubItems.Add(1) 'Quantity

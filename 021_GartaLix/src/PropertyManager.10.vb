@@ -198,7 +198,7 @@ Partial Public Class PropertyManager
                             ' is linked as a single linked document. A custom selection
                             ' without data saves nothing.
                             If IsCustomSelected = False Then
-                                oSymbolProperty.SavelinkedData(oEntity, selDrowsys.Item("ModelCode").Value)
+                                oSymbolProperty.SavelinkedData(oEntity, CStr(selDrowsys.Item("ModelCode").Value))
                             Else
                                 If Not CustomData Is Nothing Then
                                     Dim ldata As New HyDrawSystem.LinkedData

@@ -19,7 +19,7 @@ Public Class PropertySpec
         PTPipeDataExt = 6
     End Enum
 
-    Private mvarValue As String = String.Empty
+    Private mvarValue As Object = String.Empty
 
     ''' <summary>
     ''' The set or symbol that this spec was last put in; it is told of value changes.
@@ -54,17 +54,18 @@ Public Class PropertySpec
     Public Property IsReadonly As Boolean
 
     ''' <summary>
-    ''' Setting a different value tells the owning set, which passes the change on to the object
+    ''' The value as the type it holds (text, or a Boolean flag as its callers test it). Setting a
+    ''' value of different text tells the owning set, which passes the change on to the object
     ''' and its system as an event. Setting the same value again raises nothing.
     ''' </summary>
-    Public Property Value As String
+    Public Property Value As Object
         Get
             Return mvarValue
         End Get
-        Set(ByVal value As String)
-            Dim OldValue As String = mvarValue
+        Set(ByVal value As Object)
+            Dim OldValue As Object = mvarValue
             mvarValue = value
-            If OldValue <> value AndAlso Owner IsNot Nothing Then
+            If CStr(OldValue) <> CStr(value) AndAlso Owner IsNot Nothing Then
                 Owner.OnSpecValueChanged(Me, OldValue)
             End If
         End Set

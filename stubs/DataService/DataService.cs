@@ -287,7 +287,7 @@ namespace HyDrawDataServiceStandIn
                     if (model.Table.Columns.Contains(spec.InternalName) && spec.InternalName != "ModelCodeID") { model[spec.InternalName] = spec.Value ?? string.Empty; continue; }
                     DataRow p = Library.Rows("Properties", "InternalName", spec.InternalName).FirstOrDefault();
                     if (p == null) { message += spec.InternalName + " is not a property of the library. "; continue; }
-                    string value = spec.Value ?? string.Empty;
+                    string value = spec.Value?.ToString() ?? string.Empty;
                     DataRow v = Library.Table("ModelValues").Rows.Cast<DataRow>()
                         .FirstOrDefault(r => r["ModelCodeID"].ToString() == IDModelCode.ToString(Inv) && r["PropertyID"].ToString() == p["PropertyID"].ToString());
                     if (v == null) Library.Table("ModelValues").Rows.Add(IDModelCode.ToString(Inv), p["PropertyID"].ToString(), value);
@@ -371,7 +371,7 @@ namespace HyDrawDataServiceStandIn
         public bool AddSubSystem_subsystemData(PropertySpec[] SubsystemTypePropArray, string DrawingName, string Application, string Category, UnitType UnitType) => Library.Change(d =>
         {
             var specs = (SubsystemTypePropArray ?? new PropertySpec[0]).ToDictionary(s => s.InternalName, s => s, StringComparer.OrdinalIgnoreCase);
-            if (!specs.TryGetValue("ModelCode", out PropertySpec code) || string.IsNullOrEmpty(code.Value)) return false;
+            if (!specs.TryGetValue("ModelCode", out PropertySpec code) || string.IsNullOrEmpty(code.Value as string)) return false;
             if (Library.Rows("SubSystems", "ModelCode", code.Value).Any()) return false;
             string id = Library.NextID("SubSystems", "SubSystemID").ToString(Inv);
             specs.TryGetValue("Manufacturer", out PropertySpec manufacturer);

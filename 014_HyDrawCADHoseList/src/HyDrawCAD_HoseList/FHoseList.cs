@@ -450,7 +450,7 @@ namespace HyDrawCAD_HoseList
 				ScopeOfSupplyID = string.Empty;
 				if (oSymbol.Symbol.AssemblyID != null)
 				{
-					ScopeOfSupplyID = oSymbol.Symbol.AssemblyID.Value;
+					ScopeOfSupplyID = Conversions.ToString(oSymbol.Symbol.AssemblyID.Value);
 				}
 				if (HoseListTable != null)
 				{

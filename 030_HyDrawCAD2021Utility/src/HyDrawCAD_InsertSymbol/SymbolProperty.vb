@@ -632,7 +632,10 @@ Namespace Global.HyDrawCAD_InsertSymbol
             Dim el As XElement = doc.Root.Element(SetName)
             If el IsNot Nothing Then
                 For Each x As XElement In el.Elements("Property")
-                    props.AddProperty(ReadProperty(x))
+                    Dim p As HyDrawSystem.PropertySpec = ReadProperty(x), Flag As Boolean
+                    ' An internal flag (IncludedinPartsList, ...) is read as the Boolean that its callers test.
+                    If SetName = "InternalProperties" AndAlso Boolean.TryParse(p.Value, Flag) Then p.Value = Flag
+                    props.AddProperty(p)
                 Next
             End If
             Return props
@@ -651,7 +654,7 @@ Namespace Global.HyDrawCAD_InsertSymbol
 
         Private Shared Function PropertyElement(ByVal p As HyDrawSystem.PropertySpec) As XElement
             Return New XElement("Property", New XAttribute("InternalName", p.InternalName), New XAttribute("DisplayName", p.Name),
-                                New XAttribute("Value", If(p.Value, "")), New XAttribute("SortKey", p.SortKey), New XAttribute("DataType", CInt(p.Datatype)),
+                                New XAttribute("Value", If(CStr(p.Value), "")), New XAttribute("SortKey", p.SortKey), New XAttribute("DataType", CInt(p.Datatype)),
                                 New XAttribute("UnitCategory", p.UnitCategory), New XAttribute("DisplayInDrawing", p.Displayable))
         End Function
 
