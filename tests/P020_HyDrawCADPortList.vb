@@ -45,6 +45,13 @@ Public Class P020_HyDrawCADPortList
             Next
             tr.Commit()
         End Using
+        Return ListPorts(ids, Group)
+    End Function
+
+    ''' <summary>
+    ''' The symbols' ports listed as PortList lists them once the licence is granted.
+    ''' </summary>
+    Friend Shared Function ListPorts(ByVal ids As List(Of ObjectId), ByVal Group As Boolean) As HyDrawCAD_PortList.FPortList
         HyDrawCAD_PortList.FPortList.SetResourceManager(New RenneRo.ResManager)
         Dim list As HyDrawCAD_PortList.FPortList = HyDrawCAD_PortList.FPortList.GetInstance(New ObjectIdCollection(ids.ToArray()))
         Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(list)
@@ -53,7 +60,7 @@ Public Class P020_HyDrawCADPortList
         Return list
     End Function
 
-    Private Shared Function Rows(ByVal list As HyDrawCAD_PortList.FPortList) As String()
+    Friend Shared Function Rows(ByVal list As HyDrawCAD_PortList.FPortList) As String()
         Dim grid As DataGridView = P014_HyDrawCADHoseList.Find(Of DataGridView)(list, "DataGridPortList")
         Return grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join("|", Enumerable.Range(0, grid.ColumnCount - 1).Select(Function(c) r.Cells(c).Value))).ToArray()
     End Function

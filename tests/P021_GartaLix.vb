@@ -86,6 +86,28 @@ Public Class P021_GartaLix
     End Sub
 
     ''' <summary>
+    ''' A library port's size and flow typed into the palette's model data rows are kept with the
+    ''' port, as the port list (020) shows them.
+    ''' </summary>
+    <Fact>
+    Public Sub APortsSizeAndFlowTypedInTheGridShowInThePortList()
+        Dim doc As Document = NewDrawing()
+        Dim PortID As ObjectId
+        Assert.True(P015_HyDrawCADInsertSymbol.Insert(PortID, "Miscellaneous Symbols\dwg", "00148Circle.dwg", "Port", "", "P1", "0,0"))
+        Run("PROPERTYMANAGER")
+        HyDrawCAD_ObjectsManager.HyDrawObjectsManager.UpdateActiveHyDrawSystem(PortID)
+        HyDrawPropertyManager.ShowSymbolProperty(PortID)
+        Dim Rows As PropertyGrid = P003_HyDrawAddNewDisplayFormat.Find(Of PropertyGrid)(SelectedItemGrid(), "Grid")
+        For Each Typed As String() In {({"PortType", "SAE"}), ({"NominalSize", "1/2"}), ({"PortFlow", "20"})}
+            System.ComponentModel.TypeDescriptor.GetProperties(Rows.SelectedObject)("Model Data." & Typed(0)).SetValue(Rows.SelectedObject, Typed(1))
+        Next
+        Dim list As HyDrawCAD_PortList.FPortList = P020_HyDrawCADPortList.ListPorts(New List(Of ObjectId) From {PortID}, False)
+        Dim Listed As String() = P020_HyDrawCADPortList.Rows(list)
+        list.Close()
+        Assert.Equal({"P1|SAE|1/2|20"}, Listed)
+    End Sub
+
+    ''' <summary>
     ''' EDITCONPROP (its command object made once the palette has loaded, as at start-up) opens the
     ''' library's model selection for the selected symbol; the model chosen there gives the symbol
     ''' its values again.

@@ -13,7 +13,9 @@ Public MustInherit Class ComponentBase
     Private mvarAccessories As Accessories
 
     ''' <summary>
-    ''' The system whose collection holds this object, or Nothing.
+    ''' The system that this object was added to, or Nothing. An object read again into the system
+    ''' leaves the collection but keeps its system, so that an edit of it (the palette's) still
+    ''' reaches the system's events.
     ''' </summary>
     Friend System As HyDSystem
 

@@ -40,7 +40,6 @@ Public MustInherit Class SystemObjects(Of T As ComponentBase)
         Dim Item As T = ItembyNameID(NameID)
         If Item Is Nothing Then Return False
         mvarList.Remove(Item)
-        Item.System = Nothing
         Return True
     End Function
 
