@@ -86,6 +86,28 @@ Public Class P021_GartaLix
     End Sub
 
     ''' <summary>
+    ''' A library port's size and flow typed into the palette's model data rows are kept with the
+    ''' port, as the port list (020) shows them.
+    ''' </summary>
+    <Fact>
+    Public Sub APortsSizeAndFlowTypedInTheGridShowInThePortList()
+        Dim doc As Document = NewDrawing()
+        Dim PortID As ObjectId
+        Assert.True(P015_HyDrawCADInsertSymbol.Insert(PortID, "Miscellaneous Symbols\dwg", "00148Circle.dwg", "Port", "", "P1", "0,0"))
+        Run("PROPERTYMANAGER")
+        HyDrawCAD_ObjectsManager.HyDrawObjectsManager.UpdateActiveHyDrawSystem(PortID)
+        HyDrawPropertyManager.ShowSymbolProperty(PortID)
+        Dim Rows As PropertyGrid = P003_HyDrawAddNewDisplayFormat.Find(Of PropertyGrid)(SelectedItemGrid(), "Grid")
+        For Each Typed As String() In {({"PortType", "SAE"}), ({"NominalSize", "1/2"}), ({"PortFlow", "20"})}
+            System.ComponentModel.TypeDescriptor.GetProperties(Rows.SelectedObject)("Model Data." & Typed(0)).SetValue(Rows.SelectedObject, Typed(1))
+        Next
+        Dim list As HyDrawCAD_PortList.FPortList = P020_HyDrawCADPortList.ListPorts(New List(Of ObjectId) From {PortID}, False)
+        Dim Listed As String() = P020_HyDrawCADPortList.Rows(list)
+        list.Close()
+        Assert.Equal({"P1|SAE|1/2|20"}, Listed)
+    End Sub
+
+    ''' <summary>
     ''' EDITCONPROP (its command object made once the palette has loaded, as at start-up) opens the
     ''' library's model selection for the selected symbol; the model chosen there gives the symbol
     ''' its values again.
@@ -114,6 +136,38 @@ Public Class P021_GartaLix
                End Sub)
         Using tr As Transaction = doc.TransactionManager.StartTransaction()
             Assert.Equal("4/3 valve", New SymbolProperty(doc).ReadModelProperties(tr.GetObject(SymbolID, OpenMode.ForRead))("Description").Value)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A pump given its model by EDITCONPROP with the model's accessories (the selection's default):
+    ''' the accessories are numbered (the parts-list flag tested as the Boolean it is) and the model's
+    ''' linked data sheet is saved.
+    ''' </summary>
+    <Fact>
+    Public Sub EditConPropAppliesAModelWithItsAccessoriesAndLinkedData()
+        Dim doc As Document = NewDrawing()
+        Dim Pump As ObjectId
+        Assert.True(P015_HyDrawCADInsertSymbol.Insert(Pump, "Hydraulic Symbols\Symbols\Pumps\Pumpsdwg", "PUMP_FIXED.dwg", "Pump", "", "", "0,0"))
+        Run("PROPERTYMANAGER")
+        HyDrawCAD_ObjectsManager.HyDrawObjectsManager.UpdateActiveHyDrawSystem(Pump)
+        Dim Output As String = ""
+        P009_HyDrawCADDataInterface.Answer(Sub() Output = Run("EDITCONPROP", Pump.Handle.ToString()),
+               Sub(f)
+                   If f.Name = "FLinkedAccessories" Then P003_HyDrawAddNewDisplayFormat.Find(Of Button)(f, "ButSave").PerformClick() : Return
+                   P003_HyDrawAddNewDisplayFormat.Find(Of RadioButton)(f, "rbLocalComponentData").PerformClick()
+                   P003_HyDrawAddNewDisplayFormat.Find(Of TextBox)(f, "TxtModelCode").Text = "NWP-16"
+                   P003_HyDrawAddNewDisplayFormat.Find(Of Button)(f, "ButtSearch").PerformClick()
+                   Dim grid As DataGridView = P003_HyDrawAddNewDisplayFormat.Find(Of DataGridView)(f, "DGVModelProperties")
+                   grid.CurrentCell = grid.Rows(0).Cells(1)
+                   P009_HyDrawCADDataInterface.Click(grid, 1, 0)
+                   P003_HyDrawAddNewDisplayFormat.Find(Of Button)(f, "ButtOK").PerformClick()
+               End Sub)
+        Assert.False(Output.Contains("Exception"), Output)
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim br As Entity = tr.GetObject(Pump, OpenMode.ForRead)
+            Assert.Equal({"NWF-10 numbered", "CPG-400 numbered", "CPG-400 numbered"}, New SymbolProperty(doc).ReadAccessory(br).Cast(Of Accessory).Select(Function(a) a.ModelData("ModelCode").Value & If(a.ItemID.Value <> "", " numbered", "")))
+            Assert.Equal({"NWP-16.pdf"}, New SymbolProperty(doc).ReadLinkedData(br).LinkedDocuments.Cast(Of LinkedDocument).Select(Function(d) d.FileName))
         End Using
     End Sub
 
