@@ -175,6 +175,26 @@ Public Class P009_HyDrawCADDataInterface
         Assert.False(online)
     End Sub
 
+    ''' <summary>
+    ''' A criterion typed in the drawing's units (Pressure >= 3000 psi) is converted to the library's
+    ''' bar for the search: the pump of 180 bar (2611 psi) is left out.
+    ''' </summary>
+    <Fact>
+    Public Sub SearchByACriterionValueListsOnlyTheModelsMeetingIt()
+        Dim includeAcc, addAcc, online As Boolean, sheet As LinkedDocument = Nothing
+        Dim found As String() = Nothing
+        Dim pump As Component = PumpToSelect()
+        Answer(Sub() Call New FComponentSelect().SelectComponent(pump, UnitType.Imperial, includeAcc, addAcc, online, sheet, "", "2021", False, False),
+               Sub(f)
+                   CType(Find(f, "rbLocalComponentData"), RadioButton).PerformClick()
+                   Find(f, "txtDesignProp1").Text = "3000"
+                   CType(Find(f, "ButtSearch"), Button).PerformClick()
+                   found = CType(Find(f, "DGVModelProperties"), DataGridView).Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.Cells("ModelCode").Value.ToString()).ToArray()
+                   f.Close()
+               End Sub)
+        Assert.Equal({"NWP-16-210", "NWP-25-250"}, found)
+    End Sub
+
     <Fact>
     Public Sub OnlineSearchAfterTheSubscriptionNoticeShowsModelsInTheDrawingUnitsToViewOnly()
         Dim notices As New List(Of String)
