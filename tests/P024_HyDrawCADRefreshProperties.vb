@@ -131,4 +131,31 @@ Public Class P024_HyDrawCADRefreshProperties
         Assert.Equal("4569", md("Pressure").Value)
     End Sub
 
+    ''' <summary>
+    ''' A pump inserted with its model's linked accessories: the purge list of its accessories names
+    ''' each model property once, with its unit once.
+    ''' </summary>
+    <Fact>
+    Public Sub ThePurgeListOfAPumpWithAccessoriesNamesEachPropertyOnce()
+        NewDrawing()
+        Dim Pump As ObjectId
+        P009_HyDrawCADDataInterface.Answer(Sub() Assert.True(P015_HyDrawCADInsertSymbol.Insert(Pump, "Hydraulic Symbols\Symbols\Pumps\Pumpsdwg", "PUMP_FIXED.dwg", "Pump", "NWP-16-210", "", "0,0")),
+                                           Sub(f) Stepping.Find(Of Button)(f, "ButSave").PerformClick())
+        Dim Names As String() = Nothing
+        Dim tm As Timer = Stepping.Drive(Stepping.Stepping("frmPurgeProperties", Sub(f)
+                                                                                     Stepping.Find(Of CheckBox)(f, "chkComponents").Checked = False
+                                                                                     Stepping.Find(Of CheckBox)(f, "chkSubSystems").Checked = False
+                                                                                     Stepping.Find(Of Button)(f, "ButtSelectNext").PerformClick()
+                                                                                 End Sub),
+                                         Stepping.Stepping("frmPurgeProperties", Sub(f)
+                                                                                     Dim list As CheckedListBox = Stepping.Find(Of CheckedListBox)(f, "ChkBoxModelData")
+                                                                                     Names = list.Items.Cast(Of Object).Select(Function(i) list.GetItemText(i)).ToArray()
+                                                                                     f.Close()
+                                                                                 End Sub))
+        frmPurgeProperties.SetResourceManager(New RenneRo.ResManager)
+        Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(New frmPurgeProperties(New ObjectIdCollection({Pump})))
+        tm.Stop()
+        Assert.Equal({"Base Model", "Part Number", "Manufacturer", "Pressure {psi}", "Flow {gpm}", "Port Size", "Description"}, Names)
+    End Sub
+
 End Class

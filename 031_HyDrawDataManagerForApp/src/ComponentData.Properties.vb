@@ -143,22 +143,15 @@ Partial Public Class ComponentData
     End Function
 
     ''' <summary>
-    ''' The display name followed by the library's default unit of the system in braces, as
-    ''' "Pressure {bar}"; the name alone for a property without unit.
+    ''' The display name alone, as with no unit system: 009's ComponentData adds the unit of the
+    ''' system in braces.
     ''' </summary>
     Public Function GetPropertyDisplayname(ByVal InternalName As String, ByVal UnitType As EnumUnitType) As String
-        Return WithUnit(GetPropertyDisplayname(InternalName), GetPropertyUnitCategoryID(InternalName), UnitType)
+        Return GetPropertyDisplayname(InternalName)
     End Function
 
     Public Function GetPropertyDisplayname(ByVal PropertyID As Integer, ByVal UnitType As EnumUnitType) As String
-        Return WithUnit(GetStringValue(oConn, "Select DisplayName From ComponentProperty Where PropertyID = ?", PropertyID), GetPropertyUnitCategoryID(PropertyID), UnitType)
-    End Function
-
-    Private Function WithUnit(ByVal DisplayName As String, ByVal UnitCategoryID As Integer, ByVal UnitType As EnumUnitType) As String
-        If UnitCategoryID <= 0 Then Return DisplayName
-        Dim sUnit As String = mvarHyDrawGenData.GetDefaultUnit(UnitCategoryID, UnitType)
-        If sUnit.Trim() = String.Empty Then Return DisplayName
-        Return DisplayName & " {" & sUnit & "}"
+        Return GetStringValue(oConn, "Select DisplayName From ComponentProperty Where PropertyID = ?", PropertyID)
     End Function
 
     Public Function GetPropertyID(ByVal DisplayName As String) As Integer

@@ -249,8 +249,13 @@ namespace HyDrawDataServiceStandIn
             return t;
         }
 
+        /// <summary>A model's data: each column past its ID is a model property (015 makes an accessory's properties of them), so no data sheet.</summary>
         public DataTable GetModelData(int compTypeId, string modelCode, UnitType UnitType) => Library.Use(d =>
-            ModelTable(Library.Rows("Models", "ModelCode", modelCode).Where(m => compTypeId == 0 || m["ComponentTypeID"].ToString() == compTypeId.ToString(Inv)), UnitType));
+        {
+            DataTable t = ModelTable(Library.Rows("Models", "ModelCode", modelCode).Where(m => compTypeId == 0 || m["ComponentTypeID"].ToString() == compTypeId.ToString(Inv)), UnitType);
+            t.Columns.Remove("DataSheet");
+            return t;
+        });
 
         public PropertySpec[] GetModelProperties(string CompleteModelcode, UnitType UnitType) => Library.Use(d =>
         {
@@ -351,15 +356,8 @@ namespace HyDrawDataServiceStandIn
         public string GetPropertyDisplayname_InternalName_CompData(string internalName) => Library.Use(d =>
             Library.Rows("Properties", "InternalName", internalName).Select(p => p["DisplayName"].ToString()).FirstOrDefault() ?? string.Empty);
 
-        public string GetPropertyDisplayname_InternalNameUnitType_CompData(string internalName, UnitType UnitType) => Library.Use(d =>
-        {
-            DataRow p = Library.Rows("Properties", "InternalName", internalName).FirstOrDefault();
-            if (p == null) return string.Empty;
-            DataRow category = Library.Rows("UnitCategories", "ID", p["UnitCategory"]).FirstOrDefault();
-            if (category == null) return p["DisplayName"].ToString();
-            string unitID = category[UnitType == UnitType.Imperial ? "ImperialUnitID" : "MetricUnitID"].ToString();
-            return p["DisplayName"] + " {" + Library.Rows("Units", "UnitID", unitID).First()["DisplayName"] + "}";
-        });
+        /// <summary>The display name alone: 009 adds the unit of the system asked for in braces.</summary>
+        public string GetPropertyDisplayname_InternalNameUnitType_CompData(string internalName, UnitType UnitType) => GetPropertyDisplayname_InternalName_CompData(internalName);
 
         public int GetDesignPropLinkedModelPropertyID(string DesignPropInternalName) => Library.Use(d =>
             Library.Rows("DesignProperties", "InternalName", DesignPropInternalName).Select(r => int.Parse(r["ModelPropertyID"].ToString(), Inv)).FirstOrDefault());
