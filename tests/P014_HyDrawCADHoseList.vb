@@ -102,6 +102,24 @@ Public Class P014_HyDrawCADHoseList
     End Sub
 
     ''' <summary>
+    ''' On the shipped settings (hose IDs as the components', whose identical items are grouped, as the
+    ''' Options page shows them) two identical hoses, as inserted, are one row of the list.
+    ''' </summary>
+    <Fact>
+    Public Sub IdenticalHosesAreOneRowOnTheShippedSettings()
+        ShippedSettings()
+        NewDrawing()
+        Dim ids() As ObjectId = {P015_HyDrawCADInsertSymbol.InsertHose("HA-08-500", "", "0,0"), P015_HyDrawCADInsertSymbol.InsertHose("HA-08-500", "", "40,0")}
+        HyDrawCAD_HoseList.FHoseList.SetResourceManager(New RenneRo.ResManager)
+        Dim list As HyDrawCAD_HoseList.FHoseList = HyDrawCAD_HoseList.FHoseList.GetInstance(New ObjectIdCollection(ids))
+        Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(list)
+        Find(Of Button)(list, "ButtNext").PerformClick()
+        Dim listed() As String = Rows(list)
+        list.Close()
+        Assert.Equal({"1|2|Hose 1/2in|19.7"}, listed)
+    End Sub
+
+    ''' <summary>
     ''' The list, ordered by hose ID as numbers count (H9 before H10), drawn as a table from the corner
     ''' picked at the prompt, its heading above (with the unit of a column that has one).
     ''' </summary>
