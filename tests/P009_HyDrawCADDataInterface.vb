@@ -245,14 +245,24 @@ Public Class P009_HyDrawCADDataInterface
         Assert.Equal({"CPG-400"}, accessories.Cast(Of Accessory)().Select(Function(a) a.ModelData.Item("ModelCode").Value).ToArray())
     End Sub
 
+    ''' <summary>
+    ''' On a first start (the shipped online data settings) the list opens as it does later: "All" first,
+    ''' the library's manufacturers after it, all ticked. "All" cleared and two manufacturers ticked (each
+    ''' picked, then ticked, as a click does), both are kept.
+    ''' </summary>
     <Fact>
-    Public Sub ManufacturersChosenForOnlineDataAreKept()
+    Public Sub ManufacturersChosenForOnlineDataOnAFirstStartAreKept()
+        File.Delete(New HyDrawCAD2021_Utility.CUtility().LocalSettingsPath & "\OnlineDataAccessSettings.xml")
         Dim chosen As DialogResult
         Answer(Sub() chosen = New ManufacturerNames("HD-0001", False).ShowSettingsOption(),
                Sub(f)
                    Dim list As CheckedListBox = CType(Find(f, "chkLstBxManufacturers"), CheckedListBox)
-                   Assert.Equal({"Northwind Hydraulics", "Contoso Fluid Power", "Fabrikam Valves"}, list.Items.Cast(Of Object)().Select(Function(i) i.ToString()).ToArray())
-                   list.SetItemChecked(1, True)
+                   Assert.Equal({"All", "Northwind Hydraulics", "Contoso Fluid Power", "Fabrikam Valves"}, list.Items.Cast(Of Object)().Select(Function(i) i.ToString()).ToArray())
+                   Assert.Equal(4, list.CheckedItems.Count)
+                   For Each index As Integer In {0, 1, 3}
+                       list.SelectedIndex = index
+                       list.SetItemChecked(index, index > 0)
+                   Next
                    CType(Find(f, "BtnOK"), Button).PerformClick()
                End Sub)
         Assert.Equal(DialogResult.OK, chosen)
@@ -262,7 +272,7 @@ Public Class P009_HyDrawCADDataInterface
                    checkedAgain = CType(Find(f, "chkLstBxManufacturers"), CheckedListBox).CheckedItems.Cast(Of Object)().Select(Function(i) i.ToString()).ToArray()
                    f.Close()
                End Sub)
-        Assert.Equal({"Contoso Fluid Power"}, checkedAgain)
+        Assert.Equal({"Northwind Hydraulics", "Fabrikam Valves"}, checkedAgain)
     End Sub
 
     ''' <summary>
