@@ -264,6 +264,10 @@ Public Class P005_ZalbeVan
         Assert.Equal("ITEM#", ents.OfType(Of AttributeDefinition).Single().Tag)
         Dim record As DataRow = HyDrawDataServiceStandIn.Library.Rows("Symbols", "DrawingName", Path.GetFileNameWithoutExtension(written(0))).Single()
         Assert.Equal({"4", "3", "1"}, {CStr(record("NodeID")), CStr(record("ComponentTypeID")), CStr(record("ApplicationID"))})
+        ' Its preview (blank: the stand-in renders nothing) in the folder's images, and no file named by the Windows path.
+        Dim previews() As String = Directory.GetFiles(Path.Combine(library, "Hydraulic Symbols", "Symbols", "001", "001gif"))
+        Assert.Equal(Path.GetFileNameWithoutExtension(written(0)) & ".gif", Path.GetFileName(previews.Single()))
+        Assert.Empty(Directory.GetFiles(Path.GetTempPath()).Where(Function(f) f.Contains(Path.GetFileName(library) & "\")))
     End Sub
 
     <Fact>

@@ -327,8 +327,9 @@ Module MModifySymbol
             fs1.Dispose()
             'Delete Image File
             System.IO.File.Delete(SymblImg & ".bmp")
-            'Save Image with Appropriate Size.
-            image.Save(GifFileFullName)
+            'Save Image with Appropriate Size. The image library saves to the file name as given (under Mono,
+            ' libgdiplus, which does not follow MONO_IOMAP), so the path takes the system's separator.
+            image.Save(GifFileFullName.Replace("\", IO.Path.DirectorySeparatorChar))
             image.Dispose()
 
         Catch ex As Exception

@@ -32,7 +32,9 @@ namespace Autodesk.AutoCAD.Interop
             using (var b = new Bitmap(Width, Height))
             {
                 using (var g = Graphics.FromImage(b)) g.Clear(Color.White);
-                b.Save(FileName + "." + Extension.ToLowerInvariant(), System.Drawing.Imaging.ImageFormat.Bmp);
+                // Through a file stream, which follows MONO_IOMAP as the drawing's own file calls do (libgdiplus,
+                // which saves to a file name, does not).
+                using (var f = System.IO.File.Create(FileName + "." + Extension.ToLowerInvariant())) b.Save(f, System.Drawing.Imaging.ImageFormat.Bmp);
             }
         }
     }
