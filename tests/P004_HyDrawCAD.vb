@@ -201,13 +201,23 @@ Public Class P004_HyDrawCAD
     <Fact>
     Public Sub ADoubleClickedJumpingReferenceIsEditedBehindTheCheckAnyOtherBlockByAttributeEdit()
         Dim doc As Document = NewDrawing()
-        Dim valve As ObjectId = Symbol(doc, 0, 0)
+        Dim valve As ObjectId
+        Assert.True(P015_HyDrawCADInsertSymbol.InsertValve(valve, "", "0,0"))
+        ' In the system, as when the library explorer's insert command ends.
+        HyDrawCAD_ObjectsManager.HyDrawObjectsManager.UpdateActiveHyDrawSystem(valve)
         Dim line As ObjectId = P017_SelsaRen.AddLine(doc, New Point2d(10, 5), New Point2d(30, 5))
         Dim reference As ObjectId = New HyDrawCAD_JumpingReferance.ClsJumpingReferance().InsertJumpingReference(line, "A", "2", "")
         ' The menu's double-click action as the add-in's start leaves it (010's RegisterDCA, run by a user or an earlier test, puts its own in).
         HyDrawCAD.HyDrawCommands.RegisterDoubleClickActionMethodForJumpingReference()
         Assert.Contains(New RenneRo.ResManager().GetString("LicenseCheckoutFailed"), Run("DBLCLICK " & reference.Handle.ToString()))
-        Assert.Contains("Unknown command ""EATTEDIT""", Run("DBLCLICK " & valve.Handle.ToString()))
+        ' AutoCAD's attribute editor asks for each attribute by its tag, its value the default that an empty answer keeps.
+        Assert.Contains("SOLENOID1ID <Y1>", Run("DBLCLICK " & valve.Handle.ToString(), "V7", "", "", "Open", "", ""))
+        Dim List As String = Run("LIST")
+        Assert.Contains("attribute ITEM# = ""V7""", List)
+        Assert.Contains("attribute SOLENOID1ID = ""Y1""", List)
+        Assert.Contains("attribute SOLENOID1FUNCTION = ""Open""", List)
+        ' The command ends as EATTEDIT: the objects manager takes the edited item ID.
+        Assert.Equal("V7", HyDrawCAD_ObjectsManager.HyDrawObjectsManager.ActiveHydrawSystem.GetItembyID(valve.Handle.Value.ToString).Symbol.ItemID.Value)
         Assert.Null(HyDrawCAD_AutoCADAddin.VariablesNFunctions.ImpliedSelectedObjIDs)
     End Sub
 
