@@ -95,6 +95,40 @@ Public Class P019_TelvoVel
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A parts list inserted, then a valve erased (its row's quantity marked) and a hose added: Update Parts List on
+    ''' the table's right-click menu (its command stops at the licence check here) brings the table up to date, as
+    ''' its command does past the check; a row whose symbols are all gone leaves the table.
+    ''' </summary>
+    <Fact>
+    Public Sub UpdatePartsListBringsTheTableUpToDateWithTheDrawing()
+        Dim ids() As ObjectId = Nothing
+        Dim list As TelvoVel.FPartsList = OpenList(ids)
+        Try
+            Find(Of Button)(list, "ButtNext").PerformClick()
+            HostIO.In = New StringReader("100,50" & vbLf & "300,0" & vbLf)
+            Find(Of Button)(list, "ButtInsert").PerformClick()
+        Finally
+            list.Close()
+        End Try
+        Run("ERASE", ids(1).Handle.ToString())
+        Dim hose As ObjectId = P015_HyDrawCADInsertSymbol.InsertHose("HA-08-500", "", "80,0")
+        P004_HyDrawCAD.StartAddIn()
+        Host.Load(GetType(HyDrawCAD_AutoUpadatePartList.AutoUpdatePartList).Assembly.Location)
+        Autodesk.AutoCAD.ApplicationServices.Application.ContextMenuItems(Autodesk.AutoCAD.Runtime.RXClass.GetClass(GetType(DatabaseServices.Table))).
+            Single(Function(m) m.Text = New RenneRo.ResManager().GetString("UpdatePartsList")).PerformClick()
+        Assert.DoesNotContain("Unknown command", Run(""))
+        Assert.Contains("row 1: 1 | 3* | FV-43-24DC", Run("LIST"))
+        HyDrawCAD_AutoUpadatePartList.AutoUpdatePartList.UpdatePartListTables()
+        Dim Table As String = Run("LIST")
+        Assert.Contains("row 1: 1 | 2 | FV-43-24DC | 4/3 valve | Fabrikam Valves", Table)
+        Assert.Contains("row 2: 1 | 1 | HA-08-500", Table)
+        Assert.DoesNotContain("row 3", Table)
+        Run("ERASE", hose.Handle.ToString())
+        HyDrawCAD_AutoUpadatePartList.AutoUpdatePartList.UpdatePartListTables()
+        Assert.DoesNotContain("row 2", Run("LIST"))
+    End Sub
+
     <Fact>
     Public Sub SymbolsAreInsertedFromAPartsListReadFromExcel()
         Dim doc As Document = NewDrawing()
