@@ -90,6 +90,8 @@ Partial Public Class HyDrawObjectsManager
         AddHandler Application.DocumentManager.DocumentToBeDestroyed, AddressOf oDocsManager_DocumentToBeDestroyed
         AddHandler Application.DocumentManager.DocumentCreated, AddressOf oDocsManager_DocumentCreated
         AddHandler Application.DocumentManager.DocumentToBeDeactivated, AddressOf oDocsManager_DocumentToBeDeactivated
+        ' A line drawn by the connection command (lib/HyDrawCAD_Connections) enters the active system.
+        AddHandler HyDrawCAD_Connections.CreateConnection.ConnectionCreated, AddressOf UpdateActiveHyDrawSystem
 
         ' This must exist before the ContainsKey check below.
         HyDSystemCol = New Dictionary(Of IntPtr, HyDrawSystem.HyDSystem)
