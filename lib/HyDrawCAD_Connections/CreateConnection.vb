@@ -81,11 +81,14 @@ Public Class CreateConnection
             Dim Hundredths As Integer = CInt(Math.Round(Val(oType.LineWeight) * 100))
             Weight = [Enum].GetValues(GetType(LineWeight)).Cast(Of LineWeight).Where(Function(w) w >= 0 AndAlso w <= Hundredths).Max()
         End If
+        ' The colour is an OLE colour number (red in the lowest byte), or ByLayer.
+        Dim oColor As Autodesk.AutoCAD.Colors.Color = Autodesk.AutoCAD.Colors.Color.FromColorIndex(Autodesk.AutoCAD.Colors.ColorMethod.ByLayer, 256)
+        If IsNumeric(oType.ConnectionLineColor) Then oColor = Autodesk.AutoCAD.Colors.Color.FromColor(System.Drawing.ColorTranslator.FromOle(CInt(oType.ConnectionLineColor)))
         Dim oLayers As LayerTable = acTrans.GetObject(oLine.Database.LayerTableId, OpenMode.ForRead)
         If Not oLayers.Has(oType.Layer) Then
             oLayers.UpgradeOpen()
             Dim oLayer As New LayerTableRecord With {.Name = oType.Layer, .LineWeight = Weight}
-            oLayer.Color = Autodesk.AutoCAD.Colors.Color.FromColorIndex(Autodesk.AutoCAD.Colors.ColorMethod.ByAci, oType.LineColor)
+            If Not oColor.IsByLayer Then oLayer.Color = oColor
             Dim oLinetypes As LinetypeTable = acTrans.GetObject(oLine.Database.LinetypeTableId, OpenMode.ForRead)
             If oLinetypes.Has(Pattern) Then oLayer.LinetypeObjectId = oLinetypes(Pattern)
             oLayers.Add(oLayer)
@@ -93,7 +96,7 @@ Public Class CreateConnection
         End If
         oLine.UpgradeOpen()
         oLine.Layer = oType.Layer
-        oLine.ColorIndex = oType.LineColor
+        oLine.Color = oColor
         oLine.Linetype = Pattern
         oLine.LineWeight = Weight
     End Sub
