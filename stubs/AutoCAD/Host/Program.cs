@@ -21,6 +21,7 @@ namespace AutoCADHost
             }
             Application.EnableVisualStyles();
             HostIO.Echo = Console.IsInputRedirected;
+            Host.BuiltIns["RCLICK"] = RightClick.Run;
             Host.Open(drawing);
             foreach (var p in plugins) Host.Load(p);
             HostIO.WriteLine("AutoCAD stand-in: " + plugins.Count + " plug-in(s) loaded. Type a command, LIST, SAVE file or QUIT.");

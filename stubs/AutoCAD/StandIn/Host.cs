@@ -22,6 +22,8 @@ namespace Autodesk.AutoCAD.StandIn
         private static readonly List<Assembly> loaded = new List<Assembly>();
         private static readonly List<string> queued = new List<string>();
         private static readonly List<string> folders = new List<string>();
+        /// <summary>Built-in commands that the host program adds: the name, and what runs with the rest of the line.</summary>
+        public static readonly Dictionary<string, Action<Document, string>> BuiltIns = new Dictionary<string, Action<Document, string>>(StringComparer.OrdinalIgnoreCase);
         public static IEnumerable<string> CommandNames => commands.Keys.OrderBy(k => k);
         public static bool HasCommand(string name) => commands.ContainsKey(Clean(name));
 
@@ -134,6 +136,7 @@ namespace Autodesk.AutoCAD.StandIn
                 case "RECTANG": case "RECTANGLE": Rectang(doc); return true;
                 case "TEXT": case "DTEXT": Text(doc); return true;
             }
+            if (BuiltIns.TryGetValue(name, out var builtIn)) { builtIn(doc, arg); return true; }
             if (!commands.TryGetValue(name, out var m))
             {
                 doc?.RaiseUnknown(name);
