@@ -14,12 +14,9 @@ Public Class AdskCommandHandlerArx
     Public Sub Execute(ByVal parameter As Object) Implements System.Windows.Input.ICommand.Execute
         Dim Command As String = String.Empty
 
-        ' True only when the parameter is itself a RibbonButton, because TryCast returns the same
-        ' reference.
-        If parameter Is TryCast(parameter, RibbonButton) Then
-            Dim RibbonButton As RibbonButton = TryCast(parameter, RibbonButton)
-            Command = RibbonButton.CommandParameter.ToString()
-        ElseIf parameter Is TryCast(parameter, RibbonMenuItem) Then
+        ' True only when the parameter is itself a RibbonMenuItem, because TryCast returns the same
+        ' reference. A menu item is a RibbonButton too, so it is told apart first.
+        If parameter Is TryCast(parameter, RibbonMenuItem) Then
             Dim ribmenu As RibbonMenuItem = TryCast(parameter, RibbonMenuItem)
             Command = ribmenu.CommandParameter.ToString()
 
@@ -29,6 +26,9 @@ Public Class AdskCommandHandlerArx
                 ' stored as the connection name before the command starts.
                 HyDrawCAD_Connections.CreateConnection.oConnectionName = ribmenu.Id
             End If
+        ElseIf parameter Is TryCast(parameter, RibbonButton) Then
+            Dim RibbonButton As RibbonButton = TryCast(parameter, RibbonButton)
+            Command = RibbonButton.CommandParameter.ToString()
         ElseIf parameter Is TryCast(parameter, RibbonMenuButton) Then
             Dim menuButton As RibbonMenuButton = TryCast(parameter, RibbonMenuButton)
             Command = menuButton.CommandParameter.ToString()
