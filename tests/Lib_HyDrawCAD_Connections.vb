@@ -1,6 +1,10 @@
 Imports HyDrawCAD_Connections
 
 Public Class Lib_HyDrawCAD_Connections
+    Implements IClassFixture(Of DataServiceFixture)
+
+    Public Sub New(ByVal fixture As DataServiceFixture)
+    End Sub
 
     ''' <summary>
     ''' Model space gets a symbol VALVE at (10,0) whose PORT "P" sits at (1,0) of the block, line
@@ -118,6 +122,38 @@ Public Class Lib_HyDrawCAD_Connections
             Assert.Equal("L2", props.GetPropValue(tr, line, "ItemID", "InternalProperties"))
             Assert.Equal("Hose", props.GetPropValue(tr, line, "ConnectionType", "InternalProperties"))
             tr.Commit()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The layer, colour, linetype and lineweight of a line.
+    ''' </summary>
+    Private Shared Function Look(ByVal Line As ObjectId) As String
+        Using tr As Transaction = Line.Database.TransactionManager.StartTransaction()
+            Dim l As Entity = tr.GetObject(Line, OpenMode.ForRead)
+            Return String.Join(" ", l.Layer, l.Color, l.Linetype, l.LineWeight)
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' A line drawn from the ribbon's connection menu (004 hands the chosen type on as it starts the
+    ''' command) lies on that type's layer, made for it, with the type's colour, linetype and
+    ''' lineweight; Connection > type on its right-click menu gives it another type's, and the type.
+    ''' </summary>
+    <Fact>
+    Public Sub ALineTakesTheLookOfTheTypeChosenOnTheRibbonAndThenOnItsMenu()
+        Dim doc As Document = NewDrawing()
+        P004_HyDrawCAD.StartAddIn()
+        Call New HyDrawCAD.AdskCommandHandlerArx().Execute(New Autodesk.Windows.RibbonMenuItem With {.Id = "Pilot", .CommandParameter = "CustomLine "})
+        Run("", "0,0", "10,0", "")
+        Dim Line As ObjectId = CType(doc.Database.CurrentSpaceId.GetObject(OpenMode.ForRead), BlockTableRecord).Cast(Of ObjectId).Last()
+        Assert.Equal("HYD_PILOT RGB:255,128,0 DASHED LineWeight025", Look(Line))
+        doc.Editor.SetImpliedSelection({Line})
+        Dim Connection As Autodesk.AutoCAD.Windows.MenuItem = Autodesk.AutoCAD.ApplicationServices.Application.ContextMenuItems(Autodesk.AutoCAD.Runtime.RXClass.GetClass(GetType(Polyline))).Single(Function(m) m.Text = New RenneRo.ResManager().GetString("Connection"))
+        Connection.MenuItems.Single(Function(m) m.Text = "Tank").PerformClick()
+        Assert.Equal("HYD_TANK RGB:0,0,255 Continuous LineWeight035", Look(Line))
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Assert.Equal("Tank", New ConnectionProperties(doc).GetPropValue(tr, tr.GetObject(Line, OpenMode.ForRead), "Connection", "InternalProperties"))
         End Using
     End Sub
 

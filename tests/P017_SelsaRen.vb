@@ -12,7 +12,7 @@ Imports DatabaseServices = Autodesk.AutoCAD.DatabaseServices
 ''' with OK, read back, exported to Excel and inserted as a table; the checks that stop a list.
 ''' </summary>
 Public Class P017_SelsaRen
-    Implements IDisposable
+    Implements IDisposable, IClassFixture(Of DataServiceFixture)
 
     ''' <summary>
     ''' A symbol as the insert writes one: a 10 x 10 block with PORT blocks "A" at (0,5) and "B" at
@@ -129,8 +129,9 @@ Public Class P017_SelsaRen
     ''' <summary>
     ''' The plug-ins as the host loads them: the objects manager keeps each drawing's system.
     ''' </summary>
-    Public Sub New()
+    Public Sub New(ByVal fixture As DataServiceFixture)
         Host.Load(GetType(HyDrawCAD_ObjectsManager.HyDrawObjectsManager).Assembly.Location)
+        Host.Load(GetType(HyDrawCAD_Connections.CreateConnection).Assembly.Location)
         Host.Load(GetType(CNetList).Assembly.Location)
         closer = CloseMessages(messages)
     End Sub
@@ -214,6 +215,42 @@ Public Class P017_SelsaRen
         Assert.Equal("NET-1", NetOfLine(l1))
         Assert.Equal("NET-2", NetOfLine(l2))
         Assert.Contains("NetName = ""NET-1""", Run("LIST"))
+    End Sub
+
+    Private Shared Function Typed(ByVal Point As Point3d) As String
+        Return String.Format(Globalization.CultureInfo.InvariantCulture, "{0:R},{1:R}", Point.X, Point.Y)
+    End Function
+
+    ''' <summary>
+    ''' Lines drawn with the connection command, typed (so of the first type of the connection
+    ''' settings), between ports of the library's valve and pump as the insert places them: from the
+    ''' valve's P round a corner to the pump's P, and from the valve's A to a free point. They lie on the
+    ''' type's layer, enter the objects manager's system and are the nets of the list; a cancelled
+    ''' first point draws nothing.
+    ''' </summary>
+    <Fact>
+    Public Sub LinesDrawnWithTheConnectionCommandFromPortToPortAreListedAsNets()
+        Dim doc As Document = NewDrawing()
+        Dim Valve As ObjectId = P023_GallaNo.Insert("Valves\Valvesdwg", "VALVE_43.dwg", "Directional Valve", "FV-43-24DC", "0,0")
+        Dim Pump As ObjectId = P023_GallaNo.Insert("Pumps\Pumpsdwg", "PUMP_FIXED.dwg", "Pump", "NWP-16-210", "3,0")
+        Dim ValveP, ValveA, PumpP As Point3d
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            ValveP = P015_HyDrawCADInsertSymbol.PortPosition(tr, tr.GetObject(Valve, OpenMode.ForRead), "P")
+            ValveA = P015_HyDrawCADInsertSymbol.PortPosition(tr, tr.GetObject(Valve, OpenMode.ForRead), "A")
+            PumpP = P015_HyDrawCADInsertSymbol.PortPosition(tr, tr.GetObject(Pump, OpenMode.ForRead), "P")
+        End Using
+        Dim Before As String = Run("LIST")
+        Run("CustomLine", "*Cancel*")
+        Assert.Equal(Before, Run("LIST"))
+        Run("CustomLine", Typed(ValveP), Typed(New Point3d(PumpP.X, ValveP.Y, 0)), Typed(PumpP), "")
+        Run("CustomLine", Typed(ValveA), "@0,1", "")
+        Dim Lines As List(Of Polyline) = CType(doc.Database.CurrentSpaceId.GetObject(OpenMode.ForRead), BlockTableRecord).Cast(Of ObjectId).
+            Select(Function(id) TryCast(id.GetObject(OpenMode.ForRead), Polyline)).Where(Function(l) l IsNot Nothing).ToList()
+        Assert.Equal({"HYD_PRESSURE", "HYD_PRESSURE"}, Lines.Select(Function(l) l.Layer))
+        Assert.All(Lines, Sub(l) Assert.NotNull(HyDrawCAD_ObjectsManager.HyDrawObjectsManager.ActiveHydrawSystem.GetItembyID(l.Handle.Value)))
+        Dim f As FShowNetList = OpenNetList(AddEnvelope(doc, -2, -2, 5, 3))
+        Assert.Equal({"NET-1: 1-P, 2-P", "NET-2: 1-A"}, Rows(f))
+        Click(f, "ButCancel")
     End Sub
 
     <Fact>
