@@ -21,10 +21,12 @@ Public Module HostSession
 
     ''' <summary>
     ''' The settings of a user who has just installed the add-in: the user's settings file, which other
-    ''' tests save, is removed, and the add-in writes the shipped one again when it next reads it.
+    ''' tests save, is removed, and the add-in writes the shipped one again when it next reads it; so is
+    ''' the user's file of connection lines, whose shipped types are read in its place.
     ''' </summary>
     Public Sub ShippedSettings()
         File.Delete(New HyDrawCAD2021_Utility.CUtility().SettingsFile)
+        File.Delete(New HyDrawCAD2021_Utility.CUtility().LocalSettingsPath & "\ConnectionLineProperty.xml")
     End Sub
 
     Public Function Run(ByVal command As String, ParamArray answers() As String) As String

@@ -142,6 +142,7 @@ Public Class Lib_HyDrawCAD_Connections
     ''' </summary>
     <Fact>
     Public Sub ALineTakesTheLookOfTheTypeChosenOnTheRibbonAndThenOnItsMenu()
+        ShippedSettings()
         Dim doc As Document = NewDrawing()
         P004_HyDrawCAD.StartAddIn()
         Call New HyDrawCAD.AdskCommandHandlerArx().Execute(New Autodesk.Windows.RibbonMenuItem With {.Id = "Pilot", .CommandParameter = "CustomLine "})

@@ -230,6 +230,7 @@ Public Class P017_SelsaRen
     ''' </summary>
     <Fact>
     Public Sub LinesDrawnWithTheConnectionCommandFromPortToPortAreListedAsNets()
+        ShippedSettings()
         Dim doc As Document = NewDrawing()
         Dim Valve As ObjectId = P023_GallaNo.Insert("Valves\Valvesdwg", "VALVE_43.dwg", "Directional Valve", "FV-43-24DC", "0,0")
         Dim Pump As ObjectId = P023_GallaNo.Insert("Pumps\Pumpsdwg", "PUMP_FIXED.dwg", "Pump", "NWP-16-210", "3,0")

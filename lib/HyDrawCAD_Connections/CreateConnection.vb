@@ -61,6 +61,7 @@ Public Class CreateConnection
             LineID = oSpace.AppendEntity(oLine)
             acTrans.AddNewlyCreatedDBObject(oLine, True)
             SetConnectionStyle(acTrans, oLine, oType)
+            ' Its XData: the line's XML, with no display texts yet.
             oProperties.RemoveAllDisplayTextHandlesFromLine(oLine)
             HyDrawCAD_InsertSymbol.SymbolProperty.AddXRecordData(acTrans, oLine, HyDrawCAD_InsertSymbol.SymbolProperty.GetBufferFromString(Xml, ConnectionProperties.XDataAppName))
             acTrans.Commit()
