@@ -3,7 +3,11 @@ Imports HyDrawCAD_Connections
 Public Class Lib_HyDrawCAD_Connections
     Implements IClassFixture(Of DataServiceFixture)
 
+    ''' <summary>
+    ''' The library as the host loads it, with its command.
+    ''' </summary>
     Public Sub New(ByVal fixture As DataServiceFixture)
+        Autodesk.AutoCAD.StandIn.Host.Load(GetType(CreateConnection).Assembly.Location)
     End Sub
 
     ''' <summary>

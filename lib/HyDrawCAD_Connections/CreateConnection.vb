@@ -88,8 +88,9 @@ Public Class CreateConnection
         Dim oLayers As LayerTable = acTrans.GetObject(oLine.Database.LayerTableId, OpenMode.ForRead)
         If Not oLayers.Has(oType.Layer) Then
             oLayers.UpgradeOpen()
-            Dim oLayer As New LayerTableRecord With {.Name = oType.Layer, .LineWeight = Weight}
+            Dim oLayer As New LayerTableRecord With {.Name = oType.Layer}
             If Not oColor.IsByLayer Then oLayer.Color = oColor
+            If Weight <> LineWeight.ByLayer Then oLayer.LineWeight = Weight
             Dim oLinetypes As LinetypeTable = acTrans.GetObject(oLine.Database.LinetypeTableId, OpenMode.ForRead)
             If oLinetypes.Has(Pattern) Then oLayer.LinetypeObjectId = oLinetypes(Pattern)
             oLayers.Add(oLayer)
