@@ -126,13 +126,7 @@ Public Class P021_GartaLix
         HyDrawCAD_ObjectsManager.HyDrawObjectsManager.UpdateActiveHyDrawSystem(SymbolID)
         P009_HyDrawCADDataInterface.Answer(Sub() Run("EDITCONPROP", SymbolID.Handle.ToString()),
                Sub(f)
-                   P003_HyDrawAddNewDisplayFormat.Find(Of RadioButton)(f, "rbLocalComponentData").PerformClick()
-                   P003_HyDrawAddNewDisplayFormat.Find(Of TextBox)(f, "TxtModelCode").Text = "FV"
-                   P003_HyDrawAddNewDisplayFormat.Find(Of Button)(f, "ButtSearch").PerformClick()
-                   Dim grid As DataGridView = P003_HyDrawAddNewDisplayFormat.Find(Of DataGridView)(f, "DGVModelProperties")
-                   grid.CurrentCell = grid.Rows(0).Cells(1)
-                   P009_HyDrawCADDataInterface.Click(grid, 1, 0)
-                   P003_HyDrawAddNewDisplayFormat.Find(Of Button)(f, "ButtOK").PerformClick()
+                   PickLocalModel(f, "FV")
                End Sub)
         Using tr As Transaction = doc.TransactionManager.StartTransaction()
             Assert.Equal("4/3 valve", New SymbolProperty(doc).ReadModelProperties(tr.GetObject(SymbolID, OpenMode.ForRead))("Description").Value)
@@ -155,13 +149,7 @@ Public Class P021_GartaLix
         P009_HyDrawCADDataInterface.Answer(Sub() Output = Run("EDITCONPROP", Pump.Handle.ToString()),
                Sub(f)
                    If f.Name = "FLinkedAccessories" Then P003_HyDrawAddNewDisplayFormat.Find(Of Button)(f, "ButSave").PerformClick() : Return
-                   P003_HyDrawAddNewDisplayFormat.Find(Of RadioButton)(f, "rbLocalComponentData").PerformClick()
-                   P003_HyDrawAddNewDisplayFormat.Find(Of TextBox)(f, "TxtModelCode").Text = "NWP-16"
-                   P003_HyDrawAddNewDisplayFormat.Find(Of Button)(f, "ButtSearch").PerformClick()
-                   Dim grid As DataGridView = P003_HyDrawAddNewDisplayFormat.Find(Of DataGridView)(f, "DGVModelProperties")
-                   grid.CurrentCell = grid.Rows(0).Cells(1)
-                   P009_HyDrawCADDataInterface.Click(grid, 1, 0)
-                   P003_HyDrawAddNewDisplayFormat.Find(Of Button)(f, "ButtOK").PerformClick()
+                   PickLocalModel(f, "NWP-16")
                End Sub)
         Assert.False(Output.Contains("Exception"), Output)
         Using tr As Transaction = doc.TransactionManager.StartTransaction()
@@ -169,6 +157,17 @@ Public Class P021_GartaLix
             Assert.Equal({"NWF-10 numbered", "CPG-400 numbered", "CPG-400 numbered"}, New SymbolProperty(doc).ReadAccessory(br).Cast(Of Accessory).Select(Function(a) a.ModelData("ModelCode").Value & If(a.ItemID.Value <> "", " numbered", "")))
             Assert.Equal({"NWP-16.pdf"}, New SymbolProperty(doc).ReadLinkedData(br).LinkedDocuments.Cast(Of LinkedDocument).Select(Function(d) d.FileName))
         End Using
+    End Sub
+
+    ''' <summary>The model selection answered as a user does: the first local model found by its code, OK.</summary>
+    Private Shared Sub PickLocalModel(ByVal f As Form, ByVal ModelCode As String)
+        P003_HyDrawAddNewDisplayFormat.Find(Of RadioButton)(f, "rbLocalComponentData").PerformClick()
+        P003_HyDrawAddNewDisplayFormat.Find(Of TextBox)(f, "TxtModelCode").Text = ModelCode
+        P003_HyDrawAddNewDisplayFormat.Find(Of Button)(f, "ButtSearch").PerformClick()
+        Dim grid As DataGridView = P003_HyDrawAddNewDisplayFormat.Find(Of DataGridView)(f, "DGVModelProperties")
+        grid.CurrentCell = grid.Rows(0).Cells(1)
+        P009_HyDrawCADDataInterface.Click(grid, 1, 0)
+        P003_HyDrawAddNewDisplayFormat.Find(Of Button)(f, "ButtOK").PerformClick()
     End Sub
 
 End Class
