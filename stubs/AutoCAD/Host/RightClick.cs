@@ -4,7 +4,6 @@
 // and an empty line closes the menu.
 using System;
 using System.Collections.Generic;
-using System.Globalization;
 using System.Linq;
 using Autodesk.AutoCAD.ApplicationServices;
 using Autodesk.AutoCAD.DatabaseServices;
@@ -17,13 +16,7 @@ namespace AutoCADHost
     {
         internal static void Run(Document doc, string handle)
         {
-            if (!long.TryParse(handle.Split('@')[0], NumberStyles.HexNumber, null, out var h)
-                || !doc.Database.TryGetObjectId(new Handle(h), out var id) || id.IsErased)
-            {
-                HostIO.WriteLine("No entity " + handle + ".");
-                return;
-            }
-            doc.Editor.SetImpliedSelection(new[] { id });
+            if (!Host.Click(doc, handle, out var id)) return;
             var menu = Application.ContextMenuItems(id.ObjectClass).Where(m => m.Visible).ToList();
             foreach (var item in menu)
             {

@@ -13,13 +13,7 @@ namespace Autodesk.AutoCAD.StandIn
     {
         private static void DoubleClick(Document doc, string handle)
         {
-            if (!long.TryParse(handle.Split('@')[0], System.Globalization.NumberStyles.HexNumber, null, out var h)
-                || !doc.Database.TryGetObjectId(new Handle(h), out var id) || id.IsErased)
-            {
-                HostIO.WriteLine("No entity " + handle + ".");
-                return;
-            }
-            doc.Editor.SetImpliedSelection(new[] { id });
+            if (!Click(doc, handle, out var id)) return;
             doc.Editor.RaiseEnteringQuiescentState();
             var kind = id.Target is BlockReference ? "BLOCKREF" : id.Target.GetRXClass().DxfName;
             var cui = new CustomizationSection(App.GetSystemVariable("MENUNAME") + ".cuix");
@@ -27,6 +21,20 @@ namespace Autodesk.AutoCAD.StandIn
             var macro = action?.DoubleClickCmd?.MenuMacroReference.Macro?.Command;
             if (macro == null) HostIO.WriteLine("No double-click action for " + kind + ".");
             else Queue(macro.Replace("^C", ""));
+        }
+
+        /// <summary>A click on the entity of the handle (DBLCLICK, the host program's RCLICK): it becomes the implied selection.</summary>
+        public static bool Click(Document doc, string handle, out ObjectId id)
+        {
+            id = ObjectId.Null;
+            if (!long.TryParse(handle.Split('@')[0], System.Globalization.NumberStyles.HexNumber, null, out var h)
+                || !doc.Database.TryGetObjectId(new Handle(h), out id) || id.IsErased)
+            {
+                HostIO.WriteLine("No entity " + handle + ".");
+                return false;
+            }
+            doc.Editor.SetImpliedSelection(new[] { id });
+            return true;
         }
     }
 }
