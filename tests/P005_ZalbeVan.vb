@@ -161,6 +161,8 @@ Public Class P005_ZalbeVan
         Dim Selection As Type = GetType(ZalbeVan.CAddSymbol).Assembly.GetType("ZalbeVan.MModifySymbol")
         Selection.GetField("mvrDwgPath").SetValue(Nothing, Copy)
         Selection.GetField("strSymbolName").SetValue(Nothing, "PowerUnit01")
+        ' Its preview named as the library explorer names it, with the Windows separator.
+        Selection.GetField("mvrrGIFPath").SetValue(Nothing, Path.GetDirectoryName(Copy) & "\PowerUnit01.gif")
         Dim Editor As Form = NewDialog("FModifyMasterSubSys")
         ' Mono's grid, editing the first cell on entry, may empty it and say so: that message is answered.
         Dim Closer As Timer = P017_SelsaRen.CloseMessages(New List(Of String))
@@ -171,8 +173,12 @@ Public Class P005_ZalbeVan
             Assert.Equal(Copy, Core.Application.DocumentManager.MdiActiveDocument.Name)
             Assert.Equal({"P", "T"}, Find(Of DataGridView)(Editor, "DataGridViewPorts").Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Tag)))
             Assert.Equal({"Model Code", "Manufacturer", "Description"}, Find(Of ListBox)(Editor, "listProps").Items.Cast(Of Object).Select(Function(o) CStr(o)))
+            ' Saved, its preview lies beside its drawing, and no file is named by the Windows path.
+            Find(Of Button)(Editor, "cmdSave").PerformClick()
+            Assert.True(File.Exists(Path.ChangeExtension(Copy, ".gif")))
+            Assert.Empty(Directory.GetFiles(Path.GetTempPath()).Where(Function(f) f.Contains(Path.GetFileName(Path.GetDirectoryName(Copy)) & "\")))
         Finally
-            Editor.Close()
+            If Not Editor.IsDisposed Then Editor.Close()
         End Try
     End Sub
 

@@ -600,7 +600,8 @@ Public Class ExternalPort
         asd.ZoomExtents()
         ' The image size is fixed at 519 by 319 pixels.
         Dim bmp As Bitmap = acTempDoc.CapturePreviewImage(519, 319)
-        bmp.Save(GifFilepath, ImageFormat.Gif)
+        ' libgdiplus (under Mono) saves to the name as given, ignoring MONO_IOMAP: the path takes the system's separator.
+        bmp.Save(GifFilepath.Replace("\", IO.Path.DirectorySeparatorChar), ImageFormat.Gif)
         bmp.Dispose()
         Try
             Autodesk.AutoCAD.ApplicationServices.Application.Preferences.Display.GraphicsWinModelBackgrndColor = xpoint

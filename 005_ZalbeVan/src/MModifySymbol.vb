@@ -389,8 +389,8 @@ Module MModifySymbol
         ' The CUInt conversion rounds the requested size, and a negative size throws.
         Dim image As System.Drawing.Bitmap = acTempDoc.CapturePreviewImage(CUInt(owidth), CUInt(oheight))
 
-        ' Save Image
-        image.Save(GifFilepath, System.Drawing.Imaging.ImageFormat.Gif)
+        ' Save Image. libgdiplus (under Mono) saves to the name as given, ignoring MONO_IOMAP: the path takes the system's separator.
+        image.Save(GifFilepath.Replace("\", IO.Path.DirectorySeparatorChar), System.Drawing.Imaging.ImageFormat.Gif)
         image.Dispose()
 
         Try

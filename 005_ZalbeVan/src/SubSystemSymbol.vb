@@ -474,7 +474,8 @@ Public Class SubSystemSymbol
         acadAppZ.ZoomExtents()
 
         Dim b As Bitmap = Autodesk.AutoCAD.ApplicationServices.DocumentExtension.CapturePreviewImage(acTempDoc, 519, 319)
-        b.Save(GifFilepath, System.Drawing.Imaging.ImageFormat.Gif)
+        ' libgdiplus (under Mono) saves to the name as given, ignoring MONO_IOMAP: the path takes the system's separator.
+        b.Save(GifFilepath.Replace("\", IO.Path.DirectorySeparatorChar), System.Drawing.Imaging.ImageFormat.Gif)
         'Dispose of the bitmap.
         b.Dispose()
 
