@@ -271,6 +271,26 @@ Public Class P005_ZalbeVan
     End Sub
 
     <Fact>
+    Public Sub ALibraryValveIsAddedAsASymbolWithoutItsAttributeValues()
+        Host.Load(GetType(HyDrawCAD_ObjectsManager.HyDrawObjectsManager).Assembly.Location)
+        NewDrawing()
+        Dim Valve As ObjectId
+        Assert.True(P015_HyDrawCADInsertSymbol.InsertValve(Valve, "", "100,50"))
+        Dim library As String = UseLibraryCopy()
+        Dim oLibraryFolder As New ZalbeVan.CAddSymbol(1, 4)
+        HostIO.In = New StringReader(Valve.Handle.ToString() & vbLf & "100,50" & vbLf)
+        HostIO.Out = New StringWriter()
+        WhenShown("FAddSymbol", Sub(f)
+                                    Find(Of ComboBox)(f, "ComboCompType").Text = "Directional Valve"
+                                    Find(Of Button)(f, "cmdOk").PerformClick()
+                                End Sub)
+        Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(NewDialog("FAddSymbol", "", False))
+        ' The valve is exploded: its item ID, model code and solenoid attributes do not become texts; the solenoid texts are written from their values.
+        Dim ents As List(Of Entity) = Entities(Directory.GetFiles(Path.Combine(library, "Hydraulic Symbols", "Symbols", "001", "001dwg")).Single())
+        Assert.Equal({"Solenoid1Function", "Solenoid2Function", "Y1", "Y2"}, ents.Where(Function(e) e.GetType() Is GetType(DBText)).Select(Function(t) CType(t, DBText).TextString).OrderBy(Function(t) t))
+    End Sub
+
+    <Fact>
     Public Sub APortSymbolIsAddedToTheLibrarysCustomPortsAsPlugged()
         Dim doc As Document = NewDrawing()
         AddGeometry(doc)

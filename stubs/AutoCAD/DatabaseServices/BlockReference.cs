@@ -66,7 +66,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
             a %= 2 * Math.PI; Rotation = a < 0 ? a + 2 * Math.PI : a;
             foreach (ObjectId id in AttributeCollection) (id.Target as Entity)?.TransformBy(m);
         }
-        /// <summary>Copies of the block's entities (its attribute definitions too), placed by this reference; its visible attributes become text.</summary>
+        /// <summary>Copies of the block's entities (its attribute definitions too), placed by this reference; its attribute references are not part of them.</summary>
         public override void Explode(DBObjectCollection entitySet)
         {
             if (!(BlockTableRecord.Target is BlockTableRecord btr)) return;
@@ -77,15 +77,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
                 var c = (Entity)e.Clone(); c.TransformBy(m);
                 if (c.Layer == "0") c.Layer = Layer;
                 entitySet.Add(c);
-            }
-            foreach (ObjectId id in AttributeCollection)
-            {
-                var a = (AttributeReference)id.Target;
-                if (a.Invisible) continue;
-                var t = new DBText();
-                foreach (var k in new[] { "Layer", "Color", "Position", "AlignmentPoint", "TextString", "Height", "Rotation", "WidthFactor", "HorizontalMode", "VerticalMode", "TextStyleId" })
-                    if (a.F.TryGetValue(k, out var v)) t.F[k] = v;
-                entitySet.Add(t);
             }
         }
         public void ExplodeToOwnerSpace()
