@@ -71,6 +71,18 @@ Public Class P021_GartaLix
         Assert.Equal({"FV-43.pdf"}, P003_HyDrawAddNewDisplayFormat.Find(Of ListBox)(Grid, "DocumentList").Items.Cast(Of LinkedDocument).Select(Function(d) d.FileName))
     End Sub
 
+    ''' <summary>
+    ''' A valve that the user picks (the host's CLICK, no command running) is shown in the grid.
+    ''' </summary>
+    <Fact>
+    Public Sub AValvePickedByTheUserIsShownInTheGrid()
+        Dim doc As Document = NewDrawing()
+        Dim SymbolID As ObjectId = AddValve(doc)
+        Run("PROPERTYMANAGER")
+        Run("CLICK " & SymbolID.Handle.ToString())
+        Assert.Equal("FV-43-24DC", Assert.IsType(Of Component)(SelectedItemGrid().SelectedObject).ModelData("ModelCode").Value)
+    End Sub
+
     <Fact>
     Public Sub AValueEditedInTheGridIsSavedToTheSymbolAndShownInItsText()
         Dim doc As Document = NewDrawing()

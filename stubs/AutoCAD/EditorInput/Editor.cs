@@ -20,6 +20,7 @@ namespace Autodesk.AutoCAD.EditorInput
         private Database Db => doc.Database;
         private ObjectId[] implied = new ObjectId[0];
         private ObjectId[] previous = new ObjectId[0];
+        private bool picked;
         public Matrix3d CurrentUserCoordinateSystem { get; set; } = Matrix3d.Identity;
         public bool IsQuiescent => doc.CommandInProgress == "";
         public bool UseCommandLineInterface => true;
@@ -255,8 +256,15 @@ namespace Autodesk.AutoCAD.EditorInput
         }
         public PromptSelectionResult SelectAll() => SelectAll(null);
         public PromptSelectionResult SelectAll(SelectionFilter filter) => Result(SpaceEntities(), filter);
-        public PromptSelectionResult SelectImplied() => Result(implied.Where(i => !i.IsErased), null);
-        public void SetImpliedSelection(ObjectId[] selectedObjects) { implied = selectedObjects ?? new ObjectId[0]; doc.RaiseImpliedSelectionChanged(); }
+        public PromptSelectionResult SelectImplied()
+        {
+            var r = Result(implied.Where(i => !i.IsErased), null);
+            if (picked && r.Value != null) foreach (SelectedObject o in r.Value) o.SelectionMethod = SelectionMethod.PickPoint;
+            return r;
+        }
+        public void SetImpliedSelection(ObjectId[] selectedObjects) { implied = selectedObjects ?? new ObjectId[0]; picked = false; doc.RaiseImpliedSelectionChanged(); }
+        /// <summary>A user's pick of the entity (the host's CLICK, DBLCLICK, RCLICK): it becomes the implied selection, picked by point.</summary>
+        internal void Pick(ObjectId id) { implied = new[] { id }; picked = true; doc.RaiseImpliedSelectionChanged(); }
         public void SetImpliedSelection(SelectionSet selectionSet) => SetImpliedSelection(selectionSet?.GetObjectIds());
         public PromptSelectionResult SelectPrevious() => Result(previous.Where(i => !i.IsErased), null);
         public PromptSelectionResult SelectLast() => Result(SpaceEntities().Reverse().Take(1), null);

@@ -21,7 +21,7 @@ namespace Autodesk.AutoCAD.EditorInput
     {
         public SelectedObject(ObjectId id) { ObjectId = id; }
         public ObjectId ObjectId { get; }
-        public SelectionMethod SelectionMethod => SelectionMethod.NonGraphical;
+        public SelectionMethod SelectionMethod { get; internal set; } = SelectionMethod.NonGraphical;
     }
     public enum SelectionMethod { NonGraphical = 0, PickPoint = 1, Window = 2, Crossing = 3, Fence = 4, SubEntity = 5, Unavailable = -1 }
 }

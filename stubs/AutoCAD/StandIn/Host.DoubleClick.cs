@@ -23,7 +23,8 @@ namespace Autodesk.AutoCAD.StandIn
             else Queue(macro.Replace("^C", ""));
         }
 
-        /// <summary>A click on the entity of the handle (DBLCLICK, the host program's RCLICK): it becomes the implied selection.</summary>
+        /// <summary>A user's click on the entity of the handle (CLICK, DBLCLICK, the host program's RCLICK): it becomes the
+        /// implied selection, picked by point.</summary>
         public static bool Click(Document doc, string handle, out ObjectId id)
         {
             id = ObjectId.Null;
@@ -33,7 +34,7 @@ namespace Autodesk.AutoCAD.StandIn
                 HostIO.WriteLine("No entity " + handle + ".");
                 return false;
             }
-            doc.Editor.SetImpliedSelection(new[] { id });
+            doc.Editor.Pick(id);
             return true;
         }
     }

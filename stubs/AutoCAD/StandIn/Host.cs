@@ -1,7 +1,8 @@
 // Part of the AutoCAD stand-in: what AutoCAD itself does for a plug-in. It opens drawings, NETLOADs plug-in
 // assemblies (calling each IExtensionApplication.Initialize and registering every CommandMethod), and runs
 // command lines: a line names a command (case-insensitive, a leading "_" or "." ignored) and the command's
-// prompts read the next lines. Built-in commands: LIST, SAVE file, ERASE, LINE, RECTANG, TEXT, EATTEDIT, QUIT.
+// prompts read the next lines. Built-in commands: LIST, SAVE file, ERASE, LINE, RECTANG, TEXT, EATTEDIT,
+// CLICK handle (a pick with no command running), QUIT.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -132,6 +133,7 @@ namespace Autodesk.AutoCAD.StandIn
                 case "LINE": Line(doc); return true;
                 case "REGEN": case "REDRAW": case "QUIT": return true;
                 case "ZOOM": HostIO.Write("\n[All/Extents/Window/Previous] <real time>: "); HostIO.ReadLine(); return true;
+                case "CLICK": if (Click(doc, arg, out _)) doc.Editor.RaiseEnteringQuiescentState(); return true;
                 case "DBLCLICK": DoubleClick(doc, arg); return true;
                 case "EATTEDIT": Eattedit(doc); return true;
                 case "RECTANG": case "RECTANGLE": Rectang(doc); return true;
