@@ -12,11 +12,12 @@ Public Class P021_GartaLix
     Implements IClassFixture(Of DataServiceFixture)
 
     ''' <summary>
-    ''' The objects manager, which keeps each drawing's system, and the palette, as the host loads them.
+    ''' The objects manager, which keeps each drawing's system, the palette and the connection command, as the host loads them.
     ''' </summary>
     Public Sub New(ByVal fixture As DataServiceFixture)
         Host.Load(GetType(HyDrawCAD_ObjectsManager.HyDrawObjectsManager).Assembly.Location)
         Host.Load(GetType(PropertyPaletteClass).Assembly.Location)
+        Host.Load(GetType(HyDrawCAD_Connections.CreateConnection).Assembly.Location)
     End Sub
 
     ''' <summary>
@@ -72,7 +73,8 @@ Public Class P021_GartaLix
     End Sub
 
     ''' <summary>
-    ''' A valve that the user picks (the host's CLICK, no command running) is shown in the grid.
+    ''' A valve that the user picks (the host's CLICK, no command running) is shown in the grid; once
+    ''' Esc has emptied the selection, a connection line picked next is shown in its place.
     ''' </summary>
     <Fact>
     Public Sub AValvePickedByTheUserIsShownInTheGrid()
@@ -81,6 +83,11 @@ Public Class P021_GartaLix
         Run("PROPERTYMANAGER")
         Run("CLICK " & SymbolID.Handle.ToString())
         Assert.Equal("FV-43-24DC", Assert.IsType(Of Component)(SelectedItemGrid().SelectedObject).ModelData("ModelCode").Value)
+        Run("CustomLine", "0,0", "10,0", "")
+        Threading.Thread.Sleep(600)   ' a user's pause: the palette takes no quiescent state within half a second of its last refresh
+        Run("*Cancel*")
+        Run("CLICK " & CType(doc.Database.CurrentSpaceId.GetObject(OpenMode.ForRead), BlockTableRecord).Cast(Of ObjectId).Last().Handle.ToString())
+        Assert.IsType(Of Connection)(SelectedItemGrid().SelectedObject)
     End Sub
 
     <Fact>

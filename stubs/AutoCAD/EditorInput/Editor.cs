@@ -263,8 +263,9 @@ namespace Autodesk.AutoCAD.EditorInput
             return r;
         }
         public void SetImpliedSelection(ObjectId[] selectedObjects) { implied = selectedObjects ?? new ObjectId[0]; picked = false; doc.RaiseImpliedSelectionChanged(); }
-        /// <summary>A user's pick of the entity (the host's CLICK, DBLCLICK, RCLICK): it becomes the implied selection, picked by point.</summary>
-        internal void Pick(ObjectId id) { implied = new[] { id }; picked = true; doc.RaiseImpliedSelectionChanged(); }
+        /// <summary>A user's pick of the entity (the host's CLICK, DBLCLICK, RCLICK): it becomes the implied selection, picked by point,
+        /// or is added to the entities picked before it.</summary>
+        internal void Pick(ObjectId id, bool add = false) { implied = add && picked ? implied.Union(new[] { id }).ToArray() : new[] { id }; picked = true; doc.RaiseImpliedSelectionChanged(); }
         public void SetImpliedSelection(SelectionSet selectionSet) => SetImpliedSelection(selectionSet?.GetObjectIds());
         public PromptSelectionResult SelectPrevious() => Result(previous.Where(i => !i.IsErased), null);
         public PromptSelectionResult SelectLast() => Result(SpaceEntities().Reverse().Take(1), null);

@@ -24,8 +24,8 @@ namespace Autodesk.AutoCAD.StandIn
         }
 
         /// <summary>A user's click on the entity of the handle (CLICK, DBLCLICK, the host program's RCLICK): it becomes the
-        /// implied selection, picked by point.</summary>
-        public static bool Click(Document doc, string handle, out ObjectId id)
+        /// implied selection, picked by point, or with add is added to what was picked before.</summary>
+        public static bool Click(Document doc, string handle, out ObjectId id, bool add = false)
         {
             id = ObjectId.Null;
             if (!long.TryParse(handle.Split('@')[0], System.Globalization.NumberStyles.HexNumber, null, out var h)
@@ -34,7 +34,7 @@ namespace Autodesk.AutoCAD.StandIn
                 HostIO.WriteLine("No entity " + handle + ".");
                 return false;
             }
-            doc.Editor.Pick(id);
+            doc.Editor.Pick(id, add);
             return true;
         }
     }

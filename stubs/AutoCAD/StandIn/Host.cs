@@ -94,6 +94,12 @@ namespace Autodesk.AutoCAD.StandIn
         public static bool Run(string line)
         {
             var ok = RunOne(line);
+            if (line.Trim() == Cancel)   // Esc typed at the Command prompt empties the selection of the picks
+            {
+                var ed = App.DocumentManager.MdiActiveDocument.Editor;
+                ed.SetImpliedSelection((ObjectId[])null);
+                ed.RaiseEnteringQuiescentState();
+            }
             RunQueued();
             App.RaiseIdle();
             return ok;
@@ -133,7 +139,7 @@ namespace Autodesk.AutoCAD.StandIn
                 case "LINE": Line(doc); return true;
                 case "REGEN": case "REDRAW": case "QUIT": return true;
                 case "ZOOM": HostIO.Write("\n[All/Extents/Window/Previous] <real time>: "); HostIO.ReadLine(); return true;
-                case "CLICK": if (Click(doc, arg, out _)) doc.Editor.RaiseEnteringQuiescentState(); return true;
+                case "CLICK": if (Click(doc, arg, out _, Convert.ToInt32(App.GetSystemVariable("PICKADD")) != 0)) doc.Editor.RaiseEnteringQuiescentState(); return true;
                 case "DBLCLICK": DoubleClick(doc, arg); return true;
                 case "EATTEDIT": Eattedit(doc); return true;
                 case "RECTANG": case "RECTANGLE": Rectang(doc); return true;
