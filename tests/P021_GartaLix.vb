@@ -108,6 +108,27 @@ Public Class P021_GartaLix
     End Sub
 
     ''' <summary>
+    ''' A port's flow typed a second time is saved and its text, made at the first, shows it.
+    ''' </summary>
+    <Fact>
+    Public Sub APortsFlowTypedTwiceIsSavedAndShownInItsText()
+        Dim doc As Document = NewDrawing()
+        Dim PortID As ObjectId
+        Assert.True(P015_HyDrawCADInsertSymbol.Insert(PortID, "Miscellaneous Symbols\dwg", "00148Circle.dwg", "Port", "", "P1", "0,0"))
+        Run("PROPERTYMANAGER")
+        HyDrawCAD_ObjectsManager.HyDrawObjectsManager.UpdateActiveHyDrawSystem(PortID)
+        HyDrawPropertyManager.ShowSymbolProperty(PortID)
+        Dim Rows As PropertyGrid = P003_HyDrawAddNewDisplayFormat.Find(Of PropertyGrid)(SelectedItemGrid(), "Grid")
+        For Each Typed As String In {"20", "25"}
+            System.ComponentModel.TypeDescriptor.GetProperties(Rows.SelectedObject)("Model Data.PortFlow").SetValue(Rows.SelectedObject, Typed)
+        Next
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Assert.Equal("25", New SymbolProperty(doc).ReadModelProperties(tr.GetObject(PortID, OpenMode.ForRead))("PortFlow").Value)
+        End Using
+        Assert.Contains("attribute PortFlow = ""25""", Run("LIST"))
+    End Sub
+
+    ''' <summary>
     ''' EDITCONPROP (its command object made once the palette has loaded, as at start-up) opens the
     ''' library's model selection for the selected symbol; the model chosen there gives the symbol
     ''' its values again.

@@ -17,7 +17,8 @@ Namespace Global.HyDrawCAD_InsertSymbol
         ''' <summary>
         ''' Shows a property of the symbol's model or design data as its attribute tagged with the
         ''' property's internal name, placed TextGap below the symbol's shape and its other property
-        ''' texts, or updates that attribute when the symbol has it.
+        ''' texts, or updates that attribute when the symbol has it; the property is kept, shown or
+        ''' not, in the symbol's display-property list, whose texts UpdateAllDisplayPropertyValue writes.
         ''' </summary>
         Public Sub AddDisplayProperties(ByVal SymbolID As ObjectId, ByVal InternalName As String, ByVal ApplicationID As Integer, ByVal ComponentType As String,
                                         ByVal TextHeight As Double, ByVal TextGap As Double, ByVal Visible As Boolean, ByVal TextStyle As String,
@@ -49,6 +50,11 @@ Namespace Global.HyDrawCAD_InsertSymbol
                                     att.Height = TextHeight
                                 End If
                                 att.Invisible = Not Visible
+                                Dim Root As XElement = If(DisplayPropertyRoot(br), New XElement("DisplayProperties", New XAttribute("ApplicationID", ApplicationID), New XAttribute("ComponentType", If(ComponentType, ""))))
+                                Dim el As XElement = Root.Elements("DisplayProperty").FirstOrDefault(Function(x) String.Equals(CStr(x.Attribute("InternalName")), InternalName, StringComparison.OrdinalIgnoreCase))
+                                If el Is Nothing Then el = New XElement("DisplayProperty", New XAttribute("InternalName", InternalName), New XAttribute("DisplayName", If(CStr(p?.Attribute("DisplayName")), InternalName))) : Root.Add(el)
+                                el.SetAttributeValue("Visible", Visible)
+                                SaveDisplayPropertyRoot(br, tr, Root)
                             End Sub)
         End Sub
 
