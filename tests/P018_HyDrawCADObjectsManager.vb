@@ -7,6 +7,7 @@ Imports OpenMode = Autodesk.AutoCAD.DatabaseServices.OpenMode
 Imports AcColor = Autodesk.AutoCAD.Colors.Color
 
 Public Class P018_HyDrawCADObjectsManager
+    Implements IClassFixture(Of DataServiceFixture)
 
     ''' <summary>
     ''' The plug-in as the host loads it (once a run): its Initialize hooks the drawings' events.
@@ -62,7 +63,7 @@ Public Class P018_HyDrawCADObjectsManager
 
     ''' <summary>
     ''' A parts-list table as the parts-list command writes one: a header row, then one row per item
-    ''' whose "Handle" custom data keys it to its symbols ("KEY" & handle & "_COMP", joined by ";"),
+    ''' whose "Handle" custom data keys it to its symbols ("Key" & handle & "_Comp", joined by ";"),
     ''' columns named by their "ColumnName" data, and the table tagged with "VESTHyDrawPartsList".
     ''' </summary>
     Private Shared Function AddPartsList(ByVal doc As Document, ParamArray rows()() As String) As ObjectId
@@ -99,7 +100,7 @@ Public Class P018_HyDrawCADObjectsManager
     End Function
 
     Private Shared Function KeyOf(ByVal id As ObjectId) As String
-        Return "KEY" & id.Handle.Value & "_COMP"
+        Return "Key" & id.Handle.Value & "_Comp"
     End Function
 
     ''' <summary>
@@ -221,6 +222,63 @@ Public Class P018_HyDrawCADObjectsManager
             Assert.Equal(AcColor.FromColor(System.Drawing.Color.Red), t.Cells(1, 2).ContentColor)
             Assert.Equal("True", t.Rows(1).GetCustomData("IsChanged"))
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' Three library hoses, the last with an accessory, in the parts list that 019 inserts (each row keyed as 019
+    ''' keys it); their IDs given anew by 022's dialog in the shipped style mark each row, the pending ID in its
+    ''' item cell, and Update Parts List then writes the new IDs.
+    ''' </summary>
+    <Fact>
+    Public Sub HoseIDsGivenAnewMarkTheirPartsListRowsUntilTheListIsUpdated()
+        LoadPlugIn()
+        ShippedSettings()
+        Dim doc As Document = NewDrawing()
+        Dim hoses() As ObjectId = {P015_HyDrawCADInsertSymbol.InsertHose("HA-08-500", "", "0,0"), P015_HyDrawCADInsertSymbol.InsertHose("HA-08-500", "", "40,0"),
+                                   P015_HyDrawCADInsertSymbol.InsertHose("HA-12-800", "", "80,0")}
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim oAccessories As New HyDrawSystem.Accessories
+            oAccessories.Add(New HyDrawSystem.Accessory With {.NameID = "AccessoryID0", .ComponentType = "Filter"})
+            oAccessories(0).ItemID.Value = "5"
+            Call New SymbolProperty(doc).SaveAccessories(tr.GetObject(hoses(2), OpenMode.ForWrite), oAccessories)
+            tr.Commit()
+        End Using
+        HyDrawObjectsManager.UpdateActiveHyDrawSystem(hoses(2))
+        TelvoVel.FPartsList.SetResourceManager(New RenneRo.ResManager)
+        Dim list As TelvoVel.FPartsList = TelvoVel.FPartsList.GetInstance(New ObjectIdCollection(hoses))
+        Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(list)
+        Try
+            P003_HyDrawAddNewDisplayFormat.Find(Of CheckBox)(list, "ChkHoses").Checked = True
+            P003_HyDrawAddNewDisplayFormat.Find(Of Button)(list, "ButtNext").PerformClick()
+            HostIO.In = New StringReader("100,50" & vbLf & "300,0" & vbLf)
+            P003_HyDrawAddNewDisplayFormat.Find(Of Button)(list, "ButtInsert").PerformClick()
+        Finally
+            list.Close()
+        End Try
+        Dim form As Type = GetType(HyDrawCAD_ReAssignHoseID.AutoRename).Assembly.GetType("HyDrawCAD_ReAssignHoseID.FHoseID")
+        form.GetMethod("SetResourceManager").Invoke(Nothing, {New RenneRo.ResManager})
+        Dim dlg As Form = Activator.CreateInstance(form, New ObjectIdCollection(hoses), CUtility.ReadData(doc))
+        Dim tm As Timer = P003_HyDrawAddNewDisplayFormat.Drive(
+            P003_HyDrawAddNewDisplayFormat.Stepping("FHoseID", Sub(f)
+                                                                  P003_HyDrawAddNewDisplayFormat.Find(Of TextBox)(f, "txtStartWith").Text = "80"
+                                                                  P003_HyDrawAddNewDisplayFormat.Find(Of Button)(f, "CommandGenerateItem").PerformClick()
+                                                              End Sub))
+        Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(dlg)
+        tm.Stop()
+        Dim Listed As String = Run("LIST")
+        Assert.Contains("row 1: 1* | 2 | HA-08-500", Listed)
+        Assert.Contains("row 2: 1* | 1 | HA-12-800", Listed)
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim t As Table = CType(tr.GetObject(doc.Database.CurrentSpaceId, OpenMode.ForRead), BlockTableRecord).Cast(Of ObjectId).
+                Select(Function(id) TryCast(tr.GetObject(id, OpenMode.ForRead), Table)).Single(Function(x) x IsNot Nothing)
+            Assert.Equal("H80", t.Cells(1, 0).GetCustomData("ITEMID"))
+            ' The accessory's row, keyed "Key<handle>_AccessoryID0", is marked too.
+            Assert.Equal({"True", "True", "True"}, {1, 2, 3}.Select(Function(r) CStr(t.Rows(r).GetCustomData("IsChanged"))))
+        End Using
+        HyDrawCAD_AutoUpadatePartList.AutoUpdatePartList.UpdatePartListTables()
+        Listed = Run("LIST")
+        Assert.Contains("row 1: H80 | 2 | HA-08-500", Listed)
+        Assert.Contains("row 2: H81 | 1 | HA-12-800", Listed)
     End Sub
 
 End Class

@@ -88,8 +88,8 @@ Partial Public Class HyDrawObjectsManager
                                     ' After stripping the markers, the key is a
                                     ' semicolon-separated list, so one row can refer to several
                                     ' components.
-                                    myString = myString.Replace("_COMP", "")
-                                    myString = myString.Replace("KEY", "")
+                                    myString = Replace(myString, "_COMP", "", Compare:=CompareMethod.Text)
+                                    myString = Replace(myString, "KEY", "", Compare:=CompareMethod.Text)
                                     Dim oArray() = myString.Split(New Char() {";"c}).ToArray
                                     For Each itm As String In oArray
                                         Dim TextAccessoryId As String = ""
@@ -98,7 +98,7 @@ Partial Public Class HyDrawObjectsManager
                                             ' the part before the first underscore is the
                                             ' component handle, and the part after it is the key
                                             ' into that component's Accessories.
-                                            If itm.Contains("ACCESSORYID") Then
+                                            If itm.ToUpper.Contains("ACCESSORYID") Then
                                                 ' fnd is reset once per row, not once per token, so
                                                 ' after one accessory token every later token in the
                                                 ' same row is also handled as an accessory.
