@@ -246,6 +246,33 @@ Public Class P009_HyDrawCADDataInterface
     End Sub
 
     ''' <summary>
+    ''' Accessories chosen as the property palette has them chosen (SelectComponent): a gauge found by its model
+    ''' code in the Accessories search and added twice is saved as two accessories of its component type.
+    ''' </summary>
+    <Fact>
+    Public Sub AccessoriesAddedInTheSelectionKeepTheirComponentType()
+        Dim accessories As New Accessories(), added As New Accessories(), saved As Boolean
+        FAccessory.SetResourceManager(New RenneRo.ResManager())
+        Answer(Sub() saved = New FAccessory().SelectComponent(accessories, "Hydraulic", UnitType.Metric, added), AddressOf AddTwoGauges)
+        Assert.True(saved)
+        Assert.Equal({"Pressure Gauge", "Pressure Gauge"}, accessories.Cast(Of Accessory)().Select(Function(a) a.ComponentType))
+    End Sub
+
+    ''' <summary>FAccessory answered as a user does: the Accessories search for CPG-400, the gauge found added twice, OK.</summary>
+    Friend Shared Sub AddTwoGauges(ByVal f As Form)
+        CType(Find(f, "RbtnAccessories"), RadioButton).PerformClick()
+        Find(f, "txtModelCode").Text = "CPG-400"
+        CType(Find(f, "ButtSearch"), Button).PerformClick()
+        Dim found As ListView = CType(Find(f, "LVComp"), ListView)
+        found.Items(0).Selected = True
+        found.Items(0).Focused = True
+        For Each click As Integer In {1, 2}
+            CType(Find(f, "ButAdd"), Button).PerformClick()
+        Next
+        CType(Find(f, "ButSave"), Button).PerformClick()
+    End Sub
+
+    ''' <summary>
     ''' On a first start (the shipped online data settings) the list opens as it does later: "All" first,
     ''' the library's manufacturers after it, all ticked. "All" cleared and two manufacturers ticked (each
     ''' picked, then ticked, as a click does), both are kept.

@@ -366,6 +366,8 @@ Public Class FAccessory
         End If
 
         Dim existingLVItem As ListViewItem = CType(LVComp.FocusedItem.Clone, ListViewItem)
+        ' The component type ID is kept in the sub-item's Tag, which Mono's Clone leaves behind.
+        existingLVItem.SubItems(1).Tag = LVComp.FocusedItem.SubItems(1).Tag
         Dim exist As Boolean
         ' A model code already in the selection only gets its quantity raised by one; no second
         ' row is added.
