@@ -281,4 +281,25 @@ Public Class P018_HyDrawCADObjectsManager
         Assert.Contains("row 2: H81 | 1 | HA-12-800", Listed)
     End Sub
 
+    ''' <summary>
+    ''' In the shipped style (kOption0) a system accessory added in quantity on the property palette's System tab
+    ''' (its Accessory button, two CPG-400 gauges) saves both, numbered alike: the first keeps the number it shares.
+    ''' </summary>
+    <Fact>
+    Public Sub SystemAccessoriesAddedInQuantityAreSavedWithTheirItemIDs()
+        LoadPlugIn()
+        ShippedSettings()
+        Dim doc As Document = NewDrawing()
+        Host.Load(GetType(GartaLix.PropertyPaletteClass).Assembly.Location)
+        Run("PROPERTYMANAGER")
+        Dim Palette As Form = System.Windows.Forms.Application.OpenForms.Cast(Of Form).Single(Function(f) f.Controls.Find("HyDrawPropertyGridSystem", True).Any())
+        P003_HyDrawAddNewDisplayFormat.Find(Of TabControl)(Palette, "TabControl1").SelectedIndex = 1
+        Dim SystemGrid As Control = P003_HyDrawAddNewDisplayFormat.Find(Of Control)(Palette, "HyDrawPropertyGridSystem")
+        P009_HyDrawCADDataInterface.Answer(Sub() P003_HyDrawAddNewDisplayFormat.Find(Of Button)(SystemGrid, "AccessoryFetch").PerformClick(),
+                                           AddressOf P009_HyDrawCADDataInterface.AddTwoGauges)
+        Dim Saved As New HyDrawSystem.HyDSystem
+        Call New SymbolProperty(doc).ReadSystemAccessory(Saved)
+        Assert.Equal({"1", "1"}, Saved.Accessories.Cast(Of HyDrawSystem.Accessory).Select(Function(a) a.ItemID.Value))
+    End Sub
+
 End Class

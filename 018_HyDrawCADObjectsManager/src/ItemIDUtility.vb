@@ -1224,14 +1224,16 @@ Friend Class ItemIDUtility
                         separator = "."
                     End If
                     ' JIGvarnished renames "P5" to "P5A" and gives the new item count "B". The NUM
-                    ' styles use "1" and "2" with the separator, giving "P5-1" and "P5-2". Other
-                    ' styles set no new ID here.
+                    ' styles use "1" and "2" with the separator, giving "P5-1" and "P5-2". kOption0
+                    ' counts nothing: the existing item keeps the number it shares ("P5, P5").
                     If DRGSettings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kOption1 Then
                         ItemIDCount = "B"
                         IdenticalItemDetails.ItemID = CompCodeOrISOPrefix + ItemIDSeqNum + "A"
                     ElseIf DRGSettings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kOption2 Or DRGSettings.NamingStyle = HyDrawCAD2021_Utility.Settings.EnumNamingStyle.kOption3 Then
                         ItemIDCount = "2"
                         IdenticalItemDetails.ItemID = CompCodeOrISOPrefix + ItemIDSeqNum + separator + "1"
+                    Else
+                        IdenticalItemDetails.ItemID = CompCodeOrISOPrefix + ItemIDSeqNum
                     End If
                     ItemCountList.Add(1, 1)
                     ItemCountList.Add(2, 2)
