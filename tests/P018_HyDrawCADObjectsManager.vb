@@ -255,16 +255,7 @@ Public Class P018_HyDrawCADObjectsManager
         Finally
             list.Close()
         End Try
-        Dim form As Type = GetType(HyDrawCAD_ReAssignHoseID.AutoRename).Assembly.GetType("HyDrawCAD_ReAssignHoseID.FHoseID")
-        form.GetMethod("SetResourceManager").Invoke(Nothing, {New RenneRo.ResManager})
-        Dim dlg As Form = Activator.CreateInstance(form, New ObjectIdCollection(hoses), CUtility.ReadData(doc))
-        Dim tm As Timer = P003_HyDrawAddNewDisplayFormat.Drive(
-            P003_HyDrawAddNewDisplayFormat.Stepping("FHoseID", Sub(f)
-                                                                  P003_HyDrawAddNewDisplayFormat.Find(Of TextBox)(f, "txtStartWith").Text = "80"
-                                                                  P003_HyDrawAddNewDisplayFormat.Find(Of Button)(f, "CommandGenerateItem").PerformClick()
-                                                              End Sub))
-        Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(dlg)
-        tm.Stop()
+        P022_HyDrawCADReAssignHoseID.NumberFrom80(doc, hoses)
         Dim Listed As String = Run("LIST")
         Assert.Contains("row 1: 1* | 2 | HA-08-500", Listed)
         Assert.Contains("row 2: 1* | 1 | HA-12-800", Listed)

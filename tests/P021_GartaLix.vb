@@ -5,8 +5,8 @@ Imports HyDrawSystem
 
 ''' <summary>
 ''' The property palette (021), opened by its PropertyManager command as 004 starts it: the symbol,
-''' line or envelope that the commands select is shown with its properties, accessories and linked
-''' files, and a value edited in its grid is written back to the drawing.
+''' port, line or envelope that the user picks (or that a command shows) is shown with its properties,
+''' accessories and linked files, and a value edited in its grid is written back to the drawing.
 ''' </summary>
 Public Class P021_GartaLix
     Implements IClassFixture(Of DataServiceFixture)
@@ -106,7 +106,8 @@ Public Class P021_GartaLix
 
     ''' <summary>
     ''' A library port's size and flow typed into the palette's model data rows are kept with the
-    ''' port, as the port list (020) shows them.
+    ''' port, as the port list (020) shows them; the flow typed a second time is shown in its text,
+    ''' made at the first.
     ''' </summary>
     <Fact>
     Public Sub APortsSizeAndFlowTypedInTheGridShowInThePortList()
@@ -117,33 +118,13 @@ Public Class P021_GartaLix
         HyDrawCAD_ObjectsManager.HyDrawObjectsManager.UpdateActiveHyDrawSystem(PortID)
         HyDrawPropertyManager.ShowSymbolProperty(PortID)
         Dim Rows As PropertyGrid = P003_HyDrawAddNewDisplayFormat.Find(Of PropertyGrid)(SelectedItemGrid(), "Grid")
-        For Each Typed As String() In {({"PortType", "SAE"}), ({"NominalSize", "1/2"}), ({"PortFlow", "20"})}
+        For Each Typed As String() In {({"PortType", "SAE"}), ({"NominalSize", "1/2"}), ({"PortFlow", "20"}), ({"PortFlow", "25"})}
             System.ComponentModel.TypeDescriptor.GetProperties(Rows.SelectedObject)("Model Data." & Typed(0)).SetValue(Rows.SelectedObject, Typed(1))
         Next
         Dim list As HyDrawCAD_PortList.FPortList = P020_HyDrawCADPortList.ListPorts(New List(Of ObjectId) From {PortID}, False)
         Dim Listed As String() = P020_HyDrawCADPortList.Rows(list)
         list.Close()
-        Assert.Equal({"P1|SAE|1/2|20"}, Listed)
-    End Sub
-
-    ''' <summary>
-    ''' A port's flow typed a second time is saved and its text, made at the first, shows it.
-    ''' </summary>
-    <Fact>
-    Public Sub APortsFlowTypedTwiceIsSavedAndShownInItsText()
-        Dim doc As Document = NewDrawing()
-        Dim PortID As ObjectId
-        Assert.True(P015_HyDrawCADInsertSymbol.Insert(PortID, "Miscellaneous Symbols\dwg", "00148Circle.dwg", "Port", "", "P1", "0,0"))
-        Run("PROPERTYMANAGER")
-        HyDrawCAD_ObjectsManager.HyDrawObjectsManager.UpdateActiveHyDrawSystem(PortID)
-        HyDrawPropertyManager.ShowSymbolProperty(PortID)
-        Dim Rows As PropertyGrid = P003_HyDrawAddNewDisplayFormat.Find(Of PropertyGrid)(SelectedItemGrid(), "Grid")
-        For Each Typed As String In {"20", "25"}
-            System.ComponentModel.TypeDescriptor.GetProperties(Rows.SelectedObject)("Model Data.PortFlow").SetValue(Rows.SelectedObject, Typed)
-        Next
-        Using tr As Transaction = doc.TransactionManager.StartTransaction()
-            Assert.Equal("25", New SymbolProperty(doc).ReadModelProperties(tr.GetObject(PortID, OpenMode.ForRead))("PortFlow").Value)
-        End Using
+        Assert.Equal({"P1|SAE|1/2|25"}, Listed)
         Assert.Contains("attribute PortFlow = ""25""", Run("LIST"))
     End Sub
 

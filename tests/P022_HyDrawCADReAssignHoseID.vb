@@ -86,6 +86,12 @@ Public Class P022_HyDrawCADReAssignHoseID
         Dim doc As Document = NewDrawing()
         Dim hoses() As ObjectId = {P015_HyDrawCADInsertSymbol.InsertHose("HA-08-500", "", "0,0"), P015_HyDrawCADInsertSymbol.InsertHose("HA-08-500", "", "40,0"),
                                    P015_HyDrawCADInsertSymbol.InsertHose("HA-12-800", "", "80,0")}
+        NumberFrom80(doc, hoses)
+        Assert.Equal({"H80", "H80", "H81"}, hoses.Select(Function(h) ItemID(doc, h)))
+    End Sub
+
+    ''' <summary>The hoses numbered from 80 in FHoseID, as the command opens it.</summary>
+    Friend Shared Sub NumberFrom80(ByVal doc As Document, ByVal hoses() As ObjectId)
         Dim form As Type = Part.GetType("HyDrawCAD_ReAssignHoseID.FHoseID")
         form.GetMethod("SetResourceManager").Invoke(Nothing, {New RenneRo.ResManager})
         Dim dlg As Form = Activator.CreateInstance(form, New ObjectIdCollection(hoses), HyDrawCAD2021_Utility.CUtility.ReadData(doc))
@@ -96,7 +102,6 @@ Public Class P022_HyDrawCADReAssignHoseID
                                                               End Sub))
         Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(dlg)
         tm.Stop()
-        Assert.Equal({"H80", "H80", "H81"}, hoses.Select(Function(h) ItemID(doc, h)))
     End Sub
 
 End Class
