@@ -90,6 +90,34 @@ Public Class P022_HyDrawCADReAssignHoseID
         Assert.Equal({"H80", "H80", "H81"}, hoses.Select(Function(h) ItemID(doc, h)))
     End Sub
 
+    ''' <summary>
+    ''' The first hose given a new accessory of the library's type in the palette (009's dialog, as 021 opens it):
+    ''' the accessory takes the properties that every model has, its model code among them, so the hoses after it
+    ''' are numbered too, the identical one sharing the first's number.
+    ''' </summary>
+    <Fact>
+    Public Sub AHoseGivenANewAccessoryInThePaletteIsNumberedWithTheOthers()
+        Host.Load(GetType(GartaLix.PropertyPaletteClass).Assembly.Location)
+        ShippedSettings()
+        Dim doc As Document = NewDrawing()
+        Dim hoses() As ObjectId = {P015_HyDrawCADInsertSymbol.InsertHose("HA-08-500", "", "0,0"), P015_HyDrawCADInsertSymbol.InsertHose("HA-08-500", "", "40,0"),
+                                   P015_HyDrawCADInsertSymbol.InsertHose("HA-12-800", "", "80,0")}
+        HyDrawCAD_ObjectsManager.HyDrawObjectsManager.UpdateActiveHyDrawSystem(hoses(0))
+        Run("PROPERTYMANAGER")
+        Run("CLICK " & hoses(0).Handle.ToString())
+        Dim tm As Timer = P003_HyDrawAddNewDisplayFormat.Drive(
+            P003_HyDrawAddNewDisplayFormat.Stepping("SelectNewAccessory", Sub(f)
+                                                                              P003_HyDrawAddNewDisplayFormat.Find(Of RadioButton)(f, "RbtnAccessory").Checked = True
+                                                                              P003_HyDrawAddNewDisplayFormat.Find(Of ListBox)(f, "LSAccCompType").SelectedItem = "Filter"
+                                                                              P003_HyDrawAddNewDisplayFormat.Find(Of Button)(f, "ButOk").PerformClick()
+                                                                          End Sub))
+        Dim Palette As Form = System.Windows.Forms.Application.OpenForms.Cast(Of Form).Single(Function(f) f.Controls.Find("HyDrawPropertyGrid", True).Any())
+        P003_HyDrawAddNewDisplayFormat.Find(Of Button)(Palette, "AccessoryNew").PerformClick()
+        tm.Stop()
+        NumberFrom80(doc, hoses)
+        Assert.Equal({"H80", "H80", "H81"}, hoses.Select(Function(h) ItemID(doc, h)))
+    End Sub
+
     ''' <summary>The hoses numbered from 80 in FHoseID, as the command opens it.</summary>
     Friend Shared Sub NumberFrom80(ByVal doc As Document, ByVal hoses() As ObjectId)
         Dim form As Type = Part.GetType("HyDrawCAD_ReAssignHoseID.FHoseID")

@@ -213,10 +213,14 @@ namespace HyDrawDataServiceStandIn
         public DataTable GetDesignProperties() => Library.Use(d =>
             Library.Copy("DesignProperties", "DesignProperties", Library.Table("DesignProperties").Rows.Cast<DataRow>(), "DesignPropertyID:int", "InternalName", "DisplayName", "ModelPropertyID:int"));
 
+        /// <summary>The properties that every model has, kept as the model's own columns.</summary>
+        static readonly string[] ModelColumns = { "ModelCode", "BaseModel", "PartNumber", "Manufacturer" };
+
+        /// <summary>The type's properties, those that every model has among them (a new accessory of the type takes them all).</summary>
         public DataTable GetCompCustProperty(string comTypeId) => Library.Use(d =>
         {
             var ids = new HashSet<string>(Library.Rows("ComponentTypeProperties", "ComponentTypeID", comTypeId).Select(r => r["PropertyID"].ToString()));
-            return Library.Copy("Properties", "Properties", Library.Table("Properties").Rows.Cast<DataRow>().Where(p => ids.Contains(p["PropertyID"].ToString())),
+            return Library.Copy("Properties", "Properties", Library.Table("Properties").Rows.Cast<DataRow>().Where(p => ids.Contains(p["PropertyID"].ToString()) || ModelColumns.Contains(p["InternalName"].ToString())),
                 "PropertyID:int", "InternalName", "DisplayName", "PropertyDataType:int", "UnitCategory:int", "SortKey:int");
         });
 
@@ -263,7 +267,7 @@ namespace HyDrawDataServiceStandIn
             if (model == null) return new PropertySpec[0];
             string id = model["ModelCodeID"].ToString();
             var specs = new List<PropertySpec>();
-            foreach (string column in new[] { "ModelCode", "BaseModel", "PartNumber", "Manufacturer" })
+            foreach (string column in ModelColumns)
                 specs.Add(new PropertySpec(column, Library.Rows("Properties", "InternalName", column).Select(p => p["DisplayName"].ToString()).FirstOrDefault() ?? column, model[column].ToString()));
             foreach (DataRow link in Library.Rows("ComponentTypeProperties", "ComponentTypeID", model["ComponentTypeID"]))
             {
