@@ -70,7 +70,8 @@ Public Module DisplayPropertyXml
         Return Props
     End Function
 
-    Private Function Find(ByVal Root As XElement, ByVal InternalName As String) As XElement
+    ''' <summary>The list's display property of the internal name (any case), or Nothing.</summary>
+    Public Function Find(ByVal Root As XElement, ByVal InternalName As String) As XElement
         Return Root.Elements("DisplayProperty").FirstOrDefault(Function(x) String.Equals(CStr(x.Attribute("InternalName")), InternalName, StringComparison.OrdinalIgnoreCase))
     End Function
 

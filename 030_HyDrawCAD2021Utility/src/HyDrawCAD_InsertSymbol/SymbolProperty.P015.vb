@@ -51,7 +51,7 @@ Namespace Global.HyDrawCAD_InsertSymbol
                                 End If
                                 att.Invisible = Not Visible
                                 Dim Root As XElement = If(DisplayPropertyRoot(br), New XElement("DisplayProperties", New XAttribute("ApplicationID", ApplicationID), New XAttribute("ComponentType", If(ComponentType, ""))))
-                                Dim el As XElement = Root.Elements("DisplayProperty").FirstOrDefault(Function(x) String.Equals(CStr(x.Attribute("InternalName")), InternalName, StringComparison.OrdinalIgnoreCase))
+                                Dim el As XElement = HyDrawSystem.DisplayPropertyXml.Find(Root, InternalName)
                                 If el Is Nothing Then el = New XElement("DisplayProperty", New XAttribute("InternalName", InternalName), New XAttribute("DisplayName", If(CStr(p?.Attribute("DisplayName")), InternalName))) : Root.Add(el)
                                 el.SetAttributeValue("Visible", Visible)
                                 SaveDisplayPropertyRoot(br, tr, Root)
