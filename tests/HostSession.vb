@@ -10,6 +10,10 @@ Imports Autodesk.AutoCAD.StandIn
 Public Module HostSession
 
     Public Function NewDrawing() As Document
+        ' The test runner's synchronization context is taken off: in the host every command runs on one
+        ' thread, while with the runner's the next test may run on another, and a window that an earlier
+        ' test opened then waits for ever under Mono when it is shown or hidden.
+        Threading.SynchronizationContext.SetSynchronizationContext(Nothing)
         ' What an earlier test's dialog sent to the command line runs first, as it would when the
         ' application goes idle, in the drawing it was sent to.
         Dim Input As TextReader = HostIO.In, Output As TextWriter = HostIO.Out

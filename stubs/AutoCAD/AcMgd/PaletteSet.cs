@@ -18,14 +18,7 @@ namespace Autodesk.AutoCAD.Windows
         public bool Visible
         {
             get => window.Visible;
-            set
-            {
-                // AutoCAD has one UI thread; a caller here may run on another thread than the one that made the window
-                // (the tests' runner moves between threads), and under Mono a form shown or hidden from another thread
-                // waits for ever for messages that go to its own thread: the window is made again on this thread.
-                if (window.IsHandleCreated && window.InvokeRequired) typeof(Control).GetMethod("RecreateHandle", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(window, null);
-                if (value) window.Show(); else window.Hide();
-            }
+            set { if (value) window.Show(); else window.Hide(); }
         }
     }
 }
