@@ -284,10 +284,12 @@ Public Class P018_HyDrawCADObjectsManager
         Host.Load(GetType(GartaLix.PropertyPaletteClass).Assembly.Location)
         Run("PROPERTYMANAGER")
         Dim Palette As Form = System.Windows.Forms.Application.OpenForms.Cast(Of Form).Single(Function(f) f.Controls.Find("HyDrawPropertyGridSystem", True).Any())
-        P003_HyDrawAddNewDisplayFormat.Find(Of TabControl)(Palette, "TabControl1").SelectedIndex = 1
+        Dim Tabs As TabControl = P003_HyDrawAddNewDisplayFormat.Find(Of TabControl)(Palette, "TabControl1")
+        Tabs.SelectedIndex = 1
         Dim SystemGrid As Control = P003_HyDrawAddNewDisplayFormat.Find(Of Control)(Palette, "HyDrawPropertyGridSystem")
         P009_HyDrawCADDataInterface.Answer(Sub() P003_HyDrawAddNewDisplayFormat.Find(Of Button)(SystemGrid, "AccessoryFetch").PerformClick(),
                                            AddressOf P009_HyDrawCADDataInterface.AddTwoGauges)
+        Tabs.SelectedIndex = 0   ' the palette, which later tests share, is left on its Selected item tab
         Dim Saved As New HyDrawSystem.HyDSystem
         Call New SymbolProperty(doc).ReadSystemAccessory(Saved)
         Assert.Equal({"1", "1"}, Saved.Accessories.Cast(Of HyDrawSystem.Accessory).Select(Function(a) a.ItemID.Value))
