@@ -136,6 +136,26 @@ Public Class P014_HyDrawCADHoseList
         Assert.Equal("Hose 3/4in", table.Cells(2, 2).TextString)
     End Sub
 
+    ''' <summary>
+    ''' Hose IDs whose number runs past ten digits (a dated part number, as a user may type one) are ordered
+    ''' by that number too.
+    ''' </summary>
+    <Fact>
+    Public Sub HoseIDsWithLongNumbersAreOrderedByTheirValue()
+        ShippedSettings()
+        Dim doc As Document = NewDrawing()
+        Dim ids() As ObjectId = {P015_HyDrawCADInsertSymbol.InsertHose("HA-08-500", "", "0,0"), P015_HyDrawCADInsertSymbol.InsertHose("HA-12-800", "", "40,0")}
+        SymbolProperty.UpadateItemID(ids(0), "H20261216010", doc)
+        SymbolProperty.UpadateItemID(ids(1), "H20261216009", doc)
+        HyDrawCAD_HoseList.FHoseList.SetResourceManager(New RenneRo.ResManager)
+        Dim list As HyDrawCAD_HoseList.FHoseList = HyDrawCAD_HoseList.FHoseList.GetInstance(New ObjectIdCollection(ids))
+        Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(list)
+        Find(Of Button)(list, "ButtNext").PerformClick()
+        Dim listed() As String = Rows(list)
+        list.Close()
+        Assert.Equal({"H20261216009|1|Hose 3/4in|31.5", "H20261216010|1|Hose 1/2in|19.7"}, listed)
+    End Sub
+
     <Fact>
     Public Sub ListIsExportedToExcelWithItsHeading()
         Dim list As HyDrawCAD_HoseList.FHoseList = OpenList(NewDrawing(), False, "1", "HA-08-500")

@@ -93,7 +93,7 @@ namespace HyDrawCAD_HoseList
                 // Runs are compared numerically only when both are digit runs; a digit run against
                 // a text run falls back to a string compare.
                 if ((char.IsDigit(subStr1[0]) && char.IsDigit(subStr2[0])))
-                    result = int.Parse(str1).CompareTo(int.Parse(str2));
+                    result = CompareDigitRuns(new string(subStr1, 0, x1), new string(subStr2, 0, y1));
                 else
                     result = str1.CompareTo(str2);
 
@@ -104,6 +104,15 @@ namespace HyDrawCAD_HoseList
             // Every compared run matched, so the shorter label comes first: "A1" sorts before
             // "A1B".
             return length1 - length2;
+        }
+
+        private static int CompareDigitRuns(string a, string b)
+        {
+            a = a.TrimStart('0');
+            b = b.TrimStart('0');
+            if (a.Length != b.Length)
+                return a.Length.CompareTo(b.Length);
+            return string.CompareOrdinal(a, b);
         }
     }
 
