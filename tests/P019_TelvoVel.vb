@@ -96,6 +96,29 @@ Public Class P019_TelvoVel
     End Sub
 
     ''' <summary>
+    ''' Item IDs whose number runs past ten digits (a dated part number, as a user may type one) are ordered
+    ''' by that number too.
+    ''' </summary>
+    <Fact>
+    Public Sub ItemIDsWithLongNumbersAreOrderedByTheirValue()
+        ShippedSettings()
+        Dim doc As Document = NewDrawing()
+        Dim ids(1) As ObjectId
+        For i As Integer = 0 To 1
+            Assert.True(P015_HyDrawCADInsertSymbol.InsertValve(ids(i), "", (i * 40) & ",0"))
+            SymbolProperty.UpadateItemID(ids(i), {"V20261216010", "V20261216009"}(i), doc)
+        Next
+        TelvoVel.FPartsList.SetResourceManager(New RenneRo.ResManager)
+        Dim list As TelvoVel.FPartsList = TelvoVel.FPartsList.GetInstance(New ObjectIdCollection(ids))
+        Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(list)
+        Find(Of Button)(list, "ButtNext").PerformClick()
+        Dim grid As DataGridView = Find(Of DataGridView)(list, "DataGridPartsList")
+        Dim listed() As String = grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("ItemID").Value)).ToArray()
+        list.Close()
+        Assert.Equal({"V20261216009", "V20261216010"}, listed)
+    End Sub
+
+    ''' <summary>
     ''' A parts list inserted, then a valve erased (its row's quantity marked) and a hose added: Update Parts List on
     ''' the table's right-click menu (its command stops at the licence check here) brings the table up to date, as
     ''' its command does past the check; a row whose symbols are all gone leaves the table.

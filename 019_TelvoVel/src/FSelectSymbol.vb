@@ -441,10 +441,11 @@ Public Class CustomComparator
             Dim string2 As String = New String(portion2)
 
             If Char.IsDigit(portion1(0)) And Char.IsDigit(portion2(0)) Then
-                ' A digit run beyond the Integer range makes Parse throw.
-                Dim NumberOne As Integer = Integer.Parse(string1)
-                Dim NumberTwo As Integer = Integer.Parse(string2)
-                result = NumberOne.CompareTo(NumberTwo)
+                ' Digit runs compare by value, whatever their length: without leading zeros the
+                ' longer run is the larger.
+                Dim NumberOne As String = New String(portion1, 0, counter1).TrimStart("0"c)
+                Dim NumberTwo As String = New String(portion2, 0, counter2).TrimStart("0"c)
+                result = If(NumberOne.Length = NumberTwo.Length, String.CompareOrdinal(NumberOne, NumberTwo), NumberOne.Length.CompareTo(NumberTwo.Length))
             Else
                 ' String comparison.
                 result = string1.CompareTo(string2)
