@@ -11,7 +11,7 @@ Partial Public Class CCommand
 
 #Region "JIS Symbol"
 
-    '#7970, 20141201, Rewrite, from old version 20121012.
+    '20141201, Rewrite, from old version 20121012.
     Private Shared Sub UpdateFlipXData(ByRef blkRef As BlockReference, _
                                        ByVal oTrans As Transaction, _
                                        ByVal IsFHorizontal As Boolean, _
@@ -28,7 +28,7 @@ Partial Public Class CCommand
 
         Dim rb As ResultBuffer = blkRef.GetXDataForApplication("FlipAndRotate")
         ' Only the presence of "StackData" XData matters here; its contents are never read.
-        Dim rb_RotAndFlip As ResultBuffer = blkRef.GetXDataForApplication(StackXData) '#9912, 20170418, add DrawPoint Command
+        Dim rb_RotAndFlip As ResultBuffer = blkRef.GetXDataForApplication(StackXData) '20170418, add DrawPoint Command
         If Not IsNothing(rb_RotAndFlip) Then
             IsFlip_rotCount = True
         End If
@@ -162,7 +162,6 @@ Partial Public Class CCommand
         blkRef.DowngradeOpen()
     End Sub
 
-    'Fix bug #6252, #6710, #6708, #6715
     '2013.06.03, Solenoid用的特別做法. 因為計算出來的位置是錯的, 先保留, 往後再拿掉.
     '注意到每個Symbol大小有所不同
     Private Function RelocateSolenoidIDS(ByVal acTrans As Transaction, ByVal BasePoint As Point3d, ByVal FlipHorizontal As Boolean, ByVal oAttCol As AttributeCollection, ByVal InsideDict As Dictionary(Of String, Boolean)) As Point3d
@@ -175,7 +174,7 @@ Partial Public Class CCommand
             ' InsideDict must hold the tag of every non-erased attribute, or the lookup throws
             ' KeyNotFoundException.
             If Not InsideDict(AttRef.Tag) Then Continue For
-            '#6412, 20141217, 顯示位置解決
+            '20141217, 顯示位置解決
             If AttRef.Tag.ToUpperInvariant = "ITEM#" Then Continue For
 
             If AttRef.TextString = "" Then Continue For
@@ -184,10 +183,10 @@ Partial Public Class CCommand
 
             If AttRef.IsMTextAttribute Then
                 AttRef.UpdateMTextAttribute()
-                AttRef.AdjustAlignment(acDoc.Database)  'Fix bug #6248, 2013.06.03.
+                AttRef.AdjustAlignment(acDoc.Database)
             End If
 
-            '2013.04.16, Fixed text position error when mirror symbol and tag numbers. Fix bug #6254.
+            '2013.04.16, Fixed text position error when mirror symbol and tag numbers.
             Dim TextExt As Extents3d = AttRef.GeometricExtents
             Dim TextMax As Point3d = TextExt.MaxPoint
             Dim TextMin As Point3d = TextExt.MinPoint
@@ -229,7 +228,7 @@ Partial Public Class CCommand
     End Function
 
     'If IDS FlipHorizontal and FlipVertical then need to reset the symbol location (when ReSetBasePoint be used)
-    '#6999, 20150729, Solve VLV symbol flip error
+    '20150729, Solve VLV symbol flip error
     Private Shared Function GetLocationAfterReset(ByVal LocationPoint As Point3d, _
                                                   ByVal ExtentsBefore As Extents3d, _
                                                   ByVal ExtentsAfter As Extents3d) As Point3d
@@ -328,7 +327,7 @@ CommitTrans:
     'Get RGB by AutoColor.
     'Num(1=Red,2=Green,3=Blue).
     'ex: GetRGB(513, 1)=1, ex: GetRGB(513, 2)=2, ex: GetRGB(513, 3)=0
-    '#5272, 20130730, Fixed color error.
+    '20130730, Fixed color error.
     Private Function GetRGB(ByRef RGBVal As Integer, ByRef Num As Short) As Integer
         If (Num > 0) And (Num < 4) And (RGBVal > -1) And (RGBVal < 16777216) Then
             ' Num picks a byte from the low end: the value is divided by 1, 256 or 65536, then
@@ -381,7 +380,7 @@ CommitTrans:
     End Function
 #End Region
 
-    '#7153, 20140407, Dimension table XData change to DimTableData, add LineWeight item.
+    '20140407, Dimension table XData change to DimTableData, add LineWeight item.
     '根據當前值，回傳LineWeight是哪一個值
     Public Shared Function SelectLineWeight(ByVal Value As Double) As LineWeight
         ' Only exactly 0 gives LineWeight000 here. Each later branch picks the standard weight at

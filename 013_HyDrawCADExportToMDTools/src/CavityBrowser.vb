@@ -170,7 +170,6 @@ Partial Public Class CavityBrowser
     ' Highpoint Library related variable
     Private EmbossTextCollHI As Collection
     ' Highpoint Manifold
-    'Fix for Defect#7783
     'to track Event if it is Coming from Cavity Browser or from New Cavity Creation 
     Private CavitiesCollection As Collection
 #End Region

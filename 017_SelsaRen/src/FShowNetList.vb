@@ -112,7 +112,7 @@ Public Class FShowNetList
         Dim xlRange As Microsoft.Office.Interop.Excel.Range
 
         ' This makes sure a workbook with a sheet exists before Sheets(1) is read.
-        If xlApp.ActiveWorkbook Is Nothing Then 'Added 19th Sep 2006 to handle error as per devtrac 1733
+        If xlApp.ActiveWorkbook Is Nothing Then 'Added 19th Sep 2006 to handle error
             xlApp.Workbooks.Add()
         End If
         If xlApp.ActiveWorkbook.Sheets.Count = 0 Then
@@ -149,7 +149,7 @@ Public Class FShowNetList
             If AddHeader = True Then
 
                 'Write the Header Text
-                xlRange.Cells(HeaderRowIndex, 1 + intColRowIndex) = NetListDataGridView.Columns(intColRowIndex).HeaderText  'Changed on Oct 18,2006 as per devtrac 1458
+                xlRange.Cells(HeaderRowIndex, 1 + intColRowIndex) = NetListDataGridView.Columns(intColRowIndex).HeaderText  'Changed on Oct 18,2006
 
                 'Make the Header Font Bold
                 xlRange.Cells(HeaderRowIndex, 1 + intColRowIndex).Font.FontStyle = "Bold"
@@ -542,7 +542,7 @@ Public Class FShowNetList
     Private Sub FShowNetList_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         Dim acDoc As Autodesk.AutoCAD.ApplicationServices.Document = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument
         Try
-            'Changed to Form_Unload event for Devtrac - 1326
+            'Changed to Form_Unload event
             If Not acDoc Is Nothing Then
                 If Not acDoc.Database Is Nothing Then
                     UnhighlighAllRows()
@@ -747,7 +747,7 @@ Public Class FShowNetList
                 Return True
             ElseIf CDbl(FirstPart) < CDbl(FirstPartFromStringComapreWith) Then
                 Return False
-            ElseIf CDbl(FirstPart) = CDbl(FirstPartFromStringComapreWith) Then 'For Devtrac #1547
+            ElseIf CDbl(FirstPart) = CDbl(FirstPartFromStringComapreWith) Then
                 If (UCase(SecondPart) > UCase(SecondPartFromStringComapreWith)) Then
                     Return True
                 Else
@@ -761,7 +761,7 @@ Public Class FShowNetList
                 Return True
             ElseIf (UCase(FirstPart) < UCase(FirstPartFromStringComapreWith)) Then
                 Return False
-            ElseIf UCase(FirstPart) = UCase(FirstPartFromStringComapreWith) Then 'For Devtrac #1547
+            ElseIf UCase(FirstPart) = UCase(FirstPartFromStringComapreWith) Then
                 If IsNumeric(SecondPart) And IsNumeric(SecondPartFromStringComapreWith) Then
                     ' The numbers compare by absolute value.
                     If (Math.Abs(CDbl(SecondPart)) > Math.Abs(CDbl(SecondPartFromStringComapreWith))) Then
@@ -1354,7 +1354,7 @@ Public Class FShowNetList
                 Text.TextString = Str
             End If
         Next
-        GetColWidth = Text.GeometricExtents.MaxPoint.X - Text.GeometricExtents.MinPoint.X + (textHeight * 2) 'Change from 5 to 2 as per Devtrac 1756
+        GetColWidth = Text.GeometricExtents.MaxPoint.X - Text.GeometricExtents.MinPoint.X + (textHeight * 2) 'Change from 5 to 2
     End Function
 
     ''' <summary>
@@ -1443,7 +1443,7 @@ Public Class FShowNetList
                 Return 1
             ElseIf CDbl(FirstPart) < CDbl(FirstPartFromStringComapreWith) Then
                 Return -1
-            ElseIf CDbl(FirstPart) = CDbl(FirstPartFromStringComapreWith) Then 'For Devtrac #1547
+            ElseIf CDbl(FirstPart) = CDbl(FirstPartFromStringComapreWith) Then
                 Return String.Compare(SecondPart, SecondPartFromStringComapreWith, True)
             End If
         ElseIf IsNumeric(FirstPart) = False And IsNumeric(FirstPartFromStringComapreWith) = False Then
@@ -1451,7 +1451,7 @@ Public Class FShowNetList
                 Return 1
             ElseIf (UCase(FirstPart) < UCase(FirstPartFromStringComapreWith)) Then
                 Return -1
-            ElseIf UCase(FirstPart) = UCase(FirstPartFromStringComapreWith) Then 'For Devtrac #1547
+            ElseIf UCase(FirstPart) = UCase(FirstPartFromStringComapreWith) Then
                 If IsNumeric(SecondPart) And IsNumeric(SecondPartFromStringComapreWith) Then
                     If (Math.Abs(CDbl(SecondPart)).Equals(Math.Abs(CDbl(SecondPartFromStringComapreWith)))) Then
                         Return 0
@@ -1518,7 +1518,7 @@ Public Class FShowNetList
     ''' Every prefix must parse as Int32, so "12 3" and eleven-digit strings are not numeric. An
     ''' empty string returns True, which SplitToTextAndNumberPart then treats as an all-number name.
     ''' </summary>
-    Private Function IsCompleteStringNumeric(ByRef StrToCheck As String) As Boolean 'as per devtrac 1641
+    Private Function IsCompleteStringNumeric(ByRef StrToCheck As String) As Boolean
         Dim Length As Integer = Len(StrToCheck)
         Dim VarIndexNum As Integer
         For VarIndexNum = 1 To Length

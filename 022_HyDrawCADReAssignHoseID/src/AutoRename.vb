@@ -47,7 +47,7 @@ Public Class AutoRename
             Exit Sub
         End If
 
-        '+++ 09-13-2024 #3472
+        '+++ 09-13-2024
         Dim m_SymbolObjIds As ObjectIdCollection
         m_SymbolObjIds = New ObjectIdCollection
         HyDrawCAD_CommonFunction.CCommand.SelectHoses(acDoc, m_SymbolObjIds)

@@ -71,7 +71,7 @@ Partial Public Class ListsCtl
         Dim nRow As Columns
 
         If HoseConnectorDataGridColumnView.SelectedRows.Count = 0 Then
-            HoseConnectorDataGridColumnView.CurrentRow.Selected = True 'mantis 1602
+            HoseConnectorDataGridColumnView.CurrentRow.Selected = True
         End If
 
         ' The grid's row order must match the order of the Columns array in the selected format,
@@ -102,7 +102,7 @@ Partial Public Class ListsCtl
         Dim nRow As Columns
 
         If HoseConnectorDataGridColumnView.SelectedRows.Count = 0 Then
-            HoseConnectorDataGridColumnView.CurrentRow.Selected = True 'mantis 1602
+            HoseConnectorDataGridColumnView.CurrentRow.Selected = True
         End If
 
         ' The grid's Tag holds the index of the format being edited inside the HoseConnectorList
