@@ -158,7 +158,7 @@ namespace HyDrawDataServiceStandIn
             Library.Table("UnitConversion").Rows.Cast<DataRow>().Where(r => ID(r, "FromUnitID") == FromUnitID && ID(r, "ToUnitID") == ToUnitID)
                 .Select(r => Library.Number(r["MultiplicationFactor"].ToString())).FirstOrDefault());
 
-        // The unit category of a property of the library; 0 for none (connection lines and ports: DataService.P008/P003).
+        // The unit category of a property of the library; 0 for none (connection lines and ports: DataService.ConnectorList/DisplayFormats).
         public int GetPropertyUnitCategoryID_Component(string InternalName) => Library.Use(d => ID(First("Properties", "InternalName", InternalName), "UnitCategory"));
 
         public int GetPropertyUnitCategoryID(string InternalName) => GetPropertyUnitCategoryID_Component(InternalName);

@@ -1,7 +1,7 @@
 // Part of the data services' stand-in (see DataService.cs): the look-ups of the parts list (part 019), over the
 // same library file: a component property's data type and unit category (a design property's are those of the
 // model property it goes with), and whether its data type is the one named Currency. IsDesignProperty
-// (DataService.P008.cs) answers for the component design properties too. Inserting symbols from a parts list:
+// (DataService.ConnectorList.cs) answers for the component design properties too. Inserting symbols from a parts list:
 // the symbol a model (by code or part number) is linked to and its library, and where a library keeps a
 // symbol (the folder of its drawing, its application and component type: the "Symbols" table of the one symbol
 // library the stand-in keeps, the first that is no sub-system library).
