@@ -51,6 +51,7 @@ Partial Friend Class FStatus
         ' Document edits start from the dialog's click handler, so they run under this lock. The
         ' Finally block releases it before the transaction is disposed.
         Dim doclock As Autodesk.AutoCAD.ApplicationServices.DocumentLock = doc.LockDocument(DocumentLockMode.ProtectedAutoWrite, Nothing, Nothing, False)
+        Dim sErrorMessage As String = Nothing
         Try
             Dim oAccessories As HyDrawSystem.Accessories
             For Each entid As Autodesk.AutoCAD.DatabaseServices.ObjectId In oSymbolColl
@@ -241,9 +242,10 @@ Partial Friend Class FStatus
             ' without an exception.
             oTrans.Commit()
         Catch ex As Exception
-            ' Any exception rolls back this transaction's database changes. It is neither rethrown
-            ' nor shown, so execution continues to the parts-list refresh.
+            ' Any exception rolls back this transaction's database changes. It is not rethrown: its
+            ' message is shown below in place of the success text, after the parts-list refresh.
             oTrans.Abort()
+            sErrorMessage = ex.Message
         Finally
             doclock.Dispose()
             oTrans.Dispose()
@@ -257,7 +259,11 @@ Partial Friend Class FStatus
         Me.AcceptButton = Me.butCancel
         butCancel.Left = 109
         butCancel.Text = resManager.GetString("OK")
-        Label1.Text = resManager.GetString("PriceDataRemovedSuccessfully")
+        If sErrorMessage Is Nothing Then
+            Label1.Text = resManager.GetString("PriceDataRemovedSuccessfully")
+        Else
+            Label1.Text = sErrorMessage
+        End If
     End Sub
     Private Sub FStatus_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         ' Repositions the form once it is visible, overriding the CenterScreen start position.
