@@ -47,11 +47,13 @@ Module RegFunctions
         Dim dwDisposition As Integer
         Dim n As Integer
 
-        RegCreateKeyEx(hKey, lpszSubKey, 0, "", 0, KEY_ALL_ACCESS, security, hKeyResult, REG_SZ)
+        n = RegCreateKeyEx(hKey, lpszSubKey, 0, "", 0, KEY_ALL_ACCESS, security, hKeyResult, REG_SZ)
+        If n <> ERROR_SUCCESS Then Throw New System.ComponentModel.Win32Exception(n)
         ' The ANSI call needs cbData to include the terminating null, so one is added; "C:\Lib" (6
         ' chars) is written as 7 bytes.
         n = RegSetValueEx(hKeyResult, sName, 0, REG_SZ, sValue, Len(sValue) + 1)
         RegCloseKey(hKeyResult)
+        If n <> ERROR_SUCCESS Then Throw New System.ComponentModel.Win32Exception(n)
 
     End Sub
 
