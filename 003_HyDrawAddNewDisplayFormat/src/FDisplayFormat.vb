@@ -482,6 +482,7 @@ Public Class FDisplayFormat
             ' this outer transaction commits.
             Dim acDocLock As DocumentLock = acDoc.LockDocument(DocumentLockMode.ProtectedAutoWrite, Nothing, Nothing, False)
 
+            Dim AddedItems As New List(Of Object)
             Dim acTransaction As Transaction = acDoc.TransactionManager.StartTransaction()
 
             Try
@@ -515,10 +516,10 @@ Public Class FDisplayFormat
 
                                 ' The in-memory item is found by the entity handle. When none
                                 ' exists, only the drawing data is changed. The new property is
-                                ' added hidden.
+                                ' added hidden once the transaction commits.
                                 Dim item As Object = HyDrawObjectsManager.ActiveHydrawSystem.GetItembyID(oEnt.Handle.Value.ToString())
                                 If item IsNot Nothing Then
-                                    item.Symbol.DisplayProperties.Add(DispText, TxtDisplayName.Text, DisplayState.Hidden)
+                                    AddedItems.Add(item)
                                 End If
                             End If
                         ElseIf TypeOf oEnt Is AcadDBAl.Polyline Then
@@ -540,7 +541,7 @@ Public Class FDisplayFormat
                                     SaveDisplayProperties(oEnt, symId)
                                     Dim EnvItem As HyDrawSystem.Envelope = HyDrawObjectsManager.ActiveHydrawSystem.GetItembyID(oEnt.Handle.Value.ToString())
                                     If EnvItem IsNot Nothing Then
-                                        EnvItem.Symbol.DisplayProperties.Add(DispText, TxtDisplayName.Text, DisplayState.Hidden)
+                                        AddedItems.Add(EnvItem)
                                     End If
                                 End If
                             Else
@@ -555,7 +556,7 @@ Public Class FDisplayFormat
                                 SaveDisplayProperties(oEnt, symId)
                                 Dim ConItem As HyDrawSystem.Connection = HyDrawObjectsManager.ActiveHydrawSystem.GetItembyID(oEnt.Handle.Value.ToString())
                                 If ConItem IsNot Nothing Then
-                                    ConItem.Symbol.DisplayProperties.Add(DispText, TxtDisplayName.Text, DisplayState.Hidden)
+                                    AddedItems.Add(ConItem)
                                 End If
                             End If
                         End If
@@ -567,8 +568,13 @@ Public Class FDisplayFormat
                 ' Only AutoCAD runtime exceptions abort here. Any other exception leaves through
                 ' Finally, where disposing the uncommitted transaction abandons its changes.
                 acTransaction.Commit()
+                For Each addedItem As Object In AddedItems
+                    addedItem.Symbol.DisplayProperties.Add(CStr(TxtDisplayName.Tag), TxtDisplayName.Text, DisplayState.Hidden)
+                Next
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 acTransaction.Abort()
+                MsgBox(ex.Message, MsgBoxStyle.OkOnly, resManager.GetString("AddNewDisplayFormat"))
+                Exit Sub
             Finally
                 acTransaction.Dispose()
                 acDocLock.Dispose()
@@ -580,7 +586,7 @@ Public Class FDisplayFormat
                 oPortData = Nothing
             End Try
 
-            ' Closes whether or not any object received the format.
+            ' Closes after a commit, whether or not any object received the format.
             Me.Close()
 
         End If
@@ -1023,6 +1029,7 @@ Public Class FDisplayFormat
     Private Function GetCommonProperties() As Object
 
         Dim CompProperty As HyDrawSystem.Properties
+        Dim IsFirstObject As Boolean = True
         Dim oTransactionManager As Transaction = acDoc.Database.TransactionManager.StartTransaction()
         Try
             For Each ObjAcSymId As ObjectId In SymbolIdCol
@@ -1047,7 +1054,8 @@ Public Class FDisplayFormat
 
                 ' The first object seeds the list; each later object removes the properties it
                 ' lacks.
-                If ComProperties.PropertyCount = 0 Then
+                If IsFirstObject Then
+                    IsFirstObject = False
                     Dim propItem As PropertySpec
                     For Each propItem In CompProperty
                         ComProperties.AddProperty(propItem)
