@@ -343,9 +343,6 @@ Public Class FDisplayFormat_Library
                 ' The prompt answer is in degrees and Rotation takes radians, so 90 becomes about
                 ' 1.5708.
                 displayAttr.Rotation = (RotateANgle * Math.PI / 180)
-                ' Converting back stores the angle in degrees in the XData, so -90 is stored as
-                ' -90.
-                updatedisplayPropertyXdata((180 / Math.PI * displayAttr.Rotation), acTrans, displayAttr, displayAttr.Handle.Value)
                 displayAttr.Tag = PropInternalName
                 displayAttr.Visible = True
                 displayAttr.TextString = (oText + " " + GetUnitsString(PropDisplayName)).Trim()
@@ -356,6 +353,9 @@ Public Class FDisplayFormat_Library
                 displayAttr.Preset = True
                 acBlkTblRec.AppendEntity(displayAttr)
                 acTrans.AddNewlyCreatedDBObject(displayAttr, True)
+                ' Converting back stores the angle in degrees in the XData, so -90 is stored as
+                ' -90.
+                updatedisplayPropertyXdata((180 / Math.PI * displayAttr.Rotation), acTrans, displayAttr, displayAttr.Handle.Value)
                 ' Database is only reachable once the entity has been appended, so the current
                 ' color is applied after AddNewlyCreatedDBObject.
                 displayAttr.Color = displayAttr.Database.Cecolor
@@ -367,7 +367,6 @@ Public Class FDisplayFormat_Library
                 ' ones this attribute needs.
                 POSAttr.CopyFrom(displayAttr)
                 POSAttr.Rotation = (RotateANgle * Math.PI / 180)
-                updatedisplayPropertyXdata((180 / Math.PI * POSAttr.Rotation), acTrans, POSAttr, POSAttr.Handle.Value)
                 POSAttr.Tag = PropInternalName
                 POSAttr.Visible = True
                 POSAttr.TextString = (oText + " " + GetUnitsString(PropDisplayName)).Trim()
@@ -383,6 +382,7 @@ Public Class FDisplayFormat_Library
                 POSAttr.Color = displayAttr.Database.Cecolor
                 acBlkTblRec.AppendEntity(POSAttr)
                 acTrans.AddNewlyCreatedDBObject(POSAttr, True)
+                updatedisplayPropertyXdata((180 / Math.PI * POSAttr.Rotation), acTrans, POSAttr, POSAttr.Handle.Value)
             End If
             acBlkTblRec.DowngradeOpen()
             acTrans.Commit()
