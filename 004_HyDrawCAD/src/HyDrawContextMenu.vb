@@ -355,10 +355,9 @@ Public Class HyDrawContextMenu
         Try
             Dim mi As MenuItem
             If oContextMenuConn Is Nothing Then
-                ' The field is set before the items are built. An exception further down leaves it
-                ' non-Nothing with no extension registered, and later calls then skip this whole
-                ' block until DeAttachConnContextMenu resets the field. A missing icon file on
-                ' disk is one source of such an exception.
+                ' The field is set before the items are built. An exception further down is shown
+                ' and resets the field, so a later call builds the menu again. A missing icon file
+                ' on disk is one source of such an exception.
                 oContextMenuConn = New ContextMenuExtension
                 oStretch = New MenuItem(oResManager.GetString("Stretch"))
                 oStretch.Icon = ScaleIcon(GetImage("StretchConn_Only16"))
@@ -387,7 +386,7 @@ Public Class HyDrawContextMenu
                 Dim IsDashLine As Boolean
 
                 ' An empty ConnectionTypes list still adds an empty "Connection" submenu. A
-                ' Nothing ConnLines throws and lands in the silent catch below.
+                ' Nothing ConnLines throws and lands in the catch below.
                 For Count = 0 To ConnLines.ConnectionTypes.Count - 1
                     ' The caption is the connection type's display name, and ConnLine passes that
                     ' caption text to ChangeConLine. Renaming a type in the config therefore
@@ -417,7 +416,9 @@ Public Class HyDrawContextMenu
 
                 Autodesk.AutoCAD.ApplicationServices.Application.AddObjectContextMenuExtension(RXObject.GetClass(GetType(Autodesk.AutoCAD.DatabaseServices.Polyline)), oContextMenuConn)
             End If
-        Catch
+        Catch ex As System.Exception
+            oContextMenuConn = Nothing
+            MsgBox(ex.Message)
         End Try
     End Sub
     ''' <summary>
@@ -639,9 +640,8 @@ Public Class HyDrawContextMenu
                 PatternType = ConnLines.ConnectionType(LineName).LinePattern
             End If
             If Line_Color.ToUpperInvariant = "BYLAYER" Then
-                ' GetColorByLayer uses the acDoc field as it stands. Only the click handlers and
-                ' GetLinePatternByLayer refresh that field to the active document, and this call
-                ' runs before the pattern lookup below.
+                ' GetColorByLayer points the acDoc field at the active document before reading
+                ' its layer table.
                 Line_Color = GetColorByLayer(ConnLines.ConnectionType(LineName).Layer)
             End If
             If PatternType.ToUpperInvariant = "BYLAYER" Then
@@ -672,6 +672,7 @@ Public Class HyDrawContextMenu
         Dim Layerclr As New System.Drawing.Color
         Dim trColor As Integer
         Dim oTrans As Transaction
+        acDoc = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument
         oTrans = acDoc.Database.TransactionManager.StartTransaction
         Try
             Dim LayerTbl As LayerTable
@@ -732,8 +733,7 @@ Public Class HyDrawContextMenu
     End Function
     ''' <summary>
     ''' Returns "Continuous" when the layer is not found or the lookup fails, and an empty string
-    ''' when no document is active. It also points acDoc at the active document, which later
-    ''' GetColorByLayer calls use.
+    ''' when no document is active. It also points acDoc at the active document.
     ''' </summary>
     Private Function GetLinePatternByLayer(ByVal LayerName As String) As String
         Dim layerClr As New System.Drawing.Color
@@ -768,7 +768,7 @@ Public Class HyDrawContextMenu
     End Function
     ''' <summary>
     ''' Loads Line.ico from the add-in's folder on each call; a missing file throws into
-    ''' AttachConnContextMenu's silent catch. The rectangle spans x -1 to 17 and y 10 to 18, so on a
+    ''' AttachConnContextMenu's catch. The rectangle spans x -1 to 17 and y 10 to 18, so on a
     ''' 16-pixel icon the bottom six rows are painted edge to edge in the line colour.
     ''' </summary>
     Private Function GetLineIcon(ByVal ColorNumber As String) As Icon
@@ -784,8 +784,19 @@ Public Class HyDrawContextMenu
         Dim fileGraphics As Graphics = Graphics.FromImage(bmp)
         fileGraphics.FillRectangle(solidBrush, -1, 10, 18, 8)
         fileGraphics.Save()
-        Return System.Drawing.Icon.FromHandle(bmp.GetHicon())
+        Dim hIcon As IntPtr = bmp.GetHicon()
+        Dim GetLine As Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), Icon)
+        If Environment.OSVersion.Platform = PlatformID.Win32NT Then DestroyIcon(hIcon)
+        fileGraphics.Dispose()
+        solidBrush.Dispose()
+        bmp.Dispose()
+        FromImage.Dispose()
+        Return GetLine
     End Function
+    ''' <summary>
+    ''' Frees an icon handle that GetHicon made. It is Windows' own call, so it runs on Windows alone.
+    ''' </summary>
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
     ''' <summary>
     ''' Works like GetLineIcon, but starts from Line-Dash.ico and paints the same strip.
     ''' </summary>
@@ -802,7 +813,13 @@ Public Class HyDrawContextMenu
         Dim fileGraphics As Graphics = Graphics.FromImage(bmp)
         fileGraphics.FillRectangle(solidBrush, -1, 10, 18, 8)
         fileGraphics.Save()
-        Dim GetDashLine As Icon = System.Drawing.Icon.FromHandle(bmp.GetHicon())
+        Dim hIcon As IntPtr = bmp.GetHicon()
+        Dim GetDashLine As Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), Icon)
+        If Environment.OSVersion.Platform = PlatformID.Win32NT Then DestroyIcon(hIcon)
+        fileGraphics.Dispose()
+        solidBrush.Dispose()
+        bmp.Dispose()
+        FromImage.Dispose()
         Return GetDashLine
     End Function
     Public Sub RotateRight(ByVal sender As Object, ByVal e As EventArgs)
