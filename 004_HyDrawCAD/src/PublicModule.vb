@@ -428,10 +428,13 @@ Module PublicModule
 
             Dim graphics As Graphics
             ' A temporary form is created only to obtain a Graphics object for the screen DPI.
+            Dim deviceDpi As Single
             With New Windows.Forms.Form
                 graphics = .CreateGraphics
+                deviceDpi = graphics.DpiX
+                graphics.Dispose()
+                .Dispose()
             End With
-            Dim deviceDpi = graphics.DpiX
             Dim ratio = deviceDpi / 96.0F
             Dim newSize = ScaleSize(image.Size, ratio)
 
@@ -460,17 +463,20 @@ Module PublicModule
 
 
             Dim graphics As Graphics
+            Dim deviceDpi As Single
             With New Windows.Forms.Form
                 graphics = .CreateGraphics
+                deviceDpi = graphics.DpiX
+                graphics.Dispose()
+                .Dispose()
             End With
-            Dim deviceDpi = graphics.DpiX
             Dim ratio = deviceDpi / 96.0F
             Dim newSize = ScaleSize(image.Size, ratio)
 
             ' This constructor picks the source icon image closest to the requested size.
             Dim icon_scaled As New Icon(image, newSize.Width, newSize.Height)
 
-            Using g As Graphics = System.Drawing.Graphics.FromImage(icon_scaled.ToBitmap)
+            Using bmp As Bitmap = icon_scaled.ToBitmap, g As Graphics = System.Drawing.Graphics.FromImage(bmp)
                 Dim mode As Drawing2D.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
                 If (ratio >= 2) Then mode = Drawing2D.InterpolationMode.NearestNeighbor
                 g.InterpolationMode = mode
@@ -833,7 +839,7 @@ Module PublicModule
             rb.Add(New TypedValue(DxfCode.ExtendedDataControlString, gridSpacing))
             rb.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, IsSearchedSymbol))
             rb.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, angle))
-            rb.Add(New TypedValue(DxfCode.ExtendedDataInteger32, oLTS))
+            rb.Add(New TypedValue(DxfCode.ExtendedDataReal, oLTS))
             rb.Add(New TypedValue(DxfCode.ExtendedDataControlString, UnitSpc))
             rb.Add(New TypedValue(DxfCode.ExtendedDataInteger32, EditType))
 
@@ -913,7 +919,7 @@ Module PublicModule
                                 ' name, so the stored values start at index 1. When several points
                                 ' carry this xdata, the last one enumerated wins.
                                 EditingDocument.Database.Pdmode = rb(1).Value
-                                EditingDocument.Database.Pdsize = CInt(rb(2).Value)
+                                EditingDocument.Database.Pdsize = CDbl(rb(2).Value)
                             Catch ex As System.Exception
 
                             End Try
