@@ -1542,14 +1542,15 @@ Public Class clsRibbonMenu
     End Sub
     Public Sub ActivateTab(ByVal TabID As List(Of String))
         Try
+            Dim previousTab As RibbonTab = ribCntrl.ActiveTab
             For Each CurrentTabId As String In TabID
                 Dim ribtab As RibbonTab = ribCntrl.FindTab(CurrentTabId)
                 ' Tag "Active" marks a tab this class activated. A tab that already carries a
                 ' non-empty tag is skipped, so repeated calls leave it as it is until
                 ' DeactivateTab clears the tag.
                 If ribtab.Tag Is Nothing OrElse ribtab.Tag = "" Then
+                    ActiveTabBeforeEdit = previousTab
                     ribtab.IsActive = True
-                    ActiveTabBeforeEdit = ribtab.RibbonControl.ActiveTab
                     ribtab.Tag = "Active"
                 End If
 
@@ -2556,6 +2557,7 @@ Public Class clsRibbonMenu
                 If oconnData Is Nothing Then
                     ' The value -1 tells GetConnectionButtonImage to draw no colour bar.
                     ColornumString = -1
+                    LineTypeString = "Continuous"
                 Else
                     ColornumString = oconnData.ConnectionType(LineName).ConnectionLineColor
                     LineTypeString = oconnData.ConnectionType(LineName).LinePattern
@@ -2710,6 +2712,9 @@ Public Class clsRibbonMenu
             ' = -1, so it covers columns 0 to 16 and rows 10 to 17.
             g.FillRectangle(fillBrush, -1, 10, 18, 8)
             g.Save()
+            g.Dispose()
+            fillBrush.Dispose()
+            myImg.Dispose()
             Return ImgWidth
 
         Catch ex As System.Exception
@@ -2734,6 +2739,9 @@ Public Class clsRibbonMenu
         g.FillRectangle(fillBrush, -1, 10, 18, 8)
 
         g.Save()
+        g.Dispose()
+        fillBrush.Dispose()
+        myImg.Dispose()
         Return ImgWidth
     End Function
 
