@@ -265,8 +265,8 @@ Public Class CAddSymbol
                         ' first model-space entity is taken as that copied reference.
                         If acObjIdColl.Count = 1 Then
                             acBlkTblRecEnum.MoveNext()
-                            Dim acBlkRef As BlockReference = tmpTrans.GetObject(acBlkTblRecEnum.Current, OpenMode.ForWrite)
-                            If SymProp.IsValidSymbol(acBlkRef) = True Then
+                            Dim acBlkRef As BlockReference = TryCast(tmpTrans.GetObject(acBlkTblRecEnum.Current, OpenMode.ForWrite), BlockReference)
+                            If acBlkRef IsNot Nothing AndAlso SymProp.IsValidSymbol(acBlkRef) = True Then
                                 ' Scale is reset to 1 before exploding, so the exploded geometry
                                 ' keeps the block definition's size whatever scale it was inserted
                                 ' at.
@@ -308,8 +308,9 @@ Public Class CAddSymbol
                     Catch ex As Autodesk.AutoCAD.Runtime.Exception
                         ' On an AutoCAD error the scratch document is closed without saving, so no
                         ' extra drawing window is left open.
-                        Autodesk.AutoCAD.ApplicationServices.DocumentExtension.CloseAndDiscard(newDoc)
                         tmpTrans.Abort()
+                        Autodesk.AutoCAD.ApplicationServices.DocumentExtension.CloseAndDiscard(newDoc)
+                        Throw
                     Finally
                         docLock.Dispose()
                         tmpTrans.Dispose()
@@ -319,6 +320,7 @@ Public Class CAddSymbol
                     acTrans.Commit()
                 Catch ex As Autodesk.AutoCAD.Runtime.Exception
                     acTrans.Abort()
+                    Throw
                 End Try
             End Using
         End If
@@ -414,8 +416,8 @@ Public Class CAddSymbol
                         Dim IdTag As ObjectId
                         If acObjIdColl.Count = 1 Then
                             acBlkTblRecEnum.MoveNext()
-                            Dim acBlkRef As BlockReference = tmpTrans.GetObject(acBlkTblRecEnum.Current, OpenMode.ForWrite)
-                            If SymProp.IsValidSymbol(acBlkRef) = True Then
+                            Dim acBlkRef As BlockReference = TryCast(tmpTrans.GetObject(acBlkTblRecEnum.Current, OpenMode.ForWrite), BlockReference)
+                            If acBlkRef IsNot Nothing AndAlso SymProp.IsValidSymbol(acBlkRef) = True Then
                                 acBlkRef.ScaleFactors = New Geometry.Scale3d(sc3d)
                                 acBlkRef.Explode(acDBObjColl)
                                 For Each acEntObj As Entity In acDBObjColl
@@ -442,8 +444,9 @@ Public Class CAddSymbol
                         tmpTrans.Commit()
                         Autodesk.AutoCAD.ApplicationServices.DocumentExtension.CloseAndSave(newDoc, strDwgPath)
                     Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                        Autodesk.AutoCAD.ApplicationServices.DocumentExtension.CloseAndDiscard(newDoc)
                         tmpTrans.Abort()
+                        Autodesk.AutoCAD.ApplicationServices.DocumentExtension.CloseAndDiscard(newDoc)
+                        Throw
                     Finally
                         docLock.Dispose()
                         tmpTrans.Dispose()
@@ -451,6 +454,7 @@ Public Class CAddSymbol
                     acTrans.Commit()
                 Catch ex As Autodesk.AutoCAD.Runtime.Exception
                     acTrans.Abort()
+                    Throw
                 End Try
             End Using
         End If
