@@ -92,7 +92,7 @@ Public Class ExternalPort
 
                             Dim objColec As AttributeCollection = acBlkElm.AttributeCollection
                             For Each oAttObjID As ObjectId In objColec
-                                Dim objAttRef = CType(acTrans.GetObject(oAttObjID, OpenMode.ForRead), AttributeReference)
+                                Dim objAttRef = CType(acTrans.GetObject(oAttObjID, OpenMode.ForWrite), AttributeReference)
                                 If objAttRef.Tag.ToUpper() = "PORT_NAME" Then
                                     objAttRef.TextString = ""
                                 End If
@@ -358,11 +358,9 @@ Public Class ExternalPort
                         End If
                     Next
                     If iScalefactor.Equals(1) = False Then
-                        ' The inverse is rounded to one decimal place. A port at scale 2 gives
-                        ' 0.5 and ends at full size. A port at scale 3 gives 0.3, so the
-                        ' drawing ends at 0.9 of the port's size. Scaling is about the point
-                        ' the user picked.
-                        Dim trans = Matrix3d.Scaling(System.Math.Round(1 / iScalefactor, 1), srtPoint)
+                        ' The drawing is scaled by the inverse, so the port ends at full
+                        ' size. Scaling is about the point the user picked.
+                        Dim trans = Matrix3d.Scaling(1 / iScalefactor, srtPoint)
                         For Each ItemIDOBJID In acBlkTblRecSB
                             Dim LayoutEnt As Entity = acTransF.GetObject(ItemIDOBJID, OpenMode.ForWrite)
                             LayoutEnt.TransformBy(trans)
@@ -434,8 +432,8 @@ Public Class ExternalPort
                     End If
 
                     ' Nothing is saved when no ITEM# definition was found or inserted. The
-                    ' return value still becomes True once the temporary transaction commits,
-                    ' so it reflects the commit, not the save.
+                    ' return value becomes True only when the drawing was saved and the
+                    ' temporary transaction commits.
                     If Not ItemIDattrID.IsNull Then
                         ' The drawing is saved while the ITEM# definition is still present, so
                         ' the file keeps it. The erase below only touches the temporary
@@ -515,7 +513,7 @@ Public Class ExternalPort
 
                     acTransF.Commit()
 
-                    flagReturn = True
+                    flagReturn = Not ItemIDattrID.IsNull
                 Catch ex As System.Exception
                     acTransF.Abort()
 
