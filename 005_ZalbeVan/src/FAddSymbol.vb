@@ -158,9 +158,6 @@ Friend Class FAddSymbol
         End If
 
 
-        If SubSystem = True Then
-            UpdateHandlesInSelfXdata()
-        End If
         Dim genData As HyDrawGenData
         genData = New HyDrawGenData()
 
@@ -239,13 +236,16 @@ Friend Class FAddSymbol
             ' containing FUNCTION, with or without SOLENOID, goes to the function branch. IDs are
             ' numbered from 1: Solenoid1ID, Solenoid2ID.
             If idAttRef.Tag.ToUpper.Contains("SOLENOID") = True And idAttRef.Tag.ToUpper.Contains("FUNCTION") = False Then
-                TextAlignValue = idAttRef.TextString
+                If idAttRef.TextString Is Nothing Or idAttRef.TextString = String.Empty Then
+                    TextAlignValue = "Solenoid" + Convert.ToString(Counter + 1) + "ID"
+                Else
+                    TextAlignValue = idAttRef.TextString
+                End If
                 Counter = Counter + 1
-                SolDictionary.Add("Solenoid" + Counter.ToString + "ID", idAttRef.TextString)
-                ' Keyed by the attribute text, so two solenoid attributes with the same text make
-                ' Add throw. cmdOk_Click's handler then aborts the transaction and nothing is
-                ' saved.
-                SolPositionDictionary.Add(idAttRef.TextString, idAttRef.Position)
+                SolDictionary.Add("Solenoid" + Counter.ToString + "ID", TextAlignValue)
+                ' Keyed by the same name as SolDictionary, so every solenoid attribute gets its
+                ' own entry whatever its text.
+                SolPositionDictionary.Add("Solenoid" + Counter.ToString + "ID", idAttRef.Position)
                 GetTextAlignmentPosition(acTrans, blkRef, idAttRef, Vertical, Horizontal, TextAlignValue)
                 SolAlignmentDictionary.Add("Solenoid" + Counter.ToString + "ID", Horizontal + "|" + Vertical)
             ElseIf idAttRef.Tag.ToUpper.Contains("FUNCTION") = True Then
@@ -397,6 +397,10 @@ Friend Class FAddSymbol
             oPointOptions.UseBasePoint = True
         End If
 
+        If SubSystem = True Then
+            UpdateHandlesInSelfXdata()
+        End If
+
         ' These locals hide the fields of the same name. The extents loop below fills the locals,
         ' while GetBoundingBox and GetTextLocationForSol work on the fields.
         Dim minBoundryExt(1) As Double
@@ -521,6 +525,7 @@ Friend Class FAddSymbol
                         Dim oBlkTblRcd As BlockTableRecord = oTrans.GetObject(oBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
                         Dim oBlockTableEnumerator As BlockTableRecordEnumerator = oBlkTblRcd.GetEnumerator()
 
+                        Dim SolTransform As Matrix3d = Matrix3d.Identity
                         ' With one selected object, only the first model space entity is examined
                         ' (Exit While below). When it is a valid symbol, its solenoid values are
                         ' read and its attribute definitions removed. It is then scaled, exploded
@@ -536,7 +541,9 @@ Friend Class FAddSymbol
                                         ' This edits the block definition in the temporary
                                         ' database only; the user's drawing is not touched.
                                         DeleteDisplayText(oTrans, oComponent)
+                                        Dim OldTransform As Matrix3d = oComponent.BlockTransform
                                         oComponent.ScaleFactors = New Scale3d(ScaleValue)
+                                        SolTransform = oComponent.BlockTransform * OldTransform.Inverse()
                                         oComponent.ExplodeToOwnerSpace()
                                         oComponent.Erase()
                                     End If
@@ -569,6 +576,7 @@ Friend Class FAddSymbol
                         If ScaleValue.Equals(1.0) = False Then
 
                             Dim OScale As Autodesk.AutoCAD.Geometry.Matrix3d = Autodesk.AutoCAD.Geometry.Matrix3d.Scaling(Math.Round(1.0 / ScaleValue, 1), BasePoint)
+                            SolTransform = OScale * SolTransform
                             oBlockTableEnumerator = oBlkTblRcd.GetEnumerator()
                             While oBlockTableEnumerator.MoveNext()
                                 Dim oEntity As Entity = CType(oTrans.GetObject(oBlockTableEnumerator.Current, OpenMode.ForWrite), Entity)
@@ -653,7 +661,7 @@ Friend Class FAddSymbol
                                 ' of SolPositionDictionary. This holds because
                                 ' ReadSolenoidIDForComponent adds to both in the same order and
                                 ' nothing is removed. The alignment is looked up by key instead.
-                                AddOrUpdateSolenoidID(acTempDoc, SolDictionary.Keys(idx), SolDictionary.Values(idx), True, SolAlignmentDictionary(SolDictionary.Keys(idx)), SolPositionDictionary.Values(idx))
+                                AddOrUpdateSolenoidID(acTempDoc, SolDictionary.Keys(idx), SolDictionary.Values(idx), True, SolAlignmentDictionary(SolDictionary.Keys(idx)), SolPositionDictionary.Values(idx).TransformBy(SolTransform))
                             Next
                         End If
 
@@ -688,6 +696,7 @@ Friend Class FAddSymbol
                         ' temporary drawing is still closed without saving below.
                         oTrans.Abort()
                         LblMessage.Visible = False
+                        MsgBox(ex.Message, , Me.Text)
                     End Try
                 End Using
             End Using
@@ -788,7 +797,7 @@ Friend Class FAddSymbol
         Width = CUInt(Width * 3.9)
         Height = CUInt(Height * 3.9)
         If Width > 256 Then
-            Height = CUInt(Height * Width / 256)
+            Height = CUInt(Height * 256 / Width)
             Width = 256
         ElseIf Width < 116 Then
             Width = 116
@@ -897,7 +906,7 @@ Friend Class FAddSymbol
                     acLyrTblRec.Name = LayerName
                     acLyrTblRec.Color = Autodesk.AutoCAD.Colors.Color.FromColor(System.Drawing.Color.Yellow)
                     acLyrTblRec.LineWeight = Autodesk.AutoCAD.DatabaseServices.LineWeight.LineWeight025
-                    acLyrTblRec.IsOff = IsVisible
+                    acLyrTblRec.IsOff = (Not IsVisible)
                     acLyrTbl.Add(acLyrTblRec)
                     acTrans.AddNewlyCreatedDBObject(acLyrTblRec, True)
                 End If
@@ -957,7 +966,6 @@ Friend Class FAddSymbol
                         valueStatus = True
                         acLyrTblRec.UpgradeOpen()
                         acLyrTblRec.IsOff = True
-                        Exit For
                     End If
                 Next
 
@@ -1314,8 +1322,8 @@ Friend Class FAddSymbol
                         oDbtext.TextString = Propvalue
                         oDbtext.ColorIndex = 2
 
-                        ' The position was recorded by ReadSolenoidIDForComponent before the
-                        ' component was scaled and exploded.
+                        ' The position was recorded by ReadSolenoidIDForComponent and mapped by
+                        ' the caller through the same scaling as the component.
                         oDbtext.Position = oExistingPosition
 
                         Dim XDataBuffer As New ResultBuffer
