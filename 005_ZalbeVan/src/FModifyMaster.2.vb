@@ -133,11 +133,14 @@ Partial Friend Class FModifyMaster
 					btrBlockRefID = btrBlockRef.Id
 				Else
 					Dim blkDB = New Database(False, True)
-					blkDB.ReadDwgFile(portPath, FileShare.Read, True, "")
-					' The whole drawing is inserted as a new block definition and then renamed to
-					' "Port", the name checked above.
-					btrBlockRefID = acDoc.Database.Insert(String.Empty, blkDB, True)
-					blkDB.Dispose()
+					Try
+						blkDB.ReadDwgFile(portPath, FileShare.Read, True, "")
+						' The whole drawing is inserted as a new block definition and then renamed to
+						' "Port", the name checked above.
+						btrBlockRefID = acDoc.Database.Insert(String.Empty, blkDB, True)
+					Finally
+						blkDB.Dispose()
+					End Try
 					btrBlockRef = acTrans.GetObject(btrBlockRefID, OpenMode.ForWrite)
 					btrBlockRef.Name = btdRef
 				End If
@@ -177,6 +180,9 @@ Partial Friend Class FModifyMaster
                 addNewPortToList(portName, portOtherName, btrBlockRefObj)
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 acTrans.Abort()
+                TxtPortName.Text = portName
+                TxtOtherName.Text = portOtherName
+                MsgBox(ex.Message, vbOKOnly, msgboxCap)
             Finally
                 lock.Dispose()
                 acTrans.Dispose()
