@@ -94,6 +94,7 @@ Partial Friend Class FModifyMaster
             Dim acAttRefs As AttributeCollection
             Dim acAttRef As AttributeReference
 
+            Dim allSaved As Boolean = True
             For k = 0 To DataGridViewPorts.RowCount - 1
 
                 docLock = acDoc.LockDocument(DocumentLockMode.ExclusiveWrite, Nothing, Nothing, False)
@@ -180,13 +181,14 @@ Partial Friend Class FModifyMaster
 
                 Catch ex As Autodesk.AutoCAD.Runtime.Exception
                     acTrans.Abort()
+                    allSaved = False
                 Finally
                     docLock.Dispose()
                     acTrans.Dispose()
                 End Try
             Next
 
-            Return True
+            Return allSaved
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
 
             Return False
@@ -246,6 +248,7 @@ Partial Friend Class FModifyMaster
             acTrans.Commit()
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
+            MsgBox(ex.Message)
             acTrans.Abort()
 
         Finally
