@@ -276,7 +276,7 @@ Partial Friend Class FModifyMaster
             End If
 
             nme = DataGridViewSolenoid.Rows(i).Cells(0).Value
-            If nme.Trim <> "" Then
+            If nme IsNot Nothing AndAlso nme.Trim <> "" Then
                 UpdateSolenoidName(nme.ToUpper, i + 1)
             End If
         Next
@@ -286,7 +286,7 @@ Partial Friend Class FModifyMaster
         'update solenoid name
         '-----------------------------------
         Dim SolenoidProps As String = solName.Replace("SOLENOID", "").Trim
-        Dim Solenoidname As String
+        Dim Solenoidname As Integer
         Dim oTrans As Transaction = acDoc.Database.TransactionManager.StartTransaction()
         Try
             Dim oBTable As BlockTable
