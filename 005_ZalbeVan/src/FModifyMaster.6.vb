@@ -45,6 +45,7 @@ Partial Class FModifyMaster
                         acBlkTblRecM = acTransM.GetObject(acBlk_TblM(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
 
                         Dim oSolDbTextEnum As Autodesk.AutoCAD.DatabaseServices.BlockTableRecordEnumerator = acBlkTblRecM.GetEnumerator()
+                        oSolDbTextEnum.Dispose()
                         ' The registered application name carries the index, so the first text
                         ' holding XData under that name is treated as this solenoid's label. Only
                         ' its string is replaced; its position and stored names stay as they were.
@@ -81,7 +82,7 @@ Partial Class FModifyMaster
                             resBuf.Add(New TypedValue(1000, SolEUName))
                             ' Code 1071 holds a 32-bit integer, so the Boolean is stored as a
                             ' number.
-                            resBuf.Add(New TypedValue(1071, show))
+                            resBuf.Add(New TypedValue(1071, Convert.ToInt32(show)))
                             Dim acRegAppTbl As RegAppTable = acDoc.Database.RegAppTableId.GetObject(OpenMode.ForWrite)
                             If Not acRegAppTbl.Has(RegAppName) Then
                                 Dim acRegAppTblRec As New RegAppTableRecord()
@@ -95,10 +96,12 @@ Partial Class FModifyMaster
 
                         End If
                         acTransM.Commit()
+                        oDBText = oSolDbText
                     Catch ex As Autodesk.AutoCAD.Runtime.Exception
                         ' Aborting rolls back the new text and any application record added in
                         ' this transaction.
                         acTransM.Abort()
+                        Throw
                     Finally
                         acDoc.Editor.UpdateScreen()
                     End Try
@@ -106,7 +109,8 @@ Partial Class FModifyMaster
             End Using
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-
+            oDBText = Nothing
+            acDoc.Editor.WriteMessage(vbLf & ex.Message)
         End Try
 
 
@@ -131,7 +135,7 @@ Partial Class FModifyMaster
                     Dim oBlockTableRecord As BlockTableRecord = acTransM.GetObject(oBTbl.Item(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
 
                     Dim oEntity As Entity
-                    Dim iEnum As BlockTableRecordEnumerator = oBlockTableRecord.GetEnumerator
+                    Using iEnum As BlockTableRecordEnumerator = oBlockTableRecord.GetEnumerator
                     Dim isFirst As Boolean = True
                     While iEnum.MoveNext
                         oEntity = acTransM.GetObject(iEnum.Current, OpenMode.ForRead)
@@ -157,6 +161,7 @@ Partial Class FModifyMaster
                             End If
                         End If
                     End While
+                    End Using
 
                     ' Nothing is modified here; committing simply closes the read-only
                     ' transaction.
@@ -203,6 +208,7 @@ Partial Class FModifyMaster
                     acBlkTblRecM = acTransM.GetObject(acBlk_TblM(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
 
                     Dim oSolDbTextEnum As Autodesk.AutoCAD.DatabaseServices.BlockTableRecordEnumerator = acBlkTblRecM.GetEnumerator()
+                    oSolDbTextEnum.Dispose()
                     Using acObj As BlockTableRecordEnumerator = acBlkTblRecM.GetEnumerator
                         While acObj.MoveNext
                             Dim oEntity As Entity = acTransM.GetObject(acObj.Current, OpenMode.ForRead)
@@ -251,6 +257,7 @@ Partial Class FModifyMaster
                     acTransM.Commit()
                 Catch ex As Autodesk.AutoCAD.Runtime.Exception
                     acTransM.Abort()
+                    acDoc.Editor.WriteMessage(vbLf & ex.Message)
                 Finally
                     acDoc.Editor.UpdateScreen()
                 End Try
@@ -306,9 +313,9 @@ Partial Class FModifyMaster
                     ' index equals the loop counter and the loop keeps its step.
                     tb_row = DataGridViewSolenoid.Rows.Add()
                     If oHydSettings.SolinoidNamingStyle = HyDrawCAD2021_Utility.Settings.EnumSolenoidNamingStyle.kEurope Then
-                        DataGridViewSolenoid.Rows.Item(tb_row).Cells(0).Value = resManager.GetString("Solenoid") & " " & usname
-                    Else
                         DataGridViewSolenoid.Rows.Item(tb_row).Cells(0).Value = resManager.GetString("Solenoid") & " " & eusname
+                    Else
+                        DataGridViewSolenoid.Rows.Item(tb_row).Cells(0).Value = resManager.GetString("Solenoid") & " " & usname
                     End If
 
                     ' The tag keeps both names as "us|eu", whichever one the cell displays.
@@ -353,6 +360,7 @@ Partial Class FModifyMaster
                     Dim oEntity As Entity
 
                     Dim oTextEnum As BlockTableRecordEnumerator = BlkTblRecM.GetEnumerator()
+                    oTextEnum.Dispose()
                     Using acObj As BlockTableRecordEnumerator = BlkTblRecM.GetEnumerator
                         While acObj.MoveNext
                             oEntity = TransM.GetObject(acObj.Current, OpenMode.ForRead)
@@ -415,7 +423,7 @@ Partial Class FModifyMaster
                                 ' Keys are numbered "SOLENOID1", "SOLENOID2" and so on, in
                                 ' attribute order. Each value is the attribute text, trimmed. The
                                 ' cast works because AttributeReference derives from DBText.
-                                If Not solenoidIDinfos.ContainsKey(CType(oAtt, DBText).TextString.Trim) Then solenoidIDinfos.Add("SOLENOID" & (solenoidIDinfos.Count + 1).ToString, CType(oAtt, DBText).TextString.Trim)
+                                If Not solenoidIDinfos.ContainsValue(CType(oAtt, DBText).TextString.Trim) Then solenoidIDinfos.Add("SOLENOID" & (solenoidIDinfos.Count + 1).ToString, CType(oAtt, DBText).TextString.Trim)
                             End If
                         Next
                     End If
