@@ -39,6 +39,7 @@ Partial Friend Class FModifyMaster
                                 ' returned id, so the last one in model space wins.
                                 ID = oText1.TextString
                                 ReadSolenoidID = oText1.ObjectId
+                                resBuf.Dispose()
                                 resBuf = oText1.GetXDataForApplication(ShapeName)
                                 If Not resBuf Is Nothing Then
                                     For Each trb As TypedValue In resBuf
@@ -62,6 +63,7 @@ Partial Friend Class FModifyMaster
                                             End If
                                         End If
                                     Next
+                                    resBuf.Dispose()
                                 End If
                             End If
                         End If
@@ -212,9 +214,11 @@ Partial Friend Class FModifyMaster
         End If
         ' The list shows column 2, the display name, in table order. The index of each entry sets
         ' its spacing below ITEM# when it is added.
-        For i As Integer = 0 To oDisplayPropTable.Rows.Count - 1 Step 1
-            listProps.Items.Add(oDisplayPropTable.Rows(i)(2))
-        Next
+        If Not oDisplayPropTable Is Nothing Then
+            For i As Integer = 0 To oDisplayPropTable.Rows.Count - 1 Step 1
+                listProps.Items.Add(oDisplayPropTable.Rows(i)(2))
+            Next
+        End If
     End Sub
 
     Private Function GetInternalName(ByVal DisplayName As String) As String
