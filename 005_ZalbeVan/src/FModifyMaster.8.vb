@@ -28,7 +28,6 @@ Partial Class FModifyMaster
                 Dim acEnt As Autodesk.AutoCAD.DatabaseServices.Entity = CType(acTransaction.GetObject(id, OpenMode.ForRead), Autodesk.AutoCAD.DatabaseServices.Entity)
                 If TypeOf acEnt Is AttributeDefinition Then
                     Dim acAttDef As AttributeDefinition = CType(acEnt, AttributeDefinition)
-                    acAttDef.UpgradeOpen()
                     If acAttDef.Tag.ToUpper = InternalName.ToUpper Then
                         ' Returning here skips Commit, but Finally still releases the lock and
                         ' disposes the uncommitted transaction.
@@ -75,6 +74,7 @@ Partial Class FModifyMaster
                 acTransaction.Commit()
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 acTransaction.Abort()
+                MsgBox(ex.Message)
             Finally
                 acDoc.Editor.UpdateScreen()
                 DocumentLock1.Dispose()
@@ -114,7 +114,12 @@ Partial Class FModifyMaster
             Result = CInt(Value.Replace("S", ""))
             ExtensionData_InternalName = "Solenoid" & CStr(Result) & "ID"
             Function_ExtensionData_InternalName = "Solenoid" & CStr(Result) & "Function"
-            DeleteSolenoidNameAndFunction(ExtensionData_InternalName, Function_ExtensionData_InternalName)
+            Try
+                DeleteSolenoidNameAndFunction(ExtensionData_InternalName, Function_ExtensionData_InternalName)
+            Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                MsgBox(ex.Message)
+                Exit Sub
+            End Try
 
             ' The grid row is removed only after the drawing has been updated. Rows below it keep
             ' their old IDs.
@@ -154,6 +159,7 @@ Partial Class FModifyMaster
             acTransaction.Commit()
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             acTransaction.Abort()
+            Throw
         Finally
             acDoc.Editor.UpdateScreen()
             DocumentLock1.Dispose()
@@ -166,18 +172,19 @@ Partial Class FModifyMaster
         Dim Srow As Integer
         Dim Letter As String
         Dim Def_Solenoid_Len As Double = 0.0984251969
+        Dim Num As Integer = NextSolenoidNumber()
         Srow = DataGridViewSolenoid.Rows.Add()
-        ' The row index picks the letter: row 0 gives "a" and "S1", and row 2 gives "c" and "S3".
-        Letter = CStr(Chr(Srow + 1 + 96))
+        ' The solenoid number picks the letter: 1 gives "a" and "S1", and 3 gives "c" and "S3".
+        Letter = CStr(Chr(Num + 96))
         DataGridViewSolenoid.Rows(Srow).Cells(0).Value = "Solenoid " & Letter
-        DataGridViewSolenoid.Rows(Srow).Cells(1).Value = "S" & CStr(Srow + 1)
+        DataGridViewSolenoid.Rows(Srow).Cells(1).Value = "S" & CStr(Num)
         ' The cell Tag keeps the ID as it was first assigned, apart from the displayed value.
         DataGridViewSolenoid.Rows(Srow).Cells(1).Tag = DataGridViewSolenoid.Rows(Srow).Cells(1).Value
-        DataGridViewSolenoid.Rows(Srow).Tag = Srow
+        DataGridViewSolenoid.Rows(Srow).Tag = Num - 1
 
-        ' Numbers are 1-based here, while Srow is 0-based.
-        AddOrUpdateSolenoidID((Srow + 1), DataGridViewSolenoid.Rows(Srow).Cells(1).Value, True, Nothing, Letter, Letter)
-        AddOrUpdateSolenoidFunction((Srow + 1), Nothing)
+        ' Num is 1-based here, while Srow is 0-based.
+        AddOrUpdateSolenoidID(Num, DataGridViewSolenoid.Rows(Srow).Cells(1).Value, True, Nothing, Letter, Letter)
+        AddOrUpdateSolenoidFunction(Num, Nothing)
 
         DataGridViewSolenoid.ClearSelection()
         DataGridViewSolenoid.Rows(Srow).Selected = True
@@ -186,6 +193,18 @@ Partial Class FModifyMaster
         butDeleteSol.Enabled = True
 
     End Sub
+
+    ''' <summary>
+    ''' Each row's Tag holds its solenoid number less one, whatever its ID text (such as "Y1"), so a
+    ''' number left free by a delete is not given again while a higher one is in use.
+    ''' </summary>
+    Private Function NextSolenoidNumber() As Integer
+        Dim MaxNum As Integer = 0
+        For Each r As DataGridViewRow In DataGridViewSolenoid.Rows
+            If r.Tag IsNot Nothing Then MaxNum = Max(MaxNum, CInt(r.Tag) + 1)
+        Next
+        Return MaxNum + 1
+    End Function
 
     ''' <summary>
     ''' Columns 3 to 5 are the combo box columns. The grid reuses one editing control, so the
