@@ -127,13 +127,16 @@ Partial Friend Class FModifyMasterSubSys
                     BlockId = acBlkTblRecTemp.Id
                 Else
                     Dim acDbBlk As New Database(False, True)
-                    acDbBlk.ReadDwgFile(DWGFilePath, System.IO.FileShare.Read, True, "")
-                    ' The library drawing is inserted as an anonymous definition and then renamed
-                    ' to "Port" below.
-                    BlockId = acDoc.Database.Insert(String.Empty, acDbBlk, True)
-                    ' The side database can be released once its contents are copied into this
-                    ' drawing.
-                    acDbBlk.Dispose()
+                    Try
+                        acDbBlk.ReadDwgFile(DWGFilePath, System.IO.FileShare.Read, True, "")
+                        ' The library drawing is inserted as an anonymous definition and then renamed
+                        ' to "Port" below.
+                        BlockId = acDoc.Database.Insert(String.Empty, acDbBlk, True)
+                    Finally
+                        ' The side database is released once its contents are copied into this
+                        ' drawing, or when reading or inserting it fails.
+                        acDbBlk.Dispose()
+                    End Try
                     acBlkTblRecTemp = acTrans.GetObject(BlockId, OpenMode.ForWrite)
                     acBlkTblRecTemp.Name = BlockName
                 End If
@@ -183,6 +186,9 @@ Partial Friend Class FModifyMasterSubSys
 
             Catch Excp As Autodesk.AutoCAD.Runtime.Exception
                 acTrans.Abort()
+                TxtPortName.Text = PortNameOfInsertedPort
+                TxtOtherName.Text = OtherNameOfInsertedPort
+                MsgBox(Excp.Message, MsgBoxStyle.OkOnly, msgboxCap)
             Finally
                 acLockDoc.Dispose()
                 acTrans.Dispose()
