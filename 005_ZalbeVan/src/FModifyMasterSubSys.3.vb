@@ -61,6 +61,7 @@ Partial Friend Class FModifyMasterSubSys
         ClosedFrmGUI = True
         acDoc.Window.WindowState = Window.State.Minimized
         acDocMgr.CurrentDocument = acDoc
+        acDoc = Nothing
         Me.Close()
 
     End Sub
@@ -188,6 +189,9 @@ Partial Friend Class FModifyMasterSubSys
                 acDoc.SendStringToExecute("_Zoom" & vbCr & "_E" & vbCr, True, False, False)
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 MsgBox(resManager.GetString("UnableToOpenDrawing"), MsgBoxStyle.OkOnly, msgboxCap)
+                acDoc = Nothing
+                Me.Close()
+                Exit Sub
             End Try
 
             ' Style 1 shows the EU labels. Any other value shows the US labels.
@@ -423,13 +427,13 @@ Partial Friend Class FModifyMasterSubSys
         imageHeight = System.Math.Abs(maximumPoint(1) - minimumPoint(1))
 
         ' Drawing extents are scaled by 3.9 to pixels. Example: extents of 100 by 40 units give
-        ' 390 by 156; the width is over 256, so the height becomes 156 * 390 / 256 = 237.65,
-        ' stored as 238, and the width becomes 256.
+        ' 390 by 156; the width is over 256, so the height becomes 156 * 256 / 390 = 102.4,
+        ' stored as 102, and the width becomes 256.
         imageWidth = CUInt(imageWidth * 3.9)
         imageHeight = CUInt(imageHeight * 3.9)
 
         If imageWidth > 256 Then
-            imageHeight = imageHeight * imageWidth / 256
+            imageHeight = imageHeight * 256 / imageWidth
             imageWidth = 256
         ElseIf imageWidth < 116 Then
             imageWidth = 116
