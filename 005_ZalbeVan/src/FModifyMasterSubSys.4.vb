@@ -14,11 +14,12 @@ Partial Class FModifyMasterSubSys
     ''' <summary>
     ''' Each grid row gets its own lock and transaction, and each one rescans model space for the
     ''' block whose handle matches Rows(i).Tag. If one row fails, only that row is aborted; earlier
-    ''' rows stay committed and the function still returns True.
+    ''' rows stay committed, the remaining rows are still saved and the function returns False.
     ''' </summary>
     Private Function SavePortName() As Boolean
         Try
             Dim oTrans As Transaction
+            Dim bAllSaved As Boolean = True
             For i As Integer = 0 To Me.DataGridViewPorts.RowCount - 1
                 Dim docLocked = acDoc.LockDocument(DocumentLockMode.ProtectedAutoWrite, Nothing, Nothing, False)
                 oTrans = acDoc.Database.TransactionManager.StartTransaction()
@@ -90,12 +91,13 @@ Partial Class FModifyMasterSubSys
                     oTrans.Commit()
                 Catch ex As Autodesk.AutoCAD.Runtime.Exception
                     oTrans.Abort()
+                    bAllSaved = False
                 Finally
                     docLocked.Dispose()
                     oTrans.Dispose()
                 End Try
             Next
-            Return True
+            Return bAllSaved
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             Return False
         End Try
@@ -366,7 +368,9 @@ Partial Class FModifyMasterSubSys
             End If
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-
+            MsgBox(ex.Message)
+            PortName = DirectCast(oattref, DBText).TextString
+            OtherName = String.Empty
         End Try
     End Sub
     ''' <summary>
