@@ -39,9 +39,9 @@ Partial Friend Class FModifyMasterSubSys
                 row = 0
 
                 ' The edited row is counted too, so a count above 1 means another row has the same
-                ' name. Rows hidden after a delete are still in the collection and still counted.
+                ' name. Rows hidden after a delete and rows with no name are skipped.
                 For i = 0 To DataGridViewPorts.RowCount - 1
-                    If (DataGridViewPorts.Rows(e.RowIndex).Cells(1).Value = DataGridViewPorts.Rows(i).Cells(1).Value.ToString()) Then
+                    If (DataGridViewPorts.Rows(i).Visible AndAlso DataGridViewPorts.Rows(i).Cells(1).Value IsNot Nothing AndAlso DataGridViewPorts.Rows(e.RowIndex).Cells(1).Value = DataGridViewPorts.Rows(i).Cells(1).Value.ToString()) Then
                         row = row + 1
 
                     End If
@@ -455,7 +455,11 @@ Partial Friend Class FModifyMasterSubSys
                 entName = acTrans.GetObject(iter.Current, OpenMode.ForRead)
 
                 If entName.Visible = True Then
-                    geomExtents = entName.GeometricExtents
+                    Try
+                        geomExtents = entName.GeometricExtents
+                    Catch exExt As Autodesk.AutoCAD.Runtime.Exception
+                        Continue While
+                    End Try
                     If blnFirstObj = True Then
                         minBoundryExt(0) = geomExtents.MinPoint.X
                         minBoundryExt(1) = geomExtents.MinPoint.Y
@@ -520,9 +524,8 @@ Partial Friend Class FModifyMasterSubSys
         DbTextHeight = oHydSettings.DisplaySolenoidTextSize
 
         SpaceBtwFunAndPortName = (DbTextHeight * IDToFunPadding) + DbTextHeight
-        strFunXappName = "Solenoid1Function"
-        ' Every index other than 2 maps to "Solenoid1Function", so index 3 and above reuse
-        ' solenoid 1's label.
+        strFunXappName = "Solenoid" & SolIndex & "Function"
+        ' Each index maps to its own app name, as with the ID text.
         If (SolIndex = 2) Then
             strFunXappName = "Solenoid2Function"
         End If
