@@ -163,7 +163,7 @@ Partial Friend Class FModifyMasterSubSys
                             Dim oAttRef As AttributeReference = oTrans.GetObject(oAttRefID, OpenMode.ForRead)
                             ' Tags are upper-cased first, so the match ignores case.
                             If oAttRef.Tag.ToUpper.Contains("SOLENOID") And Not oAttRef.Tag.ToUpper.Contains("FUNCTION") Then
-                                If Not SolenoidNames.ContainsKey(CType(oAttRef, DBText).TextString.Trim) Then
+                                If Not SolenoidNames.ContainsValue(CType(oAttRef, DBText).TextString.Trim) Then
                                     SolenoidNames.Add(String.Format("SOLENOID{0}", SolenoidNames.Count + 1), CType(oAttRef, DBText).TextString.Trim)
                                 End If
                             End If
