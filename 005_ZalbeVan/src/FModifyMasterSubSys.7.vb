@@ -42,6 +42,7 @@ Partial Class FModifyMasterSubSys
                     If TypeOf TagObject Is AttributeDefinition Then
                         TagDefinition = CType(TagObject, AttributeDefinition)
                         If TagDefinition.Tag.ToUpper = PropInternalName.ToUpper Then
+                            TagDefinition.UpgradeOpen()
                             ' Trim drops the joining space when the units string is empty.
                             TagDefinition.TextString = (oText & " " & GetUnitsString(PropDisplayName)).Trim
                             TagDefinition.Height = TextHeight
@@ -133,6 +134,7 @@ Partial Class FModifyMasterSubSys
                     AcadTrans.Commit()
                 Catch e As Autodesk.AutoCAD.Runtime.Exception
                     AcadTrans.Abort()
+                    MsgBox(e.Message)
                 Finally
                     ' The screen is redrawn whether or not the rotation committed.
                     acDoc.Editor.UpdateScreen()
@@ -217,6 +219,7 @@ Partial Class FModifyMasterSubSys
             AcadTrans.Commit()
         Catch e As Autodesk.AutoCAD.Runtime.Exception
             AcadTrans.Abort()
+            MsgBox(e.Message)
         Finally
             acDoc.Editor.UpdateScreen()
             DLock.Dispose()
@@ -259,6 +262,7 @@ Partial Class FModifyMasterSubSys
                 AcadTrans.Commit()
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 AcadTrans.Abort()
+                MsgBox(ex.Message)
             Finally
                 acDoc.Editor.UpdateScreen()
                 DLock.Dispose()
