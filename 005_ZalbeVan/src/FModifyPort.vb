@@ -224,6 +224,7 @@ Friend Class FModifyPort
         DataGridViewPorts.Rows(rowIndex).Cells(1).Value = PortName
         DataGridViewPorts.Rows(rowIndex).Cells(1).Tag = PortName
         DataGridViewPorts.Rows(rowIndex).Tag = CType(PortblkRef, DBObject).Handle.Value
+        DataGridViewPorts.Enabled = True
     End Sub
     ''' <summary>
     ''' CheckIfPlugged must run before CloseAndSave because it decides the target path. When the
@@ -266,13 +267,14 @@ Friend Class FModifyPort
         acDoc = acDocMgr.MdiActiveDocument
         acDoc.Window.WindowState = Autodesk.AutoCAD.Windows.Window.State.Maximized
         acDocMgr.CurrentDocument = acDoc
+        acDoc = Nothing
         Me.Close()
     End Sub
     ''' <summary>
     ''' This picks the library file name from the plugged state. A path containing "Plugged" or
     ''' "Open" (case-sensitive) swaps that word when the checkbox disagrees with it. Any other path
-    ''' gets a suffix _PluggedN or _OpenN. N is found in one pass over custom\dwg that advances each
-    ''' time a file contains the next number. Example: with Valve.dwg checked and the folder listing
+    ''' gets a suffix _PluggedN or _OpenN. N is the lowest number, from 1 up, that no file in
+    ''' custom\dwg contains. Example: with Valve.dwg checked and the folder listing
     ''' A_Plugged1.dwg then B_Plugged2.dwg, N becomes 3 and the path becomes Valve_Plugged3.dwg.
     ''' </summary>
     Private Sub CheckIfPlugged()
@@ -301,20 +303,16 @@ Friend Class FModifyPort
             mvrOpenValue = 1
             If chkIsPlugged.Checked = True Then
                 'this loop will help to keep track on existing symbols name on user library 
-                For Each fileitem As String In mvrEditSymbolPath
-                    If fileitem.Contains("Plugged" + CStr(mvrPlugValue)) Then
-                        mvrPlugValue = mvrPlugValue + 1
-                    End If
-                Next
+                While Array.Exists(mvrEditSymbolPath, Function(fileitem) fileitem.Contains("Plugged" + CStr(mvrPlugValue)))
+                    mvrPlugValue = mvrPlugValue + 1
+                End While
                 mvrDwgPath = mvrDwgPath.Replace(".dwg", "_Plugged" + CStr(mvrPlugValue) + ".dwg")
                 mvrrGIFPath = mvrrGIFPath.Replace(".dwg", "_Plugged" + CStr(mvrPlugValue) + ".dwg")
             Else
                 'this loop will help to keep track on existing symbols name on user library 
-                For Each fileitem As String In mvrEditSymbolPath
-                    If fileitem.Contains("Open" + CStr(mvrOpenValue)) Then
-                        mvrOpenValue = mvrOpenValue + 1
-                    End If
-                Next
+                While Array.Exists(mvrEditSymbolPath, Function(fileitem) fileitem.Contains("Open" + CStr(mvrOpenValue)))
+                    mvrOpenValue = mvrOpenValue + 1
+                End While
                 mvrDwgPath = mvrDwgPath.Replace(".dwg", "_Open" + CStr(mvrOpenValue) + ".dwg")
                 mvrrGIFPath = mvrrGIFPath.Replace(".dwg", "_Open" + CStr(mvrOpenValue) + ".dwg")
             End If
@@ -419,6 +417,7 @@ Friend Class FModifyPort
             ' so both checkboxes do nothing.
             If File.Exists(mvrDwgPath) = False Then
                 MsgBox(resManager.GetString("DrawingFileNotExistOrUsingEvalVersion"), , msgboxCap)
+                acDoc = Nothing
                 Exit Sub
             End If
             Try
@@ -429,6 +428,8 @@ Friend Class FModifyPort
                 acDoc.SendStringToExecute("_Zoom" & vbCr & "_E" & vbCr, True, False, False)
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 MsgBox(resManager.GetString("UnableToOpenDrawing"), , msgboxCap)
+                acDoc = Nothing
+                Exit Sub
             End Try
             AddApplicationTypeDGV()
             AddConnectionTypeDGV()
@@ -617,7 +618,7 @@ Friend Class FModifyPort
         'Width is limited to 116..256 pixels, height to at least 40 pixels
 
         If symbolWidth > 256 Then
-            symbolHeight = symbolHeight * symbolWidth / 256
+            symbolHeight = symbolHeight * 256 / symbolWidth
             symbolWidth = 256
         ElseIf symbolWidth < 116 Then
             symbolWidth = 116
