@@ -365,11 +365,12 @@ Public Class LibraryEditPort
 
                         Dim acDb_temp As Database
                         ' Copies a definition used more than once into a new block with a GUID
-                        ' name. No reference is repointed to it here.
+                        ' name, then erases the copy, as no reference is repointed to it here.
                         acDb_temp = acDoc.Database.Wblock(btr.ObjectId)
                         Dim id_temp As ObjectId = acDoc.Database.Insert(String.Empty, acDb_temp, True)
                         Dim block_temp As BlockTableRecord = acTrans.GetObject(id_temp, OpenMode.ForWrite)
                         block_temp.Name = Guid.NewGuid.ToString
+                        block_temp.Erase()
 
                         block_temp.Dispose()
                         acDb_temp.Dispose()
@@ -378,6 +379,7 @@ Public Class LibraryEditPort
 
                     For Each Irow As DataGridViewRow In DGVPorts.Rows
                         Dim idblkref As ObjectId = Irow.Tag
+                        If idblkref.IsNull OrElse idblkref.IsErased Then Continue For
                         Dim Blkref As BlockReference = acTrans.GetObject(Irow.Tag, OpenMode.ForWrite)
                         If Irow.Visible = True Then
                             Dim PortNames As String
@@ -412,6 +414,7 @@ Public Class LibraryEditPort
 
         Catch ex As Exception
             acTrans.Abort()
+            MsgBox(ex.Message, , resManager.GetString("EditSymbolPort"))
         Finally
             acLckDoc.Dispose()
             acTrans.Dispose()
