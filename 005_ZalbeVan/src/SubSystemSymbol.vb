@@ -78,7 +78,6 @@ Public Class SubSystemSymbol
         'Start the transaction
         Dim acTrans As Transaction = acDoc.Database.TransactionManager.StartTransaction()
         Try
-            acTempDoc = Document.Create(CType(CLng(""), IntPtr))
             acTempDoc = MModifySymbol.acDocMgr.Add("Temp")
 
             'Filter only symbol object
@@ -251,11 +250,11 @@ Public Class SubSystemSymbol
                 oheight = CUInt(oheight * 3.6)
                 If oheight < 256 Then oheight = 256 Else If oheight > 768 Then oheight = 768
 
-                acCurDb.Dispose()
                 acTempTrans.Commit()
 
             Catch ex As Exception
                 acTempTrans.Abort()
+                Throw
             Finally
                 acTempTrans.Dispose()
                 adLock.Dispose()
@@ -275,10 +274,10 @@ Public Class SubSystemSymbol
             Catch
             End Try
 
-            acCurrentDb.Dispose()
             acTrans.Commit()
         Catch ex As Exception
             acTrans.Abort()
+            Return False
         Finally
             acTrans.Dispose()
             ' The temporary drawing is closed without saving; only the SaveAs above writes a file.
@@ -366,6 +365,7 @@ Public Class SubSystemSymbol
 
         ' Open the new drawing template.
         Dim acTempDocCurrent As Document = oDocumentCollection.Add("HyDraw Metric.dwt")
+        Try
 
         Dim UnitScaleFactor As Double = 1
         Dim os As HyDrawCAD2021_Utility.Settings
@@ -394,7 +394,7 @@ Public Class SubSystemSymbol
             Using oTrans As Transaction = acTempDocCurrent.Database.TransactionManager.StartTransaction()
 
                 'Open the symbol table to update its color
-                Using DB As Database = acTempDocCurrent.Database
+                Dim DB As Database = acTempDocCurrent.Database
 
                     Dim ObjIDMappingTable As IdMapping
                     Dim ObjIDMappingTable_Symbol As IdMapping
@@ -429,14 +429,15 @@ Public Class SubSystemSymbol
                     Call MModifySymbol.ChangeSymbolToNonColor(acTempDocCurrent)
 
                     oTrans.Commit()
-                End Using
             End Using
         End Using
 
         'restore the original background
         Call CreateImage(acTempDocCurrent, GifFilePath, OWidth, OHeight)
+        Finally
         ' The DWG was already written by SaveAs, so the open copy is discarded without a prompt.
         Autodesk.AutoCAD.ApplicationServices.DocumentExtension.CloseAndDiscard(acTempDocCurrent)
+        End Try
 
         Return True
 
@@ -578,7 +579,7 @@ Public Class SubSystemSymbol
 
             For i As Integer = 0 To THEnvelopeIDMapping.Count - 1
                 orignalID = THEnvelopeIDMapping.Values(i)
-                objIDColl = oSymbolProperty.GetSymbolBalloonIDs(oTrans, orignalID.Handle)
+                objIDColl = oSymbolProperty.GetSymbolBalloonIDs(oTrans, New Handle(Convert.ToInt64(THEnvelopeIDMapping.Keys(i))))
                 If objIDColl.Count > 0 Then
                     For Each objID As Object In objIDColl
                         oSymbolProperty.ChangeXdataToBalloon(CType(objID, ObjectId), orignalID.Handle)
