@@ -136,6 +136,7 @@ Public Class ChangeTextHeight
 
                     ' A zero height is rejected at the prompt.
                     oDoubleOptions.AllowZero = False
+                    oDoubleOptions.AllowNegative = False
                     DoubleValue = acDoc.Editor.GetDouble(oDoubleOptions)
 
                     If DoubleValue.Status = Autodesk.AutoCAD.EditorInput.PromptStatus.OK Then
@@ -745,6 +746,7 @@ Public Class ChangeTextHeight
                         ' are resized.
                         If attRef.TextString.Trim <> String.Empty Then
                             attRef.Height = TextHeight
+                            attRef.AdjustAlignment(Autodesk.AutoCAD.DatabaseServices.HostApplicationServices.WorkingDatabase)
                         End If
                     Next
                 End If
