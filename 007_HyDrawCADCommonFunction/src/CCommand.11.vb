@@ -346,10 +346,10 @@ Partial Public Class CCommand
         transmat = Matrix3d.Rotation(rangle, New Vector3d(0, 0, 1), blkref.Position)
 
         ' For a mirrored reference the flip flag was taken from the negated angle, so it is
-        ' inverted here. A request of 90 on a mirrored symbol gives -90 at the check (False), then
+        ' taken again here from the requested angle. A request of 90 on a mirrored symbol gives -90 at the check (False), then
         ' True. At 0 both angles are equal and nothing changes.
         If Not rangle = RotationAngle Then
-            SelectSymbolFlip = Not SelectSymbolFlip
+            SelectSymbolFlip = (rangle = (Math.PI / 180) * 90)
         End If
 
         oRelocateDP = New RelocateDisplayPropertiesAfterRotation(SelectSymbolFlip,
@@ -382,6 +382,7 @@ Partial Public Class CCommand
 
 
         Attref.XData = DPResultBuffer
+        DPResultBuffer.Dispose()
     End Sub
 
     ''' <summary>
@@ -465,6 +466,7 @@ Partial Public Class CCommand
 
                     ' Index 1 is the 1040 angle in degrees stored after the 1001 name.
                     Dim propertyValue = DPresultbuffer.AsArray()(1).Value
+                    DPresultbuffer.Dispose()
                     ' And binds tighter than Or, so the Solenoid and ID tests pair up. A nonzero
                     ' stored angle also counts as inside.
                     If AttRefInorOut(blkref, attref.GeometricExtents, acTrans) Or attref.Tag.Contains("Function") Or attref.Tag.Contains("Solenoid") And attref.Tag.Contains("ID") Or propertyValue <> 0.0 Then
