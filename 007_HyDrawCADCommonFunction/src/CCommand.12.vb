@@ -90,6 +90,7 @@ Partial Public Class CCommand
                     acTrans.Commit()
                 Catch ex As Autodesk.AutoCAD.Runtime.Exception
                     acTrans.Abort()
+                    Throw
                 End Try
             End Using
         End Using
@@ -129,9 +130,8 @@ Partial Public Class CCommand
                     ' position turns. Example: 90 degrees is about 1.5708 radians.
                     oAttRef.Rotation = oAttRef.Rotation - RotationRadians
                     oAttRef.Position = GetLocationAfterReset(oAttRef.Position, eAttRef, oAttRef.GeometricExtents)
-                    ' The rotation is about the world origin, not about the block's insertion
-                    ' point.
-                    Dim oMatrix As Matrix3d = Matrix3d.Rotation(RotationRadians, New Vector3d(0, 0, 1), New Point3d(0, 0, 0))
+                    ' The rotation is about the block's insertion point.
+                    Dim oMatrix As Matrix3d = Matrix3d.Rotation(RotationRadians, New Vector3d(0, 0, 1), oRfBlk.Position)
                     oAttRef.TransformBy(oMatrix)
                     ' The balloons follow the ITEM# text. Their shift is the vector from that
                     ' text's old position to its new one.
@@ -425,9 +425,9 @@ Partial Public Class CCommand
             Dim btrEnum As BlockTableRecordEnumerator = blockTableRecord1.GetEnumerator
 
             While btrEnum.MoveNext()
-                ' Nested entities are opened for write, so the transaction must allow writing to
-                ' the block definition.
-                Dim nestEnt As Entity = acTrans.GetObject(btrEnum.Current, OpenMode.ForWrite)
+                ' Nested entities are opened for read; only the matching design note is opened
+                ' for write, so the transaction must allow writing to the block definition.
+                Dim nestEnt As Entity = acTrans.GetObject(btrEnum.Current, OpenMode.ForRead)
                 If TypeOf nestEnt Is BlockReference Then
                     Dim NestBlockRef As BlockReference
                     NestBlockRef = nestEnt
@@ -438,6 +438,7 @@ Partial Public Class CCommand
                         Dim oRBHyDrawDimension As ResultBuffer
                         oRBHyDrawDimension = NestBlockRef.GetXDataForApplication("HyDrawDesignNotes")
                         If oRBHyDrawDimension IsNot Nothing Then
+                            NestBlockRef.UpgradeOpen()
                             DesignNoteRef = NestBlockRef
                             GetDesignNote = True
                             Exit Function
