@@ -171,6 +171,7 @@ Partial Public Class CCommand
             acTrans.Commit()
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             acTrans.Abort()
+            Throw
         Finally
             acDocLck.Dispose()
             acTrans.Dispose()
@@ -204,6 +205,7 @@ Partial Public Class CCommand
                     matrix = Matrix3d.Mirroring(New Line3d(StartPoint, Endpoint))
                 End If
             End If
+            Dim OrificeMatrix As Matrix3d = matrix
 
             If oSymbolProperty.IsValidSubSystem(ParentBlkRef) Then
                 Dim FlippededPosition As Point3d
@@ -242,8 +244,8 @@ Partial Public Class CCommand
 
                     ' Reassigns matrix as a mirror about an axis through the block origin, because
                     ' children are in block-definition coordinates. For a subsystem with an
-                    ' orifice disk, NewOrificeFlip later receives this matrix, not the
-                    ' extents-based one built above.
+                    ' orifice disk, NewOrificeFlip later receives the extents-based one built
+                    ' above, kept in OrificeMatrix.
                     matrix = Matrix3d.Mirroring(New Line3d(New Point3d, New Point3d(0, 1, 0)))
 
                 Else
@@ -332,7 +334,7 @@ Partial Public Class CCommand
 
 
             If OrificeDiskBlkRef Is Nothing = False Then
-                NewOrificeFlip(acTrans, OrificeDiskBlkRef, matrix, FlipHorizontal)
+                NewOrificeFlip(acTrans, OrificeDiskBlkRef, OrificeMatrix, FlipHorizontal)
             End If
             If IsManualExit Then
                 If Not Orifice_BlkRef Is Nothing Then
