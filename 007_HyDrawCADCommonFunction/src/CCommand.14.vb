@@ -258,6 +258,7 @@ Partial Public Class CCommand
                 ' it was on the sheet. A center that moved from (5,5) to (-5,5) gives a shift of
                 ' (10,0).
                 oBlkRef.Position = oBlkRef.Position.TransformBy(Matrix3d.Displacement(SymbolRedrawCenterDisposition.GetVectorTo(SymbolCenter)))
+                MirrorPostion = SymbolCenter
             Else
                 MirrorPostion = oBlkRef.Position
             End If
@@ -433,9 +434,7 @@ Partial Public Class CCommand
                     Dim oAttRef As AttributeReference = acTrans.GetObject(oAttID, OpenMode.ForWrite)
                     If oAttRef.TextString <> "" Then
                         If PosDict.ContainsKey(oAttRef.ObjectId) Then
-                            oAttRef.UpgradeOpen()
                             oAttRef.AlignmentPoint = PosDict(oAttRef.ObjectId)
-                            oAttRef.DowngradeOpen()
                         End If
                     End If
                 End If
