@@ -38,8 +38,8 @@ Partial Public Class CCommand
             Dim BMax As Point3d = acSSrcBlk.GeometryExtentsBestFit.MaxPoint
             Dim BMin As Point3d = acSSrcBlk.GeometryExtentsBestFit.MinPoint
 
-            Dim CenterY As Double = Abs((StackMaxPoint.Y + StackMinPoint.Y) / 2)
-            Dim CenterX As Double = Abs((StackMaxPoint.X + StackMinPoint.X) / 2)
+            Dim CenterY As Double = (StackMaxPoint.Y + StackMinPoint.Y) / 2
+            Dim CenterX As Double = (StackMaxPoint.X + StackMinPoint.X) / 2
             If FlipHorizontal Then
                 TempTransform = Matrix3d.Mirroring(New Line3d(New Point3d(CenterX, StackMaxPoint.Y, 0), New Point3d(CenterX, StackMinPoint.Y, 0)))
             Else
