@@ -33,8 +33,8 @@ Partial Public Class CCommand
 
             ' Centre of the stack bounds, e.g. Min (2,4) and Max (10,8) give StackMidX 6 and
             ' StackMidY 6.
-            Dim StackMidY As Double = Abs((StackMaxPoint.Y + StackMinPoint.Y) / 2)
-            Dim StackMidX As Double = Abs((StackMaxPoint.X + StackMinPoint.X) / 2)
+            Dim StackMidY As Double = (StackMaxPoint.Y + StackMinPoint.Y) / 2
+            Dim StackMidX As Double = (StackMaxPoint.X + StackMinPoint.X) / 2
             Dim EntLineStPt As Point3d
             Dim EntLineEdPt As Point3d
 
@@ -67,17 +67,17 @@ Partial Public Class CCommand
             AttCol = acBlkRef.AttributeCollection
             Dim dicSymAttLst As New Dictionary(Of String, Boolean)
             Dim dicSymAttLoc As New Dictionary(Of String, Point3d)
-            ' Add needs unique tags; a repeated tag throws ArgumentException, which the
-            ' AutoCAD-only Catch below does not handle.
+            ' A repeated tag replaces the earlier entry, so the last one with that tag is
+            ' kept.
             For Each ObjID As ObjectId In AttCol
                 acEnt = acTrans.GetObject(ObjID, OpenMode.ForRead)
                 If TypeOf acEnt Is AttributeReference Then
                     Dim AttRef = DirectCast(acEnt, AttributeReference)
-                    dicSymAttLoc.Add(AttRef.Tag, AttRef.Position)
+                    dicSymAttLoc(AttRef.Tag) = AttRef.Position
                     If AttRefPosIn(acBlkRef, AttRef.Position) Then
-                        dicSymAttLst.Add(AttRef.Tag, True) '設定為於設備內text
+                        dicSymAttLst(AttRef.Tag) = True '設定為於設備內text
                     Else
-                        dicSymAttLst.Add(AttRef.Tag, False) '設定為於設備外text
+                        dicSymAttLst(AttRef.Tag) = False '設定為於設備外text
                     End If
                 End If
 
@@ -90,7 +90,7 @@ Partial Public Class CCommand
             While acBlkTblRecEnum.MoveNext
 
                 Dim Ent As Entity = acTrans.GetObject(acBlkTblRecEnum.Current, OpenMode.ForWrite)
-                If Not TypeOf (Ent) Is AttributeReference Then
+                If Not TypeOf (Ent) Is AttributeDefinition Then
                     Dim FlipAtt As Boolean = False
 
                     Dim mir As Matrix3d
@@ -112,9 +112,9 @@ Partial Public Class CCommand
                             If FlipAtt Then
                                 If FlipHorizontal Then
                                     ' The axis lies half a stack width to the right of
-                                    ' StackMaxPoint.X, e.g. Min X 2 and Max X 10 give an axis at X
-                                    ' 14.
-                                    pointStart = New Point3d(StackMaxPoint.X + (StackMaxPoint.X - StackMinPoint.X) / 2, StackMinPoint.Y, 0)
+                                    ' StackMinPoint.X, e.g. Min X 2 and Max X 10 give an axis at X
+                                    ' 6.
+                                    pointStart = New Point3d(StackMinPoint.X + (StackMaxPoint.X - StackMinPoint.X) / 2, StackMinPoint.Y, 0)
                                     pointEnd = New Point3d(pointStart.X, StackMaxPoint.Y, 0)
                                 Else
                                     pointStart = New Point3d(StackMinPoint.X, StackMinPoint.Y + (StackMaxPoint.Y - StackMinPoint.Y) / 2, 0)
@@ -195,7 +195,7 @@ Partial Public Class CCommand
                         End If
                     End If
                 Else
-                    Dim EntAttDef = DirectCast(Ent, AttributeReference)
+                    Dim EntAttDef = DirectCast(Ent, AttributeDefinition)
                     ' ITEM# is left out here; the attribute loop below places it.
                     If EntAttDef.Tag.ToUpperInvariant() <> "ITEM#" Then
 
@@ -272,6 +272,7 @@ Partial Public Class CCommand
             acTrans.Abort()
         Finally
             acTrans.Dispose()
+            acDocLock.Dispose()
         End Try
 
     End Sub
