@@ -38,10 +38,10 @@ Partial Public Class CCommand
     Private Sub NewOrificeFlip(ByVal acTrans As Autodesk.AutoCAD.DatabaseServices.Transaction, ByVal oRfBlk As BlockReference, ByVal Flipmtx As Matrix3d, ByVal FH As Boolean)
         Dim ItemID As Point3d
         Dim ItemIDBefore As Point3d
-        ' Only AutoCAD runtime exceptions are caught, and they are ignored; anything already
-        ' transformed stays changed in the caller's transaction.
+        ' AutoCAD runtime exceptions are passed on to the caller, whose transaction should then be
+        ' aborted, because anything already transformed stays changed in it.
         Try
-            oRfBlk.UpgradeOpen()
+            If Not oRfBlk.IsWriteEnabled Then oRfBlk.UpgradeOpen()
             If (Not (oRfBlk Is Nothing)) Then
                 'Save the ItemID Location before Move
                 ItemIDBefore = ItemIDBefPos(oRfBlk, acTrans)
@@ -59,7 +59,7 @@ Partial Public Class CCommand
                     If TypeOf acEnt Is AttributeReference Then
                         Dim oAttRef As AttributeReference
                         oAttRef = acEnt
-                        oAttRef.UpgradeOpen()
+                        If Not oAttRef.IsWriteEnabled Then oAttRef.UpgradeOpen()
                         Dim attExtent As New Extents3d
                         Try
                             attExtent = oAttRef.GeometricExtents
@@ -206,6 +206,7 @@ Partial Public Class CCommand
             ' mirror.
             oRfBlk.DowngradeOpen()
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
+            Throw
         End Try
     End Sub
 
