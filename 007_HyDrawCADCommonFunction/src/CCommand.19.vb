@@ -383,9 +383,9 @@ CommitTrans:
     '20140407, Dimension table XData change to DimTableData, add LineWeight item.
     '根據當前值，回傳LineWeight是哪一個值
     Public Shared Function SelectLineWeight(ByVal Value As Double) As LineWeight
-        ' Only exactly 0 gives LineWeight000 here. Each later branch picks the standard weight at
+        ' Values below 0.05 give LineWeight000 here. Each later branch picks the standard weight at
         ' or below Value, so values between two standards round down; 0.27 gives LineWeight025.
-        If Value.Equals(0) And Value < 0.05 Then
+        If Value.Equals(0) Or Value < 0.05 Then
             Return LineWeight.LineWeight000
         ElseIf Value.Equals(0.05) Or Value < 0.09 Then
             Return LineWeight.LineWeight005
