@@ -66,6 +66,7 @@ Partial Public Class CCommand
                         Dim acPortLine2d As Line = acPortLine
                         ' ExtendArgument extends the definition line, so a line pointing at the
                         ' port block counts even if it stops short.
+                        PointCollection.Clear()
                         PortBlockRef.IntersectWith(acPortLine2d, Intersect.ExtendArgument, PointCollection, PtrIntegerOne, PtrIntegerTwo)
                         Dim PortPt1 As Point3d
                         Dim PortPt2 As Point3d
@@ -334,11 +335,12 @@ Partial Public Class CCommand
         ' is never read.
         If AfterSplittingLine = False Then IsSymbolPortConnected(SymbID, PortIDs, ConnectionsIDs)
         Dim SymbolEnt As Entity = acTrans.GetObject(SymbID, OpenMode.ForRead)
-        ' Upgrading here works whether the caller opened the entity for read or write; it is
+        ' Upgrading here happens only when the caller opened the entity for read; it is then
         ' downgraded again afterwards.
-        SymbolEnt.UpgradeOpen()
+        Dim WasWriteEnabled As Boolean = SymbolEnt.IsWriteEnabled
+        If Not WasWriteEnabled Then SymbolEnt.UpgradeOpen()
         SymbolEnt.TransformBy(Displacement)
-        SymbolEnt.DowngradeOpen()
+        If Not WasWriteEnabled Then SymbolEnt.DowngradeOpen()
         Dim CDocumentSymbolProperty As SymbolProperty = New SymbolProperty(acDoc)
         ' Anything that is neither an envelope nor a connector is cast to BlockReference, and the
         ' cast fails for any other entity type.
