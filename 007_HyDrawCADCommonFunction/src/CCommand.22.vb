@@ -392,10 +392,12 @@ Partial Public Class CCommand
         Dim oBlockRecord As BlockTableRecord = acTrans.GetObject(blkRef.BlockTableRecord, OpenMode.ForRead)
         Dim blkRecEnum As BlockTableRecordEnumerator = oBlockRecord.GetEnumerator
         attrCol = blkRef.AttributeCollection
-        ' The symbol reference must carry at least one attribute, or Item(0) throws. The attribute
+        ' The first attribute is read only when the symbol reference carries one. The attribute
         ' read here is replaced before any use.
-        objAttributeREF = acTrans.GetObject(attrCol.Item(0) _
-                                                , OpenMode.ForRead)
+        If attrCol.Count > 0 Then
+            objAttributeREF = acTrans.GetObject(attrCol.Item(0) _
+                                                    , OpenMode.ForRead)
+        End If
         Dim btrName As String = String.Empty
         Dim objBR As String = ""
 
@@ -529,9 +531,14 @@ Partial Public Class CCommand
                         If Not SymbolID = String.Empty Then
                             ' The symbol id must be a handle value that CLng can convert. Other
                             ' text throws, and the System.Exception catch then ends the whole
-                            ' sweep. With createIfNotFound False, an unknown handle gives a null
+                            ' sweep. A handle unknown to the database is treated as a null
                             ' id.
-                            Dim oObjectID As ObjectId = acDocument.Database.GetObjectId(False, New Handle(CLng(SymbolID)), 0)
+                            Dim oObjectID As ObjectId = ObjectId.Null
+                            Try
+                                oObjectID = acDocument.Database.GetObjectId(False, New Handle(CLng(SymbolID)), 0)
+                            Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                                oObjectID = ObjectId.Null
+                            End Try
                             If oObjectID.IsNull Or oObjectID.IsErased Then
                                 oTerminator.UpgradeOpen()
                                 oTerminator.Erase()
