@@ -151,9 +151,9 @@ Partial Public Class CCommand
                 IncludeSystemAccessories = True
                 Return True
             ElseIf oResManager.GetString("PromptoptionComponents").Contains(oResult.StringResult) Then
-                ' IncludePorts is not assigned here, so it keeps whatever value the caller passed
-                ' in.
+                ' Only components are chosen, so ports are cleared.
                 IncludeComponents = True
+                IncludePorts = False
                 IncludeComponentAccessories = False
                 IncludeSystemAccessories = False
                 Return True
@@ -389,8 +389,9 @@ Partial Public Class CCommand
             Else
                 UseItemID = False
             End If
-
+            Return True
         End If
+        Return False
     End Function
 
     ''' <summary>
