@@ -25,6 +25,7 @@ Partial Public Class CCommand
         Dim Db As Database = acDoc.Database
         Dim DataIntCompData As New HyDrawCAD_DataInterface.ComponentData
         Dim acTrans As Transaction = Db.TransactionManager.StartTransaction()
+        Dim ResBuff As New ResultBuffer
 
         Try
             Dim TypeCode(0) As Short
@@ -49,8 +50,6 @@ Partial Public Class CCommand
             ' oUtility is read here before it is reloaded below.
             mAppName = oUtility.Application
             intAppID = oHyDrawGen.GetApplicationID(mAppName)
-
-            Dim ResBuff As New ResultBuffer
 
             Dim MixXmlData As String
             ' The XML is built before anything is drawn, so the stored record and the labels come
@@ -166,6 +165,7 @@ Partial Public Class CCommand
             acTrans.Abort()
         Finally
             acTrans.Dispose()
+            ResBuff.Dispose()
         End Try
 
         If Not DataIntCompData Is Nothing Then
@@ -349,7 +349,7 @@ Partial Public Class CCommand
         ' This is the same test as the two nested Ifs above, so strComponentCode is already filled
         ' whenever this branch uses it.
         If oSettings.NamingStyle <> Settings.EnumNamingStyle.HyDrawDesignNotes And oSettings.GroupByComponentCode = True Then
-            MixData = MixData & " Value = " & Chr(34) & strComponentCode & CUtility.GetNewItemIDComponentCode(acDoc, mComponentType, strComponentCode) & Chr(34)
+            MixData = MixData & " Value = " & Chr(34) & ReplaceSpecialCharatersInXmlString(strComponentCode & CUtility.GetNewItemIDComponentCode(acDoc, mComponentType, strComponentCode)) & Chr(34)
         Else
             MixData = MixData & " Value = " & Chr(34) & CUtility.GetNewItemID(acDoc) & Chr(34)
         End If
@@ -674,8 +674,9 @@ Partial Public Class CCommand
             Dim ids As New ObjectIdCollection
             ids.Add(sourceId)
             ' Deep cloning also copies objects the entity owns, such as its extension dictionary.
-            acCurDb.DeepCloneObjects(ids, acCurDb.CurrentSpaceId, New IdMapping, False)
-            acEntCopy = CType(acTrans.GetObject(ids(0), OpenMode.ForRead),
+            Dim idMap As New IdMapping
+            acCurDb.DeepCloneObjects(ids, acCurDb.CurrentSpaceId, idMap, False)
+            acEntCopy = CType(acTrans.GetObject(idMap(sourceId).Value, OpenMode.ForRead),
                                             Entity)
             acEntCopy.UpgradeOpen()
             acEntCopy.ColorIndex = 2
