@@ -18,7 +18,7 @@ Partial Public Class CCommand
     ''' each call runs in its own transaction.
     ''' </summary>
     Private Function UpdateAllConectionInEnvelope(ByVal oConnColl As ObjectIdCollection, ByVal EnvelopeLine As Polyline, ByVal oConProp As HyDrawCAD_Connections.ConnectionProperties, ByVal oHyDrwData As HyDrawCAD_DataInterface.ConnectionLineData, ByVal DrawingSettings As HyDrawCAD2021_Utility.Settings) As List(Of Polyline)
-        Dim EnvelopeLineEx As Line
+        Dim EnvelopeLineEx As Line = Nothing
         Dim acTransaction As Autodesk.AutoCAD.DatabaseServices.Transaction
         Dim plConnection As Polyline
         ' This local hides the class field of the same name, so nothing in this method reads or
@@ -83,6 +83,7 @@ Partial Public Class CCommand
                                 ' True for every index but the last, whose segment runs back to
                                 ' vertex 0. Example: four vertices give segments 0-1, 1-2, 2-3 and
                                 ' 3-0.
+                                If EnvelopeLineEx IsNot Nothing Then EnvelopeLineEx.Dispose()
                                 If EnvelopeLine.NumberOfVertices > i + 1 Then 'Implied Line when packet disconnect but envelope line is not closed'
 
                                     EnvelopeLineEx = New Line(EnvelopeLine.GetPoint3dAt(i), EnvelopeLine.GetPoint3dAt(i + 1)) 'Converting Polyline to Line'
@@ -468,6 +469,7 @@ Partial Public Class CCommand
                         Else
                             'IF Envelope line is Not Closed this logic is working based on Packetdisconnected. In maincmd.vb internal name points along with data is passes (.xml, .dat)
                             'Converting Polyline to Line'
+                            If EnvelopeLineEx IsNot Nothing Then EnvelopeLineEx.Dispose()
                             EnvelopeLineEx = New Line(EnvelopeLine.GetPoint3dAt(0), EnvelopeLine.GetPoint3dAt(1))
 
                             ' Same placement as in the loop above, for the single segment from
@@ -760,7 +762,8 @@ Partial Public Class CCommand
 
                         ' Marks the original connection once all its segments and any recursive
                         ' splits are done. The id goes into whichever collection the last segment
-                        ' left in place.
+                        ' left in place, or into a new one when it left none.
+                        If oConnCompletedCollection Is Nothing Then oConnCompletedCollection = New ObjectIdCollection
                         oConnCompletedCollection.Add(plConnection.ObjectId)
                     End If
                 Next
@@ -773,6 +776,8 @@ Partial Public Class CCommand
                 ' rollback. Other exception types leave the method, and the Using block disposes
                 ' the uncommitted transaction, which also discards its changes.
                 acTransaction.Abort()
+            Finally
+                If EnvelopeLineEx IsNot Nothing Then EnvelopeLineEx.Dispose()
             End Try
         End Using
 
