@@ -182,7 +182,6 @@ Partial Public Class CCommand
             Next
             oSymbolProperty.SaveSymbolProperties(blkRefPort, oProps, "DesignData")
             blkRefPort.UpgradeOpen()
-            blkRefPort.DowngradeOpen()
             If oSetting.PortAlignment Then
                 Dim v3dCenter As Point3d = Point3d.Origin
                 Dim Max As Point3d = blkRefPort.GeometryExtentsBestFit().MaxPoint
@@ -194,6 +193,7 @@ Partial Public Class CCommand
             Else
                 blkRefPort.Position = blkRefPort.Position.TransformBy(Matrix3d.Displacement(blkRefPort.Position.GetVectorTo(PortInsPoint)))
             End If
+            blkRefPort.DowngradeOpen()
 
             oProps = Nothing
             acTrans.Commit()
@@ -321,8 +321,8 @@ Partial Public Class CCommand
             ' The group codes are stored in this order: application name, envelope handle,
             ' position, alignment flag, then rotation.
             oRb.Add(New TypedValue(1001, EnvName))
-            oRb.Add(New TypedValue(CInt(1000), oEnvelopeID.Handle.Value))
-            oRb.Add(New TypedValue(CInt(1040), Positon))
+            oRb.Add(New TypedValue(CInt(1000), oEnvelopeID.Handle.Value.ToString()))
+            oRb.Add(New TypedValue(CInt(1040), CDbl(Positon)))
             oRb.Add(New TypedValue(CInt(1041), PortAlignment))
 
             ' CDbl requires Positon to be numeric text. 2 gives 90, 4 gives -90, 1 gives 180, and
@@ -405,7 +405,7 @@ Partial Public Class CCommand
                     labeltext = acTrans.GetObject(oconProp.ConvertHandleToObjectID(Labelhandstr), OpenMode.ForRead)
                     Dim Rb As Autodesk.AutoCAD.DatabaseServices.ResultBuffer = labeltext.GetXDataForApplication("HyDrawConTextVisible")
                     Labelhandstr = oconProp.GetHandleOfDisplayText(Conline)
-                    labeltext = acTrans.GetObject(oconProp.ConvertHandleToObjectID(Labelhandstr), OpenMode.ForRead)
+                    labeltext = acTrans.GetObject(oconProp.ConvertHandleToObjectID(Labelhandstr), OpenMode.ForWrite)
                     labeltext.XData = Rb
                     oconProp.RefreshDisplayText(Conline.ObjectId)
                     Conline.Dispose()
