@@ -348,9 +348,10 @@ Partial Public Class CCommand
                 ' returns Nothing.
                 oTrans.Commit()
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                ' Only AutoCAD runtime errors are caught here. The edits are rolled back, but
-                ' ObjIdColl keeps whatever was assigned before the error.
+                ' Only AutoCAD runtime errors are caught here. The edits are rolled back and
+                ' Nothing is returned.
                 oTrans.Abort()
+                ObjIdColl = Nothing
             End Try
 
         End Using
