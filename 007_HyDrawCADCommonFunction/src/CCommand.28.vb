@@ -68,9 +68,9 @@ Partial Public Class CCommand
                     Dim objects = New ObjectIdCollection
                     objects.Add(oConnLine.ObjectId)
                     Dim objectMapping = New IdMapping
-                    ' The clone goes into the current space, and the mapping is keyed by the
+                    ' The clone goes into the original line's owner space, and the mapping is keyed by the
                     ' original id to give the clone's id.
-                    acDoc.Database.DeepCloneObjects(objects, acDoc.Database.CurrentSpaceId, objectMapping, False)
+                    acDoc.Database.DeepCloneObjects(objects, oConnLine.OwnerId, objectMapping, False)
                     JumpedConnLine = acTrans.GetObject(objectMapping(oConnLine.ObjectId).Value, OpenMode.ForWrite)
 
                     Dim oPt1DIstFromStartpt As Double
@@ -191,8 +191,7 @@ Partial Public Class CCommand
                     Dim oConns As New HyDrawCAD_Connections.Connections(acDoc)
                     oConns.ReadConnections()
                     Dim JumpedConnProp As HyDrawCAD_Connections.Connection = oConns.Item(JumpedConnLine.ObjectId)
-                    ' Only one end is updated. When the end is attached to a symbol, the start is
-                    ' not checked.
+                    ' Each end that is attached to a jumping reference marker is updated.
                     If JumpedConnProp.isEndContsToSymbol Then
                         Dim endsymbol As Autodesk.AutoCAD.DatabaseServices.Entity = acTrans.GetObject(JumpedConnProp.EndConnectedToSymbolID, OpenMode.ForRead)
                         '' Check if End connection is jumping reference if, check the valid jumping reference. 
@@ -203,7 +202,8 @@ Partial Public Class CCommand
                             GetOldValues(endsymbol)
                             AttachXDataToJumpingReference(acTrans, endsymbol, ReferenceName, CT, DS, SGP, Alignment, NewLineHandle, btrname)
                         End If
-                    ElseIf JumpedConnProp.isStartContsToSymbol Then
+                    End If
+                    If JumpedConnProp.isStartContsToSymbol Then
                         Dim startsymbol As Autodesk.AutoCAD.DatabaseServices.Entity = acTrans.GetObject(JumpedConnProp.StartConnectedToSymbolID, OpenMode.ForRead)
                         '' Check if Start connection is jumping reference if, check the valid jumping reference. 
                         If oSymbolProperty.IsHyDrawJumpingReference(startsymbol) Then
@@ -285,7 +285,7 @@ Partial Public Class CCommand
                 Alignment = IndividualValue.Value.ToString()
             End If
         Next
-        jr.XData.Dispose()
+        acxDataBuffer.Dispose()
     End Sub
     ''' <summary>
     ''' Writes the marker's xdata under the "JumpingReference" application, registering that name
