@@ -200,6 +200,8 @@ Partial Public Class CCommand
                 acBlkTblRec = acTrans.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
                 acBlkTblRec.AppendEntity(AcLine2)
                 acTrans.AddNewlyCreatedDBObject(AcLine2, True)
+            Else
+                AcLine2.Dispose()
             End If
 
         End If
@@ -312,6 +314,7 @@ Partial Public Class CCommand
             acTrans.Commit()
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             acTrans.Abort()
+            acDoc.Editor.WriteMessage(vbLf & "No symbols were deleted: " & ex.Message)
         Finally
             acLockDocCurrent.Dispose()
             acTrans.Dispose()
