@@ -94,13 +94,15 @@ Partial Public Class CCommand
                     'Add EnvelopeData, Envelope Handle, Postion XData to block reference
                     Dim oResBuf As New ResultBuffer
                     ' Fixed record order: app name, envelope handle as decimal text, position,
-                    ' flag, then the rotation angle in degrees.
+                    ' flag, then the rotation angle in whole degrees as an integer (1070), where
+                    ' RemoveXdataFromPort reads it; readers that take the last real as the position
+                    ' pass it by.
                     With oResBuf
                         .Add(New TypedValue(1001, strEnvAppName))
                         .Add(New TypedValue(1000, EnvObjID.Handle.Value.ToString))
                         .Add(New TypedValue(1040, oPosition))
                         .Add(New TypedValue(1041, True))
-                        .Add(New TypedValue(50, oRotationAngle))
+                        .Add(New TypedValue(1070, CShort(oRotationAngle)))
                     End With
                     blkRef.XData = oResBuf
 
@@ -179,7 +181,7 @@ Partial Public Class CCommand
             tempDb.Dispose()
         End If
 
-        acBlkTblRec.UpgradeOpen()
+        If Not acBlkTblRec.IsWriteEnabled Then acBlkTblRec.UpgradeOpen()
 
         Dim acBlkTblRecEnum As BlockTableRecordEnumerator
         Dim acEntity As Entity
