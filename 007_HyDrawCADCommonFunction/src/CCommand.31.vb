@@ -191,9 +191,9 @@ Partial Public Class CCommand
         Dim dbTem As Database = docTem.Database
         Dim tm As Autodesk.AutoCAD.DatabaseServices.TransactionManager = dbTem.TransactionManager
         Using myt As Transaction = tm.StartTransaction()
+            Dim lines As Line() = Nothing
             Try
                 Dim pLineObj As Entity = myt.GetObject(LineID, OpenMode.ForRead)
-                Dim lines As Line()
                 If TypeOf pLineObj Is Polyline Then
                     Dim pPoly As Polyline = pLineObj
                     ' The polyline is read as a four-corner box. If it has fewer vertices, the
@@ -259,6 +259,13 @@ Partial Public Class CCommand
                 myt.Commit()
             Catch e As System.Exception
                 myt.Abort()
+            Finally
+                If lines IsNot Nothing Then
+                    For Each ln As Line In lines
+                        ln.Dispose()
+                    Next
+                End If
+                outerPoly.Dispose()
             End Try
         End Using
         Return PortPosition
