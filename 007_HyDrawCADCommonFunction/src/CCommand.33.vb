@@ -66,9 +66,9 @@ Partial Public Class CCommand
                                                         SplitPoints.Add(New Point3d(oPoly.GetPoint3dAt(c).X, pt1.Y, 0))
                                                         SplitPoints.Add(New Point3d(oPoly.GetPoint3dAt(c).X, pt2.Y, 0))
                                                         PortPosPoint = pt1
-                                                        ' This leaves only the vertex loop; the remaining
-                                                        ' polylines in idArray are still checked for this
-                                                        ' pair.
+                                                        ' This leaves the vertex loop; the check after it
+                                                        ' then stops the polyline loop at this first
+                                                        ' match.
                                                         Exit For
                                                     End If
                                                 End If
@@ -172,6 +172,9 @@ Partial Public Class CCommand
                             End If
 
                         Next
+                        If Not CloseConObj.IsNull Then
+                            Exit For
+                        End If
                     Next
                     ' Once any port pair has found a line, later pairs are not tried.
                     If Not CloseConObj.IsNull Then
@@ -378,7 +381,7 @@ Partial Public Class CCommand
             ' Re-read from acPLine, so this is the label just created for the copy, not the
             ' trimmed line's text.
             handle = pHyCon.GetHandleOfDisplayText(acPLine)
-            cusDisplay = acTrans.GetObject(pHyCon.ConvertHandleToObjectID(handle), OpenMode.ForRead)
+            cusDisplay = acTrans.GetObject(pHyCon.ConvertHandleToObjectID(handle), OpenMode.ForWrite)
 
             ChangeDrawOrderForMasking(acTrans, cusDisplay, pHyCon)
             ' Any failure while copying the display properties or the visibility XData is ignored.
