@@ -225,7 +225,7 @@ Partial Public Class CCommand
         Dim result As PromptPointResult = acDoc.Editor.GetPoint(New ResManager().GetString("SelectInsertionPoint"))
         ' A cancelled pick returns before the document is locked.
         If result.Status <> PromptStatus.OK Then Return
-        InsPointPos = result.Value
+        InsPointPos = result.Value.TransformBy(acDoc.Editor.CurrentUserCoordinateSystem)
         Using acDocLock As DocumentLock = acDoc.LockDocument(DocumentLockMode.ProtectedAutoWrite,
                                                              Nothing, Nothing, False)
             Using acTrans As Transaction = acDoc.Database.TransactionManager.StartTransaction()
@@ -406,6 +406,7 @@ Partial Public Class CCommand
 
                     acTrans.Commit()
                 Catch exp As Autodesk.AutoCAD.Runtime.Exception
+                    If strOldCeltype <> "" Then Core.Application.SetSystemVariable("CELTYPE", strOldCeltype)
                     acTrans.Abort()
                 End Try
             End Using
