@@ -92,11 +92,11 @@ Partial Public Class CCommand
                         symBlkdef = acTrans.GetObject(acBlkTbl(PortName), OpenMode.ForRead)
                         sourceId = symBlkdef.Id
                     Else
-                        Dim sourceDb As New Database(False, True)
-                        ' Create a database to load the drawing file
-                        sourceDb.ReadDwgFile(PortDwgPath, System.IO.FileShare.Read, True, "")
-                        sourceId = acDoc.Database.Insert(String.Empty, sourceDb, True)
-                        sourceDb.Dispose()
+                        Using sourceDb As New Database(False, True)
+                            ' Create a database to load the drawing file
+                            sourceDb.ReadDwgFile(PortDwgPath, System.IO.FileShare.Read, True, "")
+                            sourceId = acDoc.Database.Insert(String.Empty, sourceDb, True)
+                        End Using
 
                         symBlkdef = acTrans.GetObject(sourceId, OpenMode.ForWrite)
                         ' The inserted definition is renamed to "Port" so the check above finds it
@@ -222,6 +222,7 @@ Partial Public Class CCommand
                     acTrans.Commit()
                 Catch acEx As Autodesk.AutoCAD.Runtime.Exception
                     acTrans.Abort()
+                    MsgBox(acEx.Message, , GetResManagerObject.GetString("InsertPort"))
                 Finally
                     docLock.Dispose()
                     acTrans.Dispose()
