@@ -119,6 +119,7 @@ Partial Public Class CCommand
                                     acTrans, IsOpenForEdit, objIdCollection1, SymbolblkRef)
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
+            Throw
         Finally
             ' This erases every temporary edge line, matched or not, so the block definition keeps
             ' only its original entities.
@@ -363,9 +364,12 @@ Partial Public Class CCommand
                 PortId = PortBlock.Id
             Else
                 Dim objectBlockDb As New Database(False, True)
-                objectBlockDb.ReadDwgFile(PortPathNFile, FileShare.Read, True, "")
-                PortId = acDoc.Database.Insert("", objectBlockDb, True)
-                objectBlockDb.Dispose()
+                Try
+                    objectBlockDb.ReadDwgFile(PortPathNFile, FileShare.Read, True, "")
+                    PortId = acDoc.Database.Insert("", objectBlockDb, True)
+                Finally
+                    objectBlockDb.Dispose()
+                End Try
                 PortBlock = acTrans.GetObject(PortId, OpenMode.ForWrite)
                 PortBlock.Name = blkName
             End If
@@ -476,6 +480,7 @@ Partial Public Class CCommand
             ' On an AutoCAD runtime error nothing from this command is kept, including any block
             ' definition just imported.
             AcTrans.Abort()
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, GetResManagerObject().GetString("InsertPort"))
         Finally
             acDocLock.Dispose()
             AcTrans.Dispose()
