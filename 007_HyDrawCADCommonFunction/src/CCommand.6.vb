@@ -271,7 +271,7 @@ Partial Public Class CCommand
         End If
         If Not objidCol.Count = 0 Then
             For Each i As ObjectId In objidCol
-                Dim acEntity As Entity = CType(acTrans.GetObject(i, OpenMode.ForRead), Entity)
+                Dim acEntity As Entity = CType(acTrans.GetObject(i, OpenMode.ForWrite), Entity)
                 If TypeOf acEntity Is Line Then
                     Dim acLine2 As Line = CType(acEntity, Line)
                     ' Moves the line by the block transform before intersecting it with acLine1.
