@@ -128,7 +128,7 @@ Partial Public Class CCommand
             oBlockTableRecord.Name = System.Guid.NewGuid.ToString
             newBlock.Dispose()
         End If
-        oBlockTableRecord.UpgradeOpen()
+        If oBlockTableRecord.IsWriteEnabled = False Then oBlockTableRecord.UpgradeOpen()
 
         ' Degrees to radians: 90 becomes PI/2.
         RotationAngle = (PI / 180) * RotationAngle
