@@ -60,7 +60,7 @@ Partial Public Class CCommand
         Dim oChBlk As BlockReference
         While acBlkTblEnu.MoveNext()
             oEnt = acTrans.GetObject(acBlkTblEnu.Current, OpenMode.ForWrite)
-            If Not TypeOf oEnt Is AttributeReference Then
+            If Not TypeOf oEnt Is AttributeDefinition Then
                 ' The rotation is about the definition's own origin, not the block centre. The
                 ' block only comes back to its old centre through the displacement at the end.
                 oEnt.TransformBy(RotationMatrix3d)
@@ -108,7 +108,7 @@ Partial Public Class CCommand
                 End If
             Else
                 Dim TextObjExtents As Extents3d
-                Dim AttBlk As AttributeReference = oEnt
+                Dim AttBlk As AttributeDefinition = oEnt
                 ' ITEM# attributes in the definition are neither moved nor counter-rotated.
                 If AttBlk.Tag.ToUpperInvariant() <> "ITEM#" Then
                     AttBlk.TransformBy(RotationMatrix3d)
