@@ -136,9 +136,9 @@ Partial Public Class CCommand
                                     If (Math.Round(dbText.Rotation, 10) = Math.Round(Math.PI, 10)) Then
                                         dbText.Rotation = 0
                                     Else
-                                        ' Text at 3*pi/2 (reading downward) is set to pi/2. This
-                                        ' is an exact comparison, not a rounded one.
-                                        If (dbText.Rotation = 4.71238898038469) Then
+                                        ' Text at 3*pi/2 (reading downward) is set to pi/2. Both
+                                        ' sides are rounded to 10 places as well.
+                                        If (Math.Round(dbText.Rotation, 10) = Math.Round(3 * Math.PI / 2, 10)) Then
                                             dbText.Rotation = 1.5707963267948966
                                         End If
                                     End If
@@ -160,7 +160,7 @@ Partial Public Class CCommand
                                 If (Math.Round(mtext.Rotation, 2) = Math.Round(Math.PI, 2)) Then
                                     mtext.Rotation = 0
                                 Else
-                                    If (mtext.Rotation = 4.71238898038469) Then
+                                    If (Math.Round(mtext.Rotation, 2) = Math.Round(3 * Math.PI / 2, 2)) Then
                                         mtext.Rotation = 1.5707963267948966
                                     End If
                                 End If
