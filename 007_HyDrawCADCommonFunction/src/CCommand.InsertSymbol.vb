@@ -159,7 +159,7 @@ Partial Public Class CCommand
     ''' gap found by PortGapFillingInStack. It then drops the deleted handle from the stack data.
     ''' </summary>
     Public Sub GapFillingAfterDeleteFromStack(symbolId As ObjectId, acTrans As Transaction)
-        ' Any failure ends silently. Moves already made stay in acTrans, and committing or
+        ' Any failure is passed on to the caller. Moves already made stay in acTrans, and committing or
         ' aborting it is left to the caller.
         Try
             Dim ExtraDisplacementY As Double = 0
@@ -182,8 +182,8 @@ Partial Public Class CCommand
                 Dim NewIndexAfterDeleted As Integer = 0
 
                 Dim acSym As BlockReference
-                ' With an empty collection acSym stays Nothing. The next read throws and the Catch
-                ' ends the method with nothing moved.
+                ' With an empty collection acSym stays Nothing. The next read throws and the error
+                ' reaches the caller with nothing moved.
                 If SymbolIDsColl.Count > 0 Then
                     acSym = acTrans.GetObject(SymbolIDsColl.Item(0), OpenMode.ForRead)
                 End If
@@ -273,6 +273,7 @@ Partial Public Class CCommand
                 RemoveSymbolFromStackXData(symbolId, acTrans, SymbolIDsColl)
             End If
         Catch ex As System.Exception
+            Throw
 
         End Try
 
