@@ -266,12 +266,12 @@ Partial Public Class CCommand
                         ArwObjID = BlkRecArrow_InClick.Id
                     Else
                         ' Load the Arrow
-                        Dim extDB As New Database(False, True)
-                        extDB.ReadDwgFile(dwgFileName, IO.FileShare.Read, True, "")
-                        ' Inserting with an empty name adds the external drawing as a new block
-                        ' definition, whose name is replaced just below.
-                        ArwObjID = acDoc.Database.Insert(String.Empty, extDB, True)
-                        extDB.Dispose()
+                        Using extDB As New Database(False, True)
+                            extDB.ReadDwgFile(dwgFileName, IO.FileShare.Read, True, "")
+                            ' Inserting with an empty name adds the external drawing as a new block
+                            ' definition, whose name is replaced just below.
+                            ArwObjID = acDoc.Database.Insert(String.Empty, extDB, True)
+                        End Using
 
                         Dim BlkTblRecArrowExtDwg As BlockTableRecord = acDbtrans.GetObject(ArwObjID,
                                                                                                 OpenMode.ForWrite)
