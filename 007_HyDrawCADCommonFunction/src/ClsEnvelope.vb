@@ -469,10 +469,9 @@ Public Class ClsEnvelope
                             ' A port matches when its EnvelopeData string equals the envelope
                             ' handle as a decimal number, or equals the original handle string. A
                             ' handle of hex 2A has value 42, so a stored "42" matches. A string
-                            ' CDbl cannot parse throws; the Catch in
-                            ' SelectPortsAttachedWithEnvelope then ends the model-space walk and
-                            ' returns the ports found so far.
-                            If CDbl(tv.Value.ToString) = EnvHandle.Value Or tv.Value.ToString = EnvhandleInEnv Then
+                            ' that is not numeric is compared only as text, and the model-space
+                            ' walk goes on.
+                            If tv.Value.ToString = EnvhandleInEnv OrElse (IsNumeric(tv.Value.ToString) AndAlso CDbl(tv.Value.ToString) = EnvHandle.Value) Then
                                 ObjIdColl.Add(oBlk.ObjectId)
                             End If
                         End If
