@@ -81,6 +81,7 @@ Public Module CommonFunction
         ' centre is matched; the new box can be a different size.
         Dim matrow As Matrix3d = Matrix3d.Displacement(BWCtrPt.GetVectorTo(OriginalCtrPt))
         attref.TransformBy(matrow)
+        Return LocationPoint.TransformBy(matrow)
     End Function
 
 End Module
