@@ -63,9 +63,9 @@ Public Class RelocateDisplayPropertiesAfterRotation
         'Relocate Display Property such that the display Property retains its orientation
         If attRef.Tag.ToUpperInvariant = "ITEM#" Then
             CType(attRef, DBText).Rotation = 0
-        ElseIf CType(attRef, DBText).Rotation = Math.PI Then
+        ElseIf Math.Abs(CType(attRef, DBText).Rotation - Math.PI) <= Tolerance.Global.EqualPoint Then
             SetAttributeRotation(0, attRef, gextents)
-        ElseIf CType(attRef, DBText).Rotation = (1.5 * Math.PI) Then
+        ElseIf Math.Abs(CType(attRef, DBText).Rotation - (1.5 * Math.PI)) <= Tolerance.Global.EqualPoint Then
             SetAttributeRotation(Math.PI / 2, attRef, gextents)
         End If
     End Sub
@@ -175,7 +175,7 @@ Public Class RelocateDisplayPropertiesAfterRotation
         ElseIf Not attRef.Tag.ToUpperInvariant.Contains("SOLENOID") Then ' solenoid attributes even when empty should not be erased
             attRef.Erase()
         End If
-        If Not ItemIDPresent Then
+        If Not ItemIDPresent AndAlso Not attRef.IsErased Then
             If attRef.Tag.ToUpperInvariant.Equals("ITEM#") Then
                 attRef.TextString = ""
             End If
