@@ -90,6 +90,7 @@ Public Class FConnectorList
             Me.Width = PanelTop.Width + ChangeDimValueAccordingToDPI(5, Me)
             Me.Height = (PanelTop.Height) + ChangeDimValueAccordingToDPI(30, Me)
         End If
+        oGraphics.Dispose()
         PanelTop.Dock = DockStyle.Top
         Dim oSettings As New HyDrawCAD2021_Utility.Settings
         oSettings = HyDrawCAD2021_Utility.CUtility.ReadData(Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument)
@@ -182,13 +183,13 @@ Public Class FConnectorList
         ReDim oArrayofWidth(selectedColumns.Length - 1)
 
         For i As Integer = 0 To selectedColumns.Length - 1
-            ' A format column with an empty InternalName gets no table column. oArrayofWidth stays
-            ' indexed by the format column's position.
+            ' A format column with an empty InternalName gets no table column. oArrayofWidth is
+            ' indexed by the table column's position, which matches the grid column.
             If selectedColumns(i).InternalName <> String.Empty Then
                 col = ConnectorListTable.Columns.Add(selectedColumns(i).InternalName.ToUpperInvariant)
                 col.Caption = selectedColumns(i).Name
                 AlignmentHashTable.Add("Key" & col.ColumnName.ToUpperInvariant, selectedColumns(i).IntColAlignment)
-                oArrayofWidth(i) = selectedColumns(i).GetWidthinCurrentUnit(oSettings.DrawingUnit)
+                oArrayofWidth(col.Ordinal) = selectedColumns(i).GetWidthinCurrentUnit(oSettings.DrawingUnit)
                 If DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumDrawingLengthUnit.kMm Then
                     oArrayofWidth(i) = oArrayofWidth(i)
                 End If
@@ -221,13 +222,16 @@ Public Class FConnectorList
         Dim SerializerFormatRead As New Xml.Serialization.XmlSerializer(GetType(ListSettings))
         Dim strSettingsFile As String = ""
         strSettingsFile = oUtility.ListsSettingsFile
-        Dim txrFormatRead As IO.StreamReader = New IO.StreamReader(strSettingsFile)
+        Dim txrFormatRead As IO.StreamReader = Nothing
         Try
+            txrFormatRead = New IO.StreamReader(strSettingsFile)
             oConnectorList = CType(SerializerFormatRead.Deserialize(txrFormatRead), ListSettings)
 
         Catch ex As Exception
             MsgBox(resManager.GetString("NoConnectorListFormatExistsCreateAFormatBeforeRunningThisCommand"), MsgBoxStyle.OkOnly, oCaption)
             Return
+        Finally
+            If txrFormatRead IsNot Nothing Then txrFormatRead.Close()
         End Try
 
         If oConnectorList.Lists(Str) Is Nothing Then
@@ -1207,6 +1211,8 @@ Public Class FConnectorList
                 Catch ex As Autodesk.AutoCAD.Runtime.Exception
 
                     acTrans.Abort()
+                    UserCancelled = True
+                    MsgBox(ex.Message, vbOKOnly, oCaption)
                 End Try
             End Using
         End Using
@@ -1368,6 +1374,9 @@ Public Class FConnectorList
             MsgBox(ex.Message, vbOKOnly, Me.Text)
             Exit Sub
         End Try
+        Dim m_xlSheet As Excel.Worksheet
+        Dim ExcelApprange As Excel.Range
+        Try
         ExcelApp.Visible = False
         Try
             ' With alerts off Excel shows no prompts of its own, for example on overwriting, since
@@ -1386,14 +1395,13 @@ Public Class FConnectorList
         End If
 
         ' Activate the first worksheet
-        Dim m_xlSheet As Excel.Worksheet
         m_xlSheet = ExcelApp.ActiveWorkbook.Sheets(1)
 
         'Clear worksheet
         m_xlSheet.Range("A1:Z1000").Clear()
 
         'Getting the list of columns(HeaderText)
-        Dim ExcelApprange As Excel.Range = m_xlSheet.Cells
+        ExcelApprange = m_xlSheet.Cells
         Dim FirstRow As Integer = 1
         Dim HeaderRow As Integer
         Dim RowStart = FirstRow
@@ -1456,9 +1464,11 @@ Public Class FConnectorList
             MsgBox(ex.Message & System.Environment.NewLine & resManager.GetString("ItMayBeOpenInAnotherApplication"), MsgBoxStyle.OkOnly, oCaption)
         End Try
 
-        ' Excel quits whether or not the user saved. The references are dropped and GC.Collect
-        ' runs so the COM wrappers let the Excel process go.
-        ExcelApp.Quit()
+        Finally
+            ' Excel quits whether or not the user saved. The references are dropped and GC.Collect
+            ' runs so the COM wrappers let the Excel process go.
+            ExcelApp.Quit()
+        End Try
 
         ExcelApp = Nothing
         ExcelWorkbook = Nothing
@@ -1646,14 +1656,17 @@ Public Class FConnectorList
                         ObjectID = GetObjectIDFromHandle(ObjectHandle)
                         ConLine = acTrans.GetObject(ObjectID, OpenMode.ForWrite)
                         ReverseConnectionLine(ConLine)
-                        Dim TempStr As String = CStr(DataGridConnectorList.SelectedRows(i).Cells("To").Value)
-                        DataGridConnectorList.SelectedRows(i).Cells("To").Value = DataGridConnectorList.SelectedRows(i).Cells("From").Value
-                        DataGridConnectorList.SelectedRows(i).Cells("From").Value = TempStr
 
                     Next
                     acTrans.Commit()
+                    For i As Integer = 0 To DataGridConnectorList.SelectedRows.Count - 1
+                        Dim TempStr As String = CStr(DataGridConnectorList.SelectedRows(i).Cells("To").Value)
+                        DataGridConnectorList.SelectedRows(i).Cells("To").Value = DataGridConnectorList.SelectedRows(i).Cells("From").Value
+                        DataGridConnectorList.SelectedRows(i).Cells("From").Value = TempStr
+                    Next
                 Catch ex As Autodesk.AutoCAD.Runtime.Exception
                     acTrans.Abort()
+                    MsgBox(ex.Message, vbOKOnly, oCaption)
 
                 End Try
             End Using
@@ -1725,7 +1738,6 @@ Public Class FConnectorList
     Private Sub BtnUpdate_Click(sender As Object, e As EventArgs) Handles BtnUpdate.Click
         If MsgBox(resManager.GetString("AreYouSureYouWantToUpdateTheChangesInTheDrawing"), vbYesNo + vbCritical + vbQuestion, oCaption) = vbYes Then
             UpdateDrawing()
-            BtnUpdate.Enabled = False
         End If
 
     End Sub
@@ -1773,6 +1785,7 @@ Public Class FConnectorList
                 Try
                     ' Create ObjectIdcollection for Connection line objects
                     Dim conColl As New ObjectIdCollection
+                    Dim clearedCells As New List(Of Integer())
                     ' Create Instance of SymbolProperty class from InsertSymbol
                     Dim oSymbolProperty As New HyDrawCAD_InsertSymbol.SymbolProperty(acDoc)
                     Dim oConnectionProperty As New HyDrawCAD_Connections.ConnectionProperties(acDoc)
@@ -1853,15 +1866,20 @@ Public Class FConnectorList
                                 End If
 
                             End If
-                            DataGridConnectorList.Rows(i).Cells(CellIndex).Tag = 0
-                            DataGridConnectorList.Rows(i).Tag = 0
+                            clearedCells.Add(New Integer() {i, CellIndex})
                         End If
                     Next
 
                     HyDrawCAD_ObjectsManager.HyDrawObjectsManager.UpdateActiveHyDrawSystem(conColl, True)
                     acTrans.Commit()
+                    For Each oCell As Integer() In clearedCells
+                        DataGridConnectorList.Rows(oCell(0)).Cells(oCell(1)).Tag = 0
+                        DataGridConnectorList.Rows(oCell(0)).Tag = 0
+                    Next
+                    BtnUpdate.Enabled = False
                 Catch ex As Autodesk.AutoCAD.Runtime.Exception
                     acTrans.Abort()
+                    MsgBox(ex.Message, vbOKOnly, oCaption)
                 End Try
             End Using
 
