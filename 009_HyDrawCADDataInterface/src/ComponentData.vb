@@ -1111,6 +1111,7 @@ Public Class ComponentData
                     End If
 
                 End If
+                Return True
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") + ex.Message)
                 Return False
@@ -1927,6 +1928,7 @@ Public Class ComponentData
             SaveCompDataWCF(SymbolName, compData, componentType, LibraryName, ApplicationType, UnitType)
         Else
             Dim oHyDrawApp As HyDrawGenData = New HyDrawGenData
+            Try
             Dim oAppID As Integer = oHyDrawApp.GetApplicationID(ApplicationType)
             Dim NewCompType As String = String.Empty
             Dim oAccessoryAdded As Boolean = False
@@ -2015,9 +2017,11 @@ Public Class ComponentData
             modelCodeID = getModelCodeIDbyModelCode(modelcode)
             ' GetParentLibraryID maps the library name to the ID the link is stored under.
             LinkComponentToSymbol(SymbolName, modelCodeID, oHyDrawApp.GetParentLibraryID(LibraryName))
-            ' This HyDrawGenData was created in this method and is released here.
+            Finally
+            ' This HyDrawGenData was created in this method and is released here on every exit.
             oHyDrawApp.Dispose()
             oHyDrawApp = Nothing
+            End Try
         End If
     End Sub
     ''' <summary>
@@ -2026,11 +2030,13 @@ Public Class ComponentData
     ''' closed last.
     ''' </summary>
     Public Sub SaveCompDataWCF(ByVal SymbolName As String, ByVal compData As HyDrawSystem.Properties, ByVal componentType As String, ByVal LibraryName As String, ByVal ApplicationType As String, ByVal UnitType As HyDrawSystem.Utilities.EnumUnitType)
+        Dim genDataConnectionOpened As Boolean = False
         Try
             Dim oGenDAta As HyDrawCAD2021_Utility.CUtility = New HyDrawCAD2021_Utility.CUtility
             ' Uses the field directly rather than returnClientHyDraw32BitDataService, so the
             ' client must already exist and be open.
             clientHyDraw32BitDataService.OpenConnection_HyDrawGenData(oGenDAta.DataPath.ToString())
+            genDataConnectionOpened = True
             oGenDAta = Nothing
             Dim oApplicationid As Integer = returnClientHyDraw32BitDataService().GetApplicationID(ApplicationType)
             Dim modelcode As String = String.Empty
@@ -2114,12 +2120,16 @@ Public Class ComponentData
             ' which sends control to the Catch below.
             LinkComponentToSymbol(SymbolName, modelCodeID, CInt(LibID))
 
-            ' Reached only when every earlier step succeeded. If anything throws, control goes to
-            ' the empty Catch and this close does not run.
-            returnClientHyDraw32BitDataService().CloseConnection_HyDrawGenData()
-
         Catch ex As Exception
-
+            MsgBox(oResManager.GetString("Error") & ex.Message)
+        Finally
+            ' Runs on every exit once the connection was opened, including early exits and errors.
+            If genDataConnectionOpened Then
+                Try
+                    returnClientHyDraw32BitDataService().CloseConnection_HyDrawGenData()
+                Catch
+                End Try
+            End If
         End Try
     End Sub
     Public Function GetSymbolsLinkedToModelCodeAndCompType(ByVal ModelCode As String, ByVal ComponentTypeID As String) As DataTable
