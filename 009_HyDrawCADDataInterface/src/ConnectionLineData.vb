@@ -32,11 +32,13 @@ Public Class ConnectionLineData
                             clientHyDraw32BitDataService.CloseConnection_ConnectionLineData()
                         Catch ex As Exception
                         Finally
-                            ' Close is only called from the Created or Opened states. A Faulted or
-                            ' Closed channel is left as it is.
+                            ' Close is only called from the Created or Opened states. A Faulted
+                            ' channel is aborted, and a Closed channel is left as it is.
                             If clientHyDraw32BitDataService.State = ServiceModel.CommunicationState.Created Or _
                                clientHyDraw32BitDataService.State = ServiceModel.CommunicationState.Opened Then
                                 clientHyDraw32BitDataService.Close()
+                            ElseIf clientHyDraw32BitDataService.State = ServiceModel.CommunicationState.Faulted Then
+                                clientHyDraw32BitDataService.Abort()
                             End If
                         End Try
                     End If
@@ -124,6 +126,7 @@ Public Class ConnectionLineData
         Catch ex As Exception
             ' An error while reopening a Created client is reported, and then a fresh client is
             ' built anyway.
+            If clientHyDraw32BitDataService IsNot Nothing Then clientHyDraw32BitDataService.Abort()
             MsgBox(oResManager.GetString("Error") & ex.Message)
         End Try
         ' Only reached when the existing client could not be reused.
