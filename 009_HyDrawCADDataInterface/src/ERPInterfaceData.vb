@@ -73,7 +73,7 @@ Public Class ERPInterfaceData
             clientHyDraw32BitDataService = HyDrawDataServiceClientConfigurator.GetConfiguredClient32BitService()
             Try
                 clientHyDraw32BitDataService.Open()
-                clientHyDraw32BitDataService.OpenConnection_ComponentData(OERPExcelPath)
+                clientHyDraw32BitDataService.OpenConnection_ERPInterface(OERPExcelPath)
             Catch ex As Exception
                 If ex.GetType().Name = "ProtocolException" Or ex.GetType().Name = "EndpointNotFoundException" Then
                     MsgBox(oResManager.GetString("ErrorInConnectingToWindowsServiceHyDraw32BitDataServicePleaseRestartService"), MsgBoxStyle.OkOnly, "ERP Interface")
@@ -114,9 +114,11 @@ Public Class ERPInterfaceData
 
                         Finally
                             ' Close is attempted only in Created or Opened. Any other state, such
-                            ' as Faulted, is skipped.
+                            ' as Faulted, is aborted.
                             If clientHyDraw32BitDataService.State = ServiceModel.CommunicationState.Created Or clientHyDraw32BitDataService.State = ServiceModel.CommunicationState.Opened Then
                                 clientHyDraw32BitDataService.Close()
+                            Else
+                                clientHyDraw32BitDataService.Abort()
                             End If
                         End Try
                     End If
