@@ -39,10 +39,16 @@ Public Class ExternalPortData
                                MsgBox("Error Dispose Port")
                            Finally
                                ' Close is called only from Created or Opened, because WCF throws
-                               ' when Close is called on a Faulted channel. Any other state
-                               ' leaves the client as it is and the field is cleared below.
+                               ' when Close is called on a Faulted channel. Any other state, or
+                               ' a failed Close, aborts the client and the field is cleared below.
                                If (Me.clientHyDraw32BitDataService.State = ServiceModel.CommunicationState.Created) Or (Me.clientHyDraw32BitDataService.State = ServiceModel.CommunicationState.Opened) Then
-                                   Me.clientHyDraw32BitDataService.Close()
+                                   Try
+                                       Me.clientHyDraw32BitDataService.Close()
+                                   Catch
+                                       Me.clientHyDraw32BitDataService.Abort()
+                                   End Try
+                               Else
+                                   Me.clientHyDraw32BitDataService.Abort()
                                End If
                            End Try
                        End If
@@ -302,10 +308,9 @@ Public Class ExternalPortData
                            propArray(ipropIndex) = changedPortData.Item(ipropIndex)
                        Next
 
-                       ' This uses the field directly instead of going through
-                       ' returnClientHyDraw32BitDataService. The field is reused from
-                       ' construction or from the last reconnect.
-                       If Me.clientHyDraw32BitDataService.IsPortExists(portSize) Then
+                       ' This goes through returnClientHyDraw32BitDataService, which
+                       ' reconnects if the channel is not open.
+                       If returnClientHyDraw32BitDataService.IsPortExists(portSize) Then
                            ' When the user answers No, control leaves the If without a Return.
                            ' The function then ends and returns the Boolean default, False.
                            If MsgBox(oResManager.GetString("PortSizeAlreadyExistsWantToOverwrite"), MsgBoxStyle.YesNo, msgCaption) = MsgBoxResult.Yes Then
@@ -367,6 +372,7 @@ Public Class ExternalPortData
            Next
            Dim UnitCategoryID As Integer
            Dim UnitName As String
+           Try
            For Each oPSpec As HyDrawSystem.PropertySpec In oPropCollection
 
                ' A value is converted only when all three hold: it is a real, its UnitCategory is
@@ -397,10 +403,12 @@ Public Class ExternalPortData
                End If
 
            Next
-           ' The converter is disposed only on the normal path, after every property has been
-           ' handled.
+           ' The converter is disposed after every property has been handled, or when a
+           ' conversion throws.
+           Finally
            oHyDrawGenData.Dispose()
            oHyDrawGenData = Nothing
+           End Try
            Return oPropCollection
        End Function
        ''' <summary>
