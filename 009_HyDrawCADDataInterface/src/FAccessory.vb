@@ -183,6 +183,7 @@ Public Class FAccessory
             lvItem.Tag = ExistingAccessory.Rows(i).Item(3).ToString
             lvItem.SubItems.Add(ExistingAccessory.Rows(i).Item(2).ToString)
             lvItem.SubItems.Add(ExistingAccessory.Rows(i).Item(1).ToString)
+            lvItem.SubItems.Add("1") 'Quantity
             LVSelComp.Items.Add(lvItem)
 
         Next
@@ -641,8 +642,10 @@ Public Class FAccessory
                 Accesories.Add(accessory, False)
             Next
             oNewAccessory = oFAccesory.accessoriesData
+            oFAccesory.Dispose()
             Return True
         Else
+            oFAccesory.Dispose()
             Return False
         End If
 
@@ -696,14 +699,14 @@ Public Class FAccessory
             ' three criteria in place, each against its property name in slots 0, 3 and 6. This
             ' happens before the search, so the library query compares converted numbers.
             If Not SearchCriteria Is Nothing Then
-                If Not (SearchCriteria(1) Is Nothing) Then
-                    If Not SearchCriteria(1).Trim() = "" Then
+                If Not (SearchCriteria(1) Is Nothing And SearchCriteria(4) Is Nothing And SearchCriteria(7) Is Nothing) Then
+                    If Not (SearchCriteria(1) & SearchCriteria(4) & SearchCriteria(7)).Trim() = "" Then
                         GetConvertedValue(dataComponent, SearchCriteria(1), SearchCriteria(4), SearchCriteria(7), SearchCriteria(0), SearchCriteria(3), SearchCriteria(6))
                     End If
                 End If
 
-                If Not (SearchCriteria(2) Is Nothing) Then
-                    If Not SearchCriteria(2).Trim() = "" Then
+                If Not (SearchCriteria(2) Is Nothing And SearchCriteria(5) Is Nothing And SearchCriteria(8) Is Nothing) Then
+                    If Not (SearchCriteria(2) & SearchCriteria(5) & SearchCriteria(8)).Trim() = "" Then
                         GetConvertedValue(dataComponent, SearchCriteria(2), SearchCriteria(5), SearchCriteria(8), SearchCriteria(0), SearchCriteria(3), SearchCriteria(6))
 
                     End If
@@ -725,6 +728,7 @@ Public Class FAccessory
             PopulateCompList(selComponentType, seleModelCode, tempTable, SearchCriteria)
 
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, Me.Text)
         End Try
 
     End Sub
