@@ -161,8 +161,11 @@ Public Class FComponentSelect
 
             reader = Nothing
             reader = New StreamReader(SavetoFileName)
-            SearchCriteriaSettings = serializer.Deserialize(reader)
-            reader.Close()
+            Try
+                SearchCriteriaSettings = serializer.Deserialize(reader)
+            Finally
+                reader.Close()
+            End Try
 
         Catch ex As Exception
         End Try
@@ -466,7 +469,8 @@ Public Class FComponentSelect
 
     ''' <summary>
     ''' Loads the online manufacturer settings. A missing file gives empty settings. A file that
-    ''' fails to deserialize leaves the previous settings in place. The return value only says
+    ''' fails to deserialize leaves the previous settings in place, or empty settings when none
+    ''' were loaded before. The return value only says
     ''' whether the file mentions "IsChecked".
     ''' </summary>
     Private Function GetOnlineManufacturer() As Boolean
@@ -482,13 +486,16 @@ Public Class FComponentSelect
                 Dim serializer As New XmlSerializer(GetType(ManufacturersSettings))
 
                 reader = New StreamReader(SavetoFileName)
-                mvarVESTOnlineDataSettings = serializer.Deserialize(reader)
-                reader.Close()
+                Try
+                    mvarVESTOnlineDataSettings = serializer.Deserialize(reader)
+                Finally
+                    reader.Close()
+                End Try
             Else
                 mvarVESTOnlineDataSettings = New ManufacturersSettings()
             End If
         Catch ex As Exception
-
+            If mvarVESTOnlineDataSettings Is Nothing Then mvarVESTOnlineDataSettings = New ManufacturersSettings()
         End Try
         Return IsValid
     End Function
@@ -897,13 +904,12 @@ Public Class FComponentSelect
                     DGVModelProperties.Rows(Index).Cells(0).Value = My.Resources.Catalog_Alternate
                     DGVModelProperties.Rows(Index).Cells(0).Tag = tempTable.Rows(Index)("DataSheet").ToString
                     ' Records ModelCode -> datasheet so icons can be restored after sorting or
-                    ' filtering. A duplicate ModelCode makes Add throw, and the catch below then
-                    ' leaves the later rows without icons.
-                    oDict.Add(tempTable.Rows(Index)("ModelCode").ToString, tempTable.Rows(Index)("DataSheet").ToString)
+                    ' filtering. A duplicate ModelCode keeps the datasheet of the later row.
+                    oDict(tempTable.Rows(Index)("ModelCode").ToString) = tempTable.Rows(Index)("DataSheet").ToString
                 Else
                     DGVModelProperties.Rows(Index).Cells(0).Value = My.Resources.Catalog
                     DGVModelProperties.Rows(Index).Cells(0).Tag = String.Empty
-                    oDict.Add(tempTable.Rows(Index)("ModelCode").ToString, String.Empty)
+                    oDict(tempTable.Rows(Index)("ModelCode").ToString) = String.Empty
                 End If
             Next
 
@@ -1233,7 +1239,7 @@ Public Class FComponentSelect
             System.Windows.Forms.Application.DoEvents()
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, Me.Text)
         End Try
 
         StatusLbl.Visible = False
@@ -1294,7 +1300,9 @@ Public Class FComponentSelect
         ' A datasheet is only returned for online results. It is Nothing otherwise.
         DataSheet = oFComponentSelect.SelectModelDataSheet
         OnLineData = oFComponentSelect.rbVESTOnlineData.Checked
-        Return oFComponentSelect.oCompdata
+        Dim oSelected As ModelData = oFComponentSelect.oCompdata
+        oFComponentSelect.Dispose()
+        Return oSelected
 
 
     End Function
