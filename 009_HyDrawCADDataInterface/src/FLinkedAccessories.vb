@@ -47,7 +47,7 @@ Public Class FLinkedAccessories
     ''' lookup fails or the dialog is cancelled, and "OK" otherwise.
     ''' </summary>
     Function SelectLinkedAccessories(ByRef Accesories As HyDrawSystem.Accessories, ByVal ModelCode As String, ByVal applicationType As String, ByVal UnitType As HyDrawSystem.Utilities.EnumUnitType, ByVal oFetchAccessory As Boolean) As String
-        Dim f As New FLinkedAccessories()
+        Using f As New FLinkedAccessories()
         f.drawingCalled = True
         Dim DataGen As New HyDrawGenData()
         f.appID = DataGen.GetApplicationID(applicationType)
@@ -167,6 +167,7 @@ Public Class FLinkedAccessories
 
             Return "Cancel"
         End If
+        End Using
 
     End Function
     Private Sub SaveSymbolAccessoryXML()
