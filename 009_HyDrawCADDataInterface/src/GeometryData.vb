@@ -51,10 +51,12 @@ Public Class GeometryData
                         Catch ex As Exception
                             MsgBox("Error Dispose Geometry")
                         Finally
-                            ' Close is only attempted from Created or Opened; a faulted channel is
-                            ' left as it is.
+                            ' Close is only attempted from Created or Opened; a channel in any
+                            ' other state, such as Faulted, is aborted.
                             If clientHyDraw32BitDataService.State = System.ServiceModel.CommunicationState.Created Or clientHyDraw32BitDataService.State = System.ServiceModel.CommunicationState.Opened Then
                                 clientHyDraw32BitDataService.Close()
+                            Else
+                                clientHyDraw32BitDataService.Abort()
                             End If
                         End Try
                     End If
@@ -102,8 +104,9 @@ Public Class GeometryData
         Catch ex As Exception
             MsgBox(oResManager.GetString("Error") & ex.Message)
         End Try
-        ' Reached whenever no early return happened above, so the old reference is dropped and a
+        ' Reached whenever no early return happened above, so the old client is aborted and a
         ' fresh client takes its place.
+        If Not clientHyDraw32BitDataService Is Nothing Then clientHyDraw32BitDataService.Abort()
         clientHyDraw32BitDataService = Nothing
         clientHyDraw32BitDataService = HyDrawDataServiceClientConfigurator.GetConfiguredClient32BitService()
         Try
