@@ -357,13 +357,13 @@ Friend Module MDataInterface
                             If oTempTable.Rows(ACount).Item(PropertyName).ToString() <> String.Empty Then
                                 If Double.TryParse(oTempTable.Rows(ACount).Item(PropertyName).ToString(), tempunit) Then
 
-                                    Dim multifact As Double = GetUnitConversionFactor(oUnitID, CurrentUnitId1, oUnitConversion)
 
                                     If oPropertyName = "Temperature" Then
 
                                         oTempTable.Rows(ACount).Item(PropertyName) = GetConversionFactorForTemparature(oTempTable.Rows(ACount).Item(PropertyName).ToString(), FromUnitName, oPrimaryUnit, UnitPrecision2)
 
                                     Else
+                                        Dim multifact As Double = GetUnitConversionFactor(oUnitID, CurrentUnitId1, oUnitConversion)
                                         oTempTable.Rows(ACount).Item(PropertyName) = GetConvertedValue(oTempTable.Rows(ACount).Item(PropertyName).ToString(), multifact, UnitPrecision2)
 
                                     End If
@@ -450,10 +450,10 @@ Friend Module MDataInterface
                         For ACount As Integer = 0 To oTempTable.Rows.Count - 1 'update values for all the ports.
                             If oTempTable.Rows(ACount).Item(PropertyName).ToString() <> String.Empty Then
                                 If Double.TryParse(oTempTable.Rows(ACount).Item(PropertyName).ToString(), tempunit) Then
-                                    Dim multifact As Double = GetUnitConversionFactor(oUnitID, CurrentUnitId1, oUnitConversion)
                                     If oPropertyName = "Temperature" Then
                                         oTempTable.Rows(ACount).Item(PropertyName) = GetConversionFactorForTemparature(oTempTable.Rows(ACount).Item(PropertyName).ToString(), FromUnitName, oPrimaryUnit, UnitPrecision2)
                                     Else
+                                        Dim multifact As Double = GetUnitConversionFactor(oUnitID, CurrentUnitId1, oUnitConversion)
                                         oTempTable.Rows(ACount).Item(PropertyName) = GetConvertedValue(oTempTable.Rows(ACount).Item(PropertyName).ToString(), multifact, UnitPrecision2)
 
                                     End If
@@ -586,7 +586,7 @@ Friend Module MDataInterface
     End Function
 
     ''' <summary>
-    ''' A comma is rewritten as a dot before CDbl. "12,34" with factor 3 and precision 2 becomes
+    ''' A comma is rewritten as a dot before the value is parsed. "12,34" with factor 3 and precision 2 becomes
     ''' 37.02, and then 37 after the magnitude rounding. The Double result is returned as a String.
     ''' An empty input falls through and returns Nothing.
     ''' </summary>
@@ -595,7 +595,7 @@ Friend Module MDataInterface
         Dim oNewOutValue As Double
         If Not oValue = "" Then
             oValue = oValue.Replace(",", ".")
-            oNewOutValue = Math.Round((CDbl(oValue) * ConversionFactor), UnitPrecision)
+            oNewOutValue = Math.Round((Double.Parse(oValue, Globalization.CultureInfo.InvariantCulture) * ConversionFactor), UnitPrecision)
             Return GetRoundOFConvertedValue(oNewOutValue)
         End If
     End Function
