@@ -50,24 +50,23 @@ Public Class ManufacturerNames
         Try
             If IO.File.Exists(path) Then
                 Dim xmlSerializer As New Xml.Serialization.XmlSerializer(GetType(HyDrawCAD_DataInterface.ManufacturersSettings))
-                Dim textReader As New IO.StreamReader(path)
-                mvarVESTOnlineDataSettings = CType(xmlSerializer.Deserialize(textReader), ManufacturersSettings)
-                textReader.Close()
+                Using textReader As New IO.StreamReader(path)
+                    mvarVESTOnlineDataSettings = CType(xmlSerializer.Deserialize(textReader), ManufacturersSettings)
+                    textReader.Close()
+                End Using
             Else
                 mvarVESTOnlineDataSettings = New ManufacturersSettings
             End If
         Catch ex As Exception
+            mvarVESTOnlineDataSettings = New ManufacturersSettings
         End Try
         Dim Summed As Boolean
         ' Detached while filling so the SetItemChecked on entry 0 after the loop does not run
         ' SelectAll.
         RemoveHandler chkLstBxManufacturers.ItemCheck, AddressOf Me.SelectAll
         Summed = True
-        ' The All entry is added only when the saved file already lists more than one name, and it
-        ' then sits at index 0.
-        If mvarVESTOnlineDataSettings.Manufacturers.Count > 1 Then
-            chkLstBxManufacturers.Items.Add(resManager.GetString("All"))
-        End If
+        ' The All entry is always added, and it sits at index 0.
+        chkLstBxManufacturers.Items.Add(resManager.GetString("All"))
         Dim chk As Boolean
         For intLoop As Integer = 0 To Manufacturers.Rows.Count - 1
             ' Column 1 of each row holds the manufacturer name.
