@@ -213,8 +213,8 @@ Public Class SelectNewAccessory
                 For Count As Integer = 0 To dt.Rows.Count - 1
                     Me.LSAccCompType.Items.Add(dt.Rows(Count).Item("ComponentType"))
                 Next
+                dt.Dispose()
             End If
-            dt.Dispose()
             dt = Nothing
 
             ' The choice is saved on every switch, including the one made during Load.
