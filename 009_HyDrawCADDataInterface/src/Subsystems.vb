@@ -335,7 +335,7 @@ Public Class Subsystems
             If IsNumericProperty(PropInternalName) Then
                 categoryID = GetPropertyUnitCategoryID(PropInternalName)
 
-                If categoryID > 0 Then
+                If categoryID > 0 AndAlso oData.IsUnitCategoryExist(categoryID) Then
                     If UnitType = HyDrawSystem.Utilities.EnumUnitType.Imperial Then
                         primaryUnit = Categories.UnitCategory(categoryID).PrimaryUnitImperial
                     Else
@@ -764,7 +764,7 @@ Public Class Subsystems
                 Return returnClientHyDraw32BitDataService.GetCurrentDataUnitType()
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
-                Return String.Empty
+                Return Nothing
             End Try
         End If
         Return oSubsystemsData.GetCurrentDataUnitType
@@ -1029,6 +1029,7 @@ Public Class Subsystems
                         End If
                         ' Failed unit lookups are swallowed, and the value conversion below still
                         ' runs.
+                        DisplaytUnit = String.Empty
                         Try
                             DisplaytUnit = Categories.UnitCategory(prop.UnitCategory).UnitByInternalName(defaultUnit).DisplayName
                             altDisplayUnit = Categories.UnitCategory(prop.UnitCategory).UnitByInternalName(dispAlterUnit).DisplayName
@@ -1068,6 +1069,7 @@ Public Class Subsystems
         tempProp.IsReadonly = True
         Dim Data As New HyDrawGenData
         tempProp.SelectionList = Data.GetApplicationList
+        Data.Dispose()
         tempTypeProp.AddProperty(tempProp)
         tempProp = Nothing
         tempProp = New HyDrawSystem.PropertySpec()
@@ -1145,6 +1147,7 @@ Public Class Subsystems
                             defaultUnit = Categories.UnitCategory(prop.UnitCategory).PrimaryUnitMetric
                             dispAlterUnit = Categories.UnitCategory(prop.UnitCategory).AlternateUnitMetric
                         End If
+                        DisplaytUnit = String.Empty
                         Try
                             DisplaytUnit = Categories.UnitCategory(prop.UnitCategory).UnitByInternalName(defaultUnit).DisplayName
                             altDisplayUnit = Categories.UnitCategory(prop.UnitCategory).UnitByInternalName(dispAlterUnit).DisplayName
