@@ -75,9 +75,11 @@ Public Class SymbolLibraryData
                         Catch ex As Exception
                         Finally
                             ' Close only from Created or Opened. In the Faulted, Closing or Closed
-                            ' states the channel is left as it is.
+                            ' states the channel is aborted.
                             If (clientHyDraw32BitDataService.State = ServiceModel.CommunicationState.Created) Or (clientHyDraw32BitDataService.State = ServiceModel.CommunicationState.Opened) Then
                                 clientHyDraw32BitDataService.Close()
+                            Else
+                                clientHyDraw32BitDataService.Abort()
                             End If
                         End Try
                     End If
@@ -129,8 +131,11 @@ Public Class SymbolLibraryData
         Catch ex As Exception
             MsgBox(oResManager.GetString("Error") & ex.Message)
         End Try
-        ' The old reference is dropped without Close. Only the Opened and Created branches return
-        ' early, so every other path ends here.
+        ' The old channel is aborted and its reference dropped. Only the Opened and Created branches
+        ' return early, so every other path ends here.
+        If clientHyDraw32BitDataService IsNot Nothing Then
+            clientHyDraw32BitDataService.Abort()
+        End If
         clientHyDraw32BitDataService = Nothing
         clientHyDraw32BitDataService = HyDrawCAD_DataInterface.HyDrawDataServiceClientConfigurator.GetConfiguredClient32BitService()
 
