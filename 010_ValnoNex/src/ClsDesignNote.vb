@@ -51,6 +51,7 @@ Public Class ClsDesignNote
 
         acDocument = e.Document
         acDocument.PushDbmod()
+        acDocument.PopDbmod()
         Dim AttMngr As New DesignNote
     End Sub
 
@@ -232,7 +233,7 @@ Public Class ClsDesignNote
                     Dim blkTbl As BlockTable = TrAx.GetObject(acDoc.Database.BlockTableId, OpenMode.ForRead)
                     Dim mdlSpc As BlockTableRecord = TrAx.GetObject(blkTbl(BlockTableRecord.ModelSpace), OpenMode.ForRead)
                     For Each ObjID As ObjectId In mdlSpc
-                        Dim Entity As Entity = TrAx.GetObject(ObjID, OpenMode.ForWrite)
+                        Dim Entity As Entity = TrAx.GetObject(ObjID, OpenMode.ForWrite, False, True)
                         If TypeOf Entity Is BlockReference Then
                             Dim BlkEnt As BlockReference = DirectCast(Entity, BlockReference)
                             ' A reference counts as a design note only if its block name contains
@@ -254,6 +255,7 @@ Public Class ClsDesignNote
                     TrAx.Commit()
                 Catch ex As Autodesk.AutoCAD.Runtime.Exception
                     TrAx.Abort()
+                    Throw
                 End Try
             End Using
         End Using
@@ -301,6 +303,7 @@ Public Class ClsDesignNote
                     TrAx.Commit()
                 Catch ex As Autodesk.AutoCAD.Runtime.Exception
                     TrAx.Abort()
+                    Throw
                 End Try
             End Using
         End Using
