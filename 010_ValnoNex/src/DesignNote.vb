@@ -209,7 +209,7 @@ Public Class DesignNote
                     End If
                     ' The application name has to be the first value in the xdata buffer.
                     XDataBuffer.Add(New TypedValue(CInt(DxfCode.ExtendedDataRegAppName), "HyDrawDesignNotesIcons"))
-                    XDataBuffer.Add(New TypedValue(CInt(DxfCode.ExtendedDataAsciiString), AcBlkRef.Handle.Value))
+                    XDataBuffer.Add(New TypedValue(CInt(DxfCode.ExtendedDataAsciiString), AcBlkRef.Handle.Value.ToString()))
                     ' The definition was opened for read in AtrbDefinitionExist. The xdata sits on
                     ' the block definition, so all references of this block share it, and the last
                     ' call wins.
