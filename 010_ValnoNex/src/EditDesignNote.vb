@@ -17,6 +17,7 @@ Public Class EditDesignNote
         Else
             sResult = oForm.TextBox1.Text
         End If
+        oForm.Dispose()
         ' Returns True whether the note was saved or cancelled.
         EditNote = True
         DesignNote = sResult
