@@ -47,8 +47,10 @@ Public Class EditSymbolPort
                 ' dialog opens only for other symbols.
                 If Not IsValidJumpingReference(SymbolObjID) Then
                     Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(oFrmEditPortName)
+                    oFrmEditPortName.Dispose()
                 Else
                     acDoc.Editor.WriteMessage(oResManager.GetString("InvalidSelection") + vbNewLine)
+                    oFrmEditPortName.Dispose()
                     oFrmEditPortName = Nothing
                     Exit Sub
                 End If
@@ -76,6 +78,7 @@ Public Class EditSymbolPort
                     Return False
                 End If
 
+                pEntRb.Dispose()
                 Return True
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 acTrans.Abort()
