@@ -44,8 +44,7 @@ Public Class frmEditPortName
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         Try
-            Call SavePortName()
-            Me.Close()
+            If SavePortName() Then Me.Close()
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             MsgBox(resManager.GetString("FollowingErrorOccurredWhileUpdatingSymbol") & Environment.NewLine & ex.Message, , "Edit Symbol port")
         End Try
@@ -370,7 +369,7 @@ Public Class frmEditPortName
                         oattref.TextString = PortName
                     End If
                 Else
-                    oattref.Visible = True
+                    oattref.Visible = False
                 End If
             Else
                 PortName = String.Empty
@@ -481,13 +480,14 @@ Public Class frmEditPortName
                 oTrans.Commit()
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 oTrans.Abort()
+                Throw
             Finally
                 DLock.Dispose()
                 oTrans.Dispose()
             End Try
             Return True
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-
+            MsgBox(resManager.GetString("FollowingErrorOccurredWhileUpdatingSymbol") & Environment.NewLine & ex.Message, , resManager.GetString("EditSymbolPort"))
             Return False
         End Try
     End Function
