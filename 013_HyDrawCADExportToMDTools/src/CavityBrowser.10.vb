@@ -133,7 +133,7 @@ Partial Public Class CavityBrowser
                                             Case "CV"
                                                 Try
                                                     CurrentPortCompNode = Nothing
-                                                    CurrentPortCompNode = ParentPortCompNode.Nodes.Find(strSubNodeName, True)(0)
+                                                    CurrentPortCompNode = ParentPortCompNode.Nodes.Find(objFCavity.CavityID, True)(0)
                                                     If CurrentPortCompNode Is Nothing Then
                                                         CurrentPortCompNode = ParentPortCompNode.Nodes.Add(strSubNodeName)
                                                         CurrentPortCompNode.ImageKey = "Cavity"
@@ -305,7 +305,7 @@ CheckNextPortCC:
                                 Case "PORT"
                                     Try
                                         CurrentPortCompNode = Nothing
-                                        CurrentPortCompNode = RootPortCompNode.Nodes.Find(strSubNodeName, True)(0)
+                                        CurrentPortCompNode = RootPortCompNode.Nodes.Find(objFCavity.CavityID, True)(0)
                                         If CurrentPortCompNode Is Nothing Then
                                             CurrentPortCompNode = RootPortCompNode.Nodes.Add(strSubNodeName)
                                             CurrentPortCompNode.ImageKey = "Cavity"
@@ -329,7 +329,7 @@ CheckNextPortCC:
                                 Case "DH"
                                     Try
                                         CurrentPortCompNode = Nothing
-                                        CurrentPortCompNode = RootPortCompNode.Nodes.Find(strSubNodeName, True)(0)
+                                        CurrentPortCompNode = RootPortCompNode.Nodes.Find(objFCavity.CavityID, True)(0)
                                         If CurrentPortCompNode Is Nothing Then
                                             CurrentPortCompNode = RootPortCompNode.Nodes.Add(strSubNodeName)
                                             CurrentPortCompNode.ImageKey = "Cavity"
@@ -387,10 +387,10 @@ CheckNextPortCC1:
             ' Only reorders the nodes. Node text and keys are unchanged.
             RenameNetsSeriallyAscending()
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, PublicFunctions.msgboxCaption)
         Finally
             ' Runs even when the build throws, so every BeginUpdate is paired with an EndUpdate
-            ' and the panel is re-enabled. The empty Catch above means a failure leaves a partial
-            ' tree and shows no message.
+            ' and the panel is re-enabled. A failure leaves a partial tree and shows its message.
             ManifoldBrowserHI.EndUpdate()
             ManifoldBrowserHI.Refresh()
             IsCavityBrowserHI = False
@@ -416,7 +416,10 @@ CheckNextPortCC1:
             Dim Height As Integer = 16
             Dim bmp As New Bitmap(Width, Height)
             Dim g As Graphics = Graphics.FromImage(bmp)
-            g.DrawImage(My.Resources.net.ToBitmap, 0, 0)
+            Using netBmp As Bitmap = My.Resources.net.ToBitmap
+                g.DrawImage(netBmp, 0, 0)
+            End Using
+            g.Dispose()
             nEtcOLOR = Nothing
             Try
                 ' Removing an existing key before adding keeps one image per key. ContainsKey and
@@ -485,13 +488,13 @@ CheckNextPortCC1:
         End If
     End Sub
     Private Function RestoreSpecialCharatersInXmlString(ByVal s As String) As String
-        ' "&amp;" is replaced first. Text escaped twice, e.g. "&amp;lt;", therefore comes out as
-        ' "<" rather than "&lt;".
-        s = s.Replace("&amp;", "&")
+        ' "&amp;" is replaced last. Text escaped twice, e.g. "&amp;lt;", therefore comes out as
+        ' "&lt;" rather than "<".
         s = s.Replace("&lt;", "<")
         s = s.Replace("&gt;", ">")
         s = s.Replace("&quot;", """")
         s = s.Replace("&apos;", "'")
+        s = s.Replace("&amp;", "&")
         Return s
     End Function
 
