@@ -57,7 +57,7 @@ Partial Public Class CavityBrowser
         End If
 
         If objSaveFileDialogMesh.ShowDialog() = DialogResult.OK Then
-            My.Settings.InitialDirectoryPath = objSaveFileDialogMesh.InitialDirectory
+            My.Settings.InitialDirectoryPath = System.IO.Path.GetDirectoryName(objSaveFileDialogMesh.FileName)
             My.Settings.Save()
             Try
                 ' A write failure is shown to the user and leaves the panel open.
@@ -235,8 +235,9 @@ Partial Public Class CavityBrowser
                 aTrans.Commit()
             Catch ex As Exception
                 ' If any one symbol fails, the whole transaction is abandoned, so no symbol keeps
-                ' partial data. The error is not reported.
+                ' partial data. The error is shown to the user.
                 aTrans.Abort()
+                MsgBox(resManager.GetString("FollowingErrorOccurredWhileSavingTheFile") & Environment.NewLine & ex.Message, MsgBoxStyle.OkOnly, PublicFunctions.msgboxCaption)
             End Try
         End Using
         aclock.Dispose()
