@@ -89,6 +89,7 @@ Partial Public Class CavityBrowser
                 End If
 
             Catch ex As Exception
+                cc.HideStausMessage()
                 MsgBox(resManager.GetString("FollowingErrorOccurredWhileReadingTheDrawing") + vbNewLine + ex.Message, MsgBoxStyle.OkOnly, PublicFunctions.msgboxCaption)
                 Return False
             End Try
