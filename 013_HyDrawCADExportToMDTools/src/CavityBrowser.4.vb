@@ -84,6 +84,7 @@ Partial Public Class CavityBrowser
                                 Port.InternalProperties.Item("NoOfPorts").Value = 1
                                 hydSysPort.Add(Port)
                             Else
+                                PopulatePortDataInHydPort(obj, Port)
                                 SRNamesForPorts(intSRId) = Port.Symbol.ItemID.Value
                                 blnPortFound = True
                                 If strPortName = String.Empty Then
@@ -141,6 +142,7 @@ Partial Public Class CavityBrowser
                                     End If
                                     hydSysComp.Add(Component)
                                 Else
+                                    PopulateComponentDataInHydComponent(obj, Component)
                                     SRNames(intSRCount) = Component.Symbol.ItemID.Value
                                     blnSRFound = True
                                     If strcomponentName = String.Empty Then
@@ -168,6 +170,7 @@ Partial Public Class CavityBrowser
             ' Any exception aborts the transaction and is not rethrown. Items added to the
             ' collections before the failure stay in them, and the warnings below still run.
             tr.Abort()
+            MsgBox(ex.Message, , msgboxCaption)
         Finally
             tr.Dispose()
         End Try
