@@ -126,6 +126,7 @@ Partial Public Class CavityBrowser
                 ' Any other failure aborts the transaction. Properties already set on
                 ' HydrawCompOrPort are not rolled back by this.
                 tr.Abort()
+                Throw
             End Try
         End Using
     End Sub
