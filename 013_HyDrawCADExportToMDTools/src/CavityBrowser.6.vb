@@ -64,11 +64,15 @@ Partial Public Class CavityBrowser
 
             If NetListcheck <> String.Empty Then
                 SameItemIDCheck = SameItemIDCheck + Environment.NewLine + NetListcheck
+                PublicFunctions.mStatus.HideStausMessage()
+                MsgBox(SameItemIDCheck, MsgBoxStyle.OkOnly, PublicFunctions.msgboxCaption)
                 Return False
             End If
         Else
             If NetListcheck <> String.Empty Then
                 SameItemIDCheck = NetListcheck
+                PublicFunctions.mStatus.HideStausMessage()
+                MsgBox(SameItemIDCheck, MsgBoxStyle.OkOnly, PublicFunctions.msgboxCaption)
                 Return False
             End If
         End If
@@ -143,6 +147,7 @@ Partial Public Class CavityBrowser
                 Catch ex As Exception
                     ' If any lookup fails, the whole step fails and the export stops.
                     MsgBox(ex.GetType.ToString, MsgBoxStyle.OkOnly, msgboxCaption)
+                    oCavLib.CloseConn()
                     Return False
                 End Try
 
@@ -176,6 +181,7 @@ Partial Public Class CavityBrowser
                     IsFootPrintProp.Value = CStr(oCavLib.IsFootPrint(CCavity))
                 Catch ex As Exception
                     MsgBox(ex.GetType.ToString, MsgBoxStyle.OkOnly, msgboxCaption)
+                    oCavLib.CloseConn()
                     Return False
                 End Try
 
@@ -187,7 +193,7 @@ Partial Public Class CavityBrowser
                         CCavityProp.Name = "Is FootPrint"
                         CCavityProp.Displayable = True
                         CCavityProp.Value = IsFootPrintProp.Value
-                        hydSysPort(PortCount_i).InternalProperties.AddProperty(IsFootPrintProp)
+                        hydSysPort(PortCount_i).InternalProperties.AddProperty(CCavityProp)
                         CCavityProp = Nothing
                     End If
                 Next
