@@ -225,7 +225,7 @@ Partial Public Class CavityBrowser
                 noOfConnectionPort = 0
                 objCavity = objManifoldHI.GetCavity(cavityNumber)
 
-                If objCavity.CavityType = "DH" Then
+                If objCavity.CavityType = "DH" AndAlso Not objCavity.IsFootPrint Then
                     noOfConnectionPort += 1 ' increment counter for getting the number of connect ports for global connection port
                 End If
                 If objCavity.IsFootPrint Then
