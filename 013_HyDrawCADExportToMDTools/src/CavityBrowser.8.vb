@@ -220,7 +220,7 @@ Partial Public Class CavityBrowser
                 If oSingleNetLoop.NetName = NetName Then
                     For Each oNetElement As NetElement In oSingleNetLoop
                         If oNetElement.IsConnectorElement Then
-                            oTempString = GetConnTypeFromConnection(oTrans, oNetElement.ObjectID)
+                            oTempString = If(GetConnTypeFromConnection(oTrans, oNetElement.ObjectID), String.Empty)
                             If StrConnectionType.Trim = "" Then
                                 StrConnectionType = oTempString
                             End If
@@ -696,7 +696,7 @@ Partial Public Class CavityBrowser
     Private Function SplitPreesurevalueAndUnit(ByVal Pressure As String, ByVal CurrentUnit As String)
         Dim SplitValues() As Object
         SplitValues = Pressure.Split(CurrentUnit)
-        Return SplitValues(0).remove(";")
+        Return CStr(SplitValues(0)).Replace(";", "")
     End Function
 
 End Class
