@@ -37,12 +37,14 @@ Partial Public Class CavityBrowser
 
                     For Each accessories In oCavity.ComponentProperties.Accessories
                         With accessories
+                            If Not .ModelData.LinkedCADFiles Is Nothing Then
                             For Each linkCADFiles In .ModelData.LinkedCADFiles
                                 ValveAry(0) = linkCADFiles.FileName
                                 ValveAry(1) = linkCADFiles.Description
 
                                 DGVCADFiles.Rows.Add(ValveAry)
                             Next
+                            End If
                         End With
                     Next
                 End If
