@@ -20,6 +20,7 @@ Public Class NodeSorter
         Else
 
         End If
+        Return String.Compare(x.Text, y.Text)
     End Function
 
 End Class
