@@ -302,9 +302,11 @@ Module PublicFunctions
         ElseIf CDia = "0" Then
             EvaluateToDouble = 0
         ElseIf IsNumeric(CDia) Then
-            ' A comma is swapped for a dot before the implicit conversion to Double.
+            ' A comma is swapped for a dot and the value is then read with a dot as the decimal
+            ' separator.
             If CDia.Contains(",") Then
                 CDia = CDia.Replace(",", ".")
+                Return Double.Parse(CDia, CultureInfo.InvariantCulture)
             End If
             EvaluateToDouble = CDia
         ElseIf Not IsNumeric(CDia) Then
@@ -427,6 +429,7 @@ Module PublicFunctions
             h = maxY - minY
             x = minX
             y = minY
+            result = True
         End If
 
 
