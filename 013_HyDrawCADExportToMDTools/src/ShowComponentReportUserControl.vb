@@ -262,7 +262,7 @@ Public Class ShowComponentReportUserControl
 
     Private Sub ShowReportDatagrid_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles ShowReportDatagrid.CellFormatting
         ' Row 0 and columns 3, 4 and 8 always show their text, even when repeated.
-        If e.RowIndex = 0 Or e.ColumnIndex = 3 Or e.ColumnIndex = 4 Or e.ColumnIndex = 8 Then
+        If e.RowIndex <= 0 Or e.ColumnIndex = 3 Or e.ColumnIndex = 4 Or e.ColumnIndex = 8 Then
             Exit Sub
         End If
         If IsTheSameCellValue(e.ColumnIndex, e.RowIndex) Then
