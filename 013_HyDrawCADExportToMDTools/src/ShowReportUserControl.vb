@@ -148,7 +148,9 @@ Public Class ShowReportUserControl
             ElseIf CDbl(ValueToCompare) < CDbl(ValueComaparedWith) Then
                 IsGreaterInPosition = False
             ElseIf CDbl(ValueToCompare) = CDbl(ValueComaparedWith) Then
-                If UCase(DescriptionToCompare) > UCase(DescriptionComaparedWith) Then
+                If IsNumeric(DescriptionToCompare) And IsNumeric(DescriptionComaparedWith) Then
+                    IsGreaterInPosition = Math.Abs(CDbl(DescriptionToCompare)) > Math.Abs(CDbl(DescriptionComaparedWith))
+                ElseIf UCase(DescriptionToCompare) > UCase(DescriptionComaparedWith) Then
                     IsGreaterInPosition = True
                 Else
                     IsGreaterInPosition = False
