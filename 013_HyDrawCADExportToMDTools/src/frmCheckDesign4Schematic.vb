@@ -155,6 +155,7 @@ Public Class frmCheckDesign4Schematic
 
         ComponentReportInGrid(ComponentUC, TextReport, collBoldLineNo)
 
+        Dim HeaderLines As Integer = DummyRTBox.GetLineFromCharIndex(DummyRTBox.TextLength)
         DummyRTBox.Text = DummyRTBox.Text + TextReport.Text
 
         BoldLine(DummyRTBox, 0)
@@ -162,7 +163,7 @@ Public Class frmCheckDesign4Schematic
         If IssuesFound Then
             For Each Ix In collBoldLineNo
                 BoldLine(TextReport, Ix)
-                BoldLine(DummyRTBox, Ix)
+                BoldLine(DummyRTBox, HeaderLines + Ix)
             Next
 
         End If
@@ -364,9 +365,9 @@ Public Class frmCheckDesign4Schematic
                                         strBuildNo &= AddColumnSeparator(objMainCav.ComponentID)
                                         strBuildNo &= AddColumnSeparator(objMainCav.CavityName)
                                         strBuildNo &= AddColumnSeparator("CV-" & ij)
-                                        strBuildNo &= AddColumnSeparator(objchildcav.GetPortFlow(1))
-                                        strBuildNo &= AddColumnSeparator(objchildcav.GetPortConnectionType(1))
-                                        strBuildNo &= AddColumnSeparator(objchildcav.GetPortNetName(1))
+                                        strBuildNo &= AddColumnSeparator(objchildcav.GetPortFlow(ij))
+                                        strBuildNo &= AddColumnSeparator(objchildcav.GetPortConnectionType(ij))
+                                        strBuildNo &= AddColumnSeparator(objchildcav.GetPortNetName(ij))
                                         strBuildNo &= AddColumnSeparator(stampingText)
                                         strBuildNo &= AddColumnSeparator(ReadCadFilemsg)
                                         strBuildNo &= vbTab
@@ -611,6 +612,8 @@ Public Class frmCheckDesign4Schematic
 
             NetListUC.Height = NetListUC.ShowReportDatagrid.Top + NetListUC.ShowReportDatagrid.PreferredSize.Height - 16
 
+        End If
+
             ' Records where this section starts so CreateReport can bold its title. On an empty
             ' box both entries are 0, which is the ComponentsAndOrifices title line.
             BoldLineColl.Add(oTextBox.Lines.Length)
@@ -625,11 +628,8 @@ Public Class frmCheckDesign4Schematic
             End Try
 
             ' Everything built above, including the component and external port rows, reaches
-            ' oTextBox only here. When the manifold reports no nets, the text report gets none of
-            ' it.
+            ' oTextBox only here.
             oTextBox.Text &= strBuildNo
-
-        End If
 
     End Sub
 
@@ -1104,7 +1104,7 @@ Public Class frmCheckDesign4Schematic
 
     End Sub
 
-    Private Sub frmCheckDesign4Schematic_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
+    Private Sub frmCheckDesign4Schematic_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 
         Dim strtempFIleDir As String
         Try
