@@ -19,6 +19,7 @@ Partial Public Class CInsertSymbol
         ' This is the centre of the reference's extents, measured before the definition changes,
         ' with Z forced to 0. For example, min (0,0) and max (10,4) give (5,2).
         cPoint = New Point3d(((maxPt.X - minPt.X) / 2) + minPt.X, ((maxPt.Y - minPt.Y) / 2) + minPt.Y, 0)
+        Dim oExtentsBlkBefore As Extents3d = blkRef.GeometricExtents
 
         ' When more than one reference uses this definition, rotating its entities would also turn
         ' every other copy of the symbol. So this reference first gets a private copy of the
@@ -55,9 +56,9 @@ Partial Public Class CInsertSymbol
         Dim btrIterator As BlockTableRecordEnumerator = btr.GetEnumerator()
         While btrIterator.MoveNext()
             Dim ent As Entity = acTrans.GetObject(btrIterator.Current, OpenMode.ForWrite)
-            ' Attribute references inside the definition take the separate path below, which keeps
+            ' Attribute definitions inside the definition take the separate path below, which keeps
             ' their text readable.
-            If Not TypeOf ent Is AttributeReference Then
+            If Not TypeOf ent Is AttributeDefinition Then
                 ent.TransformBy(trans)
                 If TypeOf ent Is BlockReference Then
                     Dim bl As BlockReference = ent
@@ -92,7 +93,7 @@ Partial Public Class CInsertSymbol
                     End If
                 End If
             Else
-                Dim oTextRef As AttributeReference = ent
+                Dim oTextRef As AttributeDefinition = ent
                 ' The ITEM# attribute is compared after ToUpperInvariant and is left unrotated.
                 If oTextRef.Tag.ToUpperInvariant <> ItemIDTag Then
 
@@ -141,8 +142,6 @@ Partial Public Class CInsertSymbol
         btr.Dispose()
         maxPt = blkRef.GeometryExtentsBestFit.MaxPoint
         minPt = blkRef.GeometryExtentsBestFit.MinPoint
-
-        Dim oExtentsBlkBefore As Extents3d = blkRef.GeometricExtents
 
         blkRef.Position = GetLocationAfterReset(blkRef.Position, oExtentsBlkBefore, blkRef.GeometricExtents)
     End Sub
