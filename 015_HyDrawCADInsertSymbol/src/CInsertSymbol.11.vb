@@ -64,10 +64,10 @@ Partial Public Class CInsertSymbol
         Try
 
 
+            oLock = oDocument.LockDocument(DocumentLockMode.ProtectedAutoWrite, Nothing, Nothing, False)
             Dim oBT As BlockTable = DirectCast(oTrans.GetObject(oCADDatabase.BlockTableId,
                                                          OpenMode.ForRead), BlockTable)
             Dim acBlkTblRec As BlockTableRecord = DirectCast(oTrans.GetObject(oBT(BlockTableRecord.ModelSpace), OpenMode.ForWrite), BlockTableRecord)
-            oLock = oDocument.LockDocument(DocumentLockMode.ProtectedAutoWrite, Nothing, Nothing, False)
             mvarInsertedBlockName = Guid.NewGuid.ToString
             oSourceDb.ReadDwgFile(drawingPath, FileShare.Read, True, "")
             ' The source base point must be read here because it anchors the displacement applied
@@ -159,21 +159,21 @@ Partial Public Class CInsertSymbol
                 mTrans.Commit()
             Catch ex As System.Exception
                 mTrans.Abort()
+                Throw
             Finally
                 mTrans.Dispose()
             End Try
-            oSourceDb.Dispose()
-            oCADDatabase.Dispose()
             oTrans.Commit()
-            ' True only means the outer transaction committed. An exception in the copy steps is
-            ' caught in the inner block and does not change this result.
+            ' True means the copy steps and the outer transaction completed. An exception in the
+            ' copy steps is passed on to the outer block, which returns False.
             InsertStack_O = True
         Catch ex As System.Exception
             oTrans.Abort()
             InsertStack_O = False
         Finally
-            oLock.Dispose()
+            If oLock IsNot Nothing Then oLock.Dispose()
             oTrans.Dispose()
+            oSourceDb.Dispose()
         End Try
     End Function
 #End Region
@@ -187,8 +187,11 @@ Partial Public Class CInsertSymbol
             Dim FileName As String = oUtility.DispSettingsFile
             Dim xmlStRW As System.IO.StreamReader = Nothing
             xmlStRW = New StreamReader(FileName)
-            mDispSetting = mXMLSerializer.Deserialize(xmlStRW)
-            xmlStRW.Close()
+            Try
+                mDispSetting = mXMLSerializer.Deserialize(xmlStRW)
+            Finally
+                xmlStRW.Close()
+            End Try
             ' Properties(0) holds block settings and Properties(1) holds attribute settings. If
             ' only one group exists, the attribute list stays Nothing and every attribute lookup
             ' returns False.
@@ -232,12 +235,15 @@ Partial Public Class CInsertSymbol
                                       ByVal acDoc As Document,
                                        ByVal EnvelopeIDMapping As Dictionary(Of String, ObjectId),
                                         ByVal PortIdMapping As Dictionary(Of String, ObjectId))
-        ' These values are declared outside the loop, so a port without EnvelopeData xdata reuses
-        ' the values read from the previous port.
+        ' These values are declared outside the loop and reset for each port, so a port without
+        ' EnvelopeData xdata gets the default values.
         Dim EnvelopeId As String = String.Empty
         Dim EnvelopePosition As Integer = 0
         Dim PortAlignment As Boolean
         For i As Integer = 0 To PortIdMapping.Count - 1
+            EnvelopeId = String.Empty
+            EnvelopePosition = 0
+            PortAlignment = False
             Dim oPortID As ObjectId = PortIdMapping.Values(i)
             Dim oPort As BlockReference = oTrans.GetObject(oPortID, OpenMode.ForRead)
             Dim outBuffer As ResultBuffer = oPort.GetXDataForApplication("EnvelopeData")
@@ -255,9 +261,11 @@ Partial Public Class CInsertSymbol
                     End If
                 Next
             End If
-            ' Every port is linked to the first envelope in the mapping; an empty mapping fails
-            ' here.
-            UpdateEnvInfoInPort(acDoc, oPort, EnvelopeIDMapping.Values(0),
+            ' Each port is linked to the envelope named in its xdata, or to the first envelope in
+            ' the mapping when that one is not found; an empty mapping fails here.
+            Dim oEnvID As ObjectId = EnvelopeIDMapping.Values(0)
+            If EnvelopeIDMapping.ContainsKey(EnvelopeId) Then oEnvID = EnvelopeIDMapping(EnvelopeId)
+            UpdateEnvInfoInPort(acDoc, oPort, oEnvID,
                         EnvelopePosition, PortAlignment)
         Next
     End Sub
@@ -275,8 +283,8 @@ Partial Public Class CInsertSymbol
             ' The layout is 1001 app name, 1000 envelope handle, 1040 position, 1041 alignment,
             ' and UpdatePortInformation reads back the same codes.
             tmpResBuff.Add(New TypedValue(1001, "EnvelopeData"))
-            tmpResBuff.Add(New TypedValue(1000, oEnvelopeID.Handle.Value))
-            tmpResBuff.Add(New TypedValue(1040, Positon))
+            tmpResBuff.Add(New TypedValue(1000, oEnvelopeID.Handle.Value.ToString))
+            tmpResBuff.Add(New TypedValue(1040, Convert.ToDouble(Positon)))
             tmpResBuff.Add(New TypedValue(1041, PortAlignment))
             regTable = mDB.RegAppTableId.GetObject(OpenMode.ForWrite)
             ' The application name must be registered in the RegApp table before xdata under it
@@ -360,11 +368,11 @@ Partial Public Class CInsertSymbol
                     Next
                 End If
                 ' Accessories are saved only if the whole loop finishes; any exception is
-                ' swallowed and nothing is stored.
+                ' passed to the caller and nothing is stored.
                 oSymbolProp.SaveAccessories(oEntity, mAccessories)
             End If
         Catch ex As Exception
-
+            Throw
         End Try
         oSymbolProp = Nothing
         drgSetting = Nothing
