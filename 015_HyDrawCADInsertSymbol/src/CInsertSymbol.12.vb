@@ -86,10 +86,12 @@ Partial Public Class CInsertSymbol
             SymbolProperty.AddXDataToEntity(MInsertSymbol.oDocument, oTransaction, oEntity, oXDataBuf, "VESTHyDraw")
 
             oTransaction.Commit()
+            AddProperties = True
         Catch ex As System.Exception
             ' The XRecord and the XData share one transaction, so a failure in either aborts
             ' both and the entity keeps neither.
             oTransaction.Abort()
+            strMsg = ex.Message
         Finally
             oTransaction.Dispose()
         End Try
@@ -281,7 +283,7 @@ Partial Public Class CInsertSymbol
                 strXML = strXML & "<Property"
                 strXML = strXML & " InternalName = """ & "SymbolName" & """"
                 strXML = strXML & " DisplayName = """ & "Symbol Name" & """"
-                strXML = strXML & " Value = """ & DrawingName.Split("."c)(0) & """"
+                strXML = strXML & " Value = """ & ReplaceSpecialCharatersInXmlString(DrawingName.Split("."c)(0)) & """"
                 strXML = strXML & " SortKey = """ & String.Empty & """"
                 strXML = strXML & " DataType = """ & String.Empty & """"
                 strXML = strXML & "></Property>"
