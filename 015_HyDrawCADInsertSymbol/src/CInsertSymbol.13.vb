@@ -95,6 +95,7 @@ Partial Public Class CInsertSymbol
 
                             Dim attdef1 As New AttributeDefinition()
                             attdef1.CopyFrom(attdef)
+                            If attdef.Tag = attrb Then attdef.Erase()
                             attdef1.TextString = Propvalue
                             attdef1.Height = textHeight / oBlkRef.ScaleFactors.X
                             attdef1.Invisible = Not show
@@ -137,12 +138,14 @@ Partial Public Class CInsertSymbol
 
                     Catch ex As Exception
                         oTrans.Abort()
+                        Throw
                     End Try
                 End Using
             End Using
 
         Catch ex As Exception
-
+            ' Passed on, so AddSolenoidInformation keeps the solenoid text it came from.
+            Throw
         End Try
         Return solIDOid
     End Function
@@ -325,13 +328,14 @@ Partial Public Class CInsertSymbol
                                 Else
                                     If Math.Round(textE.Rotation, 10) = Math.Round(Math.PI, 10) Then
                                         textE.Rotation = 0
-                                    ElseIf textE.Rotation = (3 * Math.PI) / 2 Then
+                                    ElseIf Math.Round(textE.Rotation, 10) = Math.Round((3 * Math.PI) / 2, 10) Then
                                         textE.Rotation = Math.PI * 0.5
                                     End If
                                 End If
 
                                 textE.Position = GetLocationAfterReset(textE.Position, oldextents, textE.GeometricExtents)
                             Catch ex As Exception
+                                oDocument.Editor.WriteMessage(vbLf & "Text rotation could not be adjusted: " & ex.Message)
                             End Try
                         End If
                     ElseIf TypeOf oEnt Is MText Then
@@ -344,7 +348,7 @@ Partial Public Class CInsertSymbol
                                 Dim oldextents = textE.GeometricExtents
                                 If Math.Round(textE.Rotation, 2) = Math.Round(Math.PI, 2) Then
                                     textE.Rotation = 0
-                                ElseIf textE.Rotation = (3 * Math.PI) / 2 Then
+                                ElseIf Math.Round(textE.Rotation, 2) = Math.Round((3 * Math.PI) / 2, 2) Then
                                     textE.Rotation = Math.PI * 0.5
                                 End If
                                 textE.Location = GetLocationAfterReset(textE.Location, oldextents, textE.GeometricExtents)
