@@ -221,6 +221,7 @@ Partial Public Class CInsertSymbol
 
         Catch ex As Exception
             acTrans.Abort()
+            Throw
         Finally
             acTrans.Dispose()
             oDocLock.Dispose()
