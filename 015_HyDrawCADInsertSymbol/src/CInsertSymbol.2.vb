@@ -464,10 +464,14 @@ Partial Public Class CInsertSymbol
                     End If
                 End If
 
-                ' Commit the transaction
-                acTrans.Commit()
+                If bAbortedSymbolInsertion = False Then
+                    ' Commit the transaction
+                    acTrans.Commit()
 
-                InsertOrificeIntoDrawing = True
+                    InsertOrificeIntoDrawing = True
+                Else
+                    acTrans.Abort()
+                End If
             End Using
         End Using
 
