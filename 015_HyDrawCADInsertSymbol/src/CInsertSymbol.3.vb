@@ -294,7 +294,7 @@ Partial Public Class CInsertSymbol
                 For Each FuncObjID As ObjectId In SolFuncColl
                     Dim acFuncDBText As DBText = acTran.GetObject(FuncObjID, DatabaseServices.OpenMode.ForRead)
                     If acFuncDBText.TextString.Contains(strSolName) = True Then
-                        acFuncDBText.UpgradeOpen()
+                        If acFuncDBText.IsWriteEnabled = False Then acFuncDBText.UpgradeOpen()
                         acFuncDBText.Position = New Geometry.Point3d(acDBTextPos.X, acFuncDBText.Position.Y, 0)
                         acFuncDBText.TextString = "S" & strDBText & "Function"
                         Exit For
