@@ -211,13 +211,12 @@ Partial Public Class CInsertSymbol
 
                                         End Try
                                     Next
-                                    ' This collects every MText in model space, not only the new
-                                    ' ones. Display texts are then filtered by comparing their
-                                    ' stored line id.
+                                    ' This collects only the new MTexts in model space. Display
+                                    ' texts are then filtered by comparing their stored line id.
                                     myEnum1 = ModelSpaceBlock.GetEnumerator
                                     Do While myEnum1.MoveNext
                                         Dim enumEntity As Entity = ThisTransaction.GetObject(myEnum1.Current, OpenMode.ForRead)
-                                        If TypeOf enumEntity Is MText Then
+                                        If TypeOf enumEntity Is MText AndAlso NewEntitiesIDColl.Contains(enumEntity.ObjectId) Then
                                             otherSideDisCol.Add(enumEntity.ObjectId)
                                         End If
                                     Loop
