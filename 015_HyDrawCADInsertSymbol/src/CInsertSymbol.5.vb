@@ -50,7 +50,7 @@ Partial Public Class CInsertSymbol
                             ' fails to parse is skipped, and the first one that parses
                             ' supplies SymbolID.
                             Dim EntBuff As ResultBuffer = oEnt.GetXDataForApplication("ComponentHandleStr")
-                            Dim sEnvHandlefromSymbol As String
+                            Dim sEnvHandlefromSymbol As String = String.Empty
                             If Not EntBuff Is Nothing Then
                                 For Each TypeV As TypedValue In EntBuff
                                     Try
