@@ -176,7 +176,7 @@ Partial Public Class CInsertSymbol
     Private Sub Flip(ByVal oInsertedBlkRefID As ObjectId)
         Using oTrans As Transaction = oDocument.Database.TransactionManager.StartTransaction
             mvarInsertedBlockName = Guid.NewGuid.ToString
-            Dim blkRef As BlockReference = oTrans.GetObject(oInsertedBlkRefID, OpenMode.ForRead)
+            Dim blkRef As BlockReference = oTrans.GetObject(oInsertedBlkRefID, OpenMode.ForWrite)
             Dim max As Point3d = blkRef.GeometricExtents.MaxPoint
             Dim min As Point3d = blkRef.GeometricExtents.MinPoint
 
@@ -248,14 +248,14 @@ Partial Public Class CInsertSymbol
                             If attDef.Tag = ItemIDTag And bFirst = False Then
                                 Dim attRef As AttributeReference = New AttributeReference
                                 bFirst = True
-                                attRef.Height = oSetting.ItemIDTextSize
                                 attRef.SetAttributeFromBlock(attDef, InsertedBlockReference.BlockTransform)
+                                attRef.Height = oSetting.ItemIDTextSize
                                 Dim attObjectID As ObjectId = InsertedBlockReference.AttributeCollection.AppendAttribute(attRef)
                                 oTrans.AddNewlyCreatedDBObject(attRef, True)
                             ElseIf Not (attDef.Tag = ItemIDTag) Then
                                 Dim attRef As AttributeReference = New AttributeReference
-                                attRef.Height = oSetting.DisplayTextSize
                                 attRef.SetAttributeFromBlock(attDef, InsertedBlockReference.BlockTransform)
+                                attRef.Height = oSetting.DisplayTextSize
                                 Dim attObjectID As ObjectId = InsertedBlockReference.AttributeCollection.AppendAttribute(attRef)
                                 oTrans.AddNewlyCreatedDBObject(attRef, True)
                             End If
