@@ -104,8 +104,9 @@ Partial Public Class CInsertSymbol
                 Catch
 
                     ' Any failure rolls back both the definition and reference changes, and the
-                    ' caller is not told.
+                    ' error is passed on to the caller.
                     tr.Abort()
+                    Throw
                 End Try
             End Using
         End Using
@@ -224,9 +225,8 @@ Partial Public Class CInsertSymbol
                     End If
 
 
-                    ' A cancelled pick still reaches the commit below, so the block definition
-                    ' imported by InsertFile stays in the drawing with no reference to it; only
-                    ' the reference and its data are skipped.
+                    ' A cancelled pick skips the reference and its data, and the transaction is
+                    ' aborted below so the block definition imported by InsertFile is not kept.
                     If Not IsCommandCancel Then
                         Dim symBlockRef As BlockReference = New BlockReference(basePt, SymbolModelSpaceBlockID)
                         symBlockRef.ScaleFactors = New Scale3d(ScaleFactor)
@@ -431,7 +431,11 @@ Partial Public Class CInsertSymbol
                         Status = False
                     End If
 
-                    tr.Commit()
+                    If IsCommandCancel Then
+                        tr.Abort()
+                    Else
+                        tr.Commit()
+                    End If
                 End Using
             End Using
             Return Status
