@@ -71,7 +71,8 @@ Partial Public Class CInsertSymbol
                     'If not present then add empty definition
                     If Not AttributeExistedInBlock Then
                         ' If no ITEM# definition is found, a template definition is appended so
-                        ' the copy below has a source.
+                        ' the copy below has a source, and it is erased once copied.
+                        Dim TemplateAppended As Boolean = False
                         If AtrbDefinitionExist(oAttDefinition, ItemIDTag, oBlkTblRecord, oTrans) = False Then
                             oAttDefinition = New AttributeDefinition()
                             oAttDefinition.Tag = AttributeTag
@@ -81,15 +82,17 @@ Partial Public Class CInsertSymbol
                             ' The definition lives in block units, so its height is divided by the
                             ' X scale to show TextSize once the block is scaled. TextSize 2.5 at X
                             ' scale 0.5 gives 5. Only the X factor is used.
-                            oAttDefinition.Height = TextSize / oBlkRef.ScaleFactors.X
+                            oAttDefinition.Height = TextSize / Math.Abs(oBlkRef.ScaleFactors.X)
                             oAttDefinition.Preset = False
                             oBlkTblRecord.AppendEntity(oAttDefinition)
                             oTrans.AddNewlyCreatedDBObject(oAttDefinition, True)
+                            TemplateAppended = True
                         End If
                         Dim AttributeDefinition As AttributeDefinition = New AttributeDefinition()
                         AttributeDefinition.CopyFrom(oAttDefinition)
+                        If TemplateAppended Then oAttDefinition.Erase()
                         AttributeDefinition.TextString = AttributeValue
-                        AttributeDefinition.Height = TextSize / oBlkRef.ScaleFactors.X
+                        AttributeDefinition.Height = TextSize / Math.Abs(oBlkRef.ScaleFactors.X)
                         AttributeDefinition.Invisible = False
                         AttributeDefinition.LockPositionInBlock = False
                         AttributeDefinition.Justify = AttachmentPoint.BaseLeft
@@ -118,10 +121,11 @@ Partial Public Class CInsertSymbol
                         oTrans.AddNewlyCreatedDBObject(AttributeReferanace, True)
                     End If
 
-                    ' Any exception aborts every change made here. It is not rethrown.
+                    ' Any exception aborts every change made here. It is then rethrown.
                     oTrans.Commit()
                 Catch ex As System.Exception
                     oTrans.Abort()
+                    Throw
                 End Try
             End Using
         End Using
