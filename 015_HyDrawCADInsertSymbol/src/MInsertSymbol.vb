@@ -141,7 +141,7 @@ Public Module MInsertSymbol
                     InternalName = strPrimaryUnit
                     Return strUnit
                 Else
-                    InternalName = strAlternateUnit
+                    InternalName = If(oUtilitySetting.DrawingUnit = Settings.EnumUnitType.kImperial, oCat.AlternateUnitImperial, oCat.AlternateUnitMetric)
                     Return strAlternateUnit
                 End If
             End If
