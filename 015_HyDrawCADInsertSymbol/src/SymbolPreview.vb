@@ -142,6 +142,7 @@ Public Class SymbolPreview
         Dim ed As Editor = acApp.DocumentManager.MdiActiveDocument.Editor
         Dim angleOptions As PromptDoubleOptions = New PromptDoubleOptions("" + vbLf + "Enter Angle: ")
         Dim resultAngle As PromptDoubleResult = ed.GetDouble(angleOptions)
+        If resultAngle.Status <> PromptStatus.OK Then Return String.Empty
 
         ' CStr formats with the current culture, so the decimal separator follows the regional
         ' settings.
@@ -374,6 +375,7 @@ Public Class SymbolPreview
                                     txt.Visible = False
                                     txt.DowngradeOpen()
                                     txt.Dispose()
+                                    Exit For
                                 End If
                             End If
                         Next
