@@ -180,7 +180,7 @@ Partial Public Class ManifoldInterface
                                 Dim comp0 As VESTManifoldObject.Cavity = Nothing
                                 For Id As Integer = 1 To footPrint.count
                                     If (footPrint.item(Id).cavityID = footPrint.item(1).footprintID) Then
-                                        comp0 = footPrint.item(1)
+                                        comp0 = footPrint.item(Id)
                                         Exit For
                                     End If
                                 Next
@@ -327,7 +327,7 @@ Partial Public Class ManifoldInterface
                                 ' footprint. When the removed B/2 cavity is the head, the cavity
                                 ' with that component ID takes over the head's cavity ID.
                                 If cav.CavityID = Comp.FootPrintID Then
-                                    If Not compID.Trim = "" Then
+                                    If Not String.IsNullOrWhiteSpace(compID) Then
                                         ObjManifold.GetCavityByComponentID(compID).CavityID = Comp.FootPrintID
                                     End If
                                 End If
