@@ -167,7 +167,7 @@ Partial Public Class ManifoldInterface
                     Try : accessoryData.SealKit = SysAccessory.ModelData.Item("SealKit").Value : Catch ex As NullReferenceException : End Try
                     Try : accessoryData.TighteningTorqueSteel = SysAccessory.ModelData.Item("InstallationTorqueSteel").Value : Catch ex As NullReferenceException : End Try
                     Try : accessoryData.TighteningTorqueAluminum = SysAccessory.ModelData.Item("InstallationTorqueAluminum").Value : Catch ex As NullReferenceException : End Try
-                    Try : accessoryData.TighteningTorqueAluminum = SysAccessory.ModelData.Item("CoilTorque").Value : Catch : End Try
+                    Try : accessoryData.CoilTorque = SysAccessory.ModelData.Item("CoilTorque").Value : Catch : End Try
                     Try : accessoryData.Label = SysAccessory.ModelData.Item("Label").Value : Catch ex As NullReferenceException : End Try
                     Dim LinkedData = SysAccessory.LinkedData
                     Dim LinkedDocs As New Collection
