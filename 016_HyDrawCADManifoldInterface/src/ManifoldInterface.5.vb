@@ -12,6 +12,9 @@ Imports Autodesk.AutoCAD.EditorInput
 
 Partial Public Class ManifoldInterface
 
+    ' Final ComponentID of each cavity, in the same order as ManifoldLists.
+    Private ManifoldComponentIDs As New System.Collections.Generic.List(Of String)
+
     ''' <summary>
     ''' Copies each drawing accessory into the cavity's valve property. This includes its model
     ''' data and its linked documents and CAD files.
@@ -60,21 +63,21 @@ Partial Public Class ManifoldInterface
             End Try
 
             Try
-                ' RatedFlow goes unconverted into both the GPM and the LPM field.
+                ' RatedFlow is in GPM, as for components; the LPM field holds it converted.
                 modeldata.MaximumFlowGPM = newAccessory.ModelData.Item("RatedFlow").Value
             Catch ex As System.NullReferenceException
 
             End Try
             Try
-                modeldata.MaximumFlowLPM = newAccessory.ModelData.Item("RatedFlow").Value
-            Catch ex As System.NullReferenceException
+                modeldata.MaximumFlowLPM = newAccessory.ModelData.Item("RatedFlow").Value * 3.785411784
+            Catch ex As System.Exception
 
             End Try
 
             Try
-                ' RatedPressure goes unconverted into both the BAR and the PSI field.
-                modeldata.MaximumPressureBAR = newAccessory.ModelData.Item("RatedPressure").Value
-            Catch ex As System.NullReferenceException
+                ' RatedPressure is in PSI, as for components; the BAR field holds it converted.
+                modeldata.MaximumPressureBAR = newAccessory.ModelData.Item("RatedPressure").Value / 14.5037738
+            Catch ex As System.Exception
 
             End Try
             Try
@@ -140,6 +143,7 @@ Partial Public Class ManifoldInterface
             ' Rebuilt on every call. It holds one object id per component in hydSysComp order,
             ' for ReadStackLinkedCADData to revisit.
             ManifoldLists = New ObjectIdCollection
+            ManifoldComponentIDs = New System.Collections.Generic.List(Of String)
             For index As Integer = 0 To hydSysComp.Count - 1
                 Dim cavity As New VESTManifoldObject.Cavity
                 ' Solenoid valves are marked not sinkable. Every other cavity keeps the Cavity
@@ -287,6 +291,7 @@ Partial Public Class ManifoldInterface
                 valveproperty.LinkedCADFiles = LinkedCADFiless
 
                 cavity.ComponentProperties = valveproperty
+                ManifoldComponentIDs.Add(cavity.ComponentID)
                 If cavity.IsFootPrint Then
                     Me.addChildCavities(acEnt, hydSysComp(index).InternalProperties, cavity)
                     ObjManifold.AddCavity(cavity)
@@ -323,7 +328,7 @@ Partial Public Class ManifoldInterface
     ''' </summary>
     Private Function ReadOrificeDisc(ByVal acTrans As Transaction, ByVal oBlkRef As BlockReference, ByRef oAccessories As HyDrawSystem.Accessories) As String
         Try
-            Dim acResultBuf As ResultBuffer = oBlkRef.GetXDataForApplication("OrificeDisk")
+            Using acResultBuf As ResultBuffer = oBlkRef.GetXDataForApplication("OrificeDisk")
 
             If Not acResultBuf Is Nothing Then
                 Dim acResultBufEnum As ResultBufferEnumerator = acResultBuf.GetEnumerator
@@ -355,6 +360,7 @@ Partial Public Class ManifoldInterface
                     End If
                 Loop
             End If
+            End Using
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
 
         End Try
@@ -415,7 +421,7 @@ Partial Public Class ManifoldInterface
                     CheckStackSymbol(acTrans, collDoc, endcenter, startcenter)
                 End If
 
-                Dim stackName As String = HyDrawInsertSymb.GetItemID(acBlkRef.ObjectId)
+                Dim stackName As String = ManifoldComponentIDs(index)
 
                 Dim cavity As VESTManifoldObject.Cavity = ObjManifold.GetCavityByComponentID(stackName)
                 Dim valveProperty As New VESTManifoldObject.Cavity.ValveProperty
