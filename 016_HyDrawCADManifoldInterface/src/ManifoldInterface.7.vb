@@ -313,7 +313,9 @@ Partial Public Class ManifoldInterface
                     ' A line counts as connected to the port when it crosses a circle of radius
                     ' 0.01 drawn around the port point.
                     Dim circleobj As New Circle(acPortPt, Vector3d.ZAxis, 0.01)
+                    polyarr.Clear()
                     circleobj.IntersectWith(plineobjee, Intersect.OnBothOperands, polyarr, Empt, ecmt)
+                    circleobj.Dispose()
                     If polyarr.Count > 0 Then
 
                         Dim strExamp As ResultBuffer = GetXRecordData(acTrans, plineobjee)
@@ -324,6 +326,8 @@ Partial Public Class ManifoldInterface
                             tdXdoc4.LoadXml(xmlstr)
                         Catch ex As Autodesk.AutoCAD.Runtime.Exception
 
+                        Catch ex As XmlException
+                            Continue For
                         End Try
                         If tdXdoc4.ChildNodes.Item(0).ChildNodes.Count > 0 Then
                             Dim xnodes As XmlNode = Nothing
