@@ -175,6 +175,34 @@ Public Class P003_HyDrawAddNewDisplayFormat
     End Sub
 
     ''' <summary>
+    ''' Beside the symbol's item ID the format's text takes the item ID's settings; its turn, in degrees, is
+    ''' kept in its XData under its own handle, where the symbol's insertion reads it.
+    ''' </summary>
+    <Fact>
+    Public Sub ALibraryFormatBesideTheItemIDKeepsItsTurnUnderItsOwnHandle()
+        Dim doc As Document = EditSymbol("Directional Valve")
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim ItemID As New AttributeDefinition(New Point3d(0, 0, 0), "<Item ID>", "ITEM#", "", doc.Database.Textstyle)
+            CType(tr.GetObject(doc.Database.CurrentSpaceId, OpenMode.ForWrite), BlockTableRecord).AppendEntity(ItemID)
+            tr.AddNewlyCreatedDBObject(ItemID, True)
+            tr.Commit()
+        End Using
+        Run("HyDrawLibraryAddDisplayFormat")
+        Dim dlg As Form = System.Windows.Forms.Application.OpenForms.Cast(Of Form).Single(Function(f) f.Name = "FDisplayFormat_Library" AndAlso Not f.IsDisposed)
+        Find(Of ListBox)(dlg, "DisplayFormatList").SelectedItem = "Model Code"
+        HostIO.In = New StringReader("10,20" & vbLf & "Yes" & vbLf & "Right" & vbLf)
+        Find(Of Button)(dlg, "AddDisplay").PerformClick()
+        Find(Of Button)(dlg, "Cancel").PerformClick()
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim ms As BlockTableRecord = tr.GetObject(doc.Database.CurrentSpaceId, OpenMode.ForRead)
+            Dim att As AttributeDefinition = ms.Cast(Of ObjectId).Select(Function(id) tr.GetObject(id, OpenMode.ForRead)).OfType(Of AttributeDefinition).Single(Function(a) a.Tag = "MODELCODE")
+            Dim turn As ResultBuffer = att.GetXDataForApplication(att.Handle.Value.ToString())
+            Assert.NotNull(turn)
+            Assert.Equal(-90.0, CDbl(turn.AsArray(1).Value), 6)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' The form's own command, loaded as the host loads the part: its form has no constructor without
     ''' arguments, so the command cannot start; the error is told and the next command runs.
     ''' </summary>
