@@ -31,6 +31,10 @@ Friend Class FChangeTextHeight
         ElseIf Double.TryParse(Me.TxtHeight.Text, ChkHeightvalue) = False Then
             MsgBox(FChangeTextHeight.resManager.GetString("EnterNumericValue"), , Me.Text)
             Me.TxtHeight.Focus()
+        ElseIf ChkHeightvalue <= 0 Then
+            ' A height of zero or less is refused, as at the command-line prompt.
+            MsgBox(FChangeTextHeight.resManager.GetString("TextSizeShouldNotBeZero"), , Me.Text)
+            Me.TxtHeight.Focus()
         Else
             Me.DialogResult = Windows.Forms.DialogResult.OK
             Me.Close()
