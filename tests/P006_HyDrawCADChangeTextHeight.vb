@@ -226,4 +226,14 @@ Public Class P006_HyDrawCADChangeTextHeight
         Assert.Equal(2.5, Heights(ids("V1"))("ITEM#"))
     End Sub
 
+    <Fact>
+    Public Sub DialogRefusesAHeightOfZeroOrLess()
+        Dim ids As Dictionary(Of String, ObjectId) = OpenDrawing()
+        Dim result As DialogResult = ChangeHeights(New ObjectIdCollection({ids("V1")}), Typed("-2"),
+            Sub(f) CType(f.Controls.Find("cmdClose", True)(0), Button).PerformClick())
+        Assert.Equal(DialogResult.Cancel, result)
+        Assert.Equal({"Text size should not be zero"}, messages)
+        Assert.Equal(2.5, Heights(ids("V1"))("ITEM#"))
+    End Sub
+
 End Class
