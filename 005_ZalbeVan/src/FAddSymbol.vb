@@ -260,7 +260,7 @@ Friend Class FAddSymbol
                 End If
                 SolenoidFunctionCounter = SolenoidFunctionCounter + 1
                 SolDictionary.Add(IDPropName, TextAlignValue)
-                SolPositionDictionary.Add(TextAlignValue, idAttRef.Position)
+                SolPositionDictionary.Add(IDPropName, idAttRef.Position)
                 GetTextAlignmentPosition(acTrans, blkRef, idAttRef, Vertical, Horizontal, TextAlignValue)
                 SolAlignmentDictionary.Add(IDPropName, Horizontal + "|" + Vertical)
             End If
