@@ -125,9 +125,9 @@ Partial Friend Class FModifyMaster
             Dim i As Integer
             For i = 0 To DataGridViewPorts.RowCount - 1
                 ' This count includes the edited row itself, so more than one match means another
-                ' row has the name. Rows hidden by a delete are still counted. This comparison is
-                ' case-sensitive, unlike the change test above.
-                If DataGridViewPorts.Rows(e.RowIndex).Cells(1).Value = DataGridViewPorts.Rows(i).Cells(1).Value.ToString() Then
+                ' row has the name. Rows hidden by a delete and rows with no name are skipped. This
+                ' comparison is case-sensitive, unlike the change test above.
+                If DataGridViewPorts.Rows(i).Visible AndAlso DataGridViewPorts.Rows(i).Cells(1).Value IsNot Nothing AndAlso DataGridViewPorts.Rows(e.RowIndex).Cells(1).Value = DataGridViewPorts.Rows(i).Cells(1).Value.ToString() Then
                     Count = Count + 1
                 End If
             Next i
