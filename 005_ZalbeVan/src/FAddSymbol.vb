@@ -1330,7 +1330,7 @@ Friend Class FAddSymbol
                         XDataBuffer.Add(New TypedValue(1001, oTag))
                         XDataBuffer.Add(New TypedValue(1000, "a"))
                         XDataBuffer.Add(New TypedValue(1000, "b"))
-                        XDataBuffer.Add(New TypedValue(1071, show))
+                        XDataBuffer.Add(New TypedValue(1071, Convert.ToInt32(show)))
                         Dim acRegAppTbl As RegAppTable = acTempDoc.Database.RegAppTableId.GetObject(OpenMode.ForWrite)
 
 

@@ -371,7 +371,7 @@ Partial Friend Class FModifyMasterSubSys
                         XB.Add(New TypedValue(1001, strXappName))                      '1001 indicates the AppName is following
                         XB.Add(New TypedValue(1000, SolUSName))
                         XB.Add(New TypedValue(1000, SolEUName))
-                        XB.Add(New TypedValue(1071, show))
+                        XB.Add(New TypedValue(1071, Convert.ToInt32(show)))
 
                         'If your AppName doesn't exist in the table it must be added and commited
 
