@@ -586,9 +586,9 @@ Friend Class FAddSymbol
                         End If
                         Dim ItemIsIdCollection As ObjectId
 
-                        ' Attribute definitions are left out of the bounds. If an entity has no
-                        ' extents, the exception ends the loop and the bounds keep what was
-                        ' gathered so far. With no visible entity they stay 0.
+                        ' Attribute definitions are left out of the bounds. An entity with no
+                        ' extents, such as an empty text, is skipped. With no visible entity they
+                        ' stay 0.
                         Dim FirstBound As Boolean = True
                         Try
                             oBlockTableEnumerator = oBlkTblRcd.GetEnumerator()
@@ -602,7 +602,12 @@ Friend Class FAddSymbol
                                 Else
                                     Dim obj As Entity = CType(oEntity, Entity)
                                     If obj.Visible = True Then
-                                        Dim pointExt As Extents3d = obj.GeometricExtents()
+                                        Dim pointExt As Extents3d
+                                        Try
+                                            pointExt = obj.GeometricExtents()
+                                        Catch exExt As Autodesk.AutoCAD.Runtime.Exception
+                                            Continue While
+                                        End Try
                                         If FirstBound Then
                                             minBoundryExt(0) = pointExt.MinPoint.X
                                             minBoundryExt(1) = pointExt.MinPoint.Y

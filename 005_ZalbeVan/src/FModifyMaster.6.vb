@@ -140,10 +140,14 @@ Partial Class FModifyMaster
                     While iEnum.MoveNext
                         oEntity = acTransM.GetObject(iEnum.Current, OpenMode.ForRead)
                         If oEntity.Visible Then
-                            ' Some entities cannot report extents. The AutoCAD exception this
-                            ' raises ends the scan, and the arrays keep the partial bounds
-                            ' gathered so far.
-                            Dim extent As Extents3d = oEntity.GeometricExtents
+                            ' Some entities cannot report extents, such as an empty text. They
+                            ' are skipped and the scan goes on.
+                            Dim extent As Extents3d
+                            Try
+                                extent = oEntity.GeometricExtents
+                            Catch exExt As Autodesk.AutoCAD.Runtime.Exception
+                                Continue While
+                            End Try
                             ' The first visible entity seeds the bounds, so the initial array
                             ' contents never widen the result.
                             If isFirst Then
