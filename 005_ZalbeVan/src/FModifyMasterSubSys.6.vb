@@ -394,9 +394,11 @@ Partial Friend Class FModifyMasterSubSys
             End If
         End If
 
-        For i As Integer = 0 To oDisplayPropTable.Rows.Count - 1
-            listProps.Items.Add(oDisplayPropTable.Rows(i).Item(2))
-        Next
+        If Not oDisplayPropTable Is Nothing Then
+            For i As Integer = 0 To oDisplayPropTable.Rows.Count - 1
+                listProps.Items.Add(oDisplayPropTable.Rows(i).Item(2))
+            Next
+        End If
     End Sub
 
     ''' <summary>
