@@ -67,6 +67,7 @@ Partial Friend Class FModifyMaster
         ClosedFrmGUI = True
         acDoc.Window.WindowState = Window.State.Minimized
         acDocMgr.CurrentDocument = acDoc
+        acDoc = Nothing
         Me.Close()
     End Sub
     Private Sub FModifyMaster_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
@@ -184,6 +185,7 @@ Partial Friend Class FModifyMaster
             ' PageLoad is set.
             If Not System.IO.File.Exists(MModifySymbol.mvrDwgPath) Then
                 MsgBox(resManager.GetString("DrawingFileNotExistOrUsingEvalVersion"), vbOKOnly, msgboxCap)
+                acDoc = Nothing
                 Exit Sub
             End If
 
@@ -196,6 +198,9 @@ Partial Friend Class FModifyMaster
                 acDoc.SendStringToExecute("_Zoom" & vbCr & "_E" & vbCr, True, False, False)
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 MsgBox(resManager.GetString("UnableToOpenDrawing"), vbOKOnly, msgboxCap)
+                acDoc = Nothing
+                Me.Close()
+                Exit Sub
             End Try
 
             ' Each branch turns one label layer on and the other off. A layer that does not exist
@@ -527,7 +532,7 @@ Partial Friend Class FModifyMaster
         Width *= 3.9
         Height *= 3.9
         If Width > 256 Then
-            Height = CUInt((Height * Width) / 256)
+            Height = CUInt((Height * 256) / Width)
             Width = 256
         ElseIf Width < 116 Then
             Width = 116
