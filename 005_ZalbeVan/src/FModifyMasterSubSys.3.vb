@@ -176,6 +176,7 @@ Partial Friend Class FModifyMasterSubSys
             ' If the drawing file does not exist, the form closes before anything else loads.
             If IO.File.Exists(mvrDwgPath) = False Then
                 MsgBox(resManager.GetString("DrawingFileNotExistOrUsingEvalVersion"), MsgBoxStyle.OkOnly, msgboxCap)
+                acDoc = Nothing
                 Me.Close()
                 Exit Sub
             End If
