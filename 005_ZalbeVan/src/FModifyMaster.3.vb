@@ -205,7 +205,7 @@ Partial Friend Class FModifyMaster
 
             ' Each branch turns one label layer on and the other off. A layer that does not exist
             ' is created.
-            If oHydSettings.SolinoidNamingStyle = EnumSolenoidNamingStyle.kus Then
+            If oHydSettings.SolinoidNamingStyle = EnumSolenoidNamingStyle.kEurope Then
                 ChangeSolinoidLayer("ISO_TEX_DES_EU", True)
                 ChangeSolinoidLayer("ISO_TEX_DES_US", False)
             Else
