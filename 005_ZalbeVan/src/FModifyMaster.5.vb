@@ -81,6 +81,9 @@ Partial Friend Class FModifyMaster
                 oattref.TextString = String.Empty
             End If
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
+            MsgBox(ex.Message)
+            PortName = oattref.TextString
+            OtherName = String.Empty
         End Try
     End Sub
     Private Sub ReleasesMemory()

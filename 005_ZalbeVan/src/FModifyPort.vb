@@ -1020,7 +1020,8 @@ Friend Class FModifyPort
                 CType(oattref, DBText).TextString = String.Empty
             End If
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-
+            MsgBox(ex.Message)
+            PortName = CType(oattref, DBText).TextString
         End Try
 
 
