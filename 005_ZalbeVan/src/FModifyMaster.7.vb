@@ -277,6 +277,7 @@ Partial Friend Class FModifyMaster
                             ' whose tag differs only in case is updated instead of duplicated.
                             If qAttribute.Tag.ToUpper = PropInternalName.ToUpper Then
                                 'Attribute Already Exists. Changing Text information if required
+                                qAttribute.UpgradeOpen()
                                 qAttribute.TextString = (oText & " " & GetUnitsString(PropDisplayName)).Trim
                                 qAttribute.Height = TextHeight
                                 qAttribute.Invisible = Not Visible
@@ -360,7 +361,7 @@ Partial Friend Class FModifyMaster
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 acTrans.Abort()
-
+                MsgBox(ex.Message)
             End Try
         Finally
             ' This redraws so the rotation appears while the form stays open.

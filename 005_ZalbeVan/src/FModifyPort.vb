@@ -1322,7 +1322,7 @@ Friend Class FModifyPort
                         If TypeOf ent Is AttributeDefinition Then
                             oAttdef = ent
                             If oAttdef.Tag.ToUpper = PropInternalName.ToUpper Then
-
+                                oAttdef.UpgradeOpen()
                                 CType(oAttdef, DBText).TextString = (oText + " " + GetUnitsString(PropDisplayName)).Trim
                                 CType(oAttdef, DBText).Height = TextHeight
                                 oAttdef.Invisible = Not Visible
