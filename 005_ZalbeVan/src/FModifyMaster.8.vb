@@ -38,6 +38,7 @@ Partial Class FModifyMaster
             acTransaction.Commit()
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             acTransaction.Abort()
+            MsgBox(ex.Message)
         Finally
             acDoc.Editor.UpdateScreen()
             ' The lock is released before the transaction is disposed, the reverse of the order

@@ -203,7 +203,6 @@ Partial Class FModifyMasterSubSys
                 Dim TagObject As Entity = CType(AcadTrans.GetObject(BTRecordId, OpenMode.ForRead), Entity)
                 If TypeOf TagObject Is AttributeDefinition Then
                     Dim TagDefinition As AttributeDefinition = CType(TagObject, AttributeDefinition)
-                    TagDefinition.UpgradeOpen()
                     If TagDefinition.Tag.ToUpper = InternalName.ToUpper Then
 
                         ' Returning here still runs the Finally block, which releases the lock and
