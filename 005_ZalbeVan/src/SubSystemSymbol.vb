@@ -589,7 +589,7 @@ Public Class SubSystemSymbol
 
             For i As Integer = 0 To EnvelopeIDMapping.Count - 1
                 orignalID = EnvelopeIDMapping.Values(i)
-                objIDColl = oSymbolProperty.GetSymbolBalloonIDs(oTrans, orignalID.Handle)
+                objIDColl = oSymbolProperty.GetSymbolBalloonIDs(oTrans, New Handle(Convert.ToInt64(EnvelopeIDMapping.Keys(i))))
                 If objIDColl.Count > 0 Then
                     For Each objID As Object In objIDColl
                         oSymbolProperty.ChangeXdataToBalloon(CType(objID, ObjectId), orignalID.Handle)
