@@ -229,6 +229,61 @@ Public Class P005_ZalbeVan
         Assert.Equal({"A", "B", "P", "T"}, kept)
     End Sub
 
+    ''' <summary>The symbol editor opened on a copy of the library's 4/3 valve, as CAddSymbol.EditSymbol opens it.</summary>
+    Private Shared Function OpenSymbolEditor() As Form
+        Dim valve As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".dwg")
+        File.Copy(Path.Combine(SymbolLibrary, "Hydraulic Symbols", "Symbols", "Valves", "Valvesdwg", "VALVE_43.dwg"), valve)
+        Dim oLibraryFolder As New ZalbeVan.CAddSymbol(1, 4)
+        Dim m As Type = GetType(ZalbeVan.CAddSymbol).Assembly.GetType("ZalbeVan.MModifySymbol")
+        m.GetField("mvrDwgPath").SetValue(Nothing, valve)
+        m.GetField("strSymbolName").SetValue(Nothing, "VALVE_43")
+        Dim editor As Form = NewDialog("FModifyMaster")
+        Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(editor)
+        Return editor
+    End Function
+
+    ''' <summary>
+    ''' The symbol editor's solenoids: two added to the valve's Y1 and Y2, the first of them deleted,
+    ''' and one more added takes a number that no row holds.
+    ''' </summary>
+    <Fact>
+    Public Sub ASolenoidAddedAfterADeleteTakesANumberOfItsOwn()
+        NewDrawing()
+        Dim tm As Timer = P003_HyDrawAddNewDisplayFormat.Drive()
+        Dim editor As Form = OpenSymbolEditor()
+        Dim grid As DataGridView = Find(Of DataGridView)(editor, "DataGridViewSolenoid")
+        ' The solenoids are on the panel that >> shows.
+        Dim expand As Button = Find(Of Button)(editor, "butMax")
+        Dim collapsed As Boolean = expand.Text = ">>"
+        If collapsed Then expand.PerformClick()
+        Dim ids As String()
+        Try
+            Find(Of Button)(editor, "BtnAddSol").PerformClick()
+            Find(Of Button)(editor, "BtnAddSol").PerformClick()
+            grid.ClearSelection()
+            grid.Rows(2).Selected = True
+            Find(Of Button)(editor, "butDeleteSol").PerformClick()
+            Find(Of Button)(editor, "BtnAddSol").PerformClick()
+            ids = grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value)).ToArray()
+        Finally
+            If collapsed Then expand.PerformClick()
+            tm.Stop()
+            editor.Close()
+        End Try
+        Assert.Equal({"Y1", "Y2", "S4", "S5"}, ids)
+    End Sub
+
+    <Fact>
+    Public Sub SavingAnEditedSymbolLeavesTheUsersDrawingOpen()
+        Dim doc As Document = NewDrawing()
+        Dim tm As Timer = P003_HyDrawAddNewDisplayFormat.Drive()
+        Dim editor As Form = OpenSymbolEditor()
+        Find(Of Button)(editor, "cmdSave").PerformClick()
+        tm.Stop()
+        Assert.True(editor.IsDisposed)
+        Assert.Contains(doc, Core.Application.DocumentManager.Cast(Of Document))
+    End Sub
+
     <Fact>
     Public Sub ASelectionIsWrittenAsAPortDrawingAroundThePickedPoint()
         Dim doc As Document = NewDrawing()
