@@ -387,6 +387,36 @@ Public Class P005_ZalbeVan
         Assert.Equal("ITEM#", ents.OfType(Of AttributeDefinition).Single().Tag)
     End Sub
 
+    ''' <summary>A port drawn at scale 4 is stored at full size: the drawing is scaled by a quarter.</summary>
+    <Fact>
+    Public Sub APortSymbolDrawnAtAScaleIsStoredAtFullSize()
+        Dim doc As Document = NewDrawing()
+        AddGeometry(doc)
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim port As New BlockTableRecord() With {.Name = "PORT"}
+            Dim portID As ObjectId = CType(tr.GetObject(doc.Database.BlockTableId, OpenMode.ForWrite), BlockTable).Add(port)
+            tr.AddNewlyCreatedDBObject(port, True)
+            Dim ad As New AttributeDefinition() With {.Tag = "PORT_NAME", .Height = 1}
+            port.AppendEntity(ad)
+            tr.AddNewlyCreatedDBObject(ad, True)
+            Dim br As New BlockReference(New Point3d(10, 10, 0), portID) With {.ScaleFactors = New Scale3d(4)}
+            CType(tr.GetObject(doc.Database.CurrentSpaceId, OpenMode.ForWrite), BlockTableRecord).AppendEntity(br)
+            tr.AddNewlyCreatedDBObject(br, True)
+            Dim ar As New AttributeReference()
+            ar.SetAttributeFromBlock(ad, br.BlockTransform)
+            ar.TextString = "P"
+            br.AttributeCollection.AppendAttribute(ar)
+            tr.AddNewlyCreatedDBObject(ar, True)
+            tr.Commit()
+        End Using
+        Dim library As String = UseLibraryCopy()
+        HostIO.In = New StringReader("all" & vbLf & "10,10" & vbLf & vbLf)
+        HostIO.Out = New StringWriter()
+        Assert.True(New ZalbeVan.ExternalPort().CreatExternalPort())
+        Dim ln As Line = Entities(Directory.GetFiles(Path.Combine(library, "Miscellaneous Symbols", "custom", "dwg")).Single()).OfType(Of Line).Single()
+        Assert.Equal(2.5, ln.Length, 6)
+    End Sub
+
     <Fact>
     Public Sub APortSymbolNeedsAPortInTheSelection()
         Dim doc As Document = NewDrawing()
