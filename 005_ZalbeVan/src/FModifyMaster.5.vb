@@ -270,17 +270,17 @@ Partial Friend Class FModifyMaster
                 Dim ret() As String = New String(1) {}
                 ret(0) = String.Empty
                 ret(1) = String.Empty
-                ' Row i is solenoid number i + 1. The Tag holds the ID last written and is passed
-                ' in before it is replaced, so the next update compares against the current
-                ' drawing value.
-                AddOrUpdateSolenoidID(i + 1, DataGridViewSolenoid.Rows(i).Cells(1).Value, True, DataGridViewSolenoid.Rows(i).Cells(1).Tag, ret(0), ret(1))
-                AddOrUpdateSolenoidFunction(i + 1, DataGridViewSolenoid.Rows(i).Cells(1).Tag)
+                ' The row's Tag holds its solenoid number less one, which a delete above it leaves
+                ' as it was. The cell Tag holds the ID last written and is passed in before it is
+                ' replaced, so the next update compares against the current drawing value.
+                AddOrUpdateSolenoidID(CInt(DataGridViewSolenoid.Rows(i).Tag) + 1, DataGridViewSolenoid.Rows(i).Cells(1).Value, True, DataGridViewSolenoid.Rows(i).Cells(1).Tag, ret(0), ret(1))
+                AddOrUpdateSolenoidFunction(CInt(DataGridViewSolenoid.Rows(i).Tag) + 1, DataGridViewSolenoid.Rows(i).Cells(1).Tag)
                 DataGridViewSolenoid.Rows(i).Cells(1).Tag = DataGridViewSolenoid.Rows(i).Cells(1).Value
             End If
 
             nme = DataGridViewSolenoid.Rows(i).Cells(0).Value
             If nme IsNot Nothing AndAlso nme.Trim <> "" Then
-                UpdateSolenoidName(nme.ToUpper, i + 1)
+                UpdateSolenoidName(nme.ToUpper, CInt(DataGridViewSolenoid.Rows(i).Tag) + 1)
             End If
         Next
     End Sub

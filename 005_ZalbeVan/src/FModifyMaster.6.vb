@@ -334,7 +334,7 @@ Partial Class FModifyMaster
                 ' Rows still without an ID get their name from ReadSolenoidName.
                 If DataGridViewSolenoid.Rows.Item(tb_row).Cells(1).Value = "" Then ReadSolenoidName(tb_row)
 
-                ' The row tag stores the zero-based position at load time.
+                ' The row tag stores the solenoid number less one, its position at load time.
                 DataGridViewSolenoid.Rows.Item(tb_row).Tag = tb_row
 
             Next
