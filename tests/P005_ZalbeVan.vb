@@ -244,7 +244,7 @@ Public Class P005_ZalbeVan
 
     ''' <summary>
     ''' The symbol editor's solenoids: two added to the valve's Y1 and Y2, the first of them deleted,
-    ''' and one more added takes a number that no row holds.
+    ''' and one more added takes a number that no row holds, in the grid and in the drawing's texts.
     ''' </summary>
     <Fact>
     Public Sub ASolenoidAddedAfterADeleteTakesANumberOfItsOwn()
@@ -256,7 +256,7 @@ Public Class P005_ZalbeVan
         Dim expand As Button = Find(Of Button)(editor, "butMax")
         Dim collapsed As Boolean = expand.Text = ">>"
         If collapsed Then expand.PerformClick()
-        Dim ids As String()
+        Dim ids, texts As String()
         Try
             Find(Of Button)(editor, "BtnAddSol").PerformClick()
             Find(Of Button)(editor, "BtnAddSol").PerformClick()
@@ -265,12 +265,18 @@ Public Class P005_ZalbeVan
             Find(Of Button)(editor, "butDeleteSol").PerformClick()
             Find(Of Button)(editor, "BtnAddSol").PerformClick()
             ids = grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value)).ToArray()
+            Find(Of Button)(editor, "butAddUpdateSolInfo").PerformClick()
+            Dim symbol As Document = Core.Application.DocumentManager.MdiActiveDocument
+            Using tr As Transaction = symbol.TransactionManager.StartTransaction()
+                texts = CType(tr.GetObject(symbol.Database.CurrentSpaceId, OpenMode.ForRead), BlockTableRecord).Cast(Of ObjectId).Select(Function(id) TryCast(tr.GetObject(id, OpenMode.ForRead), DBText)).Where(Function(t) t IsNot Nothing AndAlso Enumerable.Range(1, 5).Any(Function(k) t.GetXDataForApplication("Solenoid" & k & "ID") IsNot Nothing)).Select(Function(t) t.TextString).OrderBy(Function(s) s).ToArray()
+            End Using
         Finally
             If collapsed Then expand.PerformClick()
             tm.Stop()
             editor.Close()
         End Try
         Assert.Equal({"Y1", "Y2", "S4", "S5"}, ids)
+        Assert.Equal({"S4", "S5", "Y1", "Y2"}, texts)
     End Sub
 
     <Fact>
