@@ -108,7 +108,7 @@ Public Class ERPInterfaceData
                         Try
                             ' A failure here is ignored so that the Finally block still closes the
                             ' channel.
-                            clientHyDraw32BitDataService.CloseConnection_ComponentData()
+                            clientHyDraw32BitDataService.CloseConnection_ERPInterface()
 
                         Catch ex As Exception
 
