@@ -285,11 +285,11 @@ Public Class HyDrawGenData
                         End If
                     End If
                 Else
-                    ' A comma is turned into a dot before the string is implicitly converted for
-                    ' the multiplication, e.g. "1,5" with a factor of 25.4 gives 38.1.
+                    ' A comma is turned into a dot before the string is parsed for the
+                    ' multiplication, e.g. "1,5" with a factor of 25.4 gives 38.1.
                     oValue = oValue.Replace(",", ".")
                     factor = GetUnitConversionFactor(FromPropId, ToPropID)
-                    result = Math.Round(oValue * factor, precision)
+                    result = Math.Round(Double.Parse(oValue, Globalization.CultureInfo.InvariantCulture) * factor, precision)
                 End If
                 ' Two roundings apply: first to the target unit's precision, then to a magnitude
                 ' tier, so the result keeps the fewer decimals of the two. Values of 100 or more
@@ -360,7 +360,7 @@ Public Class HyDrawGenData
                 precision = GetUnitPrecision(ToPropID)
                 oValue = oValue.Replace(",", ".")
                 factor = GetUnitConversionFactor(FromPropId, ToPropID)
-                result = Math.Round(oValue * factor, precision)
+                result = Math.Round(Double.Parse(oValue, Globalization.CultureInfo.InvariantCulture) * factor, precision)
                 If result >= 100 Then
                     Return Math.Round(result, 0)
                 ElseIf 10 <= result And result < 100 Then
