@@ -113,8 +113,9 @@ Public Class ComponentData
             ' The error is shown, but execution still continues to the replacement client below.
             MsgBox(oResManager.GetString("Error") + ex.Message)
         End Try
-        ' Reached whenever no early Return happened. The old reference is dropped before the
-        ' configurator builds a fresh client.
+        ' Reached whenever no early Return happened. The old client is aborted and dropped before
+        ' the configurator builds a fresh client.
+        If Not clientHyDraw32BitDataService Is Nothing Then clientHyDraw32BitDataService.Abort()
         clientHyDraw32BitDataService = Nothing
         clientHyDraw32BitDataService = HyDrawDataServiceClientConfigurator.GetConfiguredClient32BitService()
         Try
@@ -164,9 +165,11 @@ Public Class ComponentData
 
                         Finally
                             ' Close is valid only on a Created or Opened channel. A Faulted
-                            ' channel would throw on Close, so it is left alone.
+                            ' channel would throw on Close, so it is aborted.
                             If clientHyDraw32BitDataService.State = CommunicationState.Created Or clientHyDraw32BitDataService.State = CommunicationState.Opened Then
                                 clientHyDraw32BitDataService.Close()
+                            Else
+                                clientHyDraw32BitDataService.Abort()
                             End If
                         End Try
 
