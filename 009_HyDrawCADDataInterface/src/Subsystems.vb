@@ -63,9 +63,11 @@ Public Class Subsystems
                         Finally
                             ' Close is attempted only in the Created or Opened state, because WCF
                             ' throws when Close is called on a Faulted channel. A channel in any
-                            ' other state is simply dropped below.
+                            ' other state is aborted and dropped below.
                             If clientHyDraw32BitDataService.State = ServiceModel.CommunicationState.Created Or clientHyDraw32BitDataService.State = ServiceModel.CommunicationState.Opened Then
                                 clientHyDraw32BitDataService.Close()
+                            Else
+                                clientHyDraw32BitDataService.Abort()
                             End If
                         End Try
                     End If
@@ -120,7 +122,8 @@ Public Class Subsystems
         End Try
         ' From here on a new client from the configurator replaces the old one. If opening it
         ' fails, the user is told and the unopened or faulted client is still returned. The
-        ' caller's own call then throws and ends up in the caller's Try.
+        ' caller's own call then throws and ends up in the caller's Try. The old client is aborted.
+        If Not clientHyDraw32BitDataService Is Nothing Then clientHyDraw32BitDataService.Abort()
         clientHyDraw32BitDataService = Nothing
         clientHyDraw32BitDataService = HyDrawDataServiceClientConfigurator.GetConfiguredClient32BitService
         Try
