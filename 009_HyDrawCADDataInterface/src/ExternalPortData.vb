@@ -135,7 +135,8 @@ Public Class ExternalPortData
                MsgBox(oResManager.GetString("Error") & ex.Message)
            End Try
            ' Control reaches here for Faulted, Closed, any other state, a Nothing client, or an
-           ' exception above. The old client is always replaced, never repaired.
+           ' exception above. The old client is always aborted and replaced, never repaired.
+           If Not Me.clientHyDraw32BitDataService Is Nothing Then Me.clientHyDraw32BitDataService.Abort()
            Me.clientHyDraw32BitDataService = Nothing
            Me.clientHyDraw32BitDataService = HyDrawDataServiceClientConfigurator.GetConfiguredClient32BitService()
            ' If opening fails, the message is shown and the new, unopened client is still
