@@ -44,8 +44,9 @@ Public Class ERPInterfaceData
         Catch ex As Exception
             MsgBox(oResManager.GetString("Error") & ex.Message)
         End Try
-        ' Every path that did not return above ends here and replaces the old client with a newly
-        ' configured one.
+        ' Every path that did not return above ends here, aborts the old client and replaces it
+        ' with a newly configured one.
+        If Not clientHyDraw32BitDataService Is Nothing Then clientHyDraw32BitDataService.Abort()
         clientHyDraw32BitDataService = Nothing
         clientHyDraw32BitDataService = HyDrawDataServiceClientConfigurator.GetConfiguredClient32BitService()
         Try
