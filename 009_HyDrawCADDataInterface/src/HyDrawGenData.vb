@@ -19,6 +19,9 @@ Public Class HyDrawGenData
                     If Not clientHyDraw32BitDataService Is Nothing AndAlso clientHyDraw32BitDataService.State = System.ServiceModel.CommunicationState.Opened Then
                         clientHyDraw32BitDataService.CloseConnection_HyDrawGenData()
                         clientHyDraw32BitDataService.Close()
+                    ElseIf Not clientHyDraw32BitDataService Is Nothing Then
+                        ' A channel that is not open, such as a faulted one, is aborted.
+                        clientHyDraw32BitDataService.Abort()
                     End If
                 End If
                 disposed = True
