@@ -67,6 +67,23 @@ Public Class P009_HyDrawCADDataInterface
         End Using
     End Sub
 
+    ''' <summary>
+    ''' On a system whose decimal separator is a comma, a value typed as "25,4" mm (a search criterion) is
+    ''' converted as 25.4 mm: 1 in, not 10.
+    ''' </summary>
+    <Fact>
+    Public Sub AValueWithADecimalCommaIsConvertedAsThatNumber()
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+            Using data As New HyDrawGenData()
+                Assert.Equal("1", data.GetConvertedValue("25,4", 1, 2))
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
     <Fact>
     Public Sub GenDataConvertsBetweenUnitsAndFindsLibraries()
         Using data As New HyDrawGenData()
