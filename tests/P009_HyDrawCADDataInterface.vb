@@ -275,6 +275,36 @@ Public Class P009_HyDrawCADDataInterface
         Assert.Equal({"Pressure Gauge", "Pressure Gauge"}, accessories.Cast(Of Accessory)().Select(Function(a) a.ComponentType))
     End Sub
 
+    ''' <summary>
+    ''' An accessory searched by its second criterion alone, a range typed in the drawing's units: the gauges
+    ''' of Pressure 5000-6000 psi (345-414 bar) are the one of 400 bar.
+    ''' </summary>
+    <Fact>
+    Public Sub AccessoriesSearchedByTheSecondCriterionAloneAreFoundInTheDrawingsUnits()
+        Dim found As String() = Nothing
+        FAccessory.SetResourceManager(New RenneRo.ResManager())
+        Answer(Sub() Call New FAccessory().SelectComponent(New Accessories(), "Hydraulic", UnitType.Imperial, New Accessories()),
+               Sub(f)
+                   If TypeOf f Is formSelectProperty Then
+                       Dim list As ListBox = CType(Find(f, "ListBoxProperty"), ListBox)
+                       list.SelectedIndex = list.FindString("Pressure")
+                       CType(Find(f, "OK_Button"), Button).PerformClick()
+                   ElseIf TypeOf f Is FAccessory Then
+                       CType(Find(f, "RbtnAccessories"), RadioButton).PerformClick()
+                       CType(Find(f, "ComboCompType"), ComboBox).SelectedItem = "Pressure Gauge"
+                       CType(Find(f, "ButtonParameter2"), Button).PerformClick()
+                       Find(f, "TextParameter2").Text = "5000-6000"
+                       CType(Find(f, "ButtSearch"), Button).PerformClick()
+                       If found Is Nothing Then found = CType(Find(f, "LVComp"), ListView).Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray()
+                       f.Close()
+                   Else
+                       found = {f.Text}
+                       f.Close()
+                   End If
+               End Sub)
+        Assert.Equal({"CPG-400"}, found)
+    End Sub
+
     ''' <summary>FAccessory answered as a user does: the Accessories search for CPG-400, the gauge found added twice, OK.</summary>
     Friend Shared Sub AddTwoGauges(ByVal f As Form)
         CType(Find(f, "RbtnAccessories"), RadioButton).PerformClick()
