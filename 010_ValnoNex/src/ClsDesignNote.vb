@@ -271,7 +271,7 @@ Public Class ClsDesignNote
                     Dim blkTbl As BlockTable = TrAx.GetObject(acDoc.Database.BlockTableId, OpenMode.ForRead)
                     Dim mdlSpc As BlockTableRecord = TrAx.GetObject(blkTbl(BlockTableRecord.ModelSpace), OpenMode.ForRead)
                     For Each ObjID As ObjectId In mdlSpc
-                        Dim Entity As Entity = TrAx.GetObject(ObjID, OpenMode.ForWrite)
+                        Dim Entity As Entity = TrAx.GetObject(ObjID, OpenMode.ForWrite, False, True)
                         If TypeOf Entity Is BlockReference Then
                             Dim BlkEnt As BlockReference = DirectCast(Entity, BlockReference)
                             If BlkEnt.Name.Contains("HyDrawDesignNotes") Then
@@ -285,7 +285,7 @@ Public Class ClsDesignNote
                                 ' inner scan repeats for each reference to the same block.
                                 Dim blkDef As BlockTableRecord = TrAx.GetObject(BlkEnt.BlockTableRecord, OpenMode.ForRead)
                                 For Each tObjId As ObjectId In blkDef
-                                    Dim tEntity As Entity = TrAx.GetObject(tObjId, OpenMode.ForWrite)
+                                    Dim tEntity As Entity = TrAx.GetObject(tObjId, OpenMode.ForWrite, False, True)
                                     If TypeOf tEntity Is BlockReference Then
                                         Dim tBlkEnt As BlockReference = DirectCast(tEntity, BlockReference)
                                         If tBlkEnt.Name.Contains("HyDrawDesignNotes") Then
