@@ -159,7 +159,7 @@ Partial Public Class CavityBrowser
                                             Case "PORT"
                                                 Try
                                                     CurrentPortCompNode = Nothing
-                                                    CurrentPortCompNode = ParentPortCompNode.Nodes.Find(strSubNodeName, True)(0)
+                                                    CurrentPortCompNode = ParentPortCompNode.Nodes.Find(objFCavity.CavityID, True)(0)
                                                     If CurrentPortCompNode Is Nothing Then
                                                         CurrentPortCompNode = ParentPortCompNode.Nodes.Add(strSubNodeName)
                                                         CurrentPortCompNode.ImageKey = "Cavity"
@@ -183,7 +183,7 @@ Partial Public Class CavityBrowser
                                             Case "DH"
                                                 Try
                                                     CurrentPortCompNode = Nothing
-                                                    CurrentPortCompNode = ParentPortCompNode.Nodes.Find(strSubNodeName, True)(0)
+                                                    CurrentPortCompNode = ParentPortCompNode.Nodes.Find(objFCavity.CavityID, True)(0)
                                                     If CurrentPortCompNode Is Nothing Then
                                                         CurrentPortCompNode = ParentPortCompNode.Nodes.Add(strSubNodeName)
                                                         CurrentPortCompNode.ImageKey = "Cavity"
@@ -203,7 +203,7 @@ Partial Public Class CavityBrowser
                                             Case Else
                                                 Try
                                                     CurrentPortCompNode = Nothing
-                                                    CurrentPortCompNode = ParentPortCompNode.Nodes.Find(strSubNodeName, True)(0)
+                                                    CurrentPortCompNode = ParentPortCompNode.Nodes.Find(objFCavity.CavityID, True)(0)
                                                     If CurrentPortCompNode Is Nothing Then
                                                         CurrentPortCompNode = ParentPortCompNode.Nodes.Add(strSubNodeName)
                                                         CurrentPortCompNode.ImageKey = "Cavity"
