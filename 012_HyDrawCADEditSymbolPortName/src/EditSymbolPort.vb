@@ -109,6 +109,7 @@ Public Class EditSymbolPort
                 Exit Sub
             End If
             Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(oFrmEditPortName)
+            oFrmEditPortName.Dispose()
             oFrmEditPortName = Nothing
         Else
 
@@ -124,6 +125,7 @@ Public Class EditSymbolPort
                     End If
 
                     Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(oFrmEditPortName)
+                    oFrmEditPortName.Dispose()
                     oFrmEditPortName = Nothing
 
                 End If
