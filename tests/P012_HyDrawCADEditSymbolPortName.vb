@@ -149,6 +149,9 @@ Public Class P012_HyDrawCADEditSymbolPortName
         Assert.Equal({"A", "B"}, PortTexts(ids(0)))
         EditPorts(ids(0), Named(False, False))
         Assert.Equal({"(hidden)", "(hidden)"}, PortTexts(ids(0)))
+        ' Opened again and cancelled, the dialog leaves them hidden.
+        EditPorts(ids(0), Sub(f) f.Close())
+        Assert.Equal({"(hidden)", "(hidden)"}, PortTexts(ids(0)))
     End Sub
 
     <Fact>
