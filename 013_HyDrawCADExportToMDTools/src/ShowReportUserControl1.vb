@@ -133,7 +133,9 @@ Public Class ShowReportUserControl1
             ElseIf CDbl(StringBeingComapre1) < CDbl(StringComapreWith1) Then
                 IsGreaterInPosition = False
             ElseIf CDbl(StringBeingComapre1) = CDbl(StringComapreWith1) Then
-                If UCase(StringBeingComapre2) > UCase(StringComapreWith2) Then
+                If IsNumeric(StringBeingComapre2) And IsNumeric(StringComapreWith2) Then
+                    IsGreaterInPosition = Math.Abs(CDbl(StringBeingComapre2)) > Math.Abs(CDbl(StringComapreWith2))
+                ElseIf UCase(StringBeingComapre2) > UCase(StringComapreWith2) Then
                     IsGreaterInPosition = True
                 Else
                     IsGreaterInPosition = False
