@@ -872,7 +872,9 @@ Public Class FDesignNoteList
             ElseIf CDbl(strfirstPartToComapre) < CDbl(strfirstPartComapreWith) Then
                 Return False
             ElseIf CDbl(strfirstPartToComapre) = CDbl(strfirstPartComapreWith) Then
-                If UCase(strSecondPartToComapre) > UCase(strSecondPartComapreWith) Then
+                If IsNumeric(strSecondPartToComapre) And IsNumeric(strSecondPartComapreWith) Then
+                    Return Math.Abs(CDbl(strSecondPartToComapre)) > Math.Abs(CDbl(strSecondPartComapreWith))
+                ElseIf UCase(strSecondPartToComapre) > UCase(strSecondPartComapreWith) Then
                     Return True
                 Else
                     Return False

@@ -748,7 +748,9 @@ Public Class FShowNetList
             ElseIf CDbl(FirstPart) < CDbl(FirstPartFromStringComapreWith) Then
                 Return False
             ElseIf CDbl(FirstPart) = CDbl(FirstPartFromStringComapreWith) Then
-                If (UCase(SecondPart) > UCase(SecondPartFromStringComapreWith)) Then
+                If IsNumeric(SecondPart) And IsNumeric(SecondPartFromStringComapreWith) Then
+                    Return Math.Abs(CDbl(SecondPart)) > Math.Abs(CDbl(SecondPartFromStringComapreWith))
+                ElseIf (UCase(SecondPart) > UCase(SecondPartFromStringComapreWith)) Then
                     Return True
                 Else
                     Return False
@@ -1444,6 +1446,7 @@ Public Class FShowNetList
             ElseIf CDbl(FirstPart) < CDbl(FirstPartFromStringComapreWith) Then
                 Return -1
             ElseIf CDbl(FirstPart) = CDbl(FirstPartFromStringComapreWith) Then
+                If IsNumeric(SecondPart) And IsNumeric(SecondPartFromStringComapreWith) Then Return Math.Abs(CDbl(SecondPart)).CompareTo(Math.Abs(CDbl(SecondPartFromStringComapreWith)))
                 Return String.Compare(SecondPart, SecondPartFromStringComapreWith, True)
             End If
         ElseIf IsNumeric(FirstPart) = False And IsNumeric(FirstPartFromStringComapreWith) = False Then

@@ -32,7 +32,9 @@ Partial Public Class FPartsList
             ElseIf CDbl(Num1Part1) < CDbl(Num2Part1) Then '10<12
                 Return False
             ElseIf CDbl(Num1Part1) = CDbl(Num2Part1) Then
-                If UCase(Num1Part2) > UCase(Num2Part2) Then
+                If IsNumeric(Num1Part2) And IsNumeric(Num2Part2) Then
+                    Return Math.Abs(CDbl(Num1Part2)) > Math.Abs(CDbl(Num2Part2))
+                ElseIf UCase(Num1Part2) > UCase(Num2Part2) Then
                     Return True
                 Else
                     Return False

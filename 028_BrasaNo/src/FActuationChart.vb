@@ -1105,7 +1105,9 @@ Public Class FActuationChart
             ElseIf CDbl(first_part) < CDbl(Sec_part) Then
                 Return False
             ElseIf CDbl(first_part) = CDbl(Sec_part) Then
-                If UCase(first_partWOZ) > UCase(Sec_partWOZ) Then
+                If IsNumeric(first_partWOZ) And IsNumeric(Sec_partWOZ) Then
+                    Return Math.Abs(CDbl(first_partWOZ)) > Math.Abs(CDbl(Sec_partWOZ))
+                ElseIf UCase(first_partWOZ) > UCase(Sec_partWOZ) Then
                     Return True
                 Else
                     Return False
