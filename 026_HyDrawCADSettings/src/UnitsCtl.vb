@@ -128,11 +128,10 @@ Public Class UnitsCtl
 
     End Sub
     ''' <summary>
-    ''' &amp;amp; is decoded first, so a doubly encoded text is decoded twice. For example,
-    ''' "&amp;amp;lt;" becomes "&amp;lt;" and then "&lt;".
+    ''' &amp;amp; is decoded last, so a doubly encoded text is decoded once. For example,
+    ''' "&amp;amp;lt;" becomes "&amp;lt;".
     ''' </summary>
     Private Function ReplaceCharatersFromXmlString(ByVal s As String) As String
-        s = s.Replace("&amp;", "&")
         s = s.Replace("&lt;", "<")
         s = s.Replace("&gt;", ">")
         s = s.Replace("&quot;", """")
@@ -140,6 +139,7 @@ Public Class UnitsCtl
         s = s.Replace("&deg;", "°")
         s = s.Replace("??", "°")
         s = s.Replace("&mu;", "μ")
+        s = s.Replace("&amp;", "&")
         Return s
     End Function
     Private Sub ButtonResetUnit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonResetUnit.Click

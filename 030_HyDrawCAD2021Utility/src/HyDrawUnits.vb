@@ -572,13 +572,13 @@ Public Class HyDrawUnits
 
         Private Function ReplaceCharatersFromXmlString(ByVal s As String) As String
             'Replace characters sequence that needs replacing for XML
-            s = s.Replace("&amp;", "&")
             s = s.Replace("&lt;", "<")
             s = s.Replace("&gt;", ">")
             s = s.Replace("&quot;", """")
             s = s.Replace("&apos;", "'")
             s = s.Replace("&deg;", "°")
             s = s.Replace("&mu;", "μ")
+            s = s.Replace("&amp;", "&")
             Return s
         End Function
     End Class
