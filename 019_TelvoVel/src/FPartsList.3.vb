@@ -49,7 +49,7 @@ Partial Public Class FPartsList
                             If partsListTable.Rows(i)(j).ToString.Contains(",") Then
                                 partsListTable.Rows(i)(j).ToString.Contains(",")
                                 newValue = partsListTable.Rows(i)(j).ToString.Replace(",", ".")
-                                newValue = CType(newValue, Double) * qty
+                                newValue = Double.Parse(newValue, Globalization.CultureInfo.InvariantCulture) * qty
                                 newValue = CType(newValue, String).Replace(".", ",")
                             Else
                                 newValue = partsListTable.Rows(i)(j) * qty
