@@ -276,4 +276,27 @@ Public Class P007_HyDrawCADCommonFunction
         Assert.Null(CCommand.SelectSymbolsPortConnectionLinesWithActiveSelection(doc, True))
     End Sub
 
+    ''' <summary>
+    ''' Two symbols stacked side by side left of the origin (their "StackData" XData names both and
+    ''' the side, 4), flipped: each turns over about the stack's own centre, X -27.5.
+    ''' </summary>
+    <Fact>
+    Public Sub AStackLeftOfTheOriginFlipsAboutItsOwnCentre()
+        LoadPlugIn()
+        Dim doc As Document = NewDrawing()
+        Dim Left As ObjectId = AddSymbol(doc, -40, 0, ItemID:="V1")
+        Dim Right As ObjectId = AddSymbol(doc, -25, 0, ItemID:="V2")
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            For Each id As ObjectId In {Left, Right}
+                SymbolProperty.AddXDataToEntity(doc, tr, tr.GetObject(id, OpenMode.ForWrite), New ResultBuffer(New TypedValue(1001, "StackData"), New TypedValue(1070, CShort(4)),
+                    New TypedValue(1000, Left.Handle.Value.ToString()), New TypedValue(1000, Right.Handle.Value.ToString())), "StackData")
+            Next
+            tr.Commit()
+        End Using
+        Dim cmd As New CCommand(doc)
+        cmd.MirrorSymbols(New ObjectIdCollection({Left}), True)
+        AssertNear(New Point3d(-15, 5, 0), PortPosition(Left, "A"))
+        AssertNear(New Point3d(-30, 5, 0), PortPosition(Right, "A"))
+    End Sub
+
 End Class
