@@ -55,11 +55,11 @@ Partial Public Class CInsertSymbol
                         If (attref.Tag.ToUpperInvariant = ItemIDTag) Or (attref.Tag.Contains("AccessoryID")) Then
                             attref.Rotation = 0
                         Else
-                            ' The angle must match exactly. 180 degrees becomes 0 and 270 becomes
-                            ' 90, while any other angle is left as rotated.
-                            If attref.Rotation = Math.PI Then
+                            ' The angle is compared to 10 decimal places. 180 degrees becomes 0 and
+                            ' 270 becomes 90, while any other angle is left as rotated.
+                            If Math.Round(attref.Rotation, 10) = Math.Round(Math.PI, 10) Then
                                 attref.Rotation = 0
-                            ElseIf attref.Rotation = (3 * Math.PI / 2) Then
+                            ElseIf Math.Round(attref.Rotation, 10) = Math.Round(3 * Math.PI / 2, 10) Then
                                 attref.Rotation = Math.PI / 2
                             End If
                             ' Multiline attributes are rebuilt and realigned so the extents read
