@@ -160,8 +160,8 @@ Partial Public Class ManifoldInterface
                     Try : accessoryData.Free2 = SysAccessory.ComponentType : Catch ex As NullReferenceException : End Try
 
                     Try : accessoryData.MaximumFlowGPM = SysAccessory.ModelData.Item("RatedFlow").Value : Catch ex As NullReferenceException : End Try
-                    Try : accessoryData.MaximumFlowLPM = SysAccessory.ModelData.Item("RatedFlow").Value : Catch ex As NullReferenceException : End Try
-                    Try : accessoryData.MaximumPressureBAR = SysAccessory.ModelData.Item("RatedPressure").Value : Catch ex As NullReferenceException : End Try
+                    Try : accessoryData.MaximumFlowLPM = SysAccessory.ModelData.Item("RatedFlow").Value * 3.785411784 : Catch : End Try
+                    Try : accessoryData.MaximumPressureBAR = SysAccessory.ModelData.Item("RatedPressure").Value / 14.5037738 : Catch : End Try
                     Try : accessoryData.MaximumPressurePSI = SysAccessory.ModelData.Item("RatedPressure").Value : Catch ex As NullReferenceException : End Try
                     Try : accessoryData.Price = SysAccessory.ModelData.Item("Price").Value : Catch ex As NullReferenceException : End Try
                     Try : accessoryData.SealKit = SysAccessory.ModelData.Item("SealKit").Value : Catch ex As NullReferenceException : End Try
