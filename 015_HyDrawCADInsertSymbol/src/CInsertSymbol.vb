@@ -487,8 +487,8 @@ Partial Public Class CInsertSymbol
                         sp.IsPortSymnol = True
                     End If
                     ' DoGetPoint returns False when the user cancels. Everything up to the commit
-                    ' is then skipped, but the block definition added at 440 is still committed,
-                    ' True is still returned and SymbolID is left unchanged.
+                    ' is then skipped, the block definition added at 440 is dropped with the
+                    ' aborted transaction, True is still returned and SymbolID is left unchanged.
                     IsCancelled = Not sp.DoGetPoint(NewSymbolID)
                     If IsCancelled = True Then
                         IsSelectEntity = True
@@ -753,9 +753,12 @@ Partial Public Class CInsertSymbol
 
                 End If
 
-                ' This commit also runs after a cancelled pick, so the unplaced block definition
-                ' stays in the drawing.
-                acTrans.Commit()
+                ' A cancelled pick aborts instead, so the unplaced block definition is not kept.
+                If IsSelectEntity Then
+                    acTrans.Abort()
+                Else
+                    acTrans.Commit()
+                End If
                 InsertSymbolIntoDrawing = True
 
             End Using
