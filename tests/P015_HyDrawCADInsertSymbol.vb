@@ -186,4 +186,27 @@ Public Class P015_HyDrawCADInsertSymbol
         Assert.Equal(Before, Run("LIST"))
     End Sub
 
+    ''' <summary>
+    ''' The library drawing read for an insert, of a symbol or of an orifice disc, is not kept as a
+    ''' block definition when the pick is cancelled.
+    ''' </summary>
+    <Fact>
+    Public Sub AnInsertCancelledAtThePointPromptKeepsNoBlockDefinition()
+        Dim doc As Document = NewDrawing()
+        Dim Valve, Cancelled As ObjectId
+        Assert.True(InsertValve(Valve, "", "100,50"))
+        Dim Definitions As Func(Of Integer) = Function()
+                                                  Using tr As Transaction = doc.TransactionManager.StartTransaction()
+                                                      Return CType(tr.GetObject(doc.Database.BlockTableId, OpenMode.ForRead), BlockTable).Cast(Of ObjectId).Count()
+                                                  End Using
+                                              End Function
+        Dim Before As Integer = Definitions()
+        InsertValve(Cancelled, "", "*Cancel*")
+        Assert.Equal(Before, Definitions())
+        HostIO.In = New IO.StringReader("*Cancel*" & vbLf)
+        Dim Message As String = ""
+        Assert.True(New HyDrawCAD_InsertOrificeGauge.InsertOrificeDisk().InsertOrificeDisk(Valve, Message).IsNull)
+        Assert.Equal(Before, Definitions())
+    End Sub
+
 End Class
