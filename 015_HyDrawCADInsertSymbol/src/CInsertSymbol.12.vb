@@ -153,7 +153,7 @@ Partial Public Class CInsertSymbol
         strXML = strXML & " InternalName = """ & "SymbolName" & """"
         strXML = strXML & " DisplayName = """ & "Symbol Name" & """"
         ' Only the part before the first dot is kept, so "Valve.dwg" gives "Valve".
-        strXML = strXML & " Value = """ & DrawingName.Split(".")(0) & """"
+        strXML = strXML & " Value = """ & ReplaceSpecialCharatersInXmlString(DrawingName.Split(".")(0)) & """"
         strXML = strXML & " SortKey = """ & String.Empty & """"
         strXML = strXML & " DataType = """ & String.Empty & """"
 
