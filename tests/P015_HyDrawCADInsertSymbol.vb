@@ -100,6 +100,28 @@ Public Class P015_HyDrawCADInsertSymbol
         Assert.Contains("xdata 1001=VESTHyDraw", list)
     End Sub
 
+    ''' <summary>
+    ''' A library drawing whose name holds an ampersand gives the symbol its properties all the same.
+    ''' </summary>
+    <Fact>
+    Public Sub ASymbolDrawingNamedWithAnAmpersandGivesTheSymbolItsProperties()
+        Dim doc As Document = NewDrawing()
+        Dim Folder As String = "Hydraulic Symbols\Symbols\Valves\Valvesdwg"
+        Dim Path As String = New HyDrawCAD2021_Utility.CUtility().SymbolLibraryPath & "\" & Folder & "\"
+        IO.File.Copy(Path & "VALVE_43.dwg", Path & "P&T VALVE.dwg", True)
+        Try
+            Dim SymbolID As ObjectId
+            Assert.True(Insert(SymbolID, Folder, "P&T VALVE.dwg", "Directional Valve", "FV-43-24DC", "", "100,50"))
+            Using tr As Transaction = doc.TransactionManager.StartTransaction()
+                Dim br As BlockReference = tr.GetObject(SymbolID, OpenMode.ForRead)
+                Assert.Equal("Directional Valve", New SymbolProperty(doc).GetComponentType(br))
+                Assert.Equal("FV-43-24DC", New SymbolProperty(doc).ReadSymbolProperties(br, "ModelData")("ModelCode").Value)
+            End Using
+        Finally
+            IO.File.Delete(Path & "P&T VALVE.dwg")
+        End Try
+    End Sub
+
     <Fact>
     Public Sub RotatedOrFlippedAtThePromptTheSymbolTurnsItsShapeAboutThePickedPoint()
         Dim doc As Document = NewDrawing()
