@@ -75,6 +75,37 @@ Public Class P016_HyDrawCADManifoldInterface
         File.Delete(xml)
     End Sub
 
+    ''' <summary>
+    ''' An accessory's rated flow and pressure, in GPM and PSI as a component's, are exported in LPM
+    ''' and BAR converted.
+    ''' </summary>
+    <Fact>
+    Public Sub AnAccessorysRatedFlowAndPressureAreExportedInBothUnits()
+        Dim doc As Document = NewDrawing()
+        Dim env As ObjectId = Manifold(doc)
+        Dim acc As New HyDrawSystem.Accessory With {.NameID = "C1", .ComponentType = "Coil", .ModelData = New HyDrawSystem.ModelData}
+        acc.ModelData.AddProperty(New HyDrawSystem.PropertySpec("RatedFlow", "Rated Flow", "10"))
+        acc.ModelData.AddProperty(New HyDrawSystem.PropertySpec("RatedPressure", "Rated Pressure", "145.037738"))
+        Dim accs As New HyDrawSystem.Accessories
+        accs.Add(acc)
+        Dim oSymbolProperty As New HyDrawCAD_InsertSymbol.SymbolProperty(doc)
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            For Each id As ObjectId In CType(tr.GetObject(doc.Database.CurrentSpaceId, OpenMode.ForRead), BlockTableRecord)
+                If TypeOf tr.GetObject(id, OpenMode.ForRead) Is BlockReference AndAlso oSymbolProperty.GetItemID(id) = "V1" Then oSymbolProperty.SaveAccessories(tr.GetObject(id, OpenMode.ForWrite), accs)
+            Next
+            tr.Commit()
+        End Using
+        Dim xml As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xml")
+        P011_PeldeZo.AnswerSaveDialog(xml)
+        Run("EXpManifold", env.Handle.ToString())
+        Dim Values = Function(Name As String) XElement.Load(xml).Descendants(Name).Select(Function(e) e.Value).Where(Function(v) v <> "").Distinct().Select(Function(v) Math.Round(CDbl(v), 3))
+        Assert.Equal({10.0}, Values("MaximumFlowGPM"))
+        Assert.Equal({37.854}, Values("MaximumFlowLPM"))
+        Assert.Equal({145.038}, Values("MaximumPressurePSI"))
+        Assert.Equal({10.0}, Values("MaximumPressureBAR"))
+        File.Delete(xml)
+    End Sub
+
     <Fact>
     Public Sub AComponentWithoutACavityNameStopsTheExportWithItsMessage()
         Dim env As ObjectId = Manifold(NewDrawing(), "")
