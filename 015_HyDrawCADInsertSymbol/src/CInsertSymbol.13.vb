@@ -125,7 +125,7 @@ Partial Public Class CInsertSymbol
                             rbAttributes.Add(New TypedValue(1001, attrb))
                             rbAttributes.Add(New TypedValue(1000, SolUSName))
                             rbAttributes.Add(New TypedValue(1000, SolEUName))
-                            rbAttributes.Add(New TypedValue(1071, show))
+                            rbAttributes.Add(New TypedValue(1071, Convert.ToInt32(show)))
 
                             SymbolProperty.AddXDataToEntity(oDocument, oTrans, attref1, rbAttributes, attrb)
 
