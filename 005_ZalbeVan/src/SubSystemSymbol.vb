@@ -661,8 +661,8 @@ Public Class SubSystemSymbol
             Dim oRegAppName As RegAppTableRecord
             objResultBuffer = New ResultBuffer
             objResultBuffer.Add(New TypedValue(1001, "EnvelopeData"))
-            objResultBuffer.Add(New TypedValue(1000, oEnvelopeID.Handle.Value))
-            objResultBuffer.Add(New TypedValue(1040, Positon))
+            objResultBuffer.Add(New TypedValue(1000, oEnvelopeID.Handle.Value.ToString()))
+            objResultBuffer.Add(New TypedValue(1040, CDbl(Positon)))
             objResultBuffer.Add(New TypedValue(1041, PortAlignment))
             oAppTable = acTempDoc.Database.RegAppTableId.GetObject(OpenMode.ForWrite)
             ' AsArray()(0) is the 1001 group, so its value is the application name. The name must
