@@ -278,9 +278,9 @@ Partial Public Class CCommand
         If xdataForPort IsNot Nothing Then
             Dim thisDouble As Double
             For Each item As TypedValue In xdataForPort
-                ' The first value with type code 50 is used as the angle. If there is none, zero
-                ' is passed to RotateSymbol.
-                If item.TypeCode = 50 Then
+                ' The first value with type code 1070 is used as the angle. If there is none,
+                ' zero is passed to RotateSymbol.
+                If item.TypeCode = 1070 Then
                     thisDouble = CType(item.Value(), Double)
                     Exit For
                 End If
