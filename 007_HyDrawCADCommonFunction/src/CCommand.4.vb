@@ -129,7 +129,7 @@ Partial Public Class CCommand
                         mblockdb.Dispose()
                     End If
 
-                    SymBlockTableRecord.UpgradeOpen()
+                    If Not SymBlockTableRecord.IsWriteEnabled Then SymBlockTableRecord.UpgradeOpen()
                     Dim SymTransform As Matrix3d = SymBlockRef.BlockTransform
                     ' The port is appended inside the symbol's definition, so the picked world
                     ' point is turned into block coordinates. For example, a symbol at (10,5) with
