@@ -82,7 +82,7 @@ Partial Public Class CCommand
                     oBlkTblRec.Name = Guid.NewGuid().ToString
                     InsertDb.Dispose()
                 End If
-                oBlkTblRec.UpgradeOpen()
+                If Not oBlkTblRec.IsWriteEnabled Then oBlkTblRec.UpgradeOpen()
                 Dim BlkTblRcd As BlockTableRecord
                 BlkTblRcd = acTrans.GetObject(Parentblkref.BlockTableRecord, OpenMode.ForRead)
                 Dim TblRcdIter As BlockTableRecordEnumerator = BlkTblRcd.GetEnumerator
