@@ -52,7 +52,7 @@ Partial Public Class CCommand
             acBlkTblRec.Name = Guid.NewGuid.ToString
             idmap.Dispose()
         End If
-        acBlkTblRec.UpgradeOpen()
+        If Not acBlkTblRec.IsWriteEnabled Then acBlkTblRec.UpgradeOpen()
         Dim ConnectionObject As BlockTableRecord
         ' Re-read from Parentblkref so the enumeration walks the copy when one was made.
         ConnectionObject = acTrans.GetObject(Parentblkref.BlockTableRecord, OpenMode.ForRead)
@@ -193,7 +193,7 @@ Partial Public Class CCommand
             acBlkTblRec.Name = Guid.NewGuid.ToString
             idmap.Dispose()
         End If
-        acBlkTblRec.UpgradeOpen()
+        If Not acBlkTblRec.IsWriteEnabled Then acBlkTblRec.UpgradeOpen()
         ' From here on, RotationAngle is in radians, including at the last rotation below.
         RotationAngle = (Math.PI / 180 * RotationAngle)
         Dim Rotationmatrix As Matrix3d = Matrix3d.Rotation(RotationAngle, New Vector3d(0, 0, 1), New Point3d())
