@@ -400,10 +400,10 @@ Partial Public Class CCommand
                 ArwObjID = BlkRecArrow_InClick.Id
             Else
                 ' Load the Arrow
-                Dim extDB As New Database(False, True)
-                extDB.ReadDwgFile(dwgFileName, IO.FileShare.Read, True, "")
-                ArwObjID = acDoc.Database.Insert(String.Empty, extDB, True)
-                extDB.Dispose()
+                Using extDB As New Database(False, True)
+                    extDB.ReadDwgFile(dwgFileName, IO.FileShare.Read, True, "")
+                    ArwObjID = acDoc.Database.Insert(String.Empty, extDB, True)
+                End Using
 
                 Dim BlkTblRecArrowExtDwg As BlockTableRecord = acDbtrans.GetObject(ArwObjID,
                                                                                         OpenMode.ForWrite)
