@@ -99,7 +99,7 @@ Partial Public Class CCommand
                             oDbText.Rotation = 0
                         ElseIf Math.Round(oDbText.Rotation, 10) = Math.Round(Math.PI, 10) Then
                             oDbText.Rotation = 0
-                        ElseIf oDbText.Rotation = 4.71238898038469 Then
+                        ElseIf Math.Round(oDbText.Rotation, 10) = Math.Round(3 * Math.PI / 2, 10) Then
                             oDbText.Rotation = Math.PI / 2
                         End If
                         oDbText.Position = GetLocationAfterReset(oDbText.Position, boundary, oDbText.GeometricExtents)
@@ -285,9 +285,9 @@ Partial Public Class CCommand
                         Else
                             ' Upside-down and 270-degree attributes are set to read upright, as
                             ' DBText is above.
-                            If acAttRef.Rotation = Math.PI Then
+                            If Math.Round(acAttRef.Rotation, 10) = Math.Round(Math.PI, 10) Then
                                 acAttRef.Rotation = 0
-                            ElseIf acAttRef.Rotation = 4.71238898038469 Then
+                            ElseIf Math.Round(acAttRef.Rotation, 10) = Math.Round(3 * Math.PI / 2, 10) Then
                                 acAttRef.Rotation = Math.PI / 2
                             End If
                             ' MText attributes are refreshed so the extents read next reflect the
