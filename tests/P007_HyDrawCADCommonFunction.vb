@@ -74,6 +74,41 @@ Public Class P007_HyDrawCADCommonFunction
         AssertNear(New Point3d(5, 8, 0), PortPosition(sym, "A"))
     End Sub
 
+    ''' <summary>
+    ''' A drawing not started from the add-in's template lacks the envelope layer: EnvelopeLine then
+    ''' draws nothing and leaves the current linetype as it was.
+    ''' </summary>
+    <Fact>
+    Public Sub EnvelopeLineInADrawingWithoutItsLayerLeavesTheLinetypeAsItWas()
+        LoadPlugIn()
+        NewDrawing()
+        Core.Application.DocumentManager.Add("")
+        Dim Before As Object = Core.Application.GetSystemVariable("CELTYPE")
+        Try
+            CCommand.DrawEnvelopeLine()
+            Assert.Equal(Before, Core.Application.GetSystemVariable("CELTYPE"))
+        Finally
+            Core.Application.SetSystemVariable("CELTYPE", Before)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' InsPoint under a user coordinate system 10 along X: the point typed in it, (1,1), is (11,1) of
+    ''' the drawing, where the marker goes.
+    ''' </summary>
+    <Fact>
+    Public Sub InsPointMarksThePointTypedInTheUserCoordinateSystem()
+        LoadPlugIn()
+        Dim doc As Document = NewDrawing()
+        doc.Editor.CurrentUserCoordinateSystem = Matrix3d.Displacement(New Vector3d(10, 0, 0))
+        HostIO.In = New IO.StringReader("1,1" & vbLf)
+        CCommand.ChangeInsertionPoint()
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim ms As BlockTableRecord = tr.GetObject(CType(tr.GetObject(doc.Database.BlockTableId, OpenMode.ForRead), BlockTable)(BlockTableRecord.ModelSpace), OpenMode.ForRead)
+            AssertNear(New Point3d(11, 1, 0), ms.Cast(Of ObjectId).Select(Function(id) tr.GetObject(id, OpenMode.ForRead)).OfType(Of DBPoint).Single().Position)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub RotateLeftTurnsThePortsAQuarterCounterclockwiseAboutTheSymbolsCentre()
         LoadPlugIn()
