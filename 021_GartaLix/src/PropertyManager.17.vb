@@ -121,13 +121,13 @@ Partial Public Class PropertyManager
                 ' Attributes collects label positions by tag, which are reapplied after the swap.
                 st = GetReplaceSymbolInfo(PortSymbol, Attributes)
                 ' Open the drawing to add
-                Dim acSymDb As Database = New Database(False, True)
-                acSymDb.ReadDwgFile(NewExternalPortSymbolName, System.IO.FileShare.Read _
-                    , True, "")
-                ' Brings the symbol file's definitions into this drawing; the source database is
-                ' disposed as soon as Insert returns.
-                Dim ExtDbId = oDocument.Database.Insert(String.Empty, acSymDb, True)
-                acSymDb.Dispose()
+                Using acSymDb As Database = New Database(False, True)
+                    acSymDb.ReadDwgFile(NewExternalPortSymbolName, System.IO.FileShare.Read _
+                        , True, "")
+                    ' Brings the symbol file's definitions into this drawing; the source database is
+                    ' disposed as soon as Insert returns, or when reading or inserting throws.
+                    Dim ExtDbId = oDocument.Database.Insert(String.Empty, acSymDb, True)
+                End Using
 
                 Dim oInsertSymbol As New CInsertSymbol
                 ' oldPosition must already hold the old symbol's extents; its centre is the
