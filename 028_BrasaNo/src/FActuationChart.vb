@@ -1680,10 +1680,10 @@ Public Class FActuationChart
                 ' The source drawing is read into a separate database and inserted as a new block
                 ' definition. It is renamed to BlockName below so that the Has check above finds
                 ' it next time.
-                Dim sourceDb As New Database(False, True)
-                sourceDb.ReadDwgFile(filepath, FileShare.Read, True, "")
-                id = acDoc.Database.Insert(String.Empty, sourceDb, True)
-                sourceDb.Dispose()
+                Using sourceDb As New Database(False, True)
+                    sourceDb.ReadDwgFile(filepath, FileShare.Read, True, "")
+                    id = acDoc.Database.Insert(String.Empty, sourceDb, True)
+                End Using
                 Dim TempBTr As BlockTableRecord = DirectCast(acTrans.GetObject(id, OpenMode.ForWrite), BlockTableRecord)
                 TempBTr.Name = BlockName
                 TempBTr.Dispose()
