@@ -331,15 +331,14 @@ Partial Public Class HelperClass
 
                         End If
 
-                        Dim acSourceDb As Database
                         ' The source database has no default content and no document, and the file
                         ' is opened with read sharing.
-                        acSourceDb = New Database(False, True)
-                        acSourceDb.ReadDwgFile(filename, System.IO.FileShare.Read, True, "")
-                        ' Inserting with an empty name copies the source model space into a new
-                        ' block table record on every call, so each icon gets its own definition.
-                        objID = acDoc.Database.Insert(String.Empty, acSourceDb, True)
-                        acSourceDb.Dispose()
+                        Using acSourceDb As Database = New Database(False, True)
+                            acSourceDb.ReadDwgFile(filename, System.IO.FileShare.Read, True, "")
+                            ' Inserting with an empty name copies the source model space into a new
+                            ' block table record on every call, so each icon gets its own definition.
+                            objID = acDoc.Database.Insert(String.Empty, acSourceDb, True)
+                        End Using
 
                         ' Open the newly-created block table record
                         Dim blkTableRecord As BlockTableRecord
