@@ -155,11 +155,11 @@ Friend Class FModifyPort
             Dim btrBlock As BlockTableRecord
             'check if block already exists in the drawing
             If bt.Has(DWG_BLOCK_NAME) = False Then
-                Dim dbDWGsymbol As New Database(False, True)
+                Using dbDWGsymbol As New Database(False, True)
 
-                dbDWGsymbol.ReadDwgFile(DWG_PATH, System.IO.FileShare.Read, True, "")
-                id = acDoc.Database.Insert(String.Empty, dbDWGsymbol, True)
-                dbDWGsymbol.Dispose()
+                    dbDWGsymbol.ReadDwgFile(DWG_PATH, System.IO.FileShare.Read, True, "")
+                    id = acDoc.Database.Insert(String.Empty, dbDWGsymbol, True)
+                End Using
 
                 btrBlock = otrans.GetObject(id, OpenMode.ForWrite)
                 btrBlock.Name = DWG_BLOCK_NAME
