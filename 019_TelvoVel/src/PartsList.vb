@@ -109,12 +109,13 @@ Public Class PartsList
             Else
                 ' This side database is opened without a default drawing, only to read the block
                 ' file.
-                Dim blockDB As New Database(False, True)
-                blockDB.ReadDwgFile(strSymbolPath, IO.FileShare.Read, True, "")
-                ' Then insert the graphics from the DWG into the main drawing as a block
-                oSymbolId = oDocument.Database.Insert(String.Empty, blockDB, True)
-                ' The side database is no longer needed once its contents are copied in.
-                blockDB.Dispose()
+                Using blockDB As New Database(False, True)
+                    blockDB.ReadDwgFile(strSymbolPath, IO.FileShare.Read, True, "")
+                    ' Then insert the graphics from the DWG into the main drawing as a block
+                    oSymbolId = oDocument.Database.Insert(String.Empty, blockDB, True)
+                    ' The side database is disposed once its contents are copied in, or when
+                    ' reading or inserting it throws.
+                End Using
 
                 Dim br As BlockTableRecord = trans.GetObject(oSymbolId, OpenMode.ForWrite)
                 ' Insert with an empty name makes an anonymous block. Naming it lets Has find it
