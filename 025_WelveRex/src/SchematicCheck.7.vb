@@ -180,13 +180,13 @@ Partial Public Class SchematicCheck
             Else
                 ' A side database with no document is needed to read the DWG without opening it in
                 ' the editor.
-                Dim acCurDb As New Database(False, True)
-                acCurDb.ReadDwgFile(FlagDwgPath, IO.FileShare.Read, True, "")
+                Using acCurDb As New Database(False, True)
+                    acCurDb.ReadDwgFile(FlagDwgPath, IO.FileShare.Read, True, "")
 
-                oId = oDoc.Database.Insert(String.Empty, acCurDb, True)
-                ' The side database can be disposed once Insert has copied its contents into the
-                ' current drawing.
-                acCurDb.Dispose()
+                    oId = oDoc.Database.Insert(String.Empty, acCurDb, True)
+                    ' The side database is disposed once Insert has copied its contents into the
+                    ' current drawing, or when reading or inserting it throws.
+                End Using
 
                 Dim bRec As BlockTableRecord = oTr.GetObject(oId, OpenMode.ForWrite)
                 bRec.Name = BlockName
@@ -246,11 +246,11 @@ Partial Public Class SchematicCheck
                 Dim errorDotRec As BlockTableRecord = oTr.GetObject(oBlockTable.Item(BlockName), OpenMode.ForRead)
                 oId = errorDotRec.Id
             Else
-                Dim acCurDb As New Database(False, True)
-                acCurDb.ReadDwgFile(FlagDwgPath, IO.FileShare.Read, True, "")
+                Using acCurDb As New Database(False, True)
+                    acCurDb.ReadDwgFile(FlagDwgPath, IO.FileShare.Read, True, "")
 
-                oId = oDoc.Database.Insert(String.Empty, acCurDb, True)
-                acCurDb.Dispose()
+                    oId = oDoc.Database.Insert(String.Empty, acCurDb, True)
+                End Using
 
                 Dim bRec As BlockTableRecord = oTr.GetObject(oId, OpenMode.ForWrite)
                 bRec.Name = BlockName
