@@ -1179,17 +1179,17 @@ Public Class CNetList
             Else
 
                 ' A side database with no default drawing and no document, as ReadDwgFile needs.
-                Dim ErrorDatabase As New Database(False, True)
+                Using ErrorDatabase As New Database(False, True)
 
-                ' Read the DWG into a side database
+                    ' Read the DWG into a side database
 
-                ErrorDatabase.ReadDwgFile(BlkFilepath, IO.FileShare.Read, True, "")
+                    ErrorDatabase.ReadDwgFile(BlkFilepath, IO.FileShare.Read, True, "")
 
-                ' Add the new block to the blocks table
+                    ' Add the new block to the blocks table
 
-                acBlocOID = acDoc.Database.Insert(String.Empty, ErrorDatabase, True)
+                    acBlocOID = acDoc.Database.Insert(String.Empty, ErrorDatabase, True)
 
-                ErrorDatabase.Dispose()
+                End Using
                 ' Insert with an empty name brings the side drawing in as an anonymous block. It
                 ' gets its fixed name here, so later calls find it with Has.
                 acBlocTblRecError = acTrans.GetObject(acBlocOID, OpenMode.ForWrite)
@@ -1259,17 +1259,17 @@ Public Class CNetList
 
             Else
 
-                Dim ErrorDatabase As New Database(False, True)
+                Using ErrorDatabase As New Database(False, True)
 
-                ' Read the DWG into a side database
+                    ' Read the DWG into a side database
 
-                ErrorDatabase.ReadDwgFile(BlkFilepath, IO.FileShare.Read, True, "")
+                    ErrorDatabase.ReadDwgFile(BlkFilepath, IO.FileShare.Read, True, "")
 
-                ' Add the new block to the blocks table
+                    ' Add the new block to the blocks table
 
-                acBlocOID = acDoc.Database.Insert(String.Empty, ErrorDatabase, True)
+                    acBlocOID = acDoc.Database.Insert(String.Empty, ErrorDatabase, True)
 
-                ErrorDatabase.Dispose()
+                End Using
                 acBlocTblRecError = acTrans.GetObject(acBlocOID, OpenMode.ForWrite)
 
                 acBlocTblRecError.Name = BlockRefname
