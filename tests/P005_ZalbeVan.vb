@@ -229,6 +229,67 @@ Public Class P005_ZalbeVan
         Assert.Equal({"A", "B", "P", "T"}, kept)
     End Sub
 
+    ''' <summary>The symbol editor opened on a copy of the library's 4/3 valve, as CAddSymbol.EditSymbol opens it.</summary>
+    Private Shared Function OpenSymbolEditor() As Form
+        Dim valve As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".dwg")
+        File.Copy(Path.Combine(SymbolLibrary, "Hydraulic Symbols", "Symbols", "Valves", "Valvesdwg", "VALVE_43.dwg"), valve)
+        Dim oLibraryFolder As New ZalbeVan.CAddSymbol(1, 4)
+        Dim m As Type = GetType(ZalbeVan.CAddSymbol).Assembly.GetType("ZalbeVan.MModifySymbol")
+        m.GetField("mvrDwgPath").SetValue(Nothing, valve)
+        m.GetField("strSymbolName").SetValue(Nothing, "VALVE_43")
+        Dim editor As Form = NewDialog("FModifyMaster")
+        Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(editor)
+        Return editor
+    End Function
+
+    ''' <summary>
+    ''' The symbol editor's solenoids: two added to the valve's Y1 and Y2, the first of them deleted,
+    ''' and one more added takes a number that no row holds, in the grid and in the drawing's texts.
+    ''' </summary>
+    <Fact>
+    Public Sub ASolenoidAddedAfterADeleteTakesANumberOfItsOwn()
+        NewDrawing()
+        Dim tm As Timer = P003_HyDrawAddNewDisplayFormat.Drive()
+        Dim editor As Form = OpenSymbolEditor()
+        Dim grid As DataGridView = Find(Of DataGridView)(editor, "DataGridViewSolenoid")
+        ' The solenoids are on the panel that >> shows.
+        Dim expand As Button = Find(Of Button)(editor, "butMax")
+        Dim collapsed As Boolean = expand.Text = ">>"
+        If collapsed Then expand.PerformClick()
+        Dim ids, texts As String()
+        Try
+            Find(Of Button)(editor, "BtnAddSol").PerformClick()
+            Find(Of Button)(editor, "BtnAddSol").PerformClick()
+            grid.ClearSelection()
+            grid.Rows(2).Selected = True
+            Find(Of Button)(editor, "butDeleteSol").PerformClick()
+            Find(Of Button)(editor, "BtnAddSol").PerformClick()
+            ids = grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value)).ToArray()
+            Find(Of Button)(editor, "butAddUpdateSolInfo").PerformClick()
+            Dim symbol As Document = Core.Application.DocumentManager.MdiActiveDocument
+            Using tr As Transaction = symbol.TransactionManager.StartTransaction()
+                texts = CType(tr.GetObject(symbol.Database.CurrentSpaceId, OpenMode.ForRead), BlockTableRecord).Cast(Of ObjectId).Select(Function(id) TryCast(tr.GetObject(id, OpenMode.ForRead), DBText)).Where(Function(t) t IsNot Nothing AndAlso Enumerable.Range(1, 5).Any(Function(k) t.GetXDataForApplication("Solenoid" & k & "ID") IsNot Nothing)).Select(Function(t) t.TextString).OrderBy(Function(s) s).ToArray()
+            End Using
+        Finally
+            If collapsed Then expand.PerformClick()
+            tm.Stop()
+            editor.Close()
+        End Try
+        Assert.Equal({"Y1", "Y2", "S4", "S5"}, ids)
+        Assert.Equal({"S4", "S5", "Y1", "Y2"}, texts)
+    End Sub
+
+    <Fact>
+    Public Sub SavingAnEditedSymbolLeavesTheUsersDrawingOpen()
+        Dim doc As Document = NewDrawing()
+        Dim tm As Timer = P003_HyDrawAddNewDisplayFormat.Drive()
+        Dim editor As Form = OpenSymbolEditor()
+        Find(Of Button)(editor, "cmdSave").PerformClick()
+        tm.Stop()
+        Assert.True(editor.IsDisposed)
+        Assert.Contains(doc, Core.Application.DocumentManager.Cast(Of Document))
+    End Sub
+
     <Fact>
     Public Sub ASelectionIsWrittenAsAPortDrawingAroundThePickedPoint()
         Dim doc As Document = NewDrawing()
@@ -330,6 +391,36 @@ Public Class P005_ZalbeVan
         Assert.Equal(New Point3d(0, 0, 0), ents.OfType(Of Line).Single().StartPoint)
         Assert.Equal("PORT", ents.OfType(Of BlockReference).Single().Name)
         Assert.Equal("ITEM#", ents.OfType(Of AttributeDefinition).Single().Tag)
+    End Sub
+
+    ''' <summary>A port drawn at scale 4 is stored at full size: the drawing is scaled by a quarter.</summary>
+    <Fact>
+    Public Sub APortSymbolDrawnAtAScaleIsStoredAtFullSize()
+        Dim doc As Document = NewDrawing()
+        AddGeometry(doc)
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim port As New BlockTableRecord() With {.Name = "PORT"}
+            Dim portID As ObjectId = CType(tr.GetObject(doc.Database.BlockTableId, OpenMode.ForWrite), BlockTable).Add(port)
+            tr.AddNewlyCreatedDBObject(port, True)
+            Dim ad As New AttributeDefinition() With {.Tag = "PORT_NAME", .Height = 1}
+            port.AppendEntity(ad)
+            tr.AddNewlyCreatedDBObject(ad, True)
+            Dim br As New BlockReference(New Point3d(10, 10, 0), portID) With {.ScaleFactors = New Scale3d(4)}
+            CType(tr.GetObject(doc.Database.CurrentSpaceId, OpenMode.ForWrite), BlockTableRecord).AppendEntity(br)
+            tr.AddNewlyCreatedDBObject(br, True)
+            Dim ar As New AttributeReference()
+            ar.SetAttributeFromBlock(ad, br.BlockTransform)
+            ar.TextString = "P"
+            br.AttributeCollection.AppendAttribute(ar)
+            tr.AddNewlyCreatedDBObject(ar, True)
+            tr.Commit()
+        End Using
+        Dim library As String = UseLibraryCopy()
+        HostIO.In = New StringReader("all" & vbLf & "10,10" & vbLf & vbLf)
+        HostIO.Out = New StringWriter()
+        Assert.True(New ZalbeVan.ExternalPort().CreatExternalPort())
+        Dim ln As Line = Entities(Directory.GetFiles(Path.Combine(library, "Miscellaneous Symbols", "custom", "dwg")).Single()).OfType(Of Line).Single()
+        Assert.Equal(2.5, ln.Length, 6)
     End Sub
 
     <Fact>

@@ -74,6 +74,41 @@ Public Class P007_HyDrawCADCommonFunction
         AssertNear(New Point3d(5, 8, 0), PortPosition(sym, "A"))
     End Sub
 
+    ''' <summary>
+    ''' A drawing not started from the add-in's template lacks the envelope layer: EnvelopeLine then
+    ''' draws nothing and leaves the current linetype as it was.
+    ''' </summary>
+    <Fact>
+    Public Sub EnvelopeLineInADrawingWithoutItsLayerLeavesTheLinetypeAsItWas()
+        LoadPlugIn()
+        NewDrawing()
+        Core.Application.DocumentManager.Add("")
+        Dim Before As Object = Core.Application.GetSystemVariable("CELTYPE")
+        Try
+            CCommand.DrawEnvelopeLine()
+            Assert.Equal(Before, Core.Application.GetSystemVariable("CELTYPE"))
+        Finally
+            Core.Application.SetSystemVariable("CELTYPE", Before)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' InsPoint under a user coordinate system 10 along X: the point typed in it, (1,1), is (11,1) of
+    ''' the drawing, where the marker goes.
+    ''' </summary>
+    <Fact>
+    Public Sub InsPointMarksThePointTypedInTheUserCoordinateSystem()
+        LoadPlugIn()
+        Dim doc As Document = NewDrawing()
+        doc.Editor.CurrentUserCoordinateSystem = Matrix3d.Displacement(New Vector3d(10, 0, 0))
+        HostIO.In = New IO.StringReader("1,1" & vbLf)
+        CCommand.ChangeInsertionPoint()
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim ms As BlockTableRecord = tr.GetObject(CType(tr.GetObject(doc.Database.BlockTableId, OpenMode.ForRead), BlockTable)(BlockTableRecord.ModelSpace), OpenMode.ForRead)
+            AssertNear(New Point3d(11, 1, 0), ms.Cast(Of ObjectId).Select(Function(id) tr.GetObject(id, OpenMode.ForRead)).OfType(Of DBPoint).Single().Position)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub RotateLeftTurnsThePortsAQuarterCounterclockwiseAboutTheSymbolsCentre()
         LoadPlugIn()
@@ -274,6 +309,29 @@ Public Class P007_HyDrawCADCommonFunction
         doc.Editor.SetImpliedSelection(New ObjectId() {})
         HostIO.In = New IO.StringReader("*Cancel*" & vbLf)
         Assert.Null(CCommand.SelectSymbolsPortConnectionLinesWithActiveSelection(doc, True))
+    End Sub
+
+    ''' <summary>
+    ''' Two symbols stacked side by side left of the origin (their "StackData" XData names both and
+    ''' the side, 4), flipped: each turns over about the stack's own centre, X -27.5.
+    ''' </summary>
+    <Fact>
+    Public Sub AStackLeftOfTheOriginFlipsAboutItsOwnCentre()
+        LoadPlugIn()
+        Dim doc As Document = NewDrawing()
+        Dim Left As ObjectId = AddSymbol(doc, -40, 0, ItemID:="V1")
+        Dim Right As ObjectId = AddSymbol(doc, -25, 0, ItemID:="V2")
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            For Each id As ObjectId In {Left, Right}
+                SymbolProperty.AddXDataToEntity(doc, tr, tr.GetObject(id, OpenMode.ForWrite), New ResultBuffer(New TypedValue(1001, "StackData"), New TypedValue(1070, CShort(4)),
+                    New TypedValue(1000, Left.Handle.Value.ToString()), New TypedValue(1000, Right.Handle.Value.ToString())), "StackData")
+            Next
+            tr.Commit()
+        End Using
+        Dim cmd As New CCommand(doc)
+        cmd.MirrorSymbols(New ObjectIdCollection({Left}), True)
+        AssertNear(New Point3d(-15, 5, 0), PortPosition(Left, "A"))
+        AssertNear(New Point3d(-30, 5, 0), PortPosition(Right, "A"))
     End Sub
 
 End Class

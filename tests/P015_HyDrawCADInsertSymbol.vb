@@ -100,6 +100,28 @@ Public Class P015_HyDrawCADInsertSymbol
         Assert.Contains("xdata 1001=VESTHyDraw", list)
     End Sub
 
+    ''' <summary>
+    ''' A library drawing whose name holds an ampersand gives the symbol its properties all the same.
+    ''' </summary>
+    <Fact>
+    Public Sub ASymbolDrawingNamedWithAnAmpersandGivesTheSymbolItsProperties()
+        Dim doc As Document = NewDrawing()
+        Dim Folder As String = "Hydraulic Symbols\Symbols\Valves\Valvesdwg"
+        Dim Path As String = New HyDrawCAD2021_Utility.CUtility().SymbolLibraryPath & "\" & Folder & "\"
+        IO.File.Copy(Path & "VALVE_43.dwg", Path & "P&T VALVE.dwg", True)
+        Try
+            Dim SymbolID As ObjectId
+            Assert.True(Insert(SymbolID, Folder, "P&T VALVE.dwg", "Directional Valve", "FV-43-24DC", "", "100,50"))
+            Using tr As Transaction = doc.TransactionManager.StartTransaction()
+                Dim br As BlockReference = tr.GetObject(SymbolID, OpenMode.ForRead)
+                Assert.Equal("Directional Valve", New SymbolProperty(doc).GetComponentType(br))
+                Assert.Equal("FV-43-24DC", New SymbolProperty(doc).ReadSymbolProperties(br, "ModelData")("ModelCode").Value)
+            End Using
+        Finally
+            IO.File.Delete(Path & "P&T VALVE.dwg")
+        End Try
+    End Sub
+
     <Fact>
     Public Sub RotatedOrFlippedAtThePromptTheSymbolTurnsItsShapeAboutThePickedPoint()
         Dim doc As Document = NewDrawing()
@@ -184,6 +206,29 @@ Public Class P015_HyDrawCADInsertSymbol
         Assert.True(InsertValve(SymbolID, "", "*Cancel*"))
         Assert.True(SymbolID.IsNull)
         Assert.Equal(Before, Run("LIST"))
+    End Sub
+
+    ''' <summary>
+    ''' The library drawing read for an insert, of a symbol or of an orifice disc, is not kept as a
+    ''' block definition when the pick is cancelled.
+    ''' </summary>
+    <Fact>
+    Public Sub AnInsertCancelledAtThePointPromptKeepsNoBlockDefinition()
+        Dim doc As Document = NewDrawing()
+        Dim Valve, Cancelled As ObjectId
+        Assert.True(InsertValve(Valve, "", "100,50"))
+        Dim Definitions As Func(Of Integer) = Function()
+                                                  Using tr As Transaction = doc.TransactionManager.StartTransaction()
+                                                      Return CType(tr.GetObject(doc.Database.BlockTableId, OpenMode.ForRead), BlockTable).Cast(Of ObjectId).Count()
+                                                  End Using
+                                              End Function
+        Dim Before As Integer = Definitions()
+        InsertValve(Cancelled, "", "*Cancel*")
+        Assert.Equal(Before, Definitions())
+        HostIO.In = New IO.StringReader("*Cancel*" & vbLf)
+        Dim Message As String = ""
+        Assert.True(New HyDrawCAD_InsertOrificeGauge.InsertOrificeDisk().InsertOrificeDisk(Valve, Message).IsNull)
+        Assert.Equal(Before, Definitions())
     End Sub
 
 End Class

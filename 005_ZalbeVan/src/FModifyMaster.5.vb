@@ -81,6 +81,9 @@ Partial Friend Class FModifyMaster
                 oattref.TextString = String.Empty
             End If
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
+            MsgBox(ex.Message)
+            PortName = oattref.TextString
+            OtherName = String.Empty
         End Try
     End Sub
     Private Sub ReleasesMemory()
@@ -125,9 +128,9 @@ Partial Friend Class FModifyMaster
             Dim i As Integer
             For i = 0 To DataGridViewPorts.RowCount - 1
                 ' This count includes the edited row itself, so more than one match means another
-                ' row has the name. Rows hidden by a delete are still counted. This comparison is
-                ' case-sensitive, unlike the change test above.
-                If DataGridViewPorts.Rows(e.RowIndex).Cells(1).Value = DataGridViewPorts.Rows(i).Cells(1).Value.ToString() Then
+                ' row has the name. Rows hidden by a delete and rows with no name are skipped. This
+                ' comparison is case-sensitive, unlike the change test above.
+                If DataGridViewPorts.Rows(i).Visible AndAlso DataGridViewPorts.Rows(i).Cells(1).Value IsNot Nothing AndAlso DataGridViewPorts.Rows(e.RowIndex).Cells(1).Value = DataGridViewPorts.Rows(i).Cells(1).Value.ToString() Then
                     Count = Count + 1
                 End If
             Next i
@@ -267,17 +270,17 @@ Partial Friend Class FModifyMaster
                 Dim ret() As String = New String(1) {}
                 ret(0) = String.Empty
                 ret(1) = String.Empty
-                ' Row i is solenoid number i + 1. The Tag holds the ID last written and is passed
-                ' in before it is replaced, so the next update compares against the current
-                ' drawing value.
-                AddOrUpdateSolenoidID(i + 1, DataGridViewSolenoid.Rows(i).Cells(1).Value, True, DataGridViewSolenoid.Rows(i).Cells(1).Tag, ret(0), ret(1))
-                AddOrUpdateSolenoidFunction(i + 1, DataGridViewSolenoid.Rows(i).Cells(1).Tag)
+                ' The row's Tag holds its solenoid number less one, which a delete above it leaves
+                ' as it was. The cell Tag holds the ID last written and is passed in before it is
+                ' replaced, so the next update compares against the current drawing value.
+                AddOrUpdateSolenoidID(CInt(DataGridViewSolenoid.Rows(i).Tag) + 1, DataGridViewSolenoid.Rows(i).Cells(1).Value, True, DataGridViewSolenoid.Rows(i).Cells(1).Tag, ret(0), ret(1))
+                AddOrUpdateSolenoidFunction(CInt(DataGridViewSolenoid.Rows(i).Tag) + 1, DataGridViewSolenoid.Rows(i).Cells(1).Tag)
                 DataGridViewSolenoid.Rows(i).Cells(1).Tag = DataGridViewSolenoid.Rows(i).Cells(1).Value
             End If
 
             nme = DataGridViewSolenoid.Rows(i).Cells(0).Value
-            If nme.Trim <> "" Then
-                UpdateSolenoidName(nme.ToUpper, i + 1)
+            If nme IsNot Nothing AndAlso nme.Trim <> "" Then
+                UpdateSolenoidName(nme.ToUpper, CInt(DataGridViewSolenoid.Rows(i).Tag) + 1)
             End If
         Next
     End Sub
@@ -286,7 +289,7 @@ Partial Friend Class FModifyMaster
         'update solenoid name
         '-----------------------------------
         Dim SolenoidProps As String = solName.Replace("SOLENOID", "").Trim
-        Dim Solenoidname As String
+        Dim Solenoidname As Integer
         Dim oTrans As Transaction = acDoc.Database.TransactionManager.StartTransaction()
         Try
             Dim oBTable As BlockTable

@@ -42,6 +42,7 @@ Partial Class FModifyMasterSubSys
                     If TypeOf TagObject Is AttributeDefinition Then
                         TagDefinition = CType(TagObject, AttributeDefinition)
                         If TagDefinition.Tag.ToUpper = PropInternalName.ToUpper Then
+                            TagDefinition.UpgradeOpen()
                             ' Trim drops the joining space when the units string is empty.
                             TagDefinition.TextString = (oText & " " & GetUnitsString(PropDisplayName)).Trim
                             TagDefinition.Height = TextHeight
@@ -133,6 +134,7 @@ Partial Class FModifyMasterSubSys
                     AcadTrans.Commit()
                 Catch e As Autodesk.AutoCAD.Runtime.Exception
                     AcadTrans.Abort()
+                    MsgBox(e.Message)
                 Finally
                     ' The screen is redrawn whether or not the rotation committed.
                     acDoc.Editor.UpdateScreen()
@@ -201,7 +203,6 @@ Partial Class FModifyMasterSubSys
                 Dim TagObject As Entity = CType(AcadTrans.GetObject(BTRecordId, OpenMode.ForRead), Entity)
                 If TypeOf TagObject Is AttributeDefinition Then
                     Dim TagDefinition As AttributeDefinition = CType(TagObject, AttributeDefinition)
-                    TagDefinition.UpgradeOpen()
                     If TagDefinition.Tag.ToUpper = InternalName.ToUpper Then
 
                         ' Returning here still runs the Finally block, which releases the lock and
@@ -217,6 +218,7 @@ Partial Class FModifyMasterSubSys
             AcadTrans.Commit()
         Catch e As Autodesk.AutoCAD.Runtime.Exception
             AcadTrans.Abort()
+            MsgBox(e.Message)
         Finally
             acDoc.Editor.UpdateScreen()
             DLock.Dispose()
@@ -259,6 +261,7 @@ Partial Class FModifyMasterSubSys
                 AcadTrans.Commit()
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 AcadTrans.Abort()
+                MsgBox(ex.Message)
             Finally
                 acDoc.Editor.UpdateScreen()
                 DLock.Dispose()

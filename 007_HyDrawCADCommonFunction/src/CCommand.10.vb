@@ -52,7 +52,7 @@ Partial Public Class CCommand
             acBlkTblRec.Name = Guid.NewGuid.ToString
             idmap.Dispose()
         End If
-        acBlkTblRec.UpgradeOpen()
+        If Not acBlkTblRec.IsWriteEnabled Then acBlkTblRec.UpgradeOpen()
         Dim ConnectionObject As BlockTableRecord
         ' Re-read from Parentblkref so the enumeration walks the copy when one was made.
         ConnectionObject = acTrans.GetObject(Parentblkref.BlockTableRecord, OpenMode.ForRead)
@@ -99,7 +99,7 @@ Partial Public Class CCommand
                             oDbText.Rotation = 0
                         ElseIf Math.Round(oDbText.Rotation, 10) = Math.Round(Math.PI, 10) Then
                             oDbText.Rotation = 0
-                        ElseIf oDbText.Rotation = 4.71238898038469 Then
+                        ElseIf Math.Round(oDbText.Rotation, 10) = Math.Round(3 * Math.PI / 2, 10) Then
                             oDbText.Rotation = Math.PI / 2
                         End If
                         oDbText.Position = GetLocationAfterReset(oDbText.Position, boundary, oDbText.GeometricExtents)
@@ -193,7 +193,7 @@ Partial Public Class CCommand
             acBlkTblRec.Name = Guid.NewGuid.ToString
             idmap.Dispose()
         End If
-        acBlkTblRec.UpgradeOpen()
+        If Not acBlkTblRec.IsWriteEnabled Then acBlkTblRec.UpgradeOpen()
         ' From here on, RotationAngle is in radians, including at the last rotation below.
         RotationAngle = (Math.PI / 180 * RotationAngle)
         Dim Rotationmatrix As Matrix3d = Matrix3d.Rotation(RotationAngle, New Vector3d(0, 0, 1), New Point3d())
@@ -285,9 +285,9 @@ Partial Public Class CCommand
                         Else
                             ' Upside-down and 270-degree attributes are set to read upright, as
                             ' DBText is above.
-                            If acAttRef.Rotation = Math.PI Then
+                            If Math.Round(acAttRef.Rotation, 10) = Math.Round(Math.PI, 10) Then
                                 acAttRef.Rotation = 0
-                            ElseIf acAttRef.Rotation = 4.71238898038469 Then
+                            ElseIf Math.Round(acAttRef.Rotation, 10) = Math.Round(3 * Math.PI / 2, 10) Then
                                 acAttRef.Rotation = Math.PI / 2
                             End If
                             ' MText attributes are refreshed so the extents read next reflect the

@@ -191,9 +191,9 @@ Partial Public Class CCommand
         Dim dbTem As Database = docTem.Database
         Dim tm As Autodesk.AutoCAD.DatabaseServices.TransactionManager = dbTem.TransactionManager
         Using myt As Transaction = tm.StartTransaction()
+            Dim lines As Line() = Nothing
             Try
                 Dim pLineObj As Entity = myt.GetObject(LineID, OpenMode.ForRead)
-                Dim lines As Line()
                 If TypeOf pLineObj Is Polyline Then
                     Dim pPoly As Polyline = pLineObj
                     ' The polyline is read as a four-corner box. If it has fewer vertices, the
@@ -259,6 +259,13 @@ Partial Public Class CCommand
                 myt.Commit()
             Catch e As System.Exception
                 myt.Abort()
+            Finally
+                If lines IsNot Nothing Then
+                    For Each ln As Line In lines
+                        ln.Dispose()
+                    Next
+                End If
+                outerPoly.Dispose()
             End Try
         End Using
         Return PortPosition
@@ -271,9 +278,9 @@ Partial Public Class CCommand
         If xdataForPort IsNot Nothing Then
             Dim thisDouble As Double
             For Each item As TypedValue In xdataForPort
-                ' The first value with type code 50 is used as the angle. If there is none, zero
-                ' is passed to RotateSymbol.
-                If item.TypeCode = 50 Then
+                ' The first value with type code 1070 is used as the angle. If there is none,
+                ' zero is passed to RotateSymbol.
+                If item.TypeCode = 1070 Then
                     thisDouble = CType(item.Value(), Double)
                     Exit For
                 End If

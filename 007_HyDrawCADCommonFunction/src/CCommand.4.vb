@@ -92,11 +92,11 @@ Partial Public Class CCommand
                         symBlkdef = acTrans.GetObject(acBlkTbl(PortName), OpenMode.ForRead)
                         sourceId = symBlkdef.Id
                     Else
-                        Dim sourceDb As New Database(False, True)
-                        ' Create a database to load the drawing file
-                        sourceDb.ReadDwgFile(PortDwgPath, System.IO.FileShare.Read, True, "")
-                        sourceId = acDoc.Database.Insert(String.Empty, sourceDb, True)
-                        sourceDb.Dispose()
+                        Using sourceDb As New Database(False, True)
+                            ' Create a database to load the drawing file
+                            sourceDb.ReadDwgFile(PortDwgPath, System.IO.FileShare.Read, True, "")
+                            sourceId = acDoc.Database.Insert(String.Empty, sourceDb, True)
+                        End Using
 
                         symBlkdef = acTrans.GetObject(sourceId, OpenMode.ForWrite)
                         ' The inserted definition is renamed to "Port" so the check above finds it
@@ -129,7 +129,7 @@ Partial Public Class CCommand
                         mblockdb.Dispose()
                     End If
 
-                    SymBlockTableRecord.UpgradeOpen()
+                    If Not SymBlockTableRecord.IsWriteEnabled Then SymBlockTableRecord.UpgradeOpen()
                     Dim SymTransform As Matrix3d = SymBlockRef.BlockTransform
                     ' The port is appended inside the symbol's definition, so the picked world
                     ' point is turned into block coordinates. For example, a symbol at (10,5) with
@@ -222,6 +222,7 @@ Partial Public Class CCommand
                     acTrans.Commit()
                 Catch acEx As Autodesk.AutoCAD.Runtime.Exception
                     acTrans.Abort()
+                    MsgBox(acEx.Message, , GetResManagerObject.GetString("InsertPort"))
                 Finally
                     docLock.Dispose()
                     acTrans.Dispose()

@@ -44,8 +44,9 @@ Public Class ERPInterfaceData
         Catch ex As Exception
             MsgBox(oResManager.GetString("Error") & ex.Message)
         End Try
-        ' Every path that did not return above ends here and replaces the old client with a newly
-        ' configured one.
+        ' Every path that did not return above ends here, aborts the old client and replaces it
+        ' with a newly configured one.
+        If Not clientHyDraw32BitDataService Is Nothing Then clientHyDraw32BitDataService.Abort()
         clientHyDraw32BitDataService = Nothing
         clientHyDraw32BitDataService = HyDrawDataServiceClientConfigurator.GetConfiguredClient32BitService()
         Try
@@ -73,7 +74,7 @@ Public Class ERPInterfaceData
             clientHyDraw32BitDataService = HyDrawDataServiceClientConfigurator.GetConfiguredClient32BitService()
             Try
                 clientHyDraw32BitDataService.Open()
-                clientHyDraw32BitDataService.OpenConnection_ComponentData(OERPExcelPath)
+                clientHyDraw32BitDataService.OpenConnection_ERPInterface(OERPExcelPath)
             Catch ex As Exception
                 If ex.GetType().Name = "ProtocolException" Or ex.GetType().Name = "EndpointNotFoundException" Then
                     MsgBox(oResManager.GetString("ErrorInConnectingToWindowsServiceHyDraw32BitDataServicePleaseRestartService"), MsgBoxStyle.OkOnly, "ERP Interface")
@@ -108,15 +109,17 @@ Public Class ERPInterfaceData
                         Try
                             ' A failure here is ignored so that the Finally block still closes the
                             ' channel.
-                            clientHyDraw32BitDataService.CloseConnection_ComponentData()
+                            clientHyDraw32BitDataService.CloseConnection_ERPInterface()
 
                         Catch ex As Exception
 
                         Finally
                             ' Close is attempted only in Created or Opened. Any other state, such
-                            ' as Faulted, is skipped.
+                            ' as Faulted, is aborted.
                             If clientHyDraw32BitDataService.State = ServiceModel.CommunicationState.Created Or clientHyDraw32BitDataService.State = ServiceModel.CommunicationState.Opened Then
                                 clientHyDraw32BitDataService.Close()
+                            Else
+                                clientHyDraw32BitDataService.Abort()
                             End If
                         End Try
                     End If

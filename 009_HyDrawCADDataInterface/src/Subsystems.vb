@@ -63,9 +63,11 @@ Public Class Subsystems
                         Finally
                             ' Close is attempted only in the Created or Opened state, because WCF
                             ' throws when Close is called on a Faulted channel. A channel in any
-                            ' other state is simply dropped below.
+                            ' other state is aborted and dropped below.
                             If clientHyDraw32BitDataService.State = ServiceModel.CommunicationState.Created Or clientHyDraw32BitDataService.State = ServiceModel.CommunicationState.Opened Then
                                 clientHyDraw32BitDataService.Close()
+                            Else
+                                clientHyDraw32BitDataService.Abort()
                             End If
                         End Try
                     End If
@@ -120,7 +122,8 @@ Public Class Subsystems
         End Try
         ' From here on a new client from the configurator replaces the old one. If opening it
         ' fails, the user is told and the unopened or faulted client is still returned. The
-        ' caller's own call then throws and ends up in the caller's Try.
+        ' caller's own call then throws and ends up in the caller's Try. The old client is aborted.
+        If Not clientHyDraw32BitDataService Is Nothing Then clientHyDraw32BitDataService.Abort()
         clientHyDraw32BitDataService = Nothing
         clientHyDraw32BitDataService = HyDrawDataServiceClientConfigurator.GetConfiguredClient32BitService
         Try
@@ -335,7 +338,7 @@ Public Class Subsystems
             If IsNumericProperty(PropInternalName) Then
                 categoryID = GetPropertyUnitCategoryID(PropInternalName)
 
-                If categoryID > 0 Then
+                If categoryID > 0 AndAlso oData.IsUnitCategoryExist(categoryID) Then
                     If UnitType = HyDrawSystem.Utilities.EnumUnitType.Imperial Then
                         primaryUnit = Categories.UnitCategory(categoryID).PrimaryUnitImperial
                     Else
@@ -764,7 +767,7 @@ Public Class Subsystems
                 Return returnClientHyDraw32BitDataService.GetCurrentDataUnitType()
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
-                Return String.Empty
+                Return Nothing
             End Try
         End If
         Return oSubsystemsData.GetCurrentDataUnitType
@@ -1029,6 +1032,7 @@ Public Class Subsystems
                         End If
                         ' Failed unit lookups are swallowed, and the value conversion below still
                         ' runs.
+                        DisplaytUnit = String.Empty
                         Try
                             DisplaytUnit = Categories.UnitCategory(prop.UnitCategory).UnitByInternalName(defaultUnit).DisplayName
                             altDisplayUnit = Categories.UnitCategory(prop.UnitCategory).UnitByInternalName(dispAlterUnit).DisplayName
@@ -1068,6 +1072,7 @@ Public Class Subsystems
         tempProp.IsReadonly = True
         Dim Data As New HyDrawGenData
         tempProp.SelectionList = Data.GetApplicationList
+        Data.Dispose()
         tempTypeProp.AddProperty(tempProp)
         tempProp = Nothing
         tempProp = New HyDrawSystem.PropertySpec()
@@ -1145,6 +1150,7 @@ Public Class Subsystems
                             defaultUnit = Categories.UnitCategory(prop.UnitCategory).PrimaryUnitMetric
                             dispAlterUnit = Categories.UnitCategory(prop.UnitCategory).AlternateUnitMetric
                         End If
+                        DisplaytUnit = String.Empty
                         Try
                             DisplaytUnit = Categories.UnitCategory(prop.UnitCategory).UnitByInternalName(defaultUnit).DisplayName
                             altDisplayUnit = Categories.UnitCategory(prop.UnitCategory).UnitByInternalName(dispAlterUnit).DisplayName

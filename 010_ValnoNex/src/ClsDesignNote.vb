@@ -51,6 +51,7 @@ Public Class ClsDesignNote
 
         acDocument = e.Document
         acDocument.PushDbmod()
+        acDocument.PopDbmod()
         Dim AttMngr As New DesignNote
     End Sub
 
@@ -232,7 +233,7 @@ Public Class ClsDesignNote
                     Dim blkTbl As BlockTable = TrAx.GetObject(acDoc.Database.BlockTableId, OpenMode.ForRead)
                     Dim mdlSpc As BlockTableRecord = TrAx.GetObject(blkTbl(BlockTableRecord.ModelSpace), OpenMode.ForRead)
                     For Each ObjID As ObjectId In mdlSpc
-                        Dim Entity As Entity = TrAx.GetObject(ObjID, OpenMode.ForWrite)
+                        Dim Entity As Entity = TrAx.GetObject(ObjID, OpenMode.ForWrite, False, True)
                         If TypeOf Entity Is BlockReference Then
                             Dim BlkEnt As BlockReference = DirectCast(Entity, BlockReference)
                             ' A reference counts as a design note only if its block name contains
@@ -254,6 +255,7 @@ Public Class ClsDesignNote
                     TrAx.Commit()
                 Catch ex As Autodesk.AutoCAD.Runtime.Exception
                     TrAx.Abort()
+                    Throw
                 End Try
             End Using
         End Using
@@ -269,7 +271,7 @@ Public Class ClsDesignNote
                     Dim blkTbl As BlockTable = TrAx.GetObject(acDoc.Database.BlockTableId, OpenMode.ForRead)
                     Dim mdlSpc As BlockTableRecord = TrAx.GetObject(blkTbl(BlockTableRecord.ModelSpace), OpenMode.ForRead)
                     For Each ObjID As ObjectId In mdlSpc
-                        Dim Entity As Entity = TrAx.GetObject(ObjID, OpenMode.ForWrite)
+                        Dim Entity As Entity = TrAx.GetObject(ObjID, OpenMode.ForWrite, False, True)
                         If TypeOf Entity Is BlockReference Then
                             Dim BlkEnt As BlockReference = DirectCast(Entity, BlockReference)
                             If BlkEnt.Name.Contains("HyDrawDesignNotes") Then
@@ -283,7 +285,7 @@ Public Class ClsDesignNote
                                 ' inner scan repeats for each reference to the same block.
                                 Dim blkDef As BlockTableRecord = TrAx.GetObject(BlkEnt.BlockTableRecord, OpenMode.ForRead)
                                 For Each tObjId As ObjectId In blkDef
-                                    Dim tEntity As Entity = TrAx.GetObject(tObjId, OpenMode.ForWrite)
+                                    Dim tEntity As Entity = TrAx.GetObject(tObjId, OpenMode.ForWrite, False, True)
                                     If TypeOf tEntity Is BlockReference Then
                                         Dim tBlkEnt As BlockReference = DirectCast(tEntity, BlockReference)
                                         If tBlkEnt.Name.Contains("HyDrawDesignNotes") Then
@@ -301,6 +303,7 @@ Public Class ClsDesignNote
                     TrAx.Commit()
                 Catch ex As Autodesk.AutoCAD.Runtime.Exception
                     TrAx.Abort()
+                    Throw
                 End Try
             End Using
         End Using

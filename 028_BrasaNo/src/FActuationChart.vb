@@ -1105,7 +1105,9 @@ Public Class FActuationChart
             ElseIf CDbl(first_part) < CDbl(Sec_part) Then
                 Return False
             ElseIf CDbl(first_part) = CDbl(Sec_part) Then
-                If UCase(first_partWOZ) > UCase(Sec_partWOZ) Then
+                If IsNumeric(first_partWOZ) And IsNumeric(Sec_partWOZ) Then
+                    Return Math.Abs(CDbl(first_partWOZ)) > Math.Abs(CDbl(Sec_partWOZ))
+                ElseIf UCase(first_partWOZ) > UCase(Sec_partWOZ) Then
                     Return True
                 Else
                     Return False
@@ -1678,10 +1680,10 @@ Public Class FActuationChart
                 ' The source drawing is read into a separate database and inserted as a new block
                 ' definition. It is renamed to BlockName below so that the Has check above finds
                 ' it next time.
-                Dim sourceDb As New Database(False, True)
-                sourceDb.ReadDwgFile(filepath, FileShare.Read, True, "")
-                id = acDoc.Database.Insert(String.Empty, sourceDb, True)
-                sourceDb.Dispose()
+                Using sourceDb As New Database(False, True)
+                    sourceDb.ReadDwgFile(filepath, FileShare.Read, True, "")
+                    id = acDoc.Database.Insert(String.Empty, sourceDb, True)
+                End Using
                 Dim TempBTr As BlockTableRecord = DirectCast(acTrans.GetObject(id, OpenMode.ForWrite), BlockTableRecord)
                 TempBTr.Name = BlockName
                 TempBTr.Dispose()
