@@ -98,6 +98,27 @@ Public Class P005_ZalbeVan
         End Using
     End Sub
 
+    ''' <summary>A port block named PORT with its name "P", inserted at (10,10) at the given scale.</summary>
+    Private Shared Sub AddPort(ByVal doc As Document, ByVal Scale As Double)
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim port As New BlockTableRecord() With {.Name = "PORT"}
+            Dim portID As ObjectId = CType(tr.GetObject(doc.Database.BlockTableId, OpenMode.ForWrite), BlockTable).Add(port)
+            tr.AddNewlyCreatedDBObject(port, True)
+            Dim ad As New AttributeDefinition() With {.Tag = "PORT_NAME", .Position = New Point3d(0, 1, 0), .Height = 1}
+            port.AppendEntity(ad)
+            tr.AddNewlyCreatedDBObject(ad, True)
+            Dim br As New BlockReference(New Point3d(10, 10, 0), portID) With {.ScaleFactors = New Scale3d(Scale)}
+            CType(tr.GetObject(doc.Database.CurrentSpaceId, OpenMode.ForWrite), BlockTableRecord).AppendEntity(br)
+            tr.AddNewlyCreatedDBObject(br, True)
+            Dim ar As New AttributeReference()
+            ar.SetAttributeFromBlock(ad, br.BlockTransform)
+            ar.TextString = "P"
+            br.AttributeCollection.AppendAttribute(ar)
+            tr.AddNewlyCreatedDBObject(ar, True)
+            tr.Commit()
+        End Using
+    End Sub
+
     Private Shared Function Find(Of T As Control)(ByVal parent As Control, ByVal Name As String) As T
         Return CType(parent.Controls.Find(Name, True)(0), T)
     End Function
@@ -361,25 +382,7 @@ Public Class P005_ZalbeVan
     Public Sub APortSymbolIsAddedToTheLibrarysCustomPortsAsPlugged()
         Dim doc As Document = NewDrawing()
         AddGeometry(doc)
-        Using tr As Transaction = doc.TransactionManager.StartTransaction()
-            Dim bt As BlockTable = tr.GetObject(doc.Database.BlockTableId, OpenMode.ForWrite)
-            Dim port As New BlockTableRecord() With {.Name = "PORT"}
-            Dim portID As ObjectId = bt.Add(port)
-            tr.AddNewlyCreatedDBObject(port, True)
-            Dim ad As New AttributeDefinition() With {.Tag = "PORT_NAME", .Position = New Point3d(0, 1, 0), .Height = 1}
-            port.AppendEntity(ad)
-            tr.AddNewlyCreatedDBObject(ad, True)
-            Dim ms As BlockTableRecord = tr.GetObject(doc.Database.CurrentSpaceId, OpenMode.ForWrite)
-            Dim br As New BlockReference(New Point3d(10, 10, 0), portID)
-            ms.AppendEntity(br)
-            tr.AddNewlyCreatedDBObject(br, True)
-            Dim ar As New AttributeReference()
-            ar.SetAttributeFromBlock(ad, br.BlockTransform)
-            ar.TextString = "P"
-            br.AttributeCollection.AppendAttribute(ar)
-            tr.AddNewlyCreatedDBObject(ar, True)
-            tr.Commit()
-        End Using
+        AddPort(doc, 1)
         Dim library As String = UseLibraryCopy()
         HostIO.In = New StringReader("all" & vbLf & "10,10" & vbLf & "Plugged" & vbLf)
         HostIO.Out = New StringWriter()
@@ -398,23 +401,7 @@ Public Class P005_ZalbeVan
     Public Sub APortSymbolDrawnAtAScaleIsStoredAtFullSize()
         Dim doc As Document = NewDrawing()
         AddGeometry(doc)
-        Using tr As Transaction = doc.TransactionManager.StartTransaction()
-            Dim port As New BlockTableRecord() With {.Name = "PORT"}
-            Dim portID As ObjectId = CType(tr.GetObject(doc.Database.BlockTableId, OpenMode.ForWrite), BlockTable).Add(port)
-            tr.AddNewlyCreatedDBObject(port, True)
-            Dim ad As New AttributeDefinition() With {.Tag = "PORT_NAME", .Height = 1}
-            port.AppendEntity(ad)
-            tr.AddNewlyCreatedDBObject(ad, True)
-            Dim br As New BlockReference(New Point3d(10, 10, 0), portID) With {.ScaleFactors = New Scale3d(4)}
-            CType(tr.GetObject(doc.Database.CurrentSpaceId, OpenMode.ForWrite), BlockTableRecord).AppendEntity(br)
-            tr.AddNewlyCreatedDBObject(br, True)
-            Dim ar As New AttributeReference()
-            ar.SetAttributeFromBlock(ad, br.BlockTransform)
-            ar.TextString = "P"
-            br.AttributeCollection.AppendAttribute(ar)
-            tr.AddNewlyCreatedDBObject(ar, True)
-            tr.Commit()
-        End Using
+        AddPort(doc, 4)
         Dim library As String = UseLibraryCopy()
         HostIO.In = New StringReader("all" & vbLf & "10,10" & vbLf & vbLf)
         HostIO.Out = New StringWriter()
