@@ -168,7 +168,11 @@ Partial Public Class ManifoldInterface
             Dim strHandle As String = oNode.Attributes.GetNamedItem("ID").InnerText
             acBlkRef = GetEntityFromHandle(strHandle, acTrans)
             If Not acBlkRef Is Nothing Then
-                If acBlkRef.Name.ToUpperInvariant = SymbolPortBlockName Then
+                Dim strBlkName As String = acBlkRef.Name
+                If acBlkRef.IsDynamicBlock Then
+                    strBlkName = CType(acTrans.GetObject(acBlkRef.DynamicBlockTableRecord, OpenMode.ForRead), BlockTableRecord).Name
+                End If
+                If strBlkName.ToUpperInvariant = SymbolPortBlockName Then
                     objAtrCol = acBlkRef.AttributeCollection
                     For intCount = 0 To objAtrCol.Count - 1
                         Dim objAttRef As AttributeReference = acTrans.GetObject(objAtrCol.Item(intCount), OpenMode.ForRead)
@@ -202,6 +206,7 @@ Partial Public Class ManifoldInterface
         Dim intMax As Integer
         Dim strNetName As String
         Dim CurrPortName As String
+        Dim strFallbackNet As String = Nothing
         Dim xmlDoc As New XmlDocument
         If xmlNetName Is String.Empty Then
             Return String.Empty
@@ -222,15 +227,16 @@ Partial Public Class ManifoldInterface
                         CurrPortName = "PORT1"
                     End If
                     strNetName = oNode.Attributes.GetNamedItem("NetName").InnerText
-                    ' A node whose port is PORT1 or PORT2 ends the search with its net even when
-                    ' PortName differs, so for generic ports the first such node decides.
+                    ' A node whose port is PORT1 or PORT2 supplies the net when no node matches
+                    ' PortName, so for generic ports the first such node decides.
                     If PortName = CurrPortName Then
                         Return strNetName
                     ElseIf CurrPortName = "PORT1" Or CurrPortName = "PORT2" Then
-                        Return strNetName
+                        If strFallbackNet Is Nothing Then strFallbackNet = strNetName
                     End If
                 End If
             Next
+            If strFallbackNet IsNot Nothing Then Return strFallbackNet
             Return String.Empty
         Else
             Return String.Empty
