@@ -63,7 +63,9 @@ Partial Public Class ManifoldInterface
 		acDoc = Core.Application.DocumentManager.MdiActiveDocument
 
 		oResManager = New RenneRo.ResManager
-		msgBoxCaption = oResManager.GetString("ExportToMdtools")
+		If msgBoxTitle = "Export to MDTools" Then
+			msgBoxCaption = oResManager.GetString("ExportToMdtools")
+		End If
 
 	End Sub
 
@@ -103,6 +105,14 @@ Partial Public Class ManifoldInterface
 						ObjVESTManifold.WriteToXML(dlgSaveFile.FileName)
 
 					Catch ex As Autodesk.AutoCAD.Runtime.Exception
+
+						MsgBox(ex.Message)
+
+					Catch ex As IOException
+
+						MsgBox(ex.Message)
+
+					Catch ex As UnauthorizedAccessException
 
 						MsgBox(ex.Message)
 
