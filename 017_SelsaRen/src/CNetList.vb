@@ -115,9 +115,10 @@ Public Class CNetList
         Dim ret As Boolean = False
         Dim acTrans As Transaction = acDoc.Database.TransactionManager.StartTransaction
         Dim Diskpt3dcol As New Point3dCollection
+        Dim Cir As Circle = Nothing
         Try
 
-            Dim Cir As Circle, symboInsidePos As Point3d
+            Dim symboInsidePos As Point3d
 
             ' Port positions are in block-definition coordinates; BlockTransform moves them to the
             ' world coordinates of this insert.
@@ -166,6 +167,7 @@ Public Class CNetList
         Catch ex As System.Exception
             acTrans.Abort()
         Finally
+            If Cir IsNot Nothing Then Cir.Dispose()
             acTrans.Dispose()
         End Try
         Return ret
@@ -334,6 +336,7 @@ Public Class CNetList
         ' are ever consulted; the stored net index is never read.
         Dim dictPortNets As New Dictionary(Of String, Integer)
         Dim IsnetComb As Boolean = False
+        Dim startNetCount As Integer = mvarNetLists.Count
         ' Runs from the last net to the first. Removing the current net then shifts only nets that
         ' are already done.
         For Lstcount = mvarNetLists.Count To 1 Step -1
@@ -451,7 +454,8 @@ Public Class CNetList
                     stitems = PortList(index).Trim
                     RemoveBrackets(stitems)
                     If lst.Contains(stitems) = True Then
-                        CombineNetListFor2BPort()
+                        If mvarNetLists.Count < startNetCount Then CombineNetListFor2BPort()
+                        Exit Sub
                     End If
                     lst.Add(stitems)
                 Next
@@ -738,8 +742,8 @@ Public Class CNetList
 #End Region
 #Region "DeleteErrorDots"
     ''' <summary>
-    ''' Hides every Hatch in model space by setting Visible to False; nothing is erased and no other
-    ''' entity type changes. Writing from outside a command needs the document lock.
+    ''' Erases every error dot in model space, a block reference tagged with HyDrawNetListErrorDot
+    ''' xdata; no other entity changes. Writing from outside a command needs the document lock.
     ''' </summary>
     Private Sub DeleteErrorDots()
         Dim acTrans As Transaction = acDoc.Database.TransactionManager.StartTransaction()
@@ -755,9 +759,10 @@ Public Class CNetList
             Dim acBlockRecEnum As BlockTableRecordEnumerator = acBlocTblRec.GetEnumerator()
 
             Do While acBlockRecEnum.MoveNext
-                Dim eachObj As Entity = acTrans.GetObject(acBlockRecEnum.Current, OpenMode.ForWrite)
-                If TypeOf eachObj Is Hatch Then
-                    eachObj.Visible = False
+                Dim eachObj As Entity = acTrans.GetObject(acBlockRecEnum.Current, OpenMode.ForRead)
+                If TypeOf eachObj Is BlockReference AndAlso eachObj.GetXDataForApplication("HyDrawNetListErrorDot") IsNot Nothing Then
+                    eachObj.UpgradeOpen()
+                    eachObj.Erase()
                 End If
                 eachObj = Nothing
             Loop
@@ -954,6 +959,8 @@ Public Class CNetList
         Dim acDiskPtr As New IntPtr
         pline.IntersectWith(pline1, Intersect.OnBothOperands, acPt3dCollection, acDiskPtr, acDiskPtr)
         If acPt3dCollection.Count > 0 Then RetVal = True
+        pline.Dispose()
+        pline1.Dispose()
         Return RetVal
     End Function
 
@@ -1278,7 +1285,7 @@ Public Class CNetList
 
             End If
 
-            Dim SymbolBlk As BlockReference = acTrans.GetObject(SymbolObjID, OpenMode.ForWrite)
+            Dim SymbolBlk As BlockReference = acTrans.GetObject(SymbolObjID, OpenMode.ForRead)
 
             Dim PortBlockRef As BlockReference = acTrans.GetObject(PortBlockObjID, OpenMode.ForRead)
 
@@ -1437,7 +1444,7 @@ Public Class CNetList
             Dim SymbolBlk As BlockReference
             Dim ResBuf As ResultBuffer
             For i As Integer = 1 To varSymbols.Count
-                SymbolBlk = varSymbols.Item(i)
+                SymbolBlk = acTrans.GetObject(CType(varSymbols.Item(i), Entity).ObjectId, OpenMode.ForRead)
                 Dim NetinfoStr As String = SaveNetInfoInSymbol(SymbolBlk)
                 ResBuf = GetBufferFromString(NetinfoStr, AppName)
                 ' The application must be registered before XData is set; AddXDataApp commits that
@@ -1574,11 +1581,11 @@ Public Class CNetList
 
                     NetInfoStr += "<port"
                     NetInfoStr += " ID = " & """" & oNetElement.PortID & """"
-                    NetInfoStr += " PortName = " & """" & oNetElement.PortName & """"
-                    NetInfoStr += " PortInternalName = " & """" & oNetElement.PortInternalName & """"
-                    NetInfoStr += " NetName = " & """" & oNet.NetName & """"
-                    NetInfoStr += " NetPressure = " & """" & oNet.NetPressure & """"
-                    NetInfoStr += " NetUnit = " & """" & oNet.NetUnit & """"
+                    NetInfoStr += " PortName = " & """" & System.Security.SecurityElement.Escape(oNetElement.PortName) & """"
+                    NetInfoStr += " PortInternalName = " & """" & System.Security.SecurityElement.Escape(oNetElement.PortInternalName) & """"
+                    NetInfoStr += " NetName = " & """" & System.Security.SecurityElement.Escape(oNet.NetName) & """"
+                    NetInfoStr += " NetPressure = " & """" & System.Security.SecurityElement.Escape(oNet.NetPressure) & """"
+                    NetInfoStr += " NetUnit = " & """" & System.Security.SecurityElement.Escape(oNet.NetUnit) & """"
                     NetInfoStr += "/>"
 
                 End If
