@@ -111,6 +111,7 @@ Public Class FShowNetList
         Dim xlsheet As Microsoft.Office.Interop.Excel.Worksheet
         Dim xlRange As Microsoft.Office.Interop.Excel.Range
 
+        Try
         ' This makes sure a workbook with a sheet exists before Sheets(1) is read.
         If xlApp.ActiveWorkbook Is Nothing Then 'Added 19th Sep 2006 to handle error
             xlApp.Workbooks.Add()
@@ -206,6 +207,7 @@ Public Class FShowNetList
             MsgBox(ex.Message & Environment.NewLine & resManager.GetString("ItMayBeOpenInAnotherApplication"), , Me.Text)
         End Try
 
+        Finally
         ' Excel is quit after the save attempt whether or not the user saved. The references are
         ' dropped and collected so the COM objects can be released.
         xlApp.Quit()
@@ -216,6 +218,7 @@ Public Class FShowNetList
         xlRange = Nothing
 
         GC.Collect()
+        End Try
     End Sub
 
     ''' <summary>
@@ -291,7 +294,7 @@ Public Class FShowNetList
         End Try
     End Sub
     ''' <summary>
-    ''' Any exception still closes the form, without a message.
+    ''' Any exception is shown in a message and the form stays open.
     ''' </summary>
     Private Sub cmdOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         Try
@@ -301,7 +304,7 @@ Public Class FShowNetList
             oEditor.UpdateScreen()
             Me.Close()
         Catch ex As System.Exception
-            Me.Close()
+            MsgBox(ex.Message, , MsgCaption)
         End Try
     End Sub
 
@@ -335,6 +338,9 @@ Public Class FShowNetList
                 If oNetLists(strNewNetName) Is Nothing Then
                     oNetLists(strNetName).NetName = strNewNetName
                     NetListDataGridView.Rows(e.RowIndex).Cells("NetName").Tag = strNewNetName
+                    If CStr(NetListDataGridView.Columns("NetName").Tag) = strNetName Then
+                        NetListDataGridView.Columns("NetName").Tag = strNewNetName
+                    End If
                 Else
                     MsgBox(strNewNetName & " " & resManager.GetString("AlreadyExistsEnterADifferentName"), , MsgCaption)
                     NetListDataGridView.Rows(e.RowIndex).Cells("NetName").Value = strNetName
@@ -596,12 +602,14 @@ Public Class FShowNetList
         Dim intCounter As Integer = 0
         While Logviewd = False And intCounter <= 5
             If Now.TimeOfDay.TotalSeconds - lastTime.TotalSeconds > 0.8 Then
-                If cmdClearDots.BackColor = SystemColors.Highlight Then
-                    cmdClearDots.BackColor = Me.BackColor
-                Else
-                    cmdClearDots.BackColor = SystemColors.Highlight
-                    intCounter = intCounter + 1
-                End If
+                Me.Invoke(New MethodInvoker(Sub()
+                                                If cmdClearDots.BackColor = SystemColors.Highlight Then
+                                                    cmdClearDots.BackColor = Me.BackColor
+                                                Else
+                                                    cmdClearDots.BackColor = SystemColors.Highlight
+                                                    intCounter = intCounter + 1
+                                                End If
+                                            End Sub))
                 lastTime = Now.TimeOfDay
             End If
         End While
@@ -617,6 +625,7 @@ Public Class FShowNetList
         LoadingNetList = True
         Dim ShowErrMsg As Boolean = False
         LoadNetslistFormats()
+        If oNetsListSetting Is Nothing Then Exit Sub
         ReadNetsListSettings()
 
         'Sort the Net names
@@ -664,14 +673,13 @@ Public Class FShowNetList
                 Catch
                 End Try
                 If oNet.ErrorInNet = True Then
-                    ' Index 3 is the Status column only when the format supplies three data
-                    ' columns.
-                    NetListDataGridView.Rows(Index).Cells(3).Value = My.Resources.NetErr
+                    ' The status image goes in the Status column, which is always added last.
+                    NetListDataGridView.Rows(Index).Cells("Status").Value = My.Resources.NetErr
                     ShowErrMsg = True
-                    NetListDataGridView.Rows(Index).Cells(3).ToolTipText = resManager.GetString("NetListHasChanged")
+                    NetListDataGridView.Rows(Index).Cells("Status").ToolTipText = resManager.GetString("NetListHasChanged")
                 Else
-                    NetListDataGridView.Rows(Index).Cells(3).Value = My.Resources.GreenTick
-                    NetListDataGridView.Rows(Index).Cells(3).ToolTipText = String.Empty
+                    NetListDataGridView.Rows(Index).Cells("Status").Value = My.Resources.GreenTick
+                    NetListDataGridView.Rows(Index).Cells("Status").ToolTipText = String.Empty
                 End If
 
             End If
@@ -711,11 +719,14 @@ Public Class FShowNetList
     End Sub
 
     ''' <summary>
-    ''' Counting starts at the total number of nets, not the number of NET- names. With 3 nets,
-    ''' [NET-7, PUMP, NET-3] becomes [NET-3, PUMP, NET-2].
+    ''' Counting starts at the number of NET- names. With 3 nets,
+    ''' [NET-7, PUMP, NET-3] becomes [NET-2, PUMP, NET-1].
     ''' </summary>
     Private Sub RenameNetsSeriallyDecending()
-        Dim Cnt As Integer = oNetLists.Count
+        Dim Cnt As Integer = 0
+        For i = 0 To oNetLists.Count - 1
+            If oNetLists(i).NetName.Contains("NET-") Then Cnt = Cnt + 1
+        Next
         For i = 0 To oNetLists.Count - 1
             Dim oNet As NetList = oNetLists(i)
             Dim Str As String = "NET-" + (Cnt).ToString()
@@ -859,7 +870,7 @@ Public Class FShowNetList
         Return False
     End Function
     Private Sub EnableRecreate()
-        Dim lastTime As TimeSpan = Now.TimeOfDay
+        Dim lastTime As TimeSpan = Now.TimeOfDay - TimeSpan.FromSeconds(1)
 
         If Now.TimeOfDay.TotalSeconds - lastTime.TotalSeconds > 0.8 Then
             If BtnRecreate.BackColor = SystemColors.Highlight Then
@@ -1266,6 +1277,8 @@ Public Class FShowNetList
             acTrans.Commit()
         Catch ex As System.Exception
             acTrans.Abort()
+            MsgBox(ex.Message, , MsgCaption)
+            UserCancelled = True
         Finally
             DocLock.Dispose()
             acTrans.Dispose()
@@ -1591,6 +1604,8 @@ Public Class FShowNetList
 
             MsgBox(resManager.GetString("NoNetsListFormatExistsCreateAPartsListFormatAndTryAgain"))
             Exit Sub
+        Finally
+            If objReader IsNot Nothing Then objReader.Close()
         End Try
 
         If oNetsListSetting.Lists.Formats Is Nothing Then
