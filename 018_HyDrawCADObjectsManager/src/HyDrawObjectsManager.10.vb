@@ -93,15 +93,15 @@ Partial Public Class HyDrawObjectsManager
                                     Dim oArray() = myString.Split(New Char() {";"c}).ToArray
                                     For Each itm As String In oArray
                                         Dim TextAccessoryId As String = ""
+                                        fnd = False
                                         Try
                                             ' An accessory token has the form handle_accessoryId:
                                             ' the part before the first underscore is the
                                             ' component handle, and the part after it is the key
                                             ' into that component's Accessories.
                                             If itm.ToUpper.Contains("ACCESSORYID") Then
-                                                ' fnd is reset once per row, not once per token, so
-                                                ' after one accessory token every later token in the
-                                                ' same row is also handled as an accessory.
+                                                ' fnd is reset for every token, so only this token
+                                                ' is handled as an accessory.
                                                 fnd = True
                                                 Dim oArray1() = itm.Split(New Char() {"_"c}).ToArray
                                                 itm = oArray1(0)
@@ -120,6 +120,20 @@ Partial Public Class HyDrawObjectsManager
                                         ' Components not in the edited collection keep their row
                                         ' values unchanged.
                                         If oSymbolCol.Contains(oCompId) Then
+                                            For nq As Integer = 0 To oTable.Columns.Count - 1
+                                                Dim ColumnNameQ As String = ""
+                                                Try
+                                                    ColumnNameQ = oTable.Columns(nq).GetCustomData("ColumnName")
+                                                Catch ex As Exception
+
+                                                End Try
+                                                If ColumnNameQ.ToUpperInvariant = "QTY" Or ColumnNameQ.ToUpperInvariant = "QUANTITY" Then
+                                                    Qty = oTable.Cells(j, nq).Value
+                                                    Exit For
+                                                End If
+                                            Next
+                                            Dim TableChangedBefore As Boolean = TableChanged
+                                            TableChanged = False
                                             For n As Integer = 0 To oTable.Columns.Count - 1
                                                 Dim ColumnName As String = ""
                                                 Try
@@ -141,10 +155,9 @@ Partial Public Class HyDrawObjectsManager
                                                     ElseIf ColumnName.ToUpperInvariant.Equals("ITEMID") Then
                                                         prop = oCompAcces.ItemID
                                                     Else
-                                                        ' Qty is refreshed only when the quantity column is
-                                                        ' reached, so a DOUBLE column to the left of it is
-                                                        ' scaled by the quantity read earlier, possibly from
-                                                        ' a previous row.
+                                                        ' Qty is read for the row before its columns are
+                                                        ' processed, and is read again here when the quantity
+                                                        ' column is reached.
                                                         If (ColumnName.ToUpperInvariant = "QTY" Or ColumnName.ToUpperInvariant = "QUANTITY") Then
                                                             Qty = oTable.Cells(j, n).Value
                                                         End If
@@ -205,6 +218,7 @@ Partial Public Class HyDrawObjectsManager
                                                                 SetCustomData(oTable, j, n, "ITEMID", TextItemID, prop.Datatype)
                                                             End If
                                                         ElseIf prop.InternalName.ToUpperInvariant = "ITEMID" Then
+                                                            d = 0
                                                             For n2 As Integer = 0 To oTable.Columns.Count - 1
                                                                 Dim flag1 As Boolean
                                                                 flag1 = True
@@ -212,9 +226,9 @@ Partial Public Class HyDrawObjectsManager
                                                                     Dim ColumnName1 As String
                                                                     ColumnName1 = oTable.Columns(n2).GetCustomData("ColumnName")
                                                                     If ColumnName1.ToUpperInvariant = "QTY" Or ColumnName1.ToUpperInvariant = "QUANTITY" Then
-                                                                        ' d is not reset per row. If the quantity is missing
+                                                                        ' d is reset per row. If the quantity is missing
                                                                         ' or not an integer, the exception is swallowed and
-                                                                        ' the previous value of d is kept.
+                                                                        ' d stays 0.
                                                                         d = Integer.Parse(oTable.Cells(j, n2).Value)
                                                                         Exit For
                                                                     End If
@@ -248,7 +262,7 @@ Partial Public Class HyDrawObjectsManager
                                                                 End If
                                                                 If (TextItemID.ToUpperInvariant <> prop.Value.ToUpperInvariant) And (TextAssemblyID <> "") Then
                                                                     SetCustomData(oTable, j, n, "ITEMID", TextAssemblyID + itemIDSeparator + itemID, prop.Datatype)
-                                                                ElseIf TextItemID.ToUpperInvariant <> itemID Then
+                                                                ElseIf TextItemID.ToUpperInvariant <> itemID.ToUpperInvariant Then
                                                                     SetCustomData(oTable, j, n, "ITEMID", itemID, prop.Datatype)
                                                                 End If
                                                             Else
@@ -343,11 +357,12 @@ Partial Public Class HyDrawObjectsManager
 
                                             Next
                                             If TableChanged Then
-                                                ' TableChanged covers the whole table, so once it is
-                                                ' set, every later linked row in this table is also
-                                                ' flagged IsChanged.
+                                                ' TableChanged is cleared before each linked row's
+                                                ' columns, so only rows with a change are flagged
+                                                ' IsChanged.
                                                 oTable.Rows(j).SetCustomData("IsChanged", "True")
                                             End If
+                                            TableChanged = TableChanged Or TableChangedBefore
 
                                         End If
                                     Next
@@ -361,7 +376,7 @@ Partial Public Class HyDrawObjectsManager
                                 RegisterXDataApp(oDoc, mDBTrans, "VESTHyDrawPartsList")
                                 Dim rb As ResultBuffer = New ResultBuffer
                                 rb.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "VESTHyDrawPartsList"))
-                                rb.Add(New TypedValue(DxfCode.ExtendedDataReal, False))
+                                rb.Add(New TypedValue(DxfCode.ExtendedDataReal, 0.0))
                                 oTable.XData = rb
                             End If
                         End If
