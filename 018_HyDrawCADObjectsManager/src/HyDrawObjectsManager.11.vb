@@ -89,10 +89,11 @@ Partial Public Class HyDrawObjectsManager
                                 End Try
 
                                 If bolName = True Then
-                                    ' Contains and Replace work on the whole stored string, so
-                                    ' every occurrence of the old handle text in it is replaced.
+                                    ' The stored string is a ";" list of keys such as "Key123_Comp";
+                                    ' the old handle is replaced only where no digit adjoins it, so
+                                    ' "123" does not match inside "1234".
                                     If strSymbolHandle.Contains(OldSymbolHandle) Then
-                                        oTable.Rows(i).SetCustomData("Handle", strSymbolHandle.Replace(OldSymbolHandle, NewSymbolHandle))
+                                        oTable.Rows(i).SetCustomData("Handle", RegularExpressions.Regex.Replace(strSymbolHandle, "(?<![0-9])" & RegularExpressions.Regex.Escape(OldSymbolHandle) & "(?![0-9])", NewSymbolHandle))
                                     End If
                                 End If
                             Next
