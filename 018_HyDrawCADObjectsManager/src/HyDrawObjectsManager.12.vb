@@ -29,7 +29,8 @@ Partial Public Class HyDrawObjectsManager
 
         ' A replaced ID has the symbol's assembly ID cut out, along with one leading and one
         ' trailing "." or "-". For example, "12.3" with assembly "12" becomes ".3" and then "3",
-        ' and "3-12" becomes "3". Replace removes every occurrence, not just the first. In this
+        ' and "3-12" becomes "3". Only one occurrence is removed: a leading one, else a trailing
+        ' one, else the first. In this
         ' overload the stripping happens only when DisplayAssemblyID is on.
         If Not RepalcedItemID = "" Then
             Dim SymProp As New HyDrawCAD_InsertSymbol.SymbolProperty(ActiveDWGDocument)
@@ -37,7 +38,13 @@ Partial Public Class HyDrawObjectsManager
                 Dim AssemblyID As String = SymProp.GetAssemblyID(SymbolID)
                 If Not AssemblyID = "" Then
                     If RepalcedItemID.Contains(AssemblyID) Then
-                        RepalcedItemID = RepalcedItemID.Replace(AssemblyID, "")
+                        If RepalcedItemID.StartsWith(AssemblyID) Then
+                            RepalcedItemID = RepalcedItemID.Substring(AssemblyID.Length)
+                        ElseIf RepalcedItemID.EndsWith(AssemblyID) Then
+                            RepalcedItemID = RepalcedItemID.Remove(RepalcedItemID.Length - AssemblyID.Length)
+                        Else
+                            RepalcedItemID = RepalcedItemID.Remove(RepalcedItemID.IndexOf(AssemblyID), AssemblyID.Length)
+                        End If
                         If RepalcedItemID.StartsWith(".") Or RepalcedItemID.StartsWith("-") Then
                             RepalcedItemID = RepalcedItemID.Remove(0, 1)
                         End If
@@ -181,7 +188,7 @@ Partial Public Class HyDrawObjectsManager
                         End If
                         If EnvlpComp.Accessories.Count > 0 Then
                             AssyId = EnvlpComp.Symbol.ItemID.Value.ToString
-                            utility.AssignNewItemIDToAccessories(EnvlpComp.Accessories, IsIncludedinPartsList, True, EnvlpComp.ModelData("ModelCode").Value, NewItemInt, AssyId, DRGSetting, SymbolID)
+                            utility.AssignNewItemIDToAccessories(EnvlpComp.Accessories, strISO, IsIncludedinPartsList, EnvlpComp.ModelData("ModelCode").Value, NewItemInt, AssyId, DRGSetting, SymbolID)
                             SymProp2.SaveEnvelopeAccessories(BR, EnvlpComp.Accessories)
                         End If
                     Else
@@ -191,11 +198,11 @@ Partial Public Class HyDrawObjectsManager
                 End If
 
             End If
-            ' Any exception aborts the whole transaction and is swallowed, so the caller gets no
-            ' signal of failure.
+            ' Any exception aborts the whole transaction and is reported on the command line.
             objTran.Commit()
-        Catch
+        Catch ex As System.Exception
             objTran.Abort()
+            ActiveDWGDocument.Editor.WriteMessage(vbLf & ex.Message)
         Finally
             objTran.Dispose()
         End Try
@@ -273,6 +280,7 @@ Partial Public Class HyDrawObjectsManager
                 objTran.Commit()
             Catch
                 objTran.Abort()
+                Throw
             Finally
                 objTran.Dispose()
             End Try
@@ -312,7 +320,7 @@ Partial Public Class HyDrawObjectsManager
             If DRGSetting.NamingStyle = Settings.EnumNamingStyle.kISOStyle Then
                 strISO = CUtility.GetISOPrefix(ActiveDWGDocument)
             End If
-            ' Exceptions from numbering are swallowed. No transaction is opened on this path.
+            ' Exceptions from numbering are reported on the command line. No transaction is opened on this path.
             Try
                 Dim utility As New ItemIDUtility(ActiveDWGDocument, ActiveHydrawSystem)
                 utility.IsReplaceAccessories = IsReplaceAccessory
@@ -335,7 +343,8 @@ Partial Public Class HyDrawObjectsManager
                     Dim Item As Int32
                     utility.AssignNewItemIDToAccessories(HydrwComp.Accessories, strISO, IncludeinPartsList, ModelCode, Item, AssyId, DRGSetting, SymbolID, ItemWithQMarkOnly)
                 End If
-            Catch
+            Catch ex As System.Exception
+                ActiveDWGDocument.Editor.WriteMessage(vbLf & ex.Message)
             End Try
         Else
             ' When the component is not included, every accessory ID is cleared and marked
