@@ -289,7 +289,7 @@ Partial Public Class HyDrawObjectsManager
                                             For cell As Integer = 0 To tbl.Columns.Count - 1
                                                 If tbl.Cells(Row, cell).Value Is Nothing = False Then
                                                     Dim oContents As CellContent = tbl.Cells(Row, cell).Contents(0)
-
+                                                    Try
                                                     If tbl.Cells(Row, cell).GetCustomData("CellColor") Is Nothing = False Then
                                                         Dim CellColor As Integer = tbl.Cells(Row, cell).GetCustomData("CellColor")
                                                         If oContents.ContentColor.ColorIndex <> CellColor And tbl.Cells(0, 0).Contents(0).ContentColor.ColorIndex <> CellColor Then
@@ -302,6 +302,8 @@ Partial Public Class HyDrawObjectsManager
                                                             oContents.ContentColor = Colors.Color.FromColor(System.Drawing.Color.Red)
                                                         End If
                                                     End If
+                                                    Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                                                    End Try
                                                 End If
                                             Next
                                         Else 'Mark only the Qty is Deleted
