@@ -118,10 +118,10 @@ Partial Public Class HyDrawObjectsManager
             End If
             If ModifiedObjects IsNot Nothing Then
                 If CommandsToHandleModifiedItems.Contains(e.GlobalCommandName.ToUpperInvariant()) Then
-                    ' An AutoCAD exception stops the rest of the loop without notice. Exceptions
+                    ' An AutoCAD exception skips only the item that raised it. Exceptions
                     ' of other types propagate.
-                    Try
-                        For Each eOBjectID In ModifiedObjects
+                    For Each eOBjectID In ModifiedObjects
+                        Try
                             itemID = eOBjectID
                             ' New symbols were already added in full above, so they are not
                             ' processed again as modified.
@@ -146,9 +146,9 @@ Partial Public Class HyDrawObjectsManager
                                 ' its handle value.
                                 ActiveHydrawSystem.RemoveItembyID(itemID.Handle.Value)
                             End If
-                        Next
-                    Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                    End Try
+                        Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                        End Try
+                    Next
                 End If
             End If
             oSymbolPropObj = Nothing
@@ -239,7 +239,7 @@ Partial Public Class HyDrawObjectsManager
         If ActiveDWGDocument Is Nothing Then Exit Sub
         Try
             If e.Erased Then
-                If TypeOf e.DBObject Is BlockReference Or TypeOf e.DBObject Is Polyline And Not ActiveHydrawSystem Is Nothing Then
+                If (TypeOf e.DBObject Is BlockReference Or TypeOf e.DBObject Is Polyline) And Not ActiveHydrawSystem Is Nothing Then
                     'an item has been erased
                     ActiveHydrawSystem.RemoveItembyID(e.DBObject.Handle.Value)
                     ActiveSystemUpdated = True
