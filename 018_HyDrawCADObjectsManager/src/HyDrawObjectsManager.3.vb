@@ -200,7 +200,7 @@ Partial Public Class HyDrawObjectsManager
                 Loop
             End If
         ElseIf TypeOf oEntity Is Polyline Then
-            Dim Components As Collection
+            Dim Components As Collection = New Collection()
             If oSymbolProperty.IsEnvelope(oEntity) Then
                 Components = oSymbolProperty.GetEnvDisplayTextHandles(oEntity)
             ElseIf oSymbolProperty.IsHyDrawConnector(oEntity) Then
@@ -347,9 +347,10 @@ Partial Public Class HyDrawObjectsManager
                 ' it back under the same application name.
                 AppValueCol.Add(New TypedValue(DxfCode.ExtendedDataBinaryChunk, oEncode.GetBytes(oRotation)))
 
-                oSymbol.UpgradeOpen()
+                Dim WasWriteEnabled As Boolean = oSymbol.IsWriteEnabled
+                If Not WasWriteEnabled Then oSymbol.UpgradeOpen()
                 oSymbol.XData = AppValueCol
-                oSymbol.DowngradeOpen()
+                If Not WasWriteEnabled Then oSymbol.DowngradeOpen()
 
                 'Commit Change
                 acTrans.Commit()
