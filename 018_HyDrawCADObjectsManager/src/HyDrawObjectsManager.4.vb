@@ -305,7 +305,9 @@ Partial Public Class HyDrawObjectsManager
         Next
         ' When GetPortCircleEntity returned a circle copy, that copy exists only for this test
         ' and is erased here.
-        acCurPS.Erase()
+        If acCurPS IsNot oPortBlockRef Then
+            acCurPS.Erase()
+        End If
 
         Return bIntersection
     End Function
@@ -332,6 +334,7 @@ Partial Public Class HyDrawObjectsManager
                     FirstEnt.TransformBy(ExternalPort.BlockTransform)
                     Dim acObjId As ObjectId = acCurPS.AppendEntity(FirstEnt)
                     tr.AddNewlyCreatedDBObject(FirstEnt, True)
+                    Exit For
                 End If
             Next
             tr.Commit()
@@ -346,11 +349,12 @@ Partial Public Class HyDrawObjectsManager
         Try
             Dim oXData As ResultBuffer = oEntity.GetXDataForApplication("HyDrawNetInfo")
             If oXData IsNot Nothing Then
-                oEntity.UpgradeOpen()
+                Dim bWasWrite As Boolean = oEntity.IsWriteEnabled
+                If Not bWasWrite Then oEntity.UpgradeOpen()
                 ' Setting XData to just the application-name group removes that application's
                 ' data from the entity. Data held under other application names is left alone.
                 oEntity.XData = New ResultBuffer(New TypedValue() {New TypedValue(1001, "HyDrawNetInfo")})
-                oEntity.DowngradeOpen()
+                If Not bWasWrite Then oEntity.DowngradeOpen()
             End If
         Catch ex As System.Exception
 
