@@ -376,6 +376,7 @@ Partial Public Class HyDrawObjectsManager
 
                                 '''''''''''Add Accessories Item ID
                                 If oEnvelope.Accessories.Count > 0 Then
+                                    SymbNum = oEnvelope.Symbol.ItemID.Value.ToString()
                                     ' If the property is absent, accessories are numbered anyway.
                                     ' If it is present and False, they are skipped.
                                     If oEnvelope.InternalProperties.PropertyExists("IncludedAccessoriesinPartsList") Then
