@@ -150,6 +150,9 @@ Partial Public Class HyDrawObjectsManager
         Dim oSharedSymProp As HyDrawCAD_InsertSymbol.SymbolProperty = New HyDrawCAD_InsertSymbol.SymbolProperty(ActiveDWGDocument)
 
         If IsSystemAccessoriesUpdated Then
+            If ActiveHydrawSystem Is Nothing Then
+                IntialiseObjectManager()
+            End If
             ActiveHydrawSystem.Accessories.RemoveAll()
             oSharedSymProp.ReadSystemAccessory(ActiveHydrawSystem)
             ' This event fires before the symbols are processed. A non-empty collection raises it
