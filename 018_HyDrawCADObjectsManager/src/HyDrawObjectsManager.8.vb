@@ -98,6 +98,16 @@ Partial Public Class HyDrawObjectsManager
                                             ' A changed item whose id contains "SYS" updates
                                             ' matching rows without checking oSymbolHandle.
                                             If ItemChanged.ToUpperInvariant.Contains("SYS") Then
+                                                QTY = 0
+                                                For icol = 0 To oTable.Columns.Count - 1
+                                                    Try
+                                                        sColName = CStr(oTable.Columns(icol).GetCustomData("ColumnName"))
+                                                        If sColName.ToUpperInvariant = "QTY" Or sColName.ToUpperInvariant = "QUANTITY" Then
+                                                            QTY = CInt(oTable.Cells(irow, icol).Value)
+                                                        End If
+                                                    Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                                                    End Try
+                                                Next
                                                 For icol = 0 To oTable.Columns.Count - 1
                                                     Dim IsSuccess_Col As Boolean
                                                     IsSuccess_Col = True
@@ -108,11 +118,9 @@ Partial Public Class HyDrawObjectsManager
                                                     End Try
 
                                                     If IsSuccess_Col = True Then
-                                                        ' QTY is read while walking the columns left to
-                                                        ' right. It scales the value only when the quantity
-                                                        ' column comes before the property column. Otherwise
-                                                        ' the value left from an earlier row is used, or 0
-                                                        ' on the first row.
+                                                        ' QTY is read for this row before the columns are
+                                                        ' walked, so the quantity column may come before or
+                                                        ' after the property column.
                                                         If sColName.ToUpperInvariant = "QTY" Or sColName.ToUpperInvariant = "QUANTITY" Then
                                                             QTY = CInt(oTable.Cells(irow, icol).Value)
                                                         End If
@@ -246,7 +254,7 @@ Partial Public Class HyDrawObjectsManager
                                                                                     QtyValue = Integer.Parse(oTable.Cells(irow, icolQTY).Value)
                                                                                     Exit For  'get QTY Value and exit loop
                                                                                 End If
-                                                                            Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                                                                            Catch ex As System.Exception
                                                                                 IsSuccess_Col_QTY = False
                                                                             End Try
 
@@ -293,7 +301,7 @@ Partial Public Class HyDrawObjectsManager
                                                                             If sItemIDValue.ToUpperInvariant <> oProp.Value.ToUpperInvariant And sAddress <> "" Then
                                                                                 SetCustomData(oTable, irow, icol, "ITEMID", sAddress + pSeparator + NewItemIDValue, oProp.Datatype)
                                                                             Else
-                                                                                If sItemIDValue.ToUpperInvariant <> NewItemIDValue Then
+                                                                                If sItemIDValue.ToUpperInvariant <> NewItemIDValue.ToUpperInvariant Then
                                                                                     SetCustomData(oTable, irow, icol, "ITEMID", NewItemIDValue, oProp.Datatype)
                                                                                 End If
                                                                             End If
@@ -425,7 +433,7 @@ Partial Public Class HyDrawObjectsManager
                                 RegisterXDataApp(doc, oTrans, "VESTHyDrawPartsList")
                                 Dim pReturnBuffer As ResultBuffer = New ResultBuffer()
                                 pReturnBuffer.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "VESTHyDrawPartsList"))
-                                pReturnBuffer.Add(New TypedValue(DxfCode.ExtendedDataReal, False))
+                                pReturnBuffer.Add(New TypedValue(DxfCode.ExtendedDataReal, 0.0))
                                 ' Replaces the table's XData for this app. Keeping the app name
                                 ' means the selection filter still finds the table on the next
                                 ' call.
