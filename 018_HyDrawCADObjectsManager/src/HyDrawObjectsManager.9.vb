@@ -71,10 +71,10 @@ Partial Public Class HyDrawObjectsManager
                             ' The table must be open for write before cells, row data or XData can
                             ' be set.
                             aTable.UpgradeOpen()
-                            ' This is reset per table, not per row. Once a row changes, that row
-                            ' and every later row in the table get flagged.
+                            ' This is reset per table; each row keeps its own flag below.
                             IsChanged = False
                             For row As Integer = 0 To aTable.Rows.Count - 1
+                                Dim RowChanged As Boolean = False
                                 PartList = ""
                                 Try
                                     ' Any failure reading the key leaves PartList empty, so the
@@ -94,6 +94,16 @@ Partial Public Class HyDrawObjectsManager
                                     For Each elem As String In PartList.Split(";").ToArray()
                                         Dim accItem As Accessory = ActiveHydrawSystem.Accessories.Item(elem)
                                         If Not accItem Is Nothing Then
+                                            For qcol As Integer = 0 To aTable.Columns.Count - 1
+                                                Dim qName As String = ""
+                                                Try
+                                                    qName = aTable.Columns(qcol).GetCustomData("ColumnName")
+                                                Catch
+                                                End Try
+                                                If String.Equals(qName, "QTY", StringComparison.OrdinalIgnoreCase) Or String.Equals(qName, "QUANTITY", StringComparison.OrdinalIgnoreCase) Then
+                                                    PartsQty = CInt(aTable.Cells(row, qcol).Value)
+                                                End If
+                                            Next
                                             For col As Integer = 0 To aTable.Columns.Count - 1
                                                 Dim columnName As String = ""
                                                 Try
@@ -110,10 +120,8 @@ Partial Public Class HyDrawObjectsManager
                                                     ElseIf columnName.ToUpperInvariant.Equals("ITEMID") Then
                                                         prp = accItem.ItemID
                                                     ElseIf columnName.ToUpperInvariant = "QTY" Or columnName.ToUpperInvariant = "QUANTITY" Then
-                                                        ' Columns are visited left to right, so only columns
-                                                        ' after the quantity column use this row's quantity.
-                                                        ' Earlier columns use the value left from the
-                                                        ' previous row, or 0 at first. A non-numeric
+                                                        ' This row's quantity was already read before the
+                                                        ' column loop, so every column uses it. A non-numeric
                                                         ' quantity makes CInt throw, which aborts the whole
                                                         ' transaction.
                                                         PartsQty = CInt(aTable.Cells(row, col).Value)
@@ -147,12 +155,13 @@ Partial Public Class HyDrawObjectsManager
                                                     ' The cell is rewritten only when it matches neither
                                                     ' the bare value nor the value with unit, ignoring
                                                     ' case.
-                                                    If aTable.Cells(row, col).Value.ToUpperInvariant <> valstr.ToUpperInvariant Then
-                                                        If aTable.Cells(row, col).Value.ToUpperInvariant <> datastring.ToUpperInvariant Then
+                                                    If aTable.Cells(row, col).Value.ToString().ToUpperInvariant <> valstr.ToUpperInvariant Then
+                                                        If aTable.Cells(row, col).Value.ToString().ToUpperInvariant <> datastring.ToUpperInvariant Then
                                                             ' This receives the raw property value; the quantity
                                                             ' scaling above only affects the comparison.
                                                             SetCustomData(aTable, row, col, prp.InternalName.ToUpperInvariant, prp.Value, prp.Datatype)
                                                             IsChanged = True
+                                                            RowChanged = True
                                                         End If
                                                     End If
                                                 End If
@@ -160,7 +169,7 @@ Partial Public Class HyDrawObjectsManager
                                         End If
                                     Next
                                 End If
-                                If IsChanged = True Then
+                                If RowChanged = True Then
                                     aTable.Rows(row).SetCustomData("IsChanged", "True")
                                 End If
                             Next
@@ -174,7 +183,7 @@ Partial Public Class HyDrawObjectsManager
                                 Dim commands As Autodesk.AutoCAD.DatabaseServices.ResultBuffer = New Autodesk.AutoCAD.DatabaseServices.ResultBuffer()
                                 commands.Add(New TypedValue(1001, "VESTHyDrawPartsList")) '---- X-Data name 
                                 ' Group code 1040 is the XData real-number code.
-                                commands.Add(New TypedValue(1040, False)) '----X-Data Sub-Name
+                                commands.Add(New TypedValue(1040, 0.0)) '----X-Data Sub-Name
                                 aTable.XData = commands
                             End If
                         End If
@@ -183,6 +192,7 @@ Partial Public Class HyDrawObjectsManager
                 Catch ex As Exception
                     ' An error in any table rolls back the changes to every table.
                     tr.Abort()
+                    doc.Editor.WriteMessage(vbLf & ex.Message)
                 Finally
                     tr.Dispose()
                     docLock.Dispose()
