@@ -128,7 +128,13 @@ Partial Public Class HyDrawObjectsManager
         RemoveHandler Application.DocumentManager.DocumentBecameCurrent, AddressOf oDocsManager_BecameCurrent
         RemoveHandler Application.DocumentManager.DocumentToBeDestroyed, AddressOf oDocsManager_DocumentToBeDestroyed
         RemoveHandler Application.DocumentManager.DocumentCreated, AddressOf oDocsManager_DocumentCreated
+        RemoveHandler Application.DocumentManager.DocumentToBeDeactivated, AddressOf oDocsManager_DocumentToBeDeactivated
         If (ActiveDWGDocument IsNot Nothing) Then
+            RemoveHandler ActiveDWGDocument.Database.ObjectModified, AddressOf ObjectModifiedHandler
+            RemoveHandler ActiveDWGDocument.Database.ObjectErased, AddressOf ObjectErasedHandler
+            RemoveHandler ActiveDWGDocument.Database.ObjectAppended, AddressOf OnObjectAppended
+            RemoveHandler ActiveDWGDocument.Database.ObjectReappended, AddressOf OnObjectAppended
+            RemoveHandler ActiveDWGDocument.Database.ObjectUnappended, AddressOf OnObjectUnappended
             RemoveHandler ActiveDWGDocument.CommandEnded, AddressOf CommandEndedHandler
             RemoveHandler ActiveDWGDocument.CommandWillStart, AddressOf CommandWillStartHandler
             RemoveHandler ActiveDWGDocument.CommandCancelled, AddressOf CommandCancelledHandler
