@@ -57,9 +57,14 @@ Friend Class ItemIDUtility
 
             If Not itemIDObj.ObjectID.IsNull And UpdateEquivalentCompItemID Then
                 Dim newSymbolProp As New HyDrawCAD_InsertSymbol.SymbolProperty(acDocument)
-                newSymbolProp.UpadateItemID(itemIDObj.ObjectID, itemIDObj.ItemID)
+                If isEnvelope Then
+                    newSymbolProp.UpdateEnvelopeDisplayText(itemIDObj.ObjectID, "ItemID", itemIDObj.ItemID)
+                    oHydrawSystem.Envelopes.ItembyNameID(itemIDObj.Handle).Symbol.ItemID.Value = itemIDObj.ItemID
+                Else
+                    newSymbolProp.UpadateItemID(itemIDObj.ObjectID, itemIDObj.ItemID)
 
-                oHydrawSystem.Components.ItembyNameID(itemIDObj.Handle).Symbol.ItemID.Value = itemIDObj.ItemID
+                    oHydrawSystem.Components.ItembyNameID(itemIDObj.Handle).Symbol.ItemID.Value = itemIDObj.ItemID
+                End If
             End If
         End If
         Return Result
@@ -265,6 +270,7 @@ Friend Class ItemIDUtility
                     End If
                     If isEnvelope Then
                         newSymbolProp.UpdateEnvelopeDisplayText(itemIDObj.ObjectID, "ItemID", CompItemIDText)
+                        oHydrawSystem.Envelopes.ItembyNameID(itemIDObj.Handle).Symbol.ItemID.Value = itemIDObj.ItemID
                         If oHydrawSystem.Envelopes.ItembyNameID(itemIDObj.Handle).Symbol.AssemblyID IsNot Nothing Then
                             AssemblyID = oHydrawSystem.Envelopes.ItembyNameID(itemIDObj.Handle).Symbol.AssemblyID.Value
                         Else
@@ -272,6 +278,7 @@ Friend Class ItemIDUtility
                         End If
                     Else
                         newSymbolProp.UpadateItemID(itemIDObj.ObjectID, CompItemIDText)
+                        oHydrawSystem.Components.ItembyNameID(itemIDObj.Handle).Symbol.ItemID.Value = itemIDObj.ItemID
                         If oHydrawSystem.Components.ItembyNameID(itemIDObj.Handle).Symbol.AssemblyID IsNot Nothing Then
                             oHydrawSystem.Components.ItembyNameID(itemIDObj.Handle).Symbol.AssemblyID.Value = AssemblyID
                         End If
@@ -443,7 +450,7 @@ Friend Class ItemIDUtility
                 CompItemIDSeqSortedList.Add(CompItemIDSeqNum, CompItemIDSeqNum)
             End If
 
-            If DRGSetting.DisplayItemIDAsNo1 Then
+            If DRGSetting.DisplayItemIDAsNo1 And Not CompItemIDSeqSortedList.ContainsKey(1) Then
                 CompItemIDSeqSortedList.Add(1, 1)
             End If
             countList = New Collection
@@ -664,9 +671,9 @@ Friend Class ItemIDUtility
 
                                         If isEnvelope Then
                                             If CompID <> "" And CompItemIDText <> "" Then
-                                                newSymbolProp.UpdateEnvelopeAccessoryID(SymbolID, Accessory.NameID, CompID + delimiter + CompItemIDText, DRGSetting.ItemIDTextSize, DisplayAccryID, j)
+                                                newSymbolProp.UpdateEnvelopeAccessoryID(SymbolID, Accessory.NameID, CompID + delimiter + CompItemIDText, DRGSetting.ItemIDTextSize, DisplayAccryID, I)
                                             Else
-                                                newSymbolProp.UpdateEnvelopeAccessoryID(SymbolID, Accessory.NameID, CompItemIDText, DRGSetting.ItemIDTextSize, DisplayAccryID, j)
+                                                newSymbolProp.UpdateEnvelopeAccessoryID(SymbolID, Accessory.NameID, CompItemIDText, DRGSetting.ItemIDTextSize, DisplayAccryID, I)
                                             End If
                                             If DisplayAccryID Then
                                                 If IsChild Then
@@ -678,9 +685,9 @@ Friend Class ItemIDUtility
                                         Else
                                             If CompID <> "" And CompItemIDText <> "" Then
                                                 newSymbolProp.UpdateAccessoryItemID(SymbolID, Accessory.NameID, CompID + delimiter + CompItemIDText,
-                                                             DRGSetting.ItemIDTextSize, DisplayAccryID, j)
+                                                             DRGSetting.ItemIDTextSize, DisplayAccryID, I)
                                             Else
-                                                newSymbolProp.UpdateAccessoryItemID(SymbolID, Accessory.NameID, CompItemIDText, DRGSetting.ItemIDTextSize, DisplayAccryID, j)
+                                                newSymbolProp.UpdateAccessoryItemID(SymbolID, Accessory.NameID, CompItemIDText, DRGSetting.ItemIDTextSize, DisplayAccryID, I)
                                             End If
                                             If DisplayAccryID Then
                                                 If IsChild Then
@@ -698,9 +705,9 @@ Friend Class ItemIDUtility
                                         If isEnvelope Then
                                             If CompID <> "" And CompItemIDText <> "" Then
                                                 newSymbolProp.UpdateEnvelopeAccessoryID(SymbolID, HydAccessories.Item(j).NameID, CompID + delimiter + CompItemIDText,
-                                                        DRGSetting.ItemIDTextSize, DisplayAccryID, I)
+                                                        DRGSetting.ItemIDTextSize, DisplayAccryID, j)
                                             Else
-                                                newSymbolProp.UpdateEnvelopeAccessoryID(SymbolID, HydAccessories.Item(j).NameID, CompItemIDText, DRGSetting.ItemIDTextSize, DisplayAccryID, I)
+                                                newSymbolProp.UpdateEnvelopeAccessoryID(SymbolID, HydAccessories.Item(j).NameID, CompItemIDText, DRGSetting.ItemIDTextSize, DisplayAccryID, j)
                                             End If
                                             If DisplayAccryID Then
                                                 If IsChild Then
@@ -1029,11 +1036,15 @@ Friend Class ItemIDUtility
                 End If
             End If
             If IsNumeric(itemIDtocheck) Then
-                ' A numeric text that contains a dot is counted by the part after its last dot.
+                ' A numeric text that contains a dot is counted by the part before its last dot,
+                ' or by the part after it when the dot comes first.
                 If itemIDtocheck.Contains(".") = False Then
                     Return CInt(itemIDtocheck)
                 Else
                     Dim Index As Integer = itemIDtocheck.LastIndexOf(".")
+                    If Index > 0 Then
+                        Return CInt(itemIDtocheck.Substring(0, Index))
+                    End If
                     Return CInt(itemIDtocheck.Substring(Index + 1, itemIDtocheck.Length - 1 - Index))
                 End If
             Else
@@ -1041,7 +1052,7 @@ Friend Class ItemIDUtility
             End If
         Catch ex As Exception
         End Try
-        Return itemID
+        Return -1
     End Function
 
     ''' <summary>
@@ -2161,9 +2172,9 @@ Friend Class ItemIDUtility
             Return existingNum
         Else
             ' Otherwise the first gap above the start is filled: start 1 with {1, 2, 4} gives "3".
-            For i = 0 To ItemSeqNumberSortedList.Count - 1
-                If ItemSeqNumberSortedList.GetByIndex(i) > ItemSeqStartNum And ItemSeqNumberSortedList.GetByIndex(i) <> i + ItemSeqStartNum Then
-                    existingNum = i + ItemSeqStartNum
+            For i As Integer = ItemSeqStartNum To CInt(ItemSeqNumberSortedList.GetByIndex(ItemSeqNumberSortedList.Count - 1))
+                If Not ItemSeqNumberSortedList.ContainsKey(i) Then
+                    existingNum = i
                     Return existingNum
                 End If
             Next
@@ -2352,19 +2363,15 @@ Friend Class ItemIDUtility
             Else
                 Dim seqNum As Integer = 0
                 Dim CharAsString As String = LastID
-                For i As Integer = ItemIDStratWith.Length - 2 To 1 Step -1
+                For i As Integer = ItemIDStratWith.Length - 2 To 0 Step -1
                     Dim Val As String = ItemIDStratWith.Substring(i, 1)
                     If Not IsNumeric(Val) Then
-                        If seqNum = 0 Then
-                            seqNum = Asc(Val) - 64
-                        Else
-                            seqNum = Asc(Val) - 1664 + seqNum
-                        End If
                         CharAsString = Val + CharAsString
                     Else
-                        Return seqNum
+                        Exit For
                     End If
                 Next
+                seqNum = ConvertIDTextSeqNumber(CharAsString)
                 Return seqNum
             End If
         End If
