@@ -108,6 +108,8 @@ Partial Public Class FPartsList
         Catch ex As System.Exception
             MsgBox(resManager.GetString("NoPartsListFormatExistsCreateAPartsListFormatAndTryAgain"))
             Exit Sub
+        Finally
+            ReadStream.Close()
         End Try
 
         ' A PartsList entry without formats also leaves the combo box empty.
@@ -163,7 +165,7 @@ Partial Public Class FPartsList
                     ' The assembly prefix is removed from the item number before the format test.
                     ' For AssemblyID "A1" and item "A12B", the test sees "2B".
                     If partsListTable.Rows(currentIndex).Item(0).Trim.StartsWith(AsmPrefixString) Then
-                        CurrentItemNo = partsListTable.Rows(currentIndex).Item(0).ToString.Replace(AsmPrefixString, "")
+                        CurrentItemNo = partsListTable.Rows(currentIndex).Item(0).ToString.TrimStart.Substring(AsmPrefixString.Length)
                     End If
                 End If
                 If isItemNoInNumberAlphabetForm(CurrentItemNo, NamingFormatPrefix, NamingFormatSuffix) Then
@@ -360,7 +362,7 @@ Partial Public Class FPartsList
                 CurrentItemNo = partsListTable.Rows(currentIndex).Item(0)
                 If AsmPrefixString.Trim <> "" Then
                     If partsListTable.Rows(currentIndex).Item(0).Trim.StartsWith(AsmPrefixString) Then
-                        CurrentItemNo = partsListTable.Rows(currentIndex).Item(0).ToString.Replace(AsmPrefixString, "")
+                        CurrentItemNo = partsListTable.Rows(currentIndex).Item(0).ToString.TrimStart.Substring(AsmPrefixString.Length)
                     End If
                 End If
                 ' Grouping here follows NamingFormatOption1; only the item number format test
