@@ -25,6 +25,7 @@ Partial Public Class FPartsList
         MinimumSize = New Size(PanelTop.Width + CUtility.ChangeDimValueAccordingToDPI(5, Me), PanelTop.Height + CUtility.ChangeDimValueAccordingToDPI(30, Me))
         Me.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedDialog
         Dim grp As System.Drawing.Graphics = Me.CreateGraphics()
+        grp.Dispose()
 
         Me.Width = PanelTop.Width + CUtility.ChangeDimValueAccordingToDPI(15, Me)
         Me.Height = PanelTop.Height + CUtility.ChangeDimValueAccordingToDPI(30, Me)
@@ -67,7 +68,7 @@ Partial Public Class FPartsList
         If DataGridPartsList.SelectedRows.Count = 0 Then
             Return
         End If
-        If MsgBox(resManager.GetString("AreYouSureYouWantToDeleteTheSelectedItem"), MsgBoxStyle.Critical + MsgBoxStyle.YesNo + MsgBoxStyle.Question, Text) = vbYes Then
+        If MsgBox(resManager.GetString("AreYouSureYouWantToDeleteTheSelectedItem"), MsgBoxStyle.YesNo + MsgBoxStyle.Question, Text) = vbYes Then
             ' Only the first selected row is removed.
             DataGridPartsList.Rows.RemoveAt(DataGridPartsList.SelectedRows(0).Index)
         End If
@@ -227,6 +228,7 @@ Partial Public Class FPartsList
         ElseIf CurrentFormat.Heading = "NoHeader" Then
             IsHeader = False
         End If
+        Try
         ' The loop stops at Count - 4, so the last three grid columns are neither formatted nor
         ' written to the sheet.
         For i As Integer = 0 To DataGridPartsList.Columns.Count - 4
@@ -245,7 +247,7 @@ Partial Public Class FPartsList
             If DataGridPartsList.Columns(i).Name.ToUpperInvariant = "QUANTITY" Then
                 worksheet.Range(RangeStr).NumberFormat = "0"
             ElseIf ComponentData.IsNumericProperty(DataGridPartsList.Columns(i).Name) Then
-                worksheet.Range(RangeStr).NumberFormat = "0" & CurrentCultureDecimalSaperator & "00"
+                worksheet.Range(RangeStr).NumberFormat = "0.00"
             ElseIf ComponentData.IsPropertyCurencyType(DataGridPartsList.Columns(i).Name) Then
                 ' This format is assigned through NumberFormatLocal, which Excel reads in the
                 ' user's locale, the same locale the decimal separator above comes from.
@@ -267,7 +269,7 @@ Partial Public Class FPartsList
                 If Not DataGridPartsList.Rows(rCtr).Cells(colCtr).Value Is Nothing Then
                     wkRange.Cells(cellstartRowIndex + rCtr, StartingColumn + colCtr) = DataGridPartsList.Rows(rCtr).Cells(colCtr).Value.ToString
                 End If
-                wkRange.Columns(StartingRow + rCtr).AutoFit()
+                wkRange.Columns(StartingColumn + colCtr).AutoFit()
             Next colCtr
         Next rCtr
 
@@ -303,8 +305,10 @@ Partial Public Class FPartsList
             MsgBox(ex.Message & Environment.NewLine & resManager.GetString("ItMayBeOpenInAnotherApplication"), , Text)
         End Try
 
+        Finally
         ' Excel is closed whether the user saved, cancelled or the save failed.
-        excel.Quit()
+            excel.Quit()
+        End Try
 
         excel = Nothing
         workbook = Nothing
@@ -438,9 +442,9 @@ Partial Public Class FPartsList
                         Return False
                     Else
                         ' If prefixes and numeric suffixes tie, the third character of each
-                        ' original string decides the order.
-                        Dim ToComapreAlpha As Char = (StringToComapre.ToCharArray())(2)
-                        Dim ComapreWithAlpha As Char = (StringComapreWith.ToCharArray())(2)
+                        ' original string, or none when shorter, decides the order.
+                        Dim ToComapreAlpha As Char = If(StringToComapre.Length > 2, (StringToComapre.ToCharArray())(2), ChrW(0))
+                        Dim ComapreWithAlpha As Char = If(StringComapreWith.Length > 2, (StringComapreWith.ToCharArray())(2), ChrW(0))
                         If IsNumeric(ToComapreAlpha, 0) And IsNumeric(ComapreWithAlpha, 0) Then
                             If Math.Abs(CDbl(ToComapreAlpha.ToString())) > Math.Abs(CDbl(ComapreWithAlpha.ToString())) Then Return True
                             If Math.Abs(CDbl(ToComapreAlpha.ToString())) < Math.Abs(CDbl(ComapreWithAlpha.ToString())) Then Return False
