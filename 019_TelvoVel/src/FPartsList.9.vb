@@ -321,6 +321,7 @@ Partial Public Class FPartsList
 
                 Try
                     Dim ObjIDList As New ObjectIdCollection()
+                    Dim UpdatedRows As New System.Collections.Generic.List(Of Integer)
 
                     For r As Integer = 0 To DataGridPartsList.Rows.Count - 1
                         If DataGridPartsList.Rows(r).Tag = 1 Then
@@ -416,10 +417,7 @@ Partial Public Class FPartsList
                                     End If
                                 End If
                             Next
-                            DataGridPartsList.Rows(r).Cells(IndexOfEditedColumn).Tag = 0
-                            ' Clearing the row mark makes a later update skip this row until it is
-                            ' edited again.
-                            DataGridPartsList.Rows(r).Tag = 0
+                            UpdatedRows.Add(r)
                         End If
                     Next
                     ' The system and its parts tables are refreshed inside the same transaction,
@@ -427,11 +425,20 @@ Partial Public Class FPartsList
                     UpdateActiveHyDrawSystem(ObjIDList, True)
                     UpdatePartListTableforActiveSystem(ObjIDList, True)
                     tr.Commit()
+                    For Each ur As Integer In UpdatedRows
+                        For c As Integer = 0 To DataGridPartsList.Columns.Count - 1
+                            DataGridPartsList.Rows(ur).Cells(c).Tag = 0
+                        Next
+                        ' Clearing the row mark makes a later update skip this row until it is
+                        ' edited again.
+                        DataGridPartsList.Rows(ur).Tag = 0
+                    Next
                 Catch ex As Autodesk.AutoCAD.Runtime.Exception
                     ' Only AutoCAD exceptions are caught here. Any other exception leaves through
                     ' the Using blocks, and disposing an uncommitted transaction also discards the
                     ' edits.
                     tr.Abort()
+                    MsgBox(ex.Message, vbOKOnly, Text)
                 End Try
             End Using
         End Using
