@@ -99,10 +99,9 @@ Public Class FSelectSymbol
                 LibraryID = HyDrawGenData.GetLibraryID("Hydraulic Symbols")
             End If
 
-            ' Returning here skips the remaining rows and the empty-list close below, leaving the
-            ' list empty with Insert disabled.
+            ' A library that still cannot be resolved skips only this row.
             If LibraryID = 0 Then
-                Return
+                Continue For
             End If
 
             Dim OtherDetailsTable As DataTable = HyDrawGenData.GetLibraryDetail(LibraryID)
@@ -127,8 +126,9 @@ Public Class FSelectSymbol
 
             If tablegifpath IsNot Nothing Then
 
-                ' PhysicalPath is declared outside this loop, so the last readable Path wins, and
-                ' a failed read keeps the value it had before.
+                ' PhysicalPath is reset for each symbol, so the last readable Path wins, and
+                ' a failed read keeps the value from an earlier row of this symbol.
+                PhysicalPath = String.Empty
                 For iColumn As Integer = 0 To tablegifpath.Rows.Count - 1
                     Try
                         PhysicalPath = CStr(tablegifpath.Rows(iColumn)("Path"))
@@ -180,11 +180,17 @@ Public Class FSelectSymbol
             ' Missing files do not affect the cell size; they get the placeholder image later.
             If File.Exists(lSymbol.Value & "\" & lSymbol.Key & ".gif") = True Then
                 fs = New FileStream((lSymbol.Value & "\" & lSymbol.Key & ".gif"), FileMode.Open, FileAccess.Read)
-                imageX = RemoveWhiteSpaceFromImage(System.Drawing.Bitmap.FromStream(fs))
-                fs.Close()
-                fs.Dispose()
+                Try
+                    Using decoded As Image = System.Drawing.Bitmap.FromStream(fs)
+                        imageX = RemoveWhiteSpaceFromImage(decoded)
+                    End Using
+                Finally
+                    fs.Close()
+                    fs.Dispose()
+                End Try
                 ImageWidth = imageX.Width
                 ImageHeight = imageX.Height
+                imageX.Dispose()
                 If ImageWidth > 256 Then
                     ImageWidth = 256
                 End If
@@ -213,9 +219,14 @@ Public Class FSelectSymbol
         For Each lSymbol As KeyValuePair(Of String, String) In linkedSymbols
             If File.Exists(lSymbol.Value & "\" & lSymbol.Key & ".gif") = True Then
                 fs = New FileStream((lSymbol.Value & "\" & lSymbol.Key & ".gif"), FileMode.Open, FileAccess.Read)
-                removewhitespacedImage = RemoveWhiteSpaceFromImage(System.Drawing.Bitmap.FromStream(fs))
-                fs.Close()
-                fs.Dispose()
+                Try
+                    Using decoded As Image = System.Drawing.Bitmap.FromStream(fs)
+                        removewhitespacedImage = RemoveWhiteSpaceFromImage(decoded)
+                    End Using
+                Finally
+                    fs.Close()
+                    fs.Dispose()
+                End Try
                 ' Every cell bitmap is exactly ImageSize, so the ImageList never stretches a
                 ' symbol. Smaller symbols sit at the top left.
                 image2 = New Bitmap(ImageListImage.ImageSize.Width, ImageListImage.ImageSize.Height)
@@ -232,6 +243,7 @@ Public Class FSelectSymbol
                     End If
                     graph.DrawImage(removewhitespacedImage, 0, 0, CInt(removewhitespacedImage.Width * scale) - 1, CInt(removewhitespacedImage.Height * scale) - 1)
                 End If
+                graph.Dispose()
                 ImageListImage.Images.Add(image2)
                 removewhitespacedImage.Dispose()
                 ' imageKey matches the image index because each pass adds exactly one image and
@@ -247,6 +259,7 @@ Public Class FSelectSymbol
                 image2 = New Bitmap(ImageListImage.ImageSize.Width, ImageListImage.ImageSize.Height)
                 graph = Graphics.FromImage(image2)
                 graph.DrawImage(removewhitespacedImage, 0, 0)
+                graph.Dispose()
                 ImageListImage.Images.Add(image2)
                 myListViewItem = New ListViewItem("", imageKey)
                 myListViewItem.Tag = lSymbol.Key
@@ -275,6 +288,7 @@ Public Class FSelectSymbol
             ' throw, so the untrimmed copy is returned instead.
             Dim imageSize As New Rectangle(minX, minY, maxX - minX, maxY - minY)
             Dim retBmp As Bitmap = objBmp.Clone(imageSize, objBmp.PixelFormat)
+            objBmp.Dispose()
             Return retBmp
         Catch ex As Exception
             Return objBmp
