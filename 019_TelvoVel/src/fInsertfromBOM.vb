@@ -113,6 +113,7 @@ Friend Class fInsertfromBOM
             ' Must be reset before the header row is read, because ConvertArraytoStringArray only
             ' ever adds to this count.
             usedColumnNumber = 0
+            QTYColumnNo = 0
 
             ' An empty row box means row 1. Text that CInt cannot convert lands in the outer Catch
             ' as an invalid file.
@@ -130,16 +131,14 @@ Friend Class fInsertfromBOM
                     If rowValues(colIndex) IsNot Nothing Then
                         If rowValues(colIndex) <> String.Empty Then
                             LVBOM.Columns.Add(rowValues(colIndex))
-                            ' Header matching upper-cases the cell. The localized part number and
-                            ' model code strings are compared as returned, so they only match when
-                            ' stored in upper case. The localized quantity string is upper-cased
-                            ' first.
+                            ' Header matching upper-cases the cell. The localized part number,
+                            ' model code and quantity strings are upper-cased first.
                             If Not IsSearchByModelCode Then
-                                If rowValues(colIndex).ToUpperInvariant() = "PART NUMBER" Or rowValues(colIndex).ToUpperInvariant() = "PARTNUMBER" Or rowValues(colIndex).ToUpperInvariant() = resManager.GetString("PartNumber") Then
+                                If rowValues(colIndex).ToUpperInvariant() = "PART NUMBER" Or rowValues(colIndex).ToUpperInvariant() = "PARTNUMBER" Or rowValues(colIndex).ToUpperInvariant() = resManager.GetString("PartNumber").ToUpperInvariant() Then
                                     codeColumnIndex = colIndex
                                 End If
                             Else
-                                If rowValues(colIndex).ToUpperInvariant() = "MODEL CODE" Or rowValues(colIndex).ToUpperInvariant() = "MODELCODE" Or rowValues(colIndex).ToUpperInvariant() = resManager.GetString("ModelCode") Then
+                                If rowValues(colIndex).ToUpperInvariant() = "MODEL CODE" Or rowValues(colIndex).ToUpperInvariant() = "MODELCODE" Or rowValues(colIndex).ToUpperInvariant() = resManager.GetString("ModelCode").ToUpperInvariant() Then
                                     codeColumnIndex = colIndex
                                 End If
                             End If
@@ -154,9 +153,9 @@ Friend Class fInsertfromBOM
 
             ' The found column is written back in the form the box already uses: as a number when
             ' it starts with a digit, otherwise as a letter. Index 2 becomes "3" or Chr(67) = "C".
-            ' The letter form only reaches Z.
+            ' The letter form only reaches Z, so later columns are written as numbers.
             If codeColumnIndex <> -1 Then
-                If Char.IsDigit(CChar(TxtModelCode.Text)) Then
+                If Char.IsDigit(CChar(TxtModelCode.Text)) Or codeColumnIndex >= 26 Then
                     TxtModelCode.Text = CStr(codeColumnIndex + 1)
                 Else
                     TxtModelCode.Text = CStr(Chr(codeColumnIndex + 1 + 64))
@@ -525,11 +524,18 @@ Friend Class fInsertfromBOM
                                 allInserted = False
                             Else
                                 quantity = 1
-                                If QTYColumnNo = 1 Then
-                                    quantity = CInt(LVBOM.Items(rowIndex).Text.Trim())
-                                ElseIf QTYColumnNo > 1 Then
-                                    quantity = CInt(LVBOM.Items(rowIndex).SubItems(QTYColumnNo - 1).Text.Trim())
-                                End If
+                                Try
+                                    If QTYColumnNo = 1 Then
+                                        quantity = CInt(LVBOM.Items(rowIndex).Text.Trim())
+                                    ElseIf QTYColumnNo > 1 Then
+                                        quantity = CInt(LVBOM.Items(rowIndex).SubItems(QTYColumnNo - 1).Text.Trim())
+                                    End If
+                                Catch ex As System.Exception
+                                    quantity = 0
+                                    AddLogText("Row No. " & CStr(rowIndex + 1) & " : " & ex.Message)
+                                    LVBOM.Items(rowIndex).BackColor = System.Drawing.Color.Red
+                                    allInserted = False
+                                End Try
 
                                 For count = 1 To quantity
                                     If Not firstInserted Then
@@ -589,6 +595,7 @@ Friend Class fInsertfromBOM
                                                 insertY = promptRes.Value.Y
                                                 If InsertSymbol(modelCode, insertX, insertY, symbolId, False, rowIndex) Then
                                                     LVBOM.Items(rowIndex).BackColor = System.Drawing.Color.PaleGreen
+                                                    symbolProp.UpdateAllDisplayPropertyValue(symbolId)
                                                 Else
                                                     LVBOM.Items(rowIndex).BackColor = System.Drawing.Color.Red
                                                     allInserted = False
@@ -601,6 +608,7 @@ Friend Class fInsertfromBOM
                                             If InsertSymbol(modelCode, insertX, insertY, symbolId, False, rowIndex) Then
                                                 LVBOM.Items(rowIndex).BackColor = System.Drawing.Color.PaleGreen
                                                 RelocateSybmol(doc, symbolId, xMax, leftCorner, maxHeight, symbolProp, prevHeight)
+                                                symbolProp.UpdateAllDisplayPropertyValue(symbolId)
                                                 GetSybmolInsertionData(doc, symbolId, leftCorner, prevHeight)
                                             Else
                                                 LVBOM.Items(rowIndex).BackColor = System.Drawing.Color.Red
@@ -770,6 +778,7 @@ Friend Class fInsertfromBOM
             Else
                 AddLogText("Row No. " & CStr(RowNumber + 1) & " : " & resManager.GetString("PartNumber") & " '" & modelCode & "' " & resManager.GetString("DoesNotExistsInTheLibraryOrNoSymboIIsLinkedWithIt"))
             End If
+            compData.Dispose()
             Return False
         Else
             ' Several linked symbols let the user pick one. An empty name means the choice was
@@ -787,6 +796,7 @@ Friend Class fInsertfromBOM
                         End If
                     Next
                 Else
+                    compData.Dispose()
                     Return False
                 End If
             Else
@@ -803,6 +813,8 @@ Friend Class fInsertfromBOM
             End If
             If libraryId = 0 Then
                 AddLogText(resManager.GetString("TheSymbolDoesnotExistInYourLibrary"))
+                genData.Dispose()
+                compData.Dispose()
                 Return False
             Else
                 dtSymbols = genData.GetLibraryDetail(libraryId)
@@ -880,6 +892,8 @@ Friend Class fInsertfromBOM
                 Else
                     util = Nothing
                     AddLogText(resManager.GetString("TheSymbolDoesnotExistInYourLibrary"))
+                    genData.Dispose()
+                    compData.Dispose()
                     Return False
                 End If
             End If
@@ -946,8 +960,12 @@ Friend Class fInsertfromBOM
         LoadPartslistFormats()
 
         Dim format As Formats = Nothing
-        Dim sDefaultFormat As String = oPartsList.Lists("PartsList").DefaultFormat
-        Dim customformats() As Formats = oPartsList.Lists("PartsList").Format
+        Dim sDefaultFormat As String = String.Empty
+        Dim customformats() As Formats = New Formats() {}
+        If oPartsList IsNot Nothing AndAlso oPartsList.Lists("PartsList").Format IsNot Nothing Then
+            sDefaultFormat = oPartsList.Lists("PartsList").DefaultFormat
+            customformats = oPartsList.Lists("PartsList").Format
+        End If
 
         For i As Integer = 0 To customformats.Length - 1
             If customformats(i).Name.Trim = sDefaultFormat.Trim Then
@@ -957,7 +975,7 @@ Friend Class fInsertfromBOM
         Next
 
         ' Only a format with a template path supplies the row and column defaults.
-        If Not format.TemplatePath = "" Then
+        If format IsNot Nothing AndAlso Not format.TemplatePath = "" Then
             TxtStartingRowNo.Text = format.StartRow
             TxtModelCode.Text = format.StartColumn
         End If
@@ -987,9 +1005,12 @@ Friend Class fInsertfromBOM
             fileName = util.SearchCriteriaSettingsFile
             reader = Nothing
             reader = New System.IO.StreamReader(fileName)
-            oSearchCriteria = CType(serializer.Deserialize(reader), SearchCriteria)
-            reader.Close()
-        Catch ex As Exception
+            Try
+                oSearchCriteria = CType(serializer.Deserialize(reader), SearchCriteria)
+            Finally
+                reader.Close()
+            End Try
+        Catch ex As System.Exception
         End Try
         Return oSearchCriteria
     End Function
@@ -1005,9 +1026,11 @@ Friend Class fInsertfromBOM
 
         Try
             oPartsList = CType(bf.Deserialize(reader), ListSettings)
-        Catch ex As Exception
+        Catch ex As System.Exception
             MsgBox(resManager.GetString("NoPartsListFormatExistsCreateAPartsListFormatAndTryAgain"), MsgBoxStyle.OkOnly, Nothing)
             Exit Sub
+        Finally
+            reader.Close()
         End Try
 
         If oPartsList.Lists("PartsList").Format Is Nothing Then
