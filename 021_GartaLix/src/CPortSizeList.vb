@@ -269,6 +269,7 @@ Friend Class CPortSizeList
         Dim SavI As Integer
         Dim J As Integer
         Dim SavS As String
+        Dim SavB As Boolean
 
 
         For I = 1 To mvarCount
@@ -305,6 +306,18 @@ Friend Class CPortSizeList
                     SavS = mvarCavityFootprintName(I)
                     mvarCavityFootprintName(I) = mvarCavityFootprintName(J)
                     mvarCavityFootprintName(J) = SavS
+                    SavS = mvarMounting(I)
+                    mvarMounting(I) = mvarMounting(J)
+                    mvarMounting(J) = SavS
+                    SavS = mvarNominalID(I)
+                    mvarNominalID(I) = mvarNominalID(J)
+                    mvarNominalID(J) = SavS
+                    SavB = mvarWithOring(I)
+                    mvarWithOring(I) = mvarWithOring(J)
+                    mvarWithOring(J) = SavB
+                    SavB = mvarWithThroughBoltHoles(I)
+                    mvarWithThroughBoltHoles(I) = mvarWithThroughBoltHoles(J)
+                    mvarWithThroughBoltHoles(J) = SavB
                 End If
 
             Next
