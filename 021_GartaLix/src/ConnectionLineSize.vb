@@ -175,6 +175,7 @@ Public Class ConnectionLineSize
         ' Called directly because setting an already checked radio button at 460 raises no
         ' CheckedChanged, which would leave the velocity empty.
         RadPressureLine_CheckedChanged(Nothing, Nothing)
+        PopulateNominalSize()
 
         ' Set last so that the text and selection changes above do not each rerun
         ' PopulateNominalSize through the text and material handlers.
@@ -283,7 +284,8 @@ Public Class ConnectionLineSize
         Dim oSymbolProp As New HyDrawCAD_InsertSymbol.SymbolProperty(acDoc)
 
         ' oSettings is Nothing if reading the settings at 455 failed.
-        Dim dSymbolSize As Double = oSettings.DisplayTextSize
+        Dim dSymbolSize As Double
+        If Not oSettings Is Nothing Then dSymbolSize = oSettings.DisplayTextSize
         Dim strConnType As String = mvarConnectionLineData.GetConnectionInternalName(oConnectionType)
 
         Dim actTrans As Transaction = acDoc.Database.TransactionManager.StartTransaction()
@@ -355,9 +357,11 @@ Public Class ConnectionLineSize
             acEnt.Dispose()
             actTrans.Commit()
         Catch ex As System.Exception
-            ' The exception is swallowed after the abort. The dialog still saves its settings and
-            ' closes with OK.
+            ' After the abort the error is shown and the dialog stays open without saving its
+            ' settings.
             actTrans.Abort()
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, Me.Text)
+            Exit Sub
         Finally 'All objects that are used outside the Using block should be disposed
             actTrans.Dispose()
             oBlockConnectionProp = Nothing
@@ -492,7 +496,7 @@ Public Class ConnectionLineSize
         Return Nothing
     End Function
     Friend Shared Sub AddXRecordData(ByVal acTrans As Transaction, ByVal acEntity As Entity, ByVal BufferIn As ResultBuffer)
-        ' Any failure is swallowed, so the caller cannot tell whether the data was written.
+        ' Any failure is passed on to the caller.
         Try
             ' The entity may be open for read; it is upgraded only long enough to add the
             ' dictionary.
@@ -523,6 +527,7 @@ Public Class ConnectionLineSize
                 acTrans.AddNewlyCreatedDBObject(acXRecord, True)
             End Try
         Catch
+            Throw
         End Try
     End Sub
     Friend Function GetBufferFromString(ByVal Str As String, ByVal AppName As String) As ResultBuffer
@@ -598,6 +603,7 @@ Public Class ConnectionLineSize
                 oDesignData = mvarConnectionLineData.GetDesignPropertiesForPhysicalConnectionChanged(CurntUnitType, oLineType)
                 oDisplayData = mvarConnectionLineData.GetDisplayPropertiesForPhysicalConnectionChanged(oLineType)
                 PopulateDGVColumns(oModelData)
+                AddUnitStringToColumnHeaderText()
                 Dim arrSizes(dtMaterials.Rows.Count - 1) As String
                 For i As Integer = 0 To dtMaterials.Rows.Count - 1
                     arrSizes(i) = dtMaterials.Rows(i).Item(0).ToString
