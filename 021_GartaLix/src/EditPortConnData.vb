@@ -557,7 +557,7 @@ Public Class EditPortConnData
         Try
             oattref.UpgradeOpen()
             Dim xdata = oattref.GetXDataForApplication("DualPortName")
-            Dim SubName As String
+            Dim SubName As String = String.Empty
             Dim MainPortName As String
 
             Dim txtno As Double
