@@ -187,6 +187,9 @@ Public Class fLinkCADFile
         Dim strFolderPath As String = DGVSearchResults.Rows.Item(e.RowIndex).Cells("FolderPath").Value
 
         Image1.Image = Nothing
+        Dim oldBackground As Image = Image1.BackgroundImage
+        Image1.BackgroundImage = Nothing
+        If Not oldBackground Is Nothing Then oldBackground.Dispose()
 
         If Not strFileName = String.Empty Then
             ' The path is always joined with "\", so files that File.Exists cannot find get no
