@@ -55,6 +55,7 @@ Public Class FetchPortFromLibrary
         resManager.UpdateFromResourceFile(Me.Controls, Me.Text)
         Me.Text = resManager.GetString("ConfigureExternalPort")
 
+        IsIntialize = True
     End Sub
 
     ''' <summary>
@@ -75,11 +76,12 @@ Public Class FetchPortFromLibrary
 
         Dim oGraphics As System.Drawing.Graphics
         oGraphics = Me.CreateGraphics
-        If oGraphics.DpiX = ChangeDimValueAccordingToDPI(120, Me) Then
+        If oGraphics.DpiX = 120 Then
             Me.Height = ChangeDimValueAccordingToDPI(380, Me)
         Else
             Me.Height = ChangeDimValueAccordingToDPI(300, Me)
         End If
+        oGraphics.Dispose()
         lblItemID.Visible = False
         txtItemID.Visible = False
         ' Hidden here because its handler saves through oDocument, which only the entity
@@ -89,8 +91,8 @@ Public Class FetchPortFromLibrary
         resManager.UpdateFromResourceFile(Me.Controls, Me.Text)
         Me.Text = resManager.GetString("ConfigureExternalPort")
 
-        ' Set last. PortDataRefresh does nothing while this is False, and only this constructor
-        ' sets it, so the designer's Checked = True on RadPressureLine cannot trigger a refresh
+        ' Set last. PortDataRefresh does nothing while this is False, and each constructor sets it
+        ' only at its end, so the designer's Checked = True on RadPressureLine cannot trigger a refresh
         ' before oPort exists.
         IsIntialize = True
     End Sub
@@ -327,7 +329,7 @@ Public Class FetchPortFromLibrary
                 If FromLoad Then
                     ' On load a port size already saved on the port takes priority over the
                     ' flow-based pick.
-                    If oPort.ModelData.Item("PortSize").Value.ToString <> String.Empty Then
+                    If oPort.ModelData.PropertyExists("PortSize") AndAlso oPort.ModelData.Item("PortSize").Value.ToString <> String.Empty Then
                         ComboPortSize.Text = oPort.ModelData.Item("PortSize").Value
                     Else
                         If L10 > 0 Then
@@ -345,7 +347,7 @@ Public Class FetchPortFromLibrary
                 End If
             End If
             If FromLoad Then
-                If oPort.ModelData.Item("Description").Value.ToString <> String.Empty Then
+                If oPort.ModelData.PropertyExists("Description") AndAlso oPort.ModelData.Item("Description").Value.ToString <> String.Empty Then
                     txtDescription.Text = oPort.ModelData.Item("Description").Value
                 Else
                     If oPortSizeList.Count > 0 Then
