@@ -79,10 +79,10 @@ Partial Public Class PropertyManager
                         'For blank old value Add new component id to accessory item id
                         strAccSubID = NewItemID & Str2 & strAccSubID
                     Else
-                        ' Contains looks anywhere in the accessory id, but Remove cuts the first
-                        ' OldValue.Length characters. For example, old "12", accessory "12.1" and
+                        ' StartsWith checks that the accessory id begins with the old id, and Remove
+                        ' cuts those OldValue.Length characters. For example, old "12", accessory "12.1" and
                         ' new "15" give ".1", then "15.1".
-                        If OldValue <> strAccSubID And strAccSubID.Contains(OldValue) = True Then
+                        If OldValue <> strAccSubID And strAccSubID.StartsWith(OldValue) = True Then
                             'Remove old component id from accessory item id
                             strAccSubID = strAccSubID.Remove(0, istart)
                             strAccSubID = NewItemID & strAccSubID
@@ -112,7 +112,7 @@ Partial Public Class PropertyManager
 
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
