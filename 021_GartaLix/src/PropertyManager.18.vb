@@ -55,7 +55,7 @@ Partial Public Class PropertyManager
                                 ' For justified text, AutoCAD derives Position from
                                 ' AlignmentPoint, so the alignment point is the anchor that keeps
                                 ' ITEM# in place.
-                                ReplacedSymbolDisplayPropLocationDict.Add(attDef.Tag.ToString, DirectCast(attDef, DBText).AlignmentPoint)
+                                ReplacedSymbolDisplayPropLocationDict.Add(attDef.Tag.ToString, If(attDef.IsDefaultAlignment, DirectCast(attDef, DBText).Position, DirectCast(attDef, DBText).AlignmentPoint))
                             Else
                                 ReplacedSymbolDisplayPropLocationDict.Add(attDef.Tag.ToString, DirectCast(attDef, DBText).Position)
                             End If
