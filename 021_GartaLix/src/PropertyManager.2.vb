@@ -91,6 +91,7 @@ Partial Public Class PropertyManager
                 If Not HyDrawCAD_ObjectsManager.HyDrawObjectsManager.HyDSystemCol.ContainsKey(oDocument.Window.Handle) Then
                     Dim ocommand As New HyDrawCAD_CommonFunction.CCommand
                     ocommand.ShowStatusMessage(resManager.GetString("Updating") & " " & resManager.GetString("HyDrawPropertyManager"))
+                    oHydrwSystem = Nothing
                     PopulatePropertyManager()
                     ocommand.HideStausMessage()
                     ocommand = Nothing
@@ -352,7 +353,8 @@ Partial Public Class PropertyManager
                     ' match, SelectedObjects is set to Nothing. The array grows by one per match.
                     For Z As Integer = 0 To oSelectionSet.Count - 1
                         CurrentSymbolID = oSelectionSet.Item(Z).ObjectId
-                        Dim oComp As Object = oHydrwSystem.GetItembyID(CurrentSymbolID.Handle.Value)
+                        Dim oComp As Object = Nothing
+                        If Not oHydrwSystem Is Nothing Then oComp = oHydrwSystem.GetItembyID(CurrentSymbolID.Handle.Value)
                         If Not oComp Is Nothing Then
                             If objects Is Nothing Then
                                 ReDim Preserve objects(0)
