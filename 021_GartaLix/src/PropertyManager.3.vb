@@ -106,6 +106,7 @@ Partial Public Class PropertyManager
             tm.Commit()
         Catch ex As Exception
             tm.Abort()
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, Caption)
         Finally
             tm.Dispose()
         End Try
@@ -190,6 +191,7 @@ Partial Public Class PropertyManager
             tm.Commit()
         Catch ex As Exception
             tm.Abort()
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, Caption)
         Finally
             tm.Dispose()
         End Try
