@@ -156,6 +156,7 @@ Partial Public Class PropertyManager
                     oInitialAccessories = Nothing : oAccessoriesItem = Nothing
                 End If
             Catch ex As System.Exception
+                MessageBox.Show(ex.Message, "ModifyAccessory", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End Using
     End Sub
