@@ -30,12 +30,12 @@ Partial Public Class PropertyManager
     ''' </summary>
     Private Sub HyDrawPropertyGrid_AccessoryNewButtonClick(sender As Object, e As EventArgs) Handles HyDrawPropertyGrid.AccessoryNewButtonClick
         Dim oComponent As Object = HyDrawPropertyGrid.SelectedObject
-        Dim selectedAccBalloonType = DrgSetting.AccessoryBalloonType
         ' The count is taken before the dialog runs, so zero means the component had no
         ' accessories when the button was clicked. The balloon and sub item ID steps below
         ' rely on this.
         Dim noOfExistingAcc As Integer = oComponent.Accessories.count
         DrgSetting = HyDrawCAD2021_Utility.CUtility.ReadData(oDocument)
+        Dim selectedAccBalloonType = DrgSetting.AccessoryBalloonType
         If Not oComponent Is Nothing Then
             ' Snapshot of the existing accessories keyed by NameID. A duplicate NameID makes
             ' Collection.Add throw.
@@ -144,6 +144,7 @@ Partial Public Class PropertyManager
                 ' ShowModalDialog shows the form modally with the AutoCAD main window as its
                 ' owner.
                 Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(PropertyForm)
+                PropertyForm.Dispose()
                 PropertyForm = Nothing
             End If
         End If
@@ -166,6 +167,7 @@ Partial Public Class PropertyManager
                 EditPortConnData.SetResourceManager(resManager)
                 Dim frm = New EditPortConnData(oSelectedComp, oEntity, DrgSetting.DrawingUnit)
                 Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(frm)
+                frm.Dispose()
                 frm = Nothing
             End If
             HyDrawCAD_ObjectsManager.HyDrawObjectsManager.UpdateActiveHyDrawSystem(oEntity.ObjectId)
@@ -203,10 +205,16 @@ Partial Public Class PropertyManager
                                 UpdateIncludeInParrtList(oSelectedComp, checkedstatus, ExcludeAccresult)
                             Next
                         Else
-                            ' A single selection only removes the item by its symbol handle
-                            ' here. The parts list flag is not updated on this path.
+                            ' A single selection updates the parts list flag. The item is
+                            ' removed by its symbol handle only when it is excluded.
                             HyDrawPropertyGrid.SelectedObject = oSelectedComp
-                            oHydrwSystem.RemoveItembyID(oSelectedComp.Symbol.ShapeID)
+                            If checkedstatus AndAlso oSelectedComp.accessories.count > 0 Then
+                                ExcludeAccresult = ExcludeAccessories()
+                            End If
+                            UpdateIncludeInParrtList(oSelectedComp, checkedstatus, ExcludeAccresult)
+                            If checkedstatus Then
+                                oHydrwSystem.RemoveItembyID(oSelectedComp.Symbol.ShapeID)
+                            End If
                         End If
                     Else
                         If checkedstatus Then
@@ -243,15 +251,16 @@ Partial Public Class PropertyManager
             End If
 
             FExcludeAccessories.SetResourceManager(resManager)
-            Dim dlg As New FExcludeAccessories(DrgSetting)
-            ' The settings passed to the dialog are saved whether the answer is Yes or not.
-            If dlg.ShowDialog = DialogResult.Yes Then
-                HyDrawCAD2021_Utility.CUtility.SaveData(DrgSetting, oDocument)
-                Return True
-            Else
-                HyDrawCAD2021_Utility.CUtility.SaveData(DrgSetting, oDocument)
-                Return False
-            End If
+            Using dlg As New FExcludeAccessories(DrgSetting)
+                ' The settings passed to the dialog are saved whether the answer is Yes or not.
+                If dlg.ShowDialog = DialogResult.Yes Then
+                    HyDrawCAD2021_Utility.CUtility.SaveData(DrgSetting, oDocument)
+                    Return True
+                Else
+                    HyDrawCAD2021_Utility.CUtility.SaveData(DrgSetting, oDocument)
+                    Return False
+                End If
+            End Using
         Catch ex As System.Exception
             Return False
         End Try
