@@ -77,7 +77,12 @@ Partial Public Class PropertyManager
                         IncludeAccessoryIds(acEntity, SelectedComp.accessories, False)
                         If SelectedComp.internalproperties.item("IncludedAccessoriesinPartsList") Is Nothing Then
                             oSymbolProperty.AddIncludeAccInPLInternalProperty(acEntity)
-                            CheckIncludeAccessoryInpartsListAndAdd(DirectCast(SelectedComp, HyDrawSystem.Component))
+                            Dim propitem As New PropertySpec()
+                            propitem.Name = "IncludedAccessoriesinPartsList"
+                            propitem.InternalName = "IncludedAccessoriesinPartsList"
+                            propitem.Value = True
+                            propitem.IsReadonly = True
+                            SelectedComp.internalproperties.AddProperty(propitem)
                         End If
                         SelectedComp.internalproperties.item("IncludedAccessoriesinPartsList").value = False
                         oSymbolProperty.UpadateInternalPropertyValue(acEntity, SelectedComp.internalproperties.item("IncludedAccessoriesinPartsList"))
