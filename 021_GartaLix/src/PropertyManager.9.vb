@@ -51,7 +51,7 @@ Partial Public Class PropertyManager
         ' Reassigning the selected object makes the grid show the copied values.
         HyDrawPropertyGrid.SelectedObject = crtObj
 
-        If crtObj.InternalProperties.Item("DataSource") Is Nothing Then
+        If crtObj Is Nothing OrElse crtObj.InternalProperties.Item("DataSource") Is Nothing Then
             HyDrawPropertyGrid.ModelSaveButtonEnabled = True
         Else
             If crtObj.InternalProperties.Item("DataSource").Value = "0" Then
