@@ -77,6 +77,7 @@ Public Class SelectCavity
                 cmbCategory.SelectedItem = resManager.GetString("AllCategories")
             End If
         Catch ex As Exception
+            Windows.Forms.MessageBox.Show(ex.Message, Me.Text, Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
 
         End Try
     End Sub
