@@ -34,7 +34,7 @@ Partial Class SelectFromMasterList
         Me.lsbValues.FormattingEnabled = True
         Me.lsbValues.Location = New System.Drawing.Point(6, 19)
         Me.lsbValues.Name = "lsbValues"
-        Me.lsbValues.Size = New System.Drawing.Size(307, 238)
+        Me.lsbValues.Size = New System.Drawing.Size(307, 186)
         Me.lsbValues.TabIndex = 0
         '
         'txtPropertyName
