@@ -364,6 +364,7 @@ Friend Class FHoseID
             End If
             oAcTrans.Commit()
         Catch ex As Exception
+            IdenticalSymbols = False
             oAcTrans.Abort()
         Finally
             oAcTrans.Dispose()
@@ -460,8 +461,12 @@ Friend Class FHoseID
                                 If oHyDwSetting.GroupByComponentCode Then
                                     If UCase(ArrComponents(I).ComponentType) = UCase(ArrComponents(I + 1).ComponentType) And ArrComponents(I).ComponentType.Trim <> "" And ArrComponents(I + 1).ComponentType.Trim <> "" Then
                                         CompTypeArray(I + 1) = CompTypeArray(I)
+                                        ReferCount(I + 1) = ReferCount(I) + 1
+                                        CheckIdenticalCount(I + 1) = 0
                                     Else
                                         CompTypeArray(I + 1) = oSymbolProperty.GetPropertyStoredInXRecord(ArrComponents(I + 1).SymbolObjID, "ComponentCode")
+                                        ReferCount(I + 1) = NumberStartAt
+                                        CheckIdenticalCount(I + 1) = 0
                                     End If
                                 Else
                                     If CheckIdenticalCount(I) = 0 Then
@@ -496,7 +501,7 @@ Friend Class FHoseID
                 ReferCount(I + 1) = NumberStartAt + 1
                 NumberStartAt = NumberStartAt + 1
             Else
-                If oHyDwSetting.GroupByComponentCode = True And oHyDwSetting.HoseItemIDSameAsComponent = True Then CompTypeArray(I + 1) = oSymbolProperty.GetPropertyStoredInXRecord(ArrComponents(I + 1).SymbolObjID, "ComponentCode")
+                If oHyDwSetting.GroupByComponentCode = True Then CompTypeArray(I + 1) = oSymbolProperty.GetPropertyStoredInXRecord(ArrComponents(I + 1).SymbolObjID, "ComponentCode")
                 ReferCount(I + 1) = NumberStartAt
             End If
             CheckIdenticalCount(I + 1) = 0
@@ -908,7 +913,7 @@ Friend Class FHoseID
                     Call oSymbolProperty.DrawBalloon(oSymbolID, BalloonStyle, False)
                     ' The system item records the new balloon type only when a style was picked in
                     ' the dialog.
-                    Call UpdateBalloonTypeInActiveSystem(oItem, BalloonStyle)
+                    If Not oItem Is Nothing Then Call UpdateBalloonTypeInActiveSystem(oItem, BalloonStyle)
                 Else
                     Call oSymbolProperty.DrawBalloon(oSymbolID, False)
                 End If
