@@ -52,8 +52,8 @@ Partial Public Class FGenerateItem
         Dim strTextID As String
         Dim iDisp As Integer
 
-        ' The outer Catch swallows every exception, so a failure partway through leaves earlier
-        ' symbols updated and later ones untouched, with no message.
+        ' The outer Catch reports any exception in a message; a failure partway through leaves
+        ' earlier symbols updated and later ones untouched.
         Try
             nSuffix = 0
             strSuffix = String.Empty
@@ -393,6 +393,7 @@ Partial Public Class FGenerateItem
                             acTrans.Commit()
                         Catch ex As Exception
                             acTrans.Abort()
+                            MessageBox.Show(ex.Message)
                         Finally
                             ' The lock is released in Finally, so the document is unlocked on both
                             ' the commit and the abort paths.
@@ -440,6 +441,7 @@ Partial Public Class FGenerateItem
                 End If
             Next
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
