@@ -41,7 +41,7 @@ Partial Public Class FGenerateItem
 
                 Return myInstance
             Catch ex As Exception
-                Return Nothing
+                Throw
             End Try
         Else
             Return Nothing
