@@ -107,7 +107,7 @@ Partial Public Class FGenerateItem
             End If
 
 
-            ' Both buttons stay disabled until the parts list has been updated.
+            ' Both buttons stay disabled until the parts list has been updated or the run fails.
             CommandCancel.Enabled = False
             CommandGenerateItem.Enabled = False
             ' If no radio button is checked, each style keeps the value loaded from the settings
@@ -248,6 +248,10 @@ Partial Public Class FGenerateItem
             My.Settings.Save()
             Me.Close()
         Catch ex As Exception
+            CommandCancel.Enabled = True
+            CommandGenerateItem.Enabled = True
+            lblStatus.Text = String.Empty
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, Text)
         End Try
 
     End Sub
