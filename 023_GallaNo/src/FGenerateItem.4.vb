@@ -167,7 +167,7 @@ Partial Public Class FGenerateItem
 
                             ' If item i already continues a run from item i-1, the previous pass
                             ' set its counter. Otherwise it opens a run and goes from 0 to 1.
-                            If UCase(ArrComponents(i - 1).ModelCode) = UCase(ArrComponents(i).ModelCode) Then
+                            If UCase(ArrComponents(i - 1).ModelCode) = UCase(ArrComponents(i).ModelCode) And ArrComponents(i - 1).IsSubSystem = ArrComponents(i).IsSubSystem Then
                             Else
                                 Countnumber(i) += 1
                             End If
@@ -225,7 +225,7 @@ Partial Public Class FGenerateItem
             Exit Sub
         End If
 
-        ' Any exception ends the loop without a message. Later items keep their earlier
+        ' Any exception ends the loop and is shown in a message. Later items keep their earlier
         ' identifiers, and the start values below still advance.
         Try
 
@@ -511,6 +511,7 @@ Partial Public Class FGenerateItem
             Next
 
         Catch ex As Exception
+            System.Windows.Forms.MessageBox.Show(ex.Message)
         End Try
 
         ' Advances past the last value used, so the next run continues the sequence. Example:
