@@ -90,6 +90,7 @@ Partial Public Class FGenerateItem
 
                 Catch ex As System.Exception
                     acTrans.Abort()
+                    Throw
                 End Try
             End Using
         End Using
