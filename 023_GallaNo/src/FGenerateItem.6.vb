@@ -40,9 +40,9 @@ Partial Public Class FGenerateItem
                         If ArrComponents(totalSymbol).ModelCode Is Nothing Then ArrComponents(totalSymbol).ModelCode = String.Empty
                         point3DStart = adrEnvelop.GeometricExtents.MaxPoint
                         point3DEnd = adrEnvelop.GeometricExtents.MinPoint
-                        ' Pin is the midpoint of the extents, with Z forced to 0: min (10,20) and
-                        ' max (30,60) give (20,40,0).
-                        Pt3d = New Point3d(point3DEnd.X + ((point3DStart.X - point3DEnd.X) / 2), point3DEnd.Y + ((point3DStart.Y - point3DEnd.Y) / 2), 0.0)
+                        ' Pin is the midpoint of the extents, with Z forced to 0, then mapped by
+                        ' BlockTransform: min (10,20) and max (30,60) give (20,40,0) before mapping.
+                        Pt3d = New Point3d(point3DEnd.X + ((point3DStart.X - point3DEnd.X) / 2), point3DEnd.Y + ((point3DStart.Y - point3DEnd.Y) / 2), 0.0).TransformBy(oSubSystem.BlockTransform)
                         ArrComponents(totalSymbol).SymbolObjID = adrEnvelop.ObjectId
                         ArrComponents(totalSymbol).PinX = Pt3d.X
                         ArrComponents(totalSymbol).PinY = Pt3d.Y
@@ -109,8 +109,8 @@ Partial Public Class FGenerateItem
                                     ReDim Preserve ArrComponentAccessories(CompAccryCount)
                                     ArrComponentAccessories(CompAccryCount).ModelCode = subModel(j).ModelData("ModelCode").Value
                                     ArrComponentAccessories(CompAccryCount).SymbolObjID = oBlkRef.ObjectId
-                                    ArrComponentAccessories(CompAccryCount).PinX = oBlkRef.Position.X
-                                    ArrComponentAccessories(CompAccryCount).PinY = oBlkRef.Position.Y
+                                    ArrComponentAccessories(CompAccryCount).PinX = (oBlkRef.Position.TransformBy(oSubSystem.BlockTransform)).X
+                                    ArrComponentAccessories(CompAccryCount).PinY = (oBlkRef.Position.TransformBy(oSubSystem.BlockTransform)).Y
                                     ArrComponentAccessories(CompAccryCount).AccessoryID = subModel(j).NameID
                                     ArrComponentAccessories(CompAccryCount).ComponentType = subModel(j).ComponentType
                                     ArrComponentAccessories(CompAccryCount).ComponentTypeGroup = oSymbolProperty.GetComponentTypeGroup(oBlkRef)
