@@ -171,9 +171,9 @@ Partial Public Class FGenerateItem
             Next
             Tm.Commit()
         Catch ex As Exception
-            ' Any exception aborts the transaction and is not rethrown. The sorting below still
-            ' runs on whatever entries were collected before the failure.
+            ' Any exception aborts the transaction and is rethrown to the caller.
             Tm.Abort()
+            Throw
         Finally
             Tm.Dispose()
         End Try
