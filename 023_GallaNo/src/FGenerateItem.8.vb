@@ -42,8 +42,8 @@ Partial Public Class FGenerateItem
         totalSymbol = 0
         CompAccryCount = 0
 
-        ' Any failure during collection aborts and is swallowed. The entries gathered before the
-        ' failure are still sorted, using totalSymbol as it stood then.
+        ' Any failure during collection aborts and is rethrown, so nothing is sorted or numbered
+        ' and the caller reports it.
         Dim oTrans As Transaction = acDoc.Database.TransactionManager.StartTransaction()
 
         Dim IsEnvelope As Boolean = False
@@ -157,6 +157,8 @@ Partial Public Class FGenerateItem
                                     Else
                                         totalSymbol -= 1
                                     End If
+                                Else
+                                    totalSymbol -= 1
                                 End If
 
                             End If
@@ -194,6 +196,7 @@ Partial Public Class FGenerateItem
 
         Catch ex As System.Exception
             oTrans.Abort()
+            Throw
         Finally
             oTrans.Dispose()
         End Try
