@@ -42,18 +42,17 @@ Partial Public Class FGenerateItem
                         If TmpComponentAry(k).SymbolObjID = oBlkRef.ObjectId Then
                             For it As Integer = k To n
                                 ' Between two top-level entries, the sub-component goes straight
-                                ' after the parent. Otherwise it goes at m + 1, and the entry from
-                                ' slot m moves to m + 2.
+                                ' after the parent, and the entries after it shift right by one.
+                                ' Otherwise it goes at m + 1.
                                 If Not TmpComponentAry(it).IsSubSystem And Not TmpComponentAry(it + 1).IsSubSystem Then
-                                    ReplaceAry(1) = TmpComponentAry(it + 1)
+                                    For s As Integer = m To it + 1 Step -1
+                                        TmpComponentAry(s + 1) = TmpComponentAry(s)
+                                    Next
                                     TmpComponentAry(it + 1) = ArrComponents(j)
-                                    TmpComponentAry(it + 2) = ReplaceAry(1)
                                     m += 1
                                     Exit For
                                 Else
-                                    ReplaceAry(1) = TmpComponentAry(m)
                                     TmpComponentAry(m + 1) = ArrComponents(j)
-                                    TmpComponentAry(m + 2) = ReplaceAry(1)
                                     m += 1
                                     Exit For
                                 End If
@@ -141,7 +140,7 @@ Partial Public Class FGenerateItem
         ' Scans every slot, not only the latest one, so a key that returns later is still treated
         ' as used.
         For i = 0 To LastUsedPrifix.Length - 1
-            If Prefix = LastUsedPrifix(i) Then Return True
+            If String.Equals(Prefix, LastUsedPrifix(i)) Then Return True
         Next
         Return False
     End Function
