@@ -35,11 +35,13 @@ Public Module FunctionsAndVariables
     Public Function SelectSymbols(ByVal acDoc As Document, ByRef ObjIdCollection As ObjectIdCollection, ByVal oSymbolProperty As SymbolProperty) As Boolean
         Dim oResMgr As New ResManager
 
-        Dim aFilter(1) As TypedValue
+        Dim aFilter(3) As TypedValue
         ' Unlike SelectAllSymbols there is no INSERT type filter here, so envelopes as well as
         ' symbols can be picked.
-        aFilter(0) = New TypedValue(1001, "VESTHyDraw")
-        aFilter(1) = New TypedValue(1001, "VESTHyDrawEnv")
+        aFilter(0) = New TypedValue(-4, "<OR")
+        aFilter(1) = New TypedValue(1001, "VESTHyDraw")
+        aFilter(2) = New TypedValue(1001, "VESTHyDrawEnv")
+        aFilter(3) = New TypedValue(-4, "OR>")
         Dim oFilter As New SelectionFilter(aFilter)
         Dim oPromptSelOption As New PromptSelectionOptions
         oPromptSelOption.MessageForAdding = oResMgr.GetString("SelectSymbols")
