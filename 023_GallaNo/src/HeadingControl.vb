@@ -83,6 +83,7 @@ Public Class HeadingControl
         Try
             Dim screenGraphics As Graphics = CreateGraphics()
             Dim scaleFactor As Single = screenGraphics.DpiX / 96
+            screenGraphics.Dispose()
             Dim newSize As Size = ScaleSize(image.Size, scaleFactor)
             Dim scaledImage As New Bitmap(newSize.Width, newSize.Height)
             Using g As Graphics = Graphics.FromImage(scaledImage)
