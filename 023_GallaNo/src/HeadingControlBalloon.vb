@@ -269,6 +269,7 @@ Public Class HeadingControlBalloon
             ' The factor is relative to 96 DPI. For example, at 144 DPI it is 1.5, so a 32x32
             ' image becomes 48x48.
             Dim scalingFactor As Single = Graphics.DpiX / 96
+            Graphics.Dispose()
             Dim scaledSize = ScaleSize(image.Size, scalingFactor)
             Dim scaledImage As Bitmap = New Bitmap(scaledSize.Width, scaledSize.Height)
 
