@@ -196,9 +196,9 @@ Public Class clsRefreshProperties
         Dim oResult As PromptResult = acDoc.Editor.GetKeywords(oPrKeyOp)
         If oResult.Status = PromptStatus.OK Then
             ' Matching tests whether the resource text contains the answer, not whether they are
-            ' equal. Branch order therefore decides which option wins. Child Items is caught here
-            ' together with Include All, so it also sets every flag.
-            If oResManager.GetString("IncludeChildItems").Contains(oResult.StringResult) Or oResManager.GetString("PromptoptionIncludeAll").Contains(oResult.StringResult) Then
+            ' equal. Branch order therefore decides which option wins. Child Items has its own
+            ' branch below, which sets only components and sub-items.
+            If oResManager.GetString("PromptoptionIncludeAll").Contains(oResult.StringResult) Then
                 IncludeComponents = True
                 IncludeComponentAccessories = True
                 IncludeSystemAccessories = True
