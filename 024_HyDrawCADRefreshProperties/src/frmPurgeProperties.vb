@@ -109,7 +109,7 @@ Public Class frmPurgeProperties
             Me.Text = resManager.GetString("PurgeProperties")
             ' The flags came from the constructor, so the selection page is skipped by running
             ' Next during Load.
-            ButtSelectNext.PerformClick()
+            ButtSelectNext_Click(ButtSelectNext, EventArgs.Empty)
         End If
         Dim ListBoxheight As Int32 = Me.Font.Height + ChangeDimValueAccordingToDPI(4, Me)
         ' &H1A0 is LB_SETITEMHEIGHT. Item height is the font height plus 4 scaled pixels. At 144
@@ -464,6 +464,7 @@ Public Class frmPurgeProperties
 
         Try
             PurgeProperties()
+            If UpdateCanceled Then Exit Try
             lblUpdate.Text = resManager.GetString("SelectedDataRemovedSuccessfully")
             oSymbolProperty = Nothing
             selHyDrawSystem = Nothing
@@ -475,12 +476,12 @@ Public Class frmPurgeProperties
             If HyDrawObjectsManager.IspartListTableAvailable() Then
                 lblUpdate.Text = "Updating parts List"
                 CallDoEvents()
-                HyDrawObjectsManager.UpdatePartListTableforActiveSystem(SelectedSymbolsID, chkSystemAccessories.Checked)
+                HyDrawObjectsManager.UpdatePartListTableforActiveSystem(SelectedSymbolsID, IncludeSystemAccessories)
             End If
-            ' On success the form closes. On an AutoCAD error the message is shown and the form
+            ' On success the form closes. On an error the message is shown and the form
             ' stays open with OK enabled.
             Me.Close()
-        Catch ex As Autodesk.AutoCAD.Runtime.Exception
+        Catch ex As Exception
             MsgBox(resManager.GetString("FollowingErrorOccurredWhileUpdatingTheDrawing") & Environment.NewLine & ex.Message, , Me.Text)
         End Try
         buttCancelUpdate.Enabled = False
@@ -515,8 +516,9 @@ Public Class frmPurgeProperties
             Else
                 acTrans.Commit()
             End If
-        Catch ex As Autodesk.AutoCAD.Runtime.Exception
+        Catch ex As Exception
             acTrans.Abort()
+            Throw
         Finally
             DocLock.Dispose()
             acTrans.Dispose()
@@ -537,8 +539,8 @@ Public Class frmPurgeProperties
     End Function
 
     ''' <summary>
-    ''' Catches every exception. A failure ends this step for the remaining components, and
-    ''' PurgeProperties still moves on to the next step and commits.
+    ''' Any exception is passed on, so a failure ends the purge and PurgeProperties aborts the
+    ''' transaction.
     ''' </summary>
     Private Sub PurgeComponents(ByVal acTrans As Transaction, ByRef TotalItemsUpdated As Int32, ByVal TotalItemsToUpdate As Int32)
         Try
@@ -618,6 +620,7 @@ Public Class frmPurgeProperties
                 bBlkRef.Dispose()
             Next
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -668,6 +671,7 @@ Public Class frmPurgeProperties
                 bBlkRef.Dispose()
             Next
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 #End Region
@@ -710,6 +714,7 @@ Public Class frmPurgeProperties
                     bBlkRef.Dispose()
                 Next
             Catch ex As Exception
+                Throw
             End Try
         End If
     End Sub
@@ -738,6 +743,7 @@ Public Class frmPurgeProperties
                 Next
                 oSymbolProperty.SaveSystemAccessory(selHyDrawSystem.Accessories)
             Catch ex As Exception
+                Throw
             End Try
         End If
     End Sub
@@ -850,7 +856,7 @@ Public Class frmPurgeProperties
     ''' <summary>
     ''' Next stays enabled while at least one item type is checked.
     ''' </summary>
-    Private Sub chkComponents_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkSystemAccessories.CheckedChanged, chkComponents.CheckedChanged, chkCompAccessories.CheckedChanged
+    Private Sub chkComponents_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkSystemAccessories.CheckedChanged, chkComponents.CheckedChanged, chkCompAccessories.CheckedChanged, chkSubSystems.CheckedChanged
         If chkComponents.Checked = True Or chkCompAccessories.Checked = True Or chkSystemAccessories.Checked = True Or chkSubSystems.Checked = True Then
             ButtSelectNext.Enabled = True
         Else
