@@ -123,6 +123,7 @@ Public Class frmRereshProperties
                 Me.Width = PanelSelection.Width + ChangeDimValueAccordingToDPI(15, Me)
                 Me.Height = PanelSelection.Height + ChangeDimValueAccordingToDPI(40, Me)
             End If
+            graphic.Dispose()
             If isPurgeProperties Then
                 Me.Text = resMgr.GetString("PurgeProperties")
                 Me.GroupLine2.Caption = " " & resMgr.GetString("SelectPropertiesToPurge")
@@ -399,9 +400,9 @@ Public Class frmRereshProperties
         acTrans = acdoc.Database.TransactionManager.StartTransaction()
 
         Try
-            ' Symbols are read only when components or accessories are included. With only system
-            ' accessories and child items checked, nothing is read from the selection.
-            If IncludeComponents = True Or IncludeCompAccessories = True Then
+            ' Symbols are read when components, accessories or child items are included. With only
+            ' system accessories checked, nothing is read from the selection.
+            If IncludeComponents = True Or IncludeCompAccessories = True Or IncludeSubItems = True Then
 #Region "Save to Components & Accessories"
                 Dim oSymbolId As ObjectId
                 Dim SymbolData As HyDrawSystem.Component
@@ -479,6 +480,8 @@ Public Class frmRereshProperties
             acTrans.Commit()
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             acTrans.Abort()
+            selHyDrawSystem = New HyDSystem
+            MsgBox(resMgr.GetString("FollowingErrorOccurredWhileUpdatingTheDrawing") + Environment.NewLine + ex.Message, vbOKOnly, Me.Text)
         Finally
             acTrans.Dispose()
         End Try
@@ -535,6 +538,7 @@ Public Class frmRereshProperties
                 ' Must be created before RefreshProperties, which adds missing model codes to it.
                 ModelsMissingInLibrary = New Microsoft.VisualBasic.Collection
                 RefreshProperties()
+                If UpdateCanceled Then Exit Try
                 lblUpdate.Text = resMgr.GetString("SelectedDataUpdatedSuccessfully")
 
                 If ModelsMissingInLibrary.Count > 0 Then
@@ -712,6 +716,7 @@ Public Class frmRereshProperties
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             acTrans.Abort()
+            Throw
         Finally
             docLock.Dispose()
             acTrans.Dispose()
@@ -796,12 +801,17 @@ Public Class frmRereshProperties
 
             Next
 
-            If IncludeCompAccessories Then
+            If IncludeCompAccessories Or IncludeComponents Or IncludeSubItems Then
                 For i As Integer = 0 To selHyDrawSystem.Envelopes.Count - 1
 
                     Dim oObjID As ObjectId = acdoc.Database.GetObjectId(False, New Handle(CLng(selHyDrawSystem.Envelopes.Item(i).Symbol.ShapeID)), 0)
                     Dim oBBKRef As Entity = acTrans.GetObject(oObjID, OpenMode.ForWrite, False)
-                    If selHyDrawSystem.Envelopes.Item(i).Accessories.Count > 0 Then
+                    If IncludeComponents = True Or IncludeSubItems Then
+                        'Refresh attributes from library
+                        RefreshModelData(selHyDrawSystem.Envelopes.Item(i).ModelData, ocomponentdata, CurUnit)
+                        oSymbolProperty.SaveEnvelopeModelProperties(oBBKRef, selHyDrawSystem.Envelopes.Item(i).ModelData)
+                    End If
+                    If IncludeCompAccessories AndAlso selHyDrawSystem.Envelopes.Item(i).Accessories.Count > 0 Then
                         For j = 0 To selHyDrawSystem.Envelopes.Item(i).Accessories.Count - 1
                             'Refresh attributes from library
                             RefreshModelData(selHyDrawSystem.Envelopes.Item(i).Accessories.Item(j).ModelData, ocomponentdata, CurUnit)
@@ -810,7 +820,9 @@ Public Class frmRereshProperties
                         oSymbolProperty.SaveEnvelopeAccessories(oBBKRef, selHyDrawSystem.Envelopes.Item(i).Accessories)
                     End If
                 Next
+            End If
 
+            If IncludeCompAccessories Then
                 For i As Integer = 0 To selHyDrawSystem.Connections.Count - 1
                     Dim oObjID As ObjectId = acdoc.Database.GetObjectId(False, New Handle(CLng(selHyDrawSystem.Connections.Item(i).Symbol.ShapeID)), 0)
                     Dim oBBKRef As Entity = acTrans.GetObject(oObjID, OpenMode.ForWrite, False)
@@ -869,6 +881,8 @@ Public Class frmRereshProperties
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             acTrans.Abort()
+            ocomponentdata.Dispose()
+            Throw
         Finally
             docLock.Dispose()
             acTrans.Dispose()
