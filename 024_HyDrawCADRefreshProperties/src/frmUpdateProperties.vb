@@ -97,6 +97,8 @@ Public Class frmUpdateProperties
         oSymbolProperty = New HyDrawCAD_InsertSymbol.SymbolProperty(acDoc)
         'Add any initialization after the InitializeComponent() call.
         resManager.UpdateFromResourceFile(Me.Controls, Me.Text)
+
+        ErrorLog = New FErrorLog
     End Sub
 
     ''' <summary>
@@ -278,8 +280,10 @@ Public Class frmUpdateProperties
             ' The transaction only reads; Commit simply ends it.
             trans.Commit()
         Catch ex As System.Exception
-            ' A failure keeps the items read so far and is not reported.
+            ' A failure discards the items read so far and is reported.
             trans.Abort()
+            selHyDrawSystem = New HyDrawSystem.HyDSystem
+            MsgBox(resManager.GetString("FollowingErrorOccurredWhileUpdatingTheDrawing") + Environment.NewLine + ex.Message, MsgBoxStyle.OkOnly, Me.Text)
         Finally
             trans.Dispose()
         End Try
@@ -363,6 +367,7 @@ Public Class frmUpdateProperties
             If ComponentMissingInLibrary.Count > 0 Then
                 BackgroundWorker1.CancelAsync()
                 If Not BackgroundWorker1.IsBusy Then
+                    Logviewd = False
                     BackgroundWorker1.RunWorkerAsync()
                 End If
             End If
@@ -371,7 +376,9 @@ Public Class frmUpdateProperties
             selHyDrawSystem = Nothing
             lblUpdate.Text = resManager.GetString("UpdateCompleted")
             IsUpdateCompleted = True
-            Me.Close()
+            If ComponentMissingInLibrary.Count = 0 Then
+                Me.Close()
+            End If
         Catch ex As Exception
             MsgBox(resManager.GetString("FollowingErrorOccurredWhileUpdatingTheDrawing") + Environment.NewLine + ex.Message, MsgBoxStyle.OkOnly, Me.Text)
         End Try
@@ -685,8 +692,9 @@ Public Class frmUpdateProperties
             End If
 
         Catch ex As System.Exception
-            ' Any exception rolls back the whole run and is not passed on to ButtUpdate_Click.
+            ' Any exception rolls back the whole run and is passed on to ButtUpdate_Click.
             oDBTrans.Abort()
+            Throw
         Finally
             ' The lock is released after Commit or Abort and before the transaction is disposed.
             acDocLock.Dispose()
@@ -821,6 +829,7 @@ Public Class frmUpdateProperties
             'Delete unused properties
             If ChkDelUnUsedProp.Checked = True Then                 ' Delete Unused properties
                 Dim inp As HyDrawSystem.PropertySpec
+                Dim ItemUnusedModelProp As New Collection
                 ' Names are collected first and removed in a second pass, because removing while
                 ' indexing 0..Count-1 would shift the later items.
                 For cntr As Integer = 0 To hydComponent.ModelData.Count - 1
@@ -831,6 +840,9 @@ Public Class frmUpdateProperties
                         ' and no display format refers to it.
                         If inp.Value Is Nothing Or inp.Value = String.Empty Then
                             If IsPropertyLinkedToDisplayFormat(oEntity, inp.InternalName, oSymProp) = False Then
+                                If Not ItemUnusedModelProp.Contains(String.Concat("Key", inp.InternalName)) Then
+                                    ItemUnusedModelProp.Add(inp.InternalName, String.Concat("Key", inp.InternalName))
+                                End If
                                 If Not ComponentUnusedModelProp.Contains(String.Concat("Key", inp.InternalName)) Then
                                     ComponentUnusedModelProp.Add(inp.InternalName, String.Concat("Key", inp.InternalName))
                                 End If
@@ -839,10 +851,10 @@ Public Class frmUpdateProperties
                     End If
 
                 Next
-                If ComponentUnusedModelProp.Count > 0 Then
-                    For i As Integer = 1 To ComponentUnusedModelProp.Count
-                        If hydComponent.ModelData.PropertyExists(ComponentUnusedModelProp.Item(i)) = True Then
-                            hydComponent.ModelData.Removeproperty(ComponentUnusedModelProp.Item(i))
+                If ItemUnusedModelProp.Count > 0 Then
+                    For i As Integer = 1 To ItemUnusedModelProp.Count
+                        If hydComponent.ModelData.PropertyExists(ItemUnusedModelProp.Item(i)) = True Then
+                            hydComponent.ModelData.Removeproperty(ItemUnusedModelProp.Item(i))
                         End If
                     Next
                 End If
@@ -1077,7 +1089,7 @@ Public Class frmUpdateProperties
         If CompType <> String.Empty Then
             Dim iCntr As Integer = 1
             Dim CompTypeID As Integer = oDataInterface.GetCompTypeIDFromCompType(CompType, ApplicationID)
-            Dim componentInternalProperties As HyDrawSystem.Properties = oDataInterface.GetPropertiesInsertSymbolByID(CompTypeID, ApplicationID, InsertUnit, "")
+            Dim componentInternalProperties As HyDrawSystem.Properties = oDataInterface.GetPropertiesInsertSymbolByID(CompTypeID, ApplicationID, CurUnit, "")
 
             'Add New Model properties
             If ChkAddNewModelProp.Checked = True Then
@@ -1137,10 +1149,14 @@ Public Class frmUpdateProperties
             'Delete unused properties
             If ChkDelUnUsedProp.Checked = True Then
                 'Properties in drawing minus Properties in Master\library properties = Unused properties. We need to delete them
+                Dim ItemUnusedModelProp As New Collection
                 For cntr As Integer = 0 To hydAccesory.ModelData.Count - 1
                     Dim inp As HyDrawSystem.PropertySpec = hydAccesory.ModelData(cntr)
                     'The list of properties to remove is completed before they are deleted.
                     If componentInternalProperties.PropertyExists(inp.InternalName) = False Then
+                        If Not ItemUnusedModelProp.Contains(String.Concat("Key", inp.InternalName)) Then
+                            ItemUnusedModelProp.Add(inp.InternalName, String.Concat("Key", inp.InternalName))
+                        End If
                         If Not ComponentUnusedModelProp.Contains(String.Concat("Key", inp.InternalName)) Then
                             ComponentUnusedModelProp.Add(inp.InternalName, String.Concat("Key", inp.InternalName))
                         End If
@@ -1148,10 +1164,10 @@ Public Class frmUpdateProperties
                 Next
                 Dim i As Int32
                 i = 0
-                If ComponentUnusedModelProp.Count > 0 Then
-                    For idx As Integer = 1 To ComponentUnusedModelProp.Count
-                        If hydAccesory.ModelData.PropertyExists(ComponentUnusedModelProp.Item(idx)) = True Then
-                            hydAccesory.ModelData.RemoveProperty(ComponentUnusedModelProp.Item(idx))
+                If ItemUnusedModelProp.Count > 0 Then
+                    For idx As Integer = 1 To ItemUnusedModelProp.Count
+                        If hydAccesory.ModelData.PropertyExists(ItemUnusedModelProp.Item(idx)) = True Then
+                            hydAccesory.ModelData.RemoveProperty(ItemUnusedModelProp.Item(idx))
                         End If
                     Next
                 End If
@@ -1172,11 +1188,11 @@ Public Class frmUpdateProperties
         ElseIf oDataType = HyDrawSystem.PropertySpec.EnumDataType.Numerical Then
             Dim strValue() As String
             Try
-                ' Needs a dot followed by at least two characters: "2.50" passes, while "2.5" and
-                ' "25" fail. The characters are not checked to be digits.
+                ' Needs a dot followed by at least one character: "2.5" and "2.50" pass, while
+                ' "25" fails. The characters are not checked to be digits.
                 If oValue.Contains(".") Then
                     strValue = oValue.Split("."c)
-                    If strValue(1).Length > 1 Then
+                    If strValue(1).Length > 0 Then
                         Return True
                     End If
                 End If
@@ -1222,7 +1238,7 @@ Public Class frmUpdateProperties
     ''' <summary>
     ''' Next stays disabled while no item kind is checked.
     ''' </summary>
-    Private Sub chkComponents_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkSystemAccessories.CheckedChanged, chkComponents.CheckedChanged, chkCompAccessories.CheckedChanged, chkExternalPorts.CheckedChanged, ChkConnLines.CheckedChanged
+    Private Sub chkComponents_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkSystemAccessories.CheckedChanged, chkComponents.CheckedChanged, chkCompAccessories.CheckedChanged, chkExternalPorts.CheckedChanged, ChkConnLines.CheckedChanged, chkSubSystems.CheckedChanged
         If chkComponents.Checked = True Or chkCompAccessories.Checked = True Or chkSystemAccessories.Checked = True Or chkExternalPorts.Checked = True Or ChkConnLines.Checked = True Or chkSubSystems.Checked = True Then
             ButtSelectNext.Enabled = True
         Else
@@ -1299,8 +1315,8 @@ Public Class frmUpdateProperties
     End Sub
 
     ''' <summary>
-    ''' Toggles the log button colour every 0.8 s. The loop ends only when BtnErrorLog_Click sets
-    ''' Logviewd to True.
+    ''' Toggles the log button colour every 0.8 s. The loop ends when Logviewd is set to True, by
+    ''' BtnErrorLog_Click or when the form closes.
     ''' </summary>
     Private Sub BackgroundWorker1_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
         Dim startTime As TimeSpan = Now.TimeOfDay()
@@ -1310,11 +1326,7 @@ Public Class frmUpdateProperties
 
             'Toggle the color once 0.8 seconds have elapsed
             If Now.TimeOfDay().TotalSeconds - startTime.TotalSeconds > 0.8 Then
-                If BtnErrorLog.BackColor = SystemColors.Highlight Then
-                    BtnErrorLog.BackColor = Me.BackColor
-                Else
-                    BtnErrorLog.BackColor = SystemColors.Highlight
-                End If
+                Me.Invoke(New System.Windows.Forms.MethodInvoker(AddressOf ToggleErrorLogColor))
 
                 'Reset the start time:
                 startTime = Now.TimeOfDay()
@@ -1326,6 +1338,19 @@ Public Class frmUpdateProperties
 
     Private Sub BtnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnOK.Click
         Me.Close()
+    End Sub
+
+    Private Sub ToggleErrorLogColor()
+        If Logviewd Then Exit Sub
+        If BtnErrorLog.BackColor = SystemColors.Highlight Then
+            BtnErrorLog.BackColor = Me.BackColor
+        Else
+            BtnErrorLog.BackColor = SystemColors.Highlight
+        End If
+    End Sub
+
+    Private Sub frmUpdateProperties_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+        Logviewd = True
     End Sub
 
     Private Sub frmUpdateProperties_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
