@@ -392,11 +392,12 @@ Partial Public Class SchematicCheck
                             ' Hits at any of the four segment ends are dropped, so the shared
                             ' vertex of adjacent segments does not count as a crossing; only an
                             ' interior meeting point survives.
-                            For Each pt As Point3d In oPointColl
+                            For k As Integer = oPointColl.Count - 1 To 0 Step -1
+                                Dim pt As Point3d = oPointColl(k)
                                 RoundPoint = ReturnRoundPoint(pt)
                                 If RoundPoint = ReturnRoundPoint(Point1) Or RoundPoint = ReturnRoundPoint(Point2) Or
                                     RoundPoint = ReturnRoundPoint(Point3) Or RoundPoint = ReturnRoundPoint(Point4) Then
-                                    oPointColl.Remove(pt)
+                                    oPointColl.RemoveAt(k)
                                 End If
                             Next
 
@@ -404,12 +405,13 @@ Partial Public Class SchematicCheck
                     End If
                 Next
 
-                For Each Pt As Point3d In oPointColl
+                For m As Integer = oPointColl.Count - 1 To 0 Step -1
+                    Dim Pt As Point3d = oPointColl(m)
                     ' Both conditions must hold, so this only drops points when the polyline
                     ' starts and ends at the same place.
                     If ReturnRoundPoint(Pt) = ReturnRoundPoint(pline.StartPoint) And ReturnRoundPoint(Pt) = ReturnRoundPoint(pline.EndPoint) Then
 
-                        oPointColl.Remove(Pt)
+                        oPointColl.RemoveAt(m)
                     End If
 
                 Next
