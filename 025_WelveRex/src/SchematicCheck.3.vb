@@ -39,28 +39,27 @@ Partial Public Class SchematicCheck
                 x = ergebnis_x / nenner
                 y = ergebnis_y / nenner
                 ' A point within 0.01 of an endpoint in each axis counts as a crossing and returns
-                ' before the range tests. Magnitudes are compared, so the sign of each coordinate
-                ' is ignored here.
-                If Math.Abs(Math.Abs(x) - Math.Abs(A1.X)) <= 0.01 Then
-                    If Math.Abs(Math.Abs(y) - Math.Abs(A1.Y)) <= 0.01 Then
+                ' before the range tests.
+                If Math.Abs(x - A1.X) <= 0.01 Then
+                    If Math.Abs(y - A1.Y) <= 0.01 Then
                         oPointColl.Add(New Point3d(x, y, 0))
                         Return True
                     End If
                 End If
-                If Math.Abs(Math.Abs(x) - Math.Abs(A2.X)) <= 0.01 Then
-                    If Math.Abs(Math.Abs(y) - Math.Abs(A2.Y)) <= 0.01 Then
+                If Math.Abs(x - A2.X) <= 0.01 Then
+                    If Math.Abs(y - A2.Y) <= 0.01 Then
                         oPointColl.Add(New Point3d(x, y, 0))
                         Return True
                     End If
                 End If
-                If Math.Abs(Math.Abs(x) - Math.Abs(B1.X)) <= 0.01 Then
-                    If Math.Abs(Math.Abs(y) - Math.Abs(B1.Y)) <= 0.01 Then
+                If Math.Abs(x - B1.X) <= 0.01 Then
+                    If Math.Abs(y - B1.Y) <= 0.01 Then
                         oPointColl.Add(New Point3d(x, y, 0))
                         Return True
                     End If
                 End If
-                If Math.Abs(Math.Abs(x) - Math.Abs(B2.X)) <= 0.01 Then
-                    If Math.Abs(Math.Abs(y) - Math.Abs(B2.Y)) <= 0.01 Then
+                If Math.Abs(x - B2.X) <= 0.01 Then
+                    If Math.Abs(y - B2.Y) <= 0.01 Then
                         oPointColl.Add(New Point3d(x, y, 0))
                         Return True
                     End If
@@ -70,6 +69,10 @@ Partial Public Class SchematicCheck
                 ' the point inside B's box, compared after rounding to 2 decimals. Example: A
                 ' (0,0)-(10,10) and B (0,10)-(10,0) give nenner -200, x = -1000 / -200 = 5 and y =
                 ' 5, which the second block accepts.
+                ' The point must also lie inside A's y span, which matters when A is vertical.
+                If Math.Round(y, 2) < Math.Round(Math.Min(A1.Y, A2.Y), 2) OrElse Math.Round(y, 2) > Math.Round(Math.Max(A1.Y, A2.Y), 2) Then
+                    Return False
+                End If
                 If Math.Round(A1.X, 2) <= Math.Round(x, 2) Then
                     If Math.Round(x, 2) <= Math.Round(A2.X, 2) Then
                         If Math.Round(B1.X, 2) <= Math.Round(x, 2) Then
@@ -208,10 +211,12 @@ Partial Public Class SchematicCheck
                 Dim IsTerminated As Boolean = False
                 Dim oBlockRef As BlockReference = acTrans.GetObject(oBlockRefID, OpenMode.ForWrite)
                 Dim oPortNamedetectBlockRef As BlockReference = acTrans.GetObject(PortNameObjectID, OpenMode.ForWrite)
-                Dim sPortName1 As String = GetPortName(acTrans, oBlockRefID, SymbolPortHandle.Keys(count), IsTerminated)
+                Dim oPortNameResult As Object = GetPortName(acTrans, oBlockRefID, SymbolPortHandle.Keys(count), IsTerminated)
+                IsTerminated = TypeOf oPortNameResult Is Boolean
+                Dim sPortName1 As String = oPortNameResult
 
                 Dim vRet As Boolean = IsSymbolPortConnected(oBlockRef, oPortNamedetectBlockRef, oConnections)
-                If Not vRet Then
+                If Not vRet AndAlso Not IsTerminated Then
                     If oSymbolproperty.IsPortSymbol(oBlockRefID) Then
                         ' For a port symbol, the first unconnected port only marks the symbol as
                         ' visited. The error is recorded from the second unconnected port on, and
@@ -320,9 +325,11 @@ Partial Public Class SchematicCheck
             Dim oBlkRef As BlockReference = acTrans.GetObject(objid, OpenMode.ForRead)
             oBlkRef.IntersectWith(cir, Intersect.OnBothOperands, oPtrCollct, gsmarker, gsmarker)
             If oPtrCollct.Count > 0 Then
+                cir.Dispose()
                 Return True
             End If
         Next
+        cir.Dispose()
         Return False
     End Function
     Private Sub CheckFormultipleConnectioninOnePort(ByVal oConnections As HyDrawCAD_Connections.Connections)
