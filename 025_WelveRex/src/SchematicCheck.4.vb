@@ -335,9 +335,9 @@ Partial Public Class SchematicCheck
                             oPoint2 = ReturnRoundPoint(oPoint2)
                             oOpt1 = ReturnRoundPoint(oOpt1)
                             oOpt2 = ReturnRoundPoint(oOpt2)
-                            ' Identical segments count as overlapping only when both run in the
-                            ' same direction, because start is compared with start and end with
-                            ' end.
+                            ' This exact test compares start with start and end with end, so it
+                            ' catches identical segments only when both run in the same
+                            ' direction; reversed axis-aligned ones are caught below.
                             If oPoint1 = oOpt1 And oPoint2 = oOpt2 Then
                                 ' Puts the test connection back before returning. The collection
                                 ' belongs to the caller, so this change is visible to it.
@@ -351,7 +351,7 @@ Partial Public Class SchematicCheck
                                 ' The inequalities are strict, so segments that only meet at an
                                 ' end are not an overlap. For example, a test segment with X from
                                 ' 0 to 10 and another with X from 10 to 20 gives False.
-                                If CheckIfPointLiesOnLinesOverlappingNew(oOpt1.X, oOpt2.X, oPoint1.X, oPoint2.X) Then
+                                If CheckIfPointLiesOnLinesOverlappingNew(oOpt1.X, oOpt2.X, oPoint1.X, oPoint2.X) Or CheckIfPointLiesOnLinesOverlappingNew(oPoint1.X, oPoint2.X, oOpt1.X, oOpt2.X) Or (oPoint1.X = oOpt2.X And oPoint2.X = oOpt1.X) Then
                                     ' Halving both sides means the real limit is 2 × dTol: with
                                     ' dTol 0.01, start and end Y values may differ by up to 0.02
                                     ' and still count as the same line.
@@ -361,7 +361,7 @@ Partial Public Class SchematicCheck
                                     End If
                                 End If
                             ElseIf oVect1.IsParallelTo(vVer) And oVect2.IsParallelTo(vVer) Then
-                                If CheckIfPointLiesOnLinesOverlappingNew(oOpt1.Y, oOpt2.Y, oPoint1.Y, oPoint2.Y) Then
+                                If CheckIfPointLiesOnLinesOverlappingNew(oOpt1.Y, oOpt2.Y, oPoint1.Y, oPoint2.Y) Or CheckIfPointLiesOnLinesOverlappingNew(oPoint1.Y, oPoint2.Y, oOpt1.Y, oOpt2.Y) Or (oPoint1.Y = oOpt2.Y And oPoint2.Y = oOpt1.Y) Then
                                     If Math.Abs(oPoint1.X / 2 - oOpt1.X / 2) < dTol And Math.Abs(oPoint2.X / 2 - oOpt2.X / 2) < dTol Then
                                         objidColl.Add(acPline.ObjectId)
                                         Return True
