@@ -195,6 +195,8 @@ Partial Public Class SchematicCheck
 
             oletinitialdimention = SecondEntity.GeometryExtentsBestFit.MinPoint
 
+            If Port Is Nothing Then Return False
+
             ' Port.Position is in block-definition space. BlockTransform moves it into drawing
             ' space so it can be compared with the neighbour's world extents.
             Dim TransformedPt As Point3d = Port.Position.TransformBy(FirstEntity.BlockTransform)
