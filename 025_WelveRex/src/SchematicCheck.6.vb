@@ -157,11 +157,11 @@ Partial Public Class SchematicCheck
         objCollection = New ObjectIdCollection
         GetSelection()
 
+        ' Zoom is turned off while the report and checks run and is restored afterwards.
+        Dim chkZoomState As Boolean = Me.chkZoom.CheckState
         Try
             If objCollection.Count > 0 Then
 
-                ' Zoom is turned off while the report and checks run and is restored afterwards.
-                Dim chkZoomState As Boolean = Me.chkZoom.CheckState
                 Me.chkZoom.Checked = False
                 CreateReport()
 
@@ -189,6 +189,8 @@ Partial Public Class SchematicCheck
                 Me.chkZoom.Checked = chkZoomState
             End If
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
+            Me.chkZoom.Checked = chkZoomState
+            oDoc.Editor.WriteMessage(vbLf & ex.Message)
         End Try
         ' After a run the cancel button reads Close.
         Me.CommandCancel.Text = oResManager.GetString("Close")
@@ -268,12 +270,14 @@ Partial Public Class SchematicCheck
         Do While (Logviewd = False) And (cnt <= 5)
 
             If Now.TimeOfDay.TotalSeconds - timer.TotalSeconds > 0.8 Then
-                If Me.Btn_ClearDots.BackColor = System.Drawing.SystemColors.Highlight Then
-                    Me.Btn_ClearDots.BackColor = Me.BackColor
-                Else
-                    Me.Btn_ClearDots.BackColor = System.Drawing.SystemColors.Highlight
-                    cnt = cnt + 1
-                End If
+                Me.Invoke(New MethodInvoker(Sub()
+                                                If Me.Btn_ClearDots.BackColor = System.Drawing.SystemColors.Highlight Then
+                                                    Me.Btn_ClearDots.BackColor = Me.BackColor
+                                                Else
+                                                    Me.Btn_ClearDots.BackColor = System.Drawing.SystemColors.Highlight
+                                                    cnt = cnt + 1
+                                                End If
+                                            End Sub))
                 timer = Now.TimeOfDay
             End If
 
