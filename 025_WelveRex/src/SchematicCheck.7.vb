@@ -39,7 +39,7 @@ Partial Public Class SchematicCheck
 
             ' The 0.01 radius circle is the tolerance: a terminator that touches within 0.01 of
             ' the port counts as connecting it.
-            Dim SymbolBoundingCircle As New Circle(midPt, Vector3d.ZAxis, 0.01)
+            Using SymbolBoundingCircle As New Circle(midPt, Vector3d.ZAxis, 0.01)
 
             For Each objConnection As Connection In oConnections.Connections
                 If objConnection.EndConnectedToPortID.Equals(PortBlockRef.ObjectId) And objConnection.EndConnectedToSymbolID.Equals(SymbolBlk.ObjectId) Then
@@ -84,6 +84,7 @@ Partial Public Class SchematicCheck
                     End If
                 Next
             End If
+            End Using
             myT.Commit()
         Catch ex As System.Exception
             myT.Abort()
@@ -258,7 +259,7 @@ Partial Public Class SchematicCheck
             End If
 
             Dim SymbolBlkRef As BlockReference
-            SymbolBlkRef = oTr.GetObject(SymbolObjID, OpenMode.ForWrite)
+            SymbolBlkRef = oTr.GetObject(SymbolObjID, OpenMode.ForRead)
             Dim PortBlkRef As BlockReference = oTr.GetObject(PortBlockObjID, OpenMode.ForRead)
 
             Dim point1 = PortBlkRef.Position
