@@ -28,6 +28,7 @@ Partial Public Class SchematicCheck
 
 
         Dim oPt3dCollection As New Point3dCollection
+        Dim oCirc As Circle = Nothing
 
         Try
             Dim oPoint As Point3d
@@ -36,7 +37,7 @@ Partial Public Class SchematicCheck
 
             ' A 0.01-radius probe circle: a terminator counts only if its geometry passes within
             ' that distance of the port point.
-            Dim oCirc As New Circle(oPoint, Vector3d.ZAxis, 0.01)
+            oCirc = New Circle(oPoint, Vector3d.ZAxis, 0.01)
 
             For Each oConn As Connection In oConnections.Connections
                 ' A port counts as connected if either end of any connection names both this port
@@ -91,6 +92,7 @@ Partial Public Class SchematicCheck
             ' On any failure the transaction is aborted and the result reached so far is returned.
             Trans.Abort()
         Finally
+            If Not oCirc Is Nothing Then oCirc.Dispose()
             Trans.Dispose()
         End Try
         Return IsConnected
