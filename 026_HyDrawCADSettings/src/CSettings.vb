@@ -46,6 +46,7 @@ Public Class CSettings
                 setting.ShowInTaskbar = False
                 Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(setting)
                 dlgres = setting.DialogResult
+                setting.Dispose()
                 setting = Nothing
             Catch myException As Autodesk.AutoCAD.Runtime.Exception
             End Try
