@@ -17,7 +17,7 @@ Namespace ColorPickerCombo
             Set(ByVal value As DataGridViewCell)
                 ' Nothing skips the type check and goes straight to the base property. Any other
                 ' value that fails the check throws before the current template is replaced.
-                If value IsNot Nothing AndAlso Not value.[GetType]().IsAssignableFrom(GetType(ColorPickerCell)) Then
+                If value IsNot Nothing AndAlso Not GetType(ColorPickerCell).IsAssignableFrom(value.[GetType]()) Then
                     Throw New InvalidCastException("Must be a ColorPicker")
                 End If
                 MyBase.CellTemplate = value
