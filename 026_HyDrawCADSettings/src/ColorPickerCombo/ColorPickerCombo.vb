@@ -98,7 +98,8 @@ Public Class ColorPickerCell
             rectBrush = New SolidBrush(GetColorByLayer(selectedLayerName))
             ' A string value of "ByLayer", in any case, fills the swatch with the layer's colour.
             If (value IsNot Nothing AndAlso value.ToString().ToUpperInvariant() = "BYLAYER") Then
-                b = New SolidBrush(GetColorByLayer(selectedLayerName))
+                b.Dispose()
+                b = rectBrush
                 rectBrush = b
             End If
             graphics.FillRectangle(b, colorBoxRect)
@@ -119,6 +120,7 @@ Public Class ColorPickerCell
                 End If
             End If
             b.Dispose()
+            If rectBrush IsNot b Then rectBrush.Dispose()
         End If
     End Sub
 
@@ -253,7 +255,7 @@ Class ColorPickerControl
 
     Public Property EditingControlFormattedValue() As Object Implements IDataGridViewEditingControl.EditingControlFormattedValue
         Get
-            Return Me
+            Return GetEditingControlFormattedValue(DataGridViewDataErrorContexts.Formatting)
         End Get
         Set(value As Object)
             ' A Color is taken. The cell's formatted text, which Mono's grid hands in as an edit
