@@ -138,9 +138,12 @@ Module CommonFunc
     ''' </summary>
     Public Sub UpdatesForCAD2018(NewDatapath As String, NewSubSyspath As String)
         Dim objCompNew As New ComponentData
-        objCompNew.UpdatetoCAD2018(NewDatapath)
-        objCompNew.Dispose()
-        objCompNew = Nothing
+        Try
+            objCompNew.UpdatetoCAD2018(NewDatapath)
+        Finally
+            objCompNew.Dispose()
+            objCompNew = Nothing
+        End Try
     End Sub
 
     Dim dataComponent As ComponentData
