@@ -193,13 +193,12 @@ Public Class ConnectionAppCtl
 
                                 ' Other line types use the tail of their description, read
                                 ' backwards until it is wide enough. If the description is shorter
-                                ' than that, Chars throws, the Catch aborts, and later line types
-                                ' and Others are not listed.
+                                ' than that, the whole description is used.
                                 Dim i As Integer = acLineTypeTblRec.Comments.Length - 1
                                 Dim txt As String = String.Empty
 
                                 txtWidth.Width = 0
-                                While txtWidth.Width <= FontWidth.Width
+                                While txtWidth.Width <= FontWidth.Width AndAlso i >= 0
 
                                     txt = CStr(acLineTypeTblRec.Comments.Chars(i)) & txt
                                     i = i - 1
@@ -227,6 +226,7 @@ Public Class ConnectionAppCtl
 
             End Try
         End Using
+        fnt.Dispose()
     End Sub
 
     ''' <summary>
@@ -236,6 +236,7 @@ Public Class ConnectionAppCtl
         Dim grap As Graphics
         grap = Me.CreateGraphics
         Dim ExactDpiFactor As Double = grap.DpiX / 96.0F
+        grap.Dispose()
         Return Value * ExactDpiFactor
 
     End Function
@@ -255,6 +256,7 @@ Public Class ConnectionAppCtl
             DGVConnections.Columns("Color").Width = ChangeDimValueAccordingToDPI(90)
             DGVConnections.Columns("Color").MinimumWidth = ChangeDimValueAccordingToDPI(90)
             DGVConnections.Columns("Color").AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
+            DGVConnections.ResumeLayout()
         End If
 
 
@@ -297,7 +299,8 @@ Public Class ConnectionAppCtl
 
     ''' <summary>
     ''' Fills the layer and line type lists from the drawing, adds the code-built columns, then adds
-    ''' one row per connection. Any exception is absorbed, leaving only the rows loaded so far.
+    ''' one row per connection. A row that fails is dropped and the load goes on; any other
+    ''' exception is absorbed, leaving only the rows loaded so far.
     ''' </summary>
     Public Sub LoadConnectionLines(ByVal oConnData As Connections, ByVal acDoc As Document)
         Try
@@ -310,6 +313,7 @@ Public Class ConnectionAppCtl
             PopulateLayerAndLineType(acDoc)
 
             AddColorColumn()
+            Dim loadFailed As Boolean = False
 
 
             If Not oConnData Is Nothing Then
@@ -318,7 +322,8 @@ Public Class ConnectionAppCtl
                 TempConnectionColl = New Dictionary(Of String, ConnectionType)
 
                 For Each tempConnection In oConnData.ConnectionTypes
-
+                    index = -1
+                    Try
                     index = DGVConnections.Rows.Add
 
                     DGVConnections.Rows(index).Cells("InternalName").Value = tempConnection.InternalName
@@ -413,15 +418,15 @@ Public Class ConnectionAppCtl
                     DGVConnections.Rows(index).Cells("ConnectionLineWeight").Tag = tempConnection.ApplicationID
 
                     ' A pattern just loaded into the drawing is not yet in LineTypDict, so
-                    ' AddLinePattern adds it here. The lookup below throws if the pattern is still
-                    ' missing, and the outer Catch then ends the whole load.
+                    ' AddLinePattern adds it here. A pattern that is still missing gets the first
+                    ' line type.
                     If Not LineTypDict.ContainsKey(tempConnection.LinePattern.ToUpperInvariant()) Then
                         LoadLineType(tempConnection.LinePattern.ToUpperInvariant(), acDoc)
                         AddLinePattern(tempConnection)
 
                     End If
 
-                    If ConnectionLineType.Items.Contains(LineTypDict(tempConnection.LinePattern.ToUpperInvariant())) Then
+                    If LineTypDict.ContainsKey(tempConnection.LinePattern.ToUpperInvariant()) AndAlso ConnectionLineType.Items.Contains(LineTypDict(tempConnection.LinePattern.ToUpperInvariant())) Then
 
                         DGVConnections.Rows(index).Cells("ConnectionLineType").Value = LineTypDict(tempConnection.LinePattern.ToUpperInvariant())
                     Else
@@ -429,7 +434,7 @@ Public Class ConnectionAppCtl
                     End If
 
                     ' Keys are internal names, so two connections with the same internal name make
-                    ' Add throw and end the load.
+                    ' Add throw, and the second row is dropped.
                     TempConnectionColl.Add(tempConnection.InternalName, tempConnection)
 
                     ' Only the built-in types carry an ISO checkbox. Their Type cell is locked and
@@ -462,10 +467,16 @@ Public Class ConnectionAppCtl
                         DGVConnections.Rows(index).Cells("ISO").ReadOnly = True
 
                     End If
+                    Catch ex As Exception
+                        ' A row that fails to load is dropped, and the load goes on with the
+                        ' next connection.
+                        loadFailed = True
+                        If index >= 0 Then DGVConnections.Rows.RemoveAt(index)
+                    End Try
                 Next
 
             End If
-            Isloadcomplete = True
+            Isloadcomplete = Not loadFailed
             DGVConnections.ClearSelection()
         Catch ex As Exception
 
@@ -524,6 +535,7 @@ Public Class ConnectionAppCtl
 
             End Try
         End Using
+        fnt.Dispose()
     End Sub
 
     ''' <summary>
@@ -633,8 +645,9 @@ Public Class ConnectionAppCtl
                 Dim tempConnection As ConnectionType
 
 
-                ' Runs first, so deleted rows no longer exist when rows are matched below.
-                DeleteConnectionLines(oConnData)
+                ' Runs first, so deleted rows no longer exist when rows are matched below. It is
+                ' skipped when the last load did not complete, so entries not loaded are kept.
+                If Isloadcomplete Then DeleteConnectionLines(oConnData)
 
                 For i = 0 To DGVConnections.RowCount - 1
 
@@ -938,8 +951,9 @@ Public Class ConnectionAppCtl
                 If Not otempdata Is Nothing Then
 
                     ' Runs before the loop, so the row indexes found by ExitsInDataGrid stay
-                    ' valid.
+                    ' valid. The grid then follows the library, so Save deletes again.
                     DeleteConnectionLines(otempdata)
+                    Isloadcomplete = True
 
 
                     For i = 0 To otempdata.Rows.Count - 1
@@ -1040,8 +1054,9 @@ Public Class ConnectionAppCtl
                                             DGVConnections.Rows(k).Cells("ConnectionLineType").Value = LineTypDict(otempdata.Rows(i)(4).ToString.ToUpperInvariant())
                                         Else
                                             ' A loaded pattern not in LineTypDict is listed by its
-                                            ' bare name.
-                                            ConnectionLineType.Items.Add(otempdata.Rows(i)(4).ToString.ToUpperInvariant())
+                                            ' bare name and recorded in LineTypDict, so Save can map it back.
+                                            LineTypDict.Add(otempdata.Rows(i)(4).ToString.ToUpperInvariant(), otempdata.Rows(i)(4).ToString.ToUpperInvariant())
+                                            ConnectionLineType.Items.Insert(ConnectionLineType.Items.Count - 1, otempdata.Rows(i)(4).ToString.ToUpperInvariant())
                                             DGVConnections.Rows(k).Cells("ConnectionLineType").Value = otempdata.Rows(i)(4).ToString.ToUpperInvariant()
                                         End If
 
@@ -1130,7 +1145,8 @@ Public Class ConnectionAppCtl
                                     If LineTypDict.ContainsKey(otempdata.Rows(i)(4).ToString.ToUpperInvariant()) Then
                                         DGVConnections.Rows(k).Cells("ConnectionLineType").Value = LineTypDict(otempdata.Rows(i)(4).ToString.ToUpperInvariant())
                                     Else
-                                        ConnectionLineType.Items.Add(otempdata.Rows(i)(4).ToString.ToUpperInvariant())
+                                        LineTypDict.Add(otempdata.Rows(i)(4).ToString.ToUpperInvariant(), otempdata.Rows(i)(4).ToString.ToUpperInvariant())
+                                        ConnectionLineType.Items.Insert(ConnectionLineType.Items.Count - 1, otempdata.Rows(i)(4).ToString.ToUpperInvariant())
                                         DGVConnections.Rows(k).Cells("ConnectionLineType").Value = otempdata.Rows(i)(4).ToString.ToUpperInvariant()
                                     End If
 
@@ -1196,7 +1212,7 @@ Public Class ConnectionAppCtl
                                     ' Here the bare name is also recorded in LineTypDict, so Save
                                     ' can map it back.
                                     LineTypDict.Add(otempdata.Rows(i)(4).ToString.ToUpperInvariant(), otempdata.Rows(i)(4).ToString.ToUpperInvariant())
-                                    ConnectionLineType.Items.Add(otempdata.Rows(i)(4).ToString.ToUpperInvariant())
+                                    ConnectionLineType.Items.Insert(ConnectionLineType.Items.Count - 1, otempdata.Rows(i)(4).ToString.ToUpperInvariant())
 
                                     DGVConnections.Rows(k).Cells("ConnectionLineType").Value = otempdata.Rows(i)(4).ToString.ToUpperInvariant()
                                 End If
@@ -1730,6 +1746,7 @@ Public Class ConnectionAppCtl
 
             End If
         End If
+        fnt.Dispose()
 
     End Sub
 
