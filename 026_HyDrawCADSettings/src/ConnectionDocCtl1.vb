@@ -76,8 +76,8 @@ Public Class ConnectionDocCtl1
             Distancebwlines.Maximum = 1
             Distancebwlines.Minimum = 0.1
             ' Value must be set after Minimum and Maximum. NumericUpDown throws if it is outside
-            ' the range. A stored value outside 0.1–1 inch or 4–24 mm therefore throws here.
-            Distancebwlines.Value = oConfig.DistanceBwLinesIN
+            ' the range, so a stored value outside 0.1–1 inch or 4–24 mm is kept within it here.
+            Distancebwlines.Value = Math.Max(Distancebwlines.Minimum, Math.Min(Distancebwlines.Maximum, CDec(oConfig.DistanceBwLinesIN)))
             ' 0.0787 inch is about 2 mm (2 / 25.4 = 0.07874), matching the metric step.
             Distancebwlines.Increment = 0.0787
             Distancebwlines.DecimalPlaces = 4
@@ -86,7 +86,7 @@ Public Class ConnectionDocCtl1
             TxtDotSize.Text = oConfig.ConnectorSizeMM
             Distancebwlines.Maximum = 24
             Distancebwlines.Minimum = 4
-            Distancebwlines.Value = oConfig.DistanceBwLinesMM
+            Distancebwlines.Value = Math.Max(Distancebwlines.Minimum, Math.Min(Distancebwlines.Maximum, CDec(oConfig.DistanceBwLinesMM)))
             Distancebwlines.Increment = 2
             Distancebwlines.DecimalPlaces = 2
         End If
