@@ -61,7 +61,12 @@ Public Class DSelectPartColumns
 
 
         ' Column 1 of each bound row must be InternalName. "Quantity" has no list entry and drives
-        ' ChkQuantity instead, but only when the property list has at least one item.
+        ' ChkQuantity instead.
+        For Count As Integer = 0 To selColumns.Length - 1
+            If (selColumns(Count).InternalName = "Quantity") Then
+                ChkQuantity.Checked = True
+            End If
+        Next
         For index As Integer = 0 To CheckedListBox1.Items.Count - 1 Step 1
 
             For Count As Integer = 0 To selColumns.Length - 1
