@@ -62,7 +62,7 @@ Public Class DSelectPortColumns
             Dim oModelProperties As System.Data.DataTable
             Dim i As Integer, ii As Integer, j As Integer, jj As Integer
             ' Must run before oHydrawGenData is used. It pairs with DisposeHyDrawGenData, which is
-            ' reached only when nothing throws.
+            ' called in the Finally block.
             Call CommonFunc.GetHyDrawGenData()
             oModelProperties = oHydrawGenData.GetLinkedModelPropertiesToConnectionType(PropertyList)
             If Not (oModelProperties Is Nothing) Then
@@ -93,7 +93,7 @@ Public Class DSelectPortColumns
             End If
 
             ' Unlike the model table, this result is bound without checking for Nothing or for its
-            ' columns. Any exception lands in the empty Catch, leaving the lists partly filled.
+            ' columns. Any exception lands in the Catch, which reports it; the lists may stay partly filled.
             oProperties = oHydrawGenData.GetLinkedDesignPropertiesToConnectionType(PropertyList)
             chkListDesignProps.DataSource = oProperties
             chkListDesignProps.DisplayMember = "DisplayName"
@@ -111,8 +111,10 @@ Public Class DSelectPortColumns
                 Next
             Next
 
-            Call CommonFunc.DisposeHyDrawGenData()
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
+        Finally
+            Call CommonFunc.DisposeHyDrawGenData()
         End Try
     End Sub
 
@@ -122,8 +124,9 @@ Public Class DSelectPortColumns
     ''' ExternalPortData.
     ''' </summary>
     Private Sub LoadPortModel_DesignProperties()
+        Dim oPortData As HyDrawCAD_DataInterface.ExternalPortData = Nothing
         Try
-            Dim oPortData As New HyDrawCAD_DataInterface.ExternalPortData
+            oPortData = New HyDrawCAD_DataInterface.ExternalPortData
 
             Dim oProperties As System.Data.DataTable
             Dim oModelProperties As System.Data.DataTable
@@ -167,10 +170,14 @@ Public Class DSelectPortColumns
                     End If
                 Next
             Next
-            ' Dispose is reached only when no step above throws.
-            oPortData.Dispose()
-            oPortData = Nothing
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
+        Finally
+            ' Dispose runs whether or not a step above throws.
+            If oPortData IsNot Nothing Then
+                oPortData.Dispose()
+                oPortData = Nothing
+            End If
         End Try
     End Sub
 
@@ -203,11 +210,11 @@ Public Class DSelectPortColumns
     End Sub
 
     ''' <summary>
-    ''' Only this list's ticks are counted, so clearing it disables OK even while the other list has
+    ''' Ticks in either list are counted, so OK stays enabled while the other list has
     ''' ticks.
     ''' </summary>
     Private Sub CheckedListBox1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckedListBox1.SelectedIndexChanged
-        If CheckedListBox1.CheckedItems.Count > 0 Then
+        If CheckedListBox1.CheckedItems.Count > 0 Or chkListDesignProps.CheckedItems.Count > 0 Then
             Me.OK_Button.Enabled = True
         Else
             Me.OK_Button.Enabled = False
@@ -219,7 +226,7 @@ Public Class DSelectPortColumns
     End Sub
 
     Private Sub chkListDesignProps_SelectedIndexChanged(sender As Object, e As System.EventArgs) Handles chkListDesignProps.SelectedIndexChanged
-        If chkListDesignProps.CheckedItems.Count > 0 Then
+        If chkListDesignProps.CheckedItems.Count > 0 Or CheckedListBox1.CheckedItems.Count > 0 Then
             Me.OK_Button.Enabled = True
         Else
             Me.OK_Button.Enabled = False
