@@ -271,6 +271,8 @@ Public Class DataPathCtl
                 DataChanged = False
             End If
         Catch ex As Exception
+            DataChanged = False
+            Windows.Forms.MessageBox.Show(Me, ex.Message, msgCaption, Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
         End Try
     End Sub
 
