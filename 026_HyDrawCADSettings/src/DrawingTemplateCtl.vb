@@ -83,9 +83,6 @@ Public Class DrawingTemplateCtl
         ' picked again.
         TxtPath.Text = String.Empty
         TxtPath.Text = FolderBrowserDialog1.SelectedPath
-        ' This runs after the TextChanged handler, so the file cells end blank instead of showing
-        ' the saved mapping.
-        PopulateDataGrid()
     End Sub
 
     Private Sub PopulateDataGrid()
