@@ -67,7 +67,7 @@ Public Class ERPSettingsCtl
         If Not path.Contains("://") Then
             If path.Contains(":/") Then
                 path = path.Replace(":/", "://")
-            ElseIf path.Contains(":") Then
+            ElseIf path.Contains(":") AndAlso Not (path.IndexOf(":"c) + 1 < path.Length AndAlso Char.IsDigit(path, path.IndexOf(":"c) + 1)) Then
                 path = path.Replace(":", "://")
             End If
         End If
@@ -76,7 +76,7 @@ Public Class ERPSettingsCtl
             Dim Comp() As String = path.Split(":"c)
             If Not Comp(0).ToUpper(myCultureInfo) = "http".ToUpper(myCultureInfo) And Not Comp(0).ToUpper(myCultureInfo) = "https".ToUpper(myCultureInfo) Then
 
-                path = path.Replace(Comp(0), "http://")
+                path = "http" & path.Substring(Comp(0).Length)
 
             End If
         Else
