@@ -33,6 +33,7 @@ Partial Public Class ExtrnalPortCtl
             Dim objGraphics As Graphics = Me.CreateGraphics()
             ' Calculate scaling factor for our monitor - my screen is 120 dpi.
             Dim scale As Single = objGraphics.DpiX / 96.0F
+            objGraphics.Dispose()
             ' Evaluate new scaling factor for our resized image.
             Dim newSize As Size = Me.ScaleSizeDown(image.Size, scale)
             Dim resizedImage As Bitmap = New Bitmap(newSize.Width, newSize.Height)
@@ -70,7 +71,11 @@ Partial Public Class ExtrnalPortCtl
         ' Items cannot be changed while DataSource is set, so the binding is cleared before items
         ' are added.
         If CmbDefaultExtPort.DataSource IsNot Nothing Then
+            Dim oldImages As List(Of ComboImage) = CType(CmbDefaultExtPort.DataSource, List(Of ComboImage))
             CmbDefaultExtPort.DataSource = Nothing
+            For Each oldImage As ComboImage In oldImages
+                oldImage.Image.Dispose()
+            Next
         End If
         Dim utils As CUtility = New CUtility()
         Dim lstDefaultPortImage As List(Of ComboImage) = New List(Of ComboImage)()
@@ -92,6 +97,7 @@ Partial Public Class ExtrnalPortCtl
                     bm = New Bitmap(width, height)
                     Dim g As Graphics = Graphics.FromImage(bm)
                     g.DrawImage(myImage, New Point(0, 0))
+                    g.Dispose()
                     bm.MakeTransparent()
                     Dim comboImage As ComboImage = New ComboImage("00148Circle", bm)
                     .Items.Add(comboImage)
@@ -106,6 +112,7 @@ Partial Public Class ExtrnalPortCtl
                     bm = New Bitmap(width, height)
                     Dim g As Graphics = Graphics.FromImage(bm)
                     g.DrawImage(myImage, New Point(0, 0))
+                    g.Dispose()
                     bm.MakeTransparent()
                     ' The item text is the gif's base name, and it becomes the combo's value.
                     Dim comboImage As ComboImage = New ComboImage("00148Elipse", bm)
@@ -121,6 +128,7 @@ Partial Public Class ExtrnalPortCtl
                     bm = New Bitmap(width, height)
                     Dim g As Graphics = Graphics.FromImage(bm)
                     g.DrawImage(myImage, New Point(0, 0))
+                    g.Dispose()
                     bm.MakeTransparent()
                     Dim comboImage As ComboImage = New ComboImage("00148Rectangle", bm)
                     .Items.Add(comboImage)
@@ -135,6 +143,7 @@ Partial Public Class ExtrnalPortCtl
                     bm = New Bitmap(width, height)
                     Dim g As Graphics = Graphics.FromImage(bm)
                     g.DrawImage(myImage, New Point(0, 0))
+                    g.Dispose()
                     bm.MakeTransparent()
                     Dim comboImage As ComboImage = New ComboImage("00148Square", bm)
                     .Items.Add(comboImage)
@@ -149,6 +158,7 @@ Partial Public Class ExtrnalPortCtl
                     bm = New Bitmap(width, height)
                     Dim g As Graphics = Graphics.FromImage(bm)
                     g.DrawImage(myImage, New Point(0, 0))
+                    g.Dispose()
                     bm.MakeTransparent()
                     Dim comboImage As ComboImage = New ComboImage("00148D Line", bm)
                     .Items.Add(comboImage)
@@ -169,6 +179,8 @@ Partial Public Class ExtrnalPortCtl
                         bm = New Bitmap(width, height)
                         Dim g As Graphics = Graphics.FromImage(bm)
                         g.DrawImage(myImage, New Point(0, 0))
+                        g.Dispose()
+                        myImage.Dispose()
                         bm.MakeTransparent()
                         Dim comboImage As ComboImage = New ComboImage(aryFi(i).Name.Replace(".gif", ""), bm)
                         .Items.Add(comboImage)
@@ -218,7 +230,7 @@ Partial Public Class ExtrnalPortCtl
         Me.PanelDefaultExtPort.Focus()
     End Sub
 
-    Private Sub CmbDefaultExtPort_SelectedIndexChanged(sender As Object, e As System.EventArgs) Handles CmbOpenPort.SelectionChangeCommitted
+    Private Sub CmbDefaultExtPort_SelectedIndexChanged(sender As Object, e As System.EventArgs) Handles CmbDefaultExtPort.SelectionChangeCommitted
         Me.PanelDefaultExtPort.Focus()
     End Sub
 
