@@ -65,9 +65,10 @@ Public Class GaugePortCtl
         With CmbOpenPort
             .DrawMode = DrawMode.OwnerDrawVariable
             .ItemHeight = 50
+            .Items.Clear()
             ' Substring match on the upper-cased text. Any CheckedPorts value containing CIRCLE
-            ' matches, and CheckedPorts must not be Nothing. Nothing clears Items here, so each
-            ' call appends to the existing entries.
+            ' matches, and CheckedPorts must not be Nothing. Items is cleared first, so each
+            ' call starts from an empty list.
             If CheckedPorts.ToUpperInvariant.Contains("CIRCLE") Then
                 ' The file only gates whether the entry appears. The picture comes from the
                 ' embedded resource, while FullPaths records the library path. Items and FullPaths
@@ -79,6 +80,7 @@ Public Class GaugePortCtl
                     bmp = New Bitmap(ImageWidth, ImageHeight)
                     myGraphics = Graphics.FromImage(bmp)
                     myGraphics.DrawImage(img, New Point(0, 0))
+                    myGraphics.Dispose()
                     bmp.MakeTransparent()
                     myCombo = New ComboImage("00148Circle", bmp)
                     .Items.Add(myCombo)
@@ -91,6 +93,7 @@ Public Class GaugePortCtl
                     bmp = New Bitmap(ImageWidth, ImageHeight)
                     gr = Graphics.FromImage(bmp)
                     gr.DrawImage(img, New Point(0, 0))
+                    gr.Dispose()
                     bmp.MakeTransparent()
                     myCombo = New ComboImage("00148Elipse", bmp)
                     .Items.Add(myCombo)
@@ -103,6 +106,7 @@ Public Class GaugePortCtl
                     bmp = New Bitmap(ImageWidth, ImageHeight)
                     gr = Graphics.FromImage(bmp)
                     gr.DrawImage(img, New Point(0, 0))
+                    gr.Dispose()
                     bmp.MakeTransparent()
                     myCombo = New ComboImage("00148Rectangle", bmp)
                     .Items.Add(myCombo)
@@ -115,6 +119,7 @@ Public Class GaugePortCtl
                     bmp = New Bitmap(ImageWidth, ImageHeight)
                     gr = Graphics.FromImage(bmp)
                     gr.DrawImage(img, New Point(0, 0))
+                    gr.Dispose()
                     bmp.MakeTransparent()
                     myCombo = New ComboImage("00148Square", bmp)
                     .Items.Add(myCombo)
@@ -127,6 +132,7 @@ Public Class GaugePortCtl
                     bmp = New Bitmap(ImageWidth, ImageHeight)
                     gr = Graphics.FromImage(bmp)
                     gr.DrawImage(img, New Point(0, 0))
+                    gr.Dispose()
                     bmp.MakeTransparent()
                     myCombo = New ComboImage("00148D Line", bmp)
                     .Items.Add(myCombo)
@@ -145,6 +151,8 @@ Public Class GaugePortCtl
                         bmp = New Bitmap(ImageWidth, ImageHeight)
                         gr = Graphics.FromImage(bmp)
                         gr.DrawImage(img, New Point(0, 0))
+                        gr.Dispose()
+                        img.Dispose()
                         bmp.MakeTransparent()
                         ' GetFiles("*.gif") also returns names ending in ".GIF", but Replace is
                         ' case-sensitive, so such names keep their extension. Replace also removes
@@ -169,6 +177,7 @@ Public Class GaugePortCtl
         With CmbClosePort
             .DrawMode = DrawMode.OwnerDrawVariable
             .ItemHeight = 50
+            .Items.Clear()
             If CheckedPorts.ToUpperInvariant.Contains("CIRCLE") Then
                 ' Plugged-port symbols use the files with the 1 suffix, a separate set from the
                 ' open-port symbols.
@@ -177,6 +186,7 @@ Public Class GaugePortCtl
                     bmp = New Bitmap(ImageWidth, ImageHeight)
                     myGraphics = Graphics.FromImage(bmp)
                     myGraphics.DrawImage(img, New Point(0, 0))
+                    myGraphics.Dispose()
                     bmp.MakeTransparent()
                     myCombo = New ComboImage("00148Circle1", bmp)
                     .Items.Add(myCombo)
@@ -189,6 +199,7 @@ Public Class GaugePortCtl
                     bmp = New Bitmap(ImageWidth, ImageHeight)
                     gr = Graphics.FromImage(bmp)
                     gr.DrawImage(img, New Point(0, 0))
+                    gr.Dispose()
                     bmp.MakeTransparent()
                     myCombo = New ComboImage("00148Elipse1", bmp)
                     .Items.Add(myCombo)
@@ -201,6 +212,7 @@ Public Class GaugePortCtl
                     bmp = New Bitmap(ImageWidth, ImageHeight)
                     gr = Graphics.FromImage(bmp)
                     gr.DrawImage(img, New Point(0, 0))
+                    gr.Dispose()
                     bmp.MakeTransparent()
                     myCombo = New ComboImage("00148Rectangle1", bmp)
                     .Items.Add(myCombo)
@@ -213,6 +225,7 @@ Public Class GaugePortCtl
                     bmp = New Bitmap(ImageWidth, ImageHeight)
                     gr = Graphics.FromImage(bmp)
                     gr.DrawImage(img, New Point(0, 0))
+                    gr.Dispose()
                     bmp.MakeTransparent()
                     myCombo = New ComboImage("00148Square1", bmp)
                     .Items.Add(myCombo)
@@ -225,6 +238,7 @@ Public Class GaugePortCtl
                     bmp = New Bitmap(ImageWidth, ImageHeight)
                     gr = Graphics.FromImage(bmp)
                     gr.DrawImage(img, New Point(0, 0))
+                    gr.Dispose()
                     bmp.MakeTransparent()
                     myCombo = New ComboImage("00148D Line1", bmp)
                     .Items.Add(myCombo)
@@ -240,6 +254,8 @@ Public Class GaugePortCtl
                         bmp = New Bitmap(ImageWidth, ImageHeight)
                         gr = Graphics.FromImage(bmp)
                         gr.DrawImage(img, New Point(0, 0))
+                        gr.Dispose()
+                        img.Dispose()
                         bmp.MakeTransparent()
                         myCombo = New ComboImage(FileInfos(i).Name.Replace(".gif", ""), bmp)
                         .Items.Add(myCombo)
@@ -278,7 +294,7 @@ Public Class GaugePortCtl
     End Sub
 
     Private Sub CmbClosePort_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmbClosePort.MouseLeave
-        PanelOpen.Focus()
+        PanelClose.Focus()
     End Sub
 
     Private Sub CmbOpenPort_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmbOpenPort.SelectionChangeCommitted
@@ -328,6 +344,7 @@ Public Class GaugePortCtl
         Try
             Dim g As Graphics = CreateGraphics()
             Dim scale As Single = g.DpiX / 96
+            g.Dispose()
 
             ' Scale the size.
             Dim size As Size = ScaleSizeDown(image.Size, scale)
