@@ -6,8 +6,8 @@ Public Class HeadingControl
             BtnHeading.FlatStyle = FlatStyle.Popup
             Me.Panel2.Visible = True
             ' Tag stays Nothing until a radio button is clicked, so the first opening checks
-            ' RbtnNoHeader.
-            If BtnHeading.Tag = "Above" Then
+            ' RbtnHeaderUp, matching the button's initial image.
+            If BtnHeading.Tag Is Nothing OrElse BtnHeading.Tag = "Above" Then
                 Me.RbtnHeaderUp.Checked = True
                 Me.RbtnHeaderUp.FlatStyle = FlatStyle.Popup
             ElseIf BtnHeading.Tag = "Below" Then
@@ -45,6 +45,7 @@ Public Class HeadingControl
             ' Scale factor relative to 96 DPI; at 144 DPI it is 1.5, so a 20x20 image becomes
             ' 30x30.
             Dim factor = g.DpiX / 96
+            g.Dispose()
             Dim size = Me.ScaleSize(image.Size, factor)
             Dim bmp As New Bitmap(size.Width, size.Height)
             Using gr = Graphics.FromImage(bmp)
