@@ -82,6 +82,7 @@ Public Class HeadingControlBalloon
         Try
             Dim screenGraphics = CreateGraphics()
             Dim scale As Single = screenGraphics.DpiX / 96
+            screenGraphics.Dispose()
             Dim newSize = ScaleSize(image.Size, scale)
             Dim destImage = New Bitmap(newSize.Width, newSize.Height)
 
