@@ -177,7 +177,7 @@ Partial Public Class ListsCtl
 
         ToolTipSettings.SetToolTip(HoseConnectorAddNewBtn, resManager.GetString("Add"))
         ToolTipSettings.SetToolTip(HoseConnectorDeleteColumnBtn, resManager.GetString("Delete"))
-        ToolTipSettings.SetToolTip(HoseAssemblyListMoveUpBtn, resManager.GetString("MoveUp"))
+        ToolTipSettings.SetToolTip(HoseConnectorMoveUpBtn, resManager.GetString("MoveUp"))
         ToolTipSettings.SetToolTip(HoseConnectorMoveDownBtn, resManager.GetString("MoveDown"))
 
 
@@ -188,7 +188,7 @@ Partial Public Class ListsCtl
     ''' file.
     ''' </summary>
     Public Sub SaveListsSettings()
-        ' Any exception here, including one from writing the file, is caught and not reported, and
+        ' Any exception here, including one from writing the file, is caught and shown to the user, and
         ' the save stops at that point.
         Try
 
@@ -265,6 +265,7 @@ Partial Public Class ListsCtl
 
             WriteListsSetttings()
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, msgCaption)
         End Try
     End Sub
     ''' <summary>
@@ -274,9 +275,10 @@ Partial Public Class ListsCtl
         Dim xs As New XmlSerializer(GetType(ListSettings))
         ' The StreamWriter overwrites the file rather than appending, so the file holds only this
         ' serialization.
-        Dim objStreamWriter As New System.IO.StreamWriter(oUtility.ListsSettingsFile)
-        xs.Serialize(objStreamWriter, Me.ListSettings)
-        objStreamWriter.Close()
+        Using objStreamWriter As New System.IO.StreamWriter(oUtility.ListsSettingsFile)
+            xs.Serialize(objStreamWriter, Me.ListSettings)
+            objStreamWriter.Close()
+        End Using
     End Sub
     ''' <summary>
     ''' Menu items are enabled according to the node under the right-click, and then the menu is
@@ -425,7 +427,7 @@ Partial Public Class ListsCtl
             TxtFormat.Text = String.Empty
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Critical, msgCaption)
         End Try
     End Sub
     ''' <summary>
