@@ -407,7 +407,7 @@ Partial Public Class ListsCtl
                 oTreeListColumns = New Columns
                 oTreeListColumns.Name = CStr(MRow.item(2).ToString)
                 oTreeListColumns.InternalName = CStr(MRow.item(1).ToString)
-                oTreeListColumns.ColAlignment = resManager.GetString("Left")
+                oTreeListColumns.ColAlignment = "Left"
                 ' The default width is name length times text size, capped at 2.5 in or 63.5 mm,
                 ' which are the same length. For example, a 6-character name at 0.125 gives 0.75,
                 ' while a 30-character name would give 3.75 and is capped at 2.5.
@@ -435,11 +435,15 @@ Partial Public Class ListsCtl
                 oTreeListColumns = New Columns
                 oTreeListColumns.Name = MRow.item(2).ToString
                 oTreeListColumns.InternalName = MRow.item(1).ToString
-                oTreeListColumns.ColAlignment = resManager.GetString("Left")
+                oTreeListColumns.ColAlignment = "Left"
                 oTreeListColumns.IsDesignProperty = True
-                ' Unlike the property loop, the computed width below is applied after the stored
-                ' values are copied. An existing design column therefore keeps its name and
-                ' alignment, but its width is recalculated.
+                If (((oTreeListColumns.Name.Length * strTextSize) > oWidth)) Then
+                    oTreeListColumns.SetWidthInCurrentUnit(oType, oWidth)
+                Else
+                    oTreeListColumns.SetWidthInCurrentUnit(oType, oTreeListColumns.Name.Length * strTextSize)
+                End If
+                ' As in the property loop, an existing design column keeps its stored name,
+                ' alignment and width.
                 For Index = 0 To oColumns.Length - 1
                     If oTreeListColumns.InternalName = oColumns(Index).InternalName Then
                         oTreeListColumns.ColAlignment = oColumns(Index).ColAlignment
@@ -447,11 +451,6 @@ Partial Public Class ListsCtl
                         oTreeListColumns.SetWidthInCurrentUnit(oType, oColumns(Index).GetWidthinCurrentUnit(oType))
                     End If
                 Next
-                If (((oTreeListColumns.Name.Length * strTextSize) > oWidth)) Then
-                    oTreeListColumns.SetWidthInCurrentUnit(oType, oWidth)
-                Else
-                    oTreeListColumns.SetWidthInCurrentUnit(oType, oTreeListColumns.Name.Length * strTextSize)
-                End If
                 oTargetCol(nIndex) = oTreeListColumns
                 nIndex = nIndex + 1
             Next
