@@ -70,7 +70,7 @@ Partial Public Class ListsCtl
             Me.ListSettings.Lists("PipeAndTubeList").Format(FormatIndex).Columns = oColData
             PopulatePipe_TubeListSettingsValues(FormatIndex)
             Pipe_TubeDataGridColumnView.Rows(0).Selected = False
-            Pipe_TubeDataGridColumnView.Rows(2).Selected = False
+            If Pipe_TubeDataGridColumnView.Rows.Count > 2 Then Pipe_TubeDataGridColumnView.Rows(2).Selected = False
             ' Selection follows the moved column down one row.
             Pipe_TubeDataGridColumnView.Rows(rowIndex + 1).Selected = True
         End If
@@ -433,6 +433,13 @@ Partial Public Class ListsCtl
                 newCol.InternalName = item.item(1).ToString
                 newCol.ColAlignment = resManager.GetString("Left")
                 newCol.IsDesignProperty = True
+                ' Here the default width is applied before the stored values are copied, so an
+                ' existing design column keeps its stored width.
+                If (newCol.Name.Length * TextSize) > cDefaultWidth Then
+                    newCol.SetWidthInCurrentUnit(oUnitType, cDefaultWidth)
+                Else
+                    newCol.SetWidthInCurrentUnit(oUnitType, newCol.Name.Length * TextSize)
+                End If
                 For index As Integer = 0 To oColumns.Length - 1
                     If newCol.InternalName = oColumns(index).InternalName Then
                         newCol.ColAlignment = oColumns(index).ColAlignment
@@ -440,13 +447,6 @@ Partial Public Class ListsCtl
                         newCol.SetWidthInCurrentUnit(oUnitType, oColumns(index).GetWidthinCurrentUnit(oUnitType))
                     End If
                 Next
-                ' Here the default width is applied after the stored values are copied, so it
-                ' replaces the stored width of an existing design column.
-                If (newCol.Name.Length * TextSize) > cDefaultWidth Then
-                    newCol.SetWidthInCurrentUnit(oUnitType, cDefaultWidth)
-                Else
-                    newCol.SetWidthInCurrentUnit(oUnitType, newCol.Name.Length * TextSize)
-                End If
 
                 newColumns(newColsIndex) = newCol
                 newColsIndex += 1
