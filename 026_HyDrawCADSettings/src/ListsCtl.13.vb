@@ -120,7 +120,7 @@ Partial Public Class ListsCtl
             ' selected after the grid is repopulated.
             PopulateHoseConnectorListSettingsValues(ColIndex)
             HoseConnectorDataGridColumnView.rows(0).Selected = False
-            HoseConnectorDataGridColumnView.rows(2).Selected = False
+            If HoseConnectorDataGridColumnView.Rows.Count > 2 Then HoseConnectorDataGridColumnView.rows(2).Selected = False
             HoseConnectorDataGridColumnView.rows(RowIndex + 1).Selected = True
         End If
     End Sub
