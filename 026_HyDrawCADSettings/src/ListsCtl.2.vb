@@ -32,7 +32,9 @@ Partial Public Class ListsCtl
         oUtility = New HyDrawCAD2021_Utility.CUtility
         ' This call is required by the designer.
         InitializeComponent()
-        resManager = New RenneRo.ResManager
+        If resManager Is Nothing Then
+            resManager = New RenneRo.ResManager
+        End If
         ' Add any initialization after the InitializeComponent() call.
         Me.PartListGroup.Location = New Point(4, 4)
         Me.PartListGroup.Dock = DockStyle.Fill
