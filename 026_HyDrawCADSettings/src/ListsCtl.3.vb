@@ -10,7 +10,7 @@ Partial Public Class ListsCtl
     Private Shared resManager As RenneRo.ResManager
 
     ''' <summary>
-    ''' Any exception aborts the remaining steps without notice. An early failure can therefore
+    ''' Any exception aborts the remaining steps and is shown in a message box. An early failure can therefore
     ''' leave the grids without their alignment combo or minimum widths.
     ''' </summary>
     Public Sub LoadListsTab()
@@ -57,13 +57,15 @@ Partial Public Class ListsCtl
             HeadingCtlPart.ScaleControls()
             HeadingCtlPort.ScaleControls()
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
     Private Sub TreeView1_NodeMouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles TreeViewListsNode.NodeMouseClick
-        ' Root nodes only switch the visible group. Child nodes also enable TxtFormat, so the
+        ' Root nodes switch the visible group and disable TxtFormat. Child nodes also enable TxtFormat, so the
         ' format text can be edited only once a format or sub-list is chosen.
         Select Case e.Node.Parent Is Nothing
             Case True
+                TxtFormat.Enabled = False
                 Select Case e.Node.Name
                     Case "PartsList"
                         PartListGroup.Visible = True
@@ -373,6 +375,8 @@ Partial Public Class ListsCtl
             Catch ex As Exception
                 ListSettings = New ListSettings
                 CreateHyDrawDefaultListSettings()
+            Finally
+                If Not oStreamReader Is Nothing Then oStreamReader.Close()
             End Try
 
             ' PartsList through DesignNote are assumed to exist. If one is missing, its lookup
