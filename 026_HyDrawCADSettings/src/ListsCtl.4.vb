@@ -700,6 +700,9 @@ Partial Public Class ListsCtl
                 PartListExcelPathTxt.Text = oFormat.TemplatePath
 
                 BtnDeletePath.Enabled = True
+            Else
+                PartListExcelPathTxt.Text = ""
+                BtnDeletePath.Enabled = False
             End If
 
             PartListStartRowTxt.Text = oFormat.StartRow
