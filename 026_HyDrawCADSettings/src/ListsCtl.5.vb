@@ -264,9 +264,8 @@ Partial Public Class ListsCtl
             Next
 
 
-            ' Design-property columns copy from an old column before the estimate runs. So an
-            ' existing one keeps its name and alignment, but its width is always recomputed from
-            ' the name.
+            ' Design-property columns start from the estimate, then copy from an old column. So an
+            ' existing one keeps its name, alignment and width.
             checkedCollection = dlg.chkListDesignProps.CheckedItems
             For Each columnObject In checkedCollection
                 ReDim Preserve newList(NewColCount)
@@ -275,6 +274,12 @@ Partial Public Class ListsCtl
                 newCol.InternalName = columnObject.item(1).ToString
                 newCol.ColAlignment = resManager.GetString("Left")
                 newCol.IsDesignProperty = True
+                If newCol.Name.Length * g_iNumChars > MaxPixSize Then
+                    newCol.SetWidthInCurrentUnit(UnitEnum, MaxPixSize)
+                Else
+                    newCol.SetWidthInCurrentUnit(UnitEnum, newCol.Name.Length * g_iNumChars)
+                End If
+
                 For iCount As Integer = 0 To partsList.Length - 1
                     If newCol.InternalName = partsList(iCount).InternalName Then
                         newCol.ColAlignment = partsList(iCount).ColAlignment
@@ -282,12 +287,6 @@ Partial Public Class ListsCtl
                         newCol.SetWidthInCurrentUnit(UnitEnum, partsList(iCount).GetWidthinCurrentUnit(UnitEnum))
                     End If
                 Next
-
-                If newCol.Name.Length * g_iNumChars > MaxPixSize Then
-                    newCol.SetWidthInCurrentUnit(UnitEnum, MaxPixSize)
-                Else
-                    newCol.SetWidthInCurrentUnit(UnitEnum, newCol.Name.Length * g_iNumChars)
-                End If
 
                 newList(NewColCount) = newCol
                 NewColCount += 1
@@ -300,6 +299,7 @@ Partial Public Class ListsCtl
 
         End If
 
+        dlg.Dispose()
         m_ResManager = Nothing
 
     End Sub
