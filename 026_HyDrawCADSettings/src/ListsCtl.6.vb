@@ -184,7 +184,7 @@ Partial Public Class ListsCtl
                 tempCol.Name = colItem.Item(2).ToString()
                 tempCol.InternalName = colItem.Item(1).ToString()
 
-                tempCol.ColAlignment = resManager.GetString("Left") 'New Port Added in the last should be left alignment.
+                tempCol.ColAlignment = "Left" 'New Port Added in the last should be left alignment.
 
                 ' The width is estimated as name length × text size and capped at unitsSubset. For
                 ' example, 10 characters at 0.125 in gives 1.25 in, while 30 characters would give
@@ -219,7 +219,7 @@ Partial Public Class ListsCtl
                 tempCol.Name = designcolItem.Item(2).ToString()
                 tempCol.InternalName = designcolItem.Item(1).ToString()
 
-                tempCol.ColAlignment = resManager.GetString("Left") 'New Port Added in the last should be left alignment.
+                tempCol.ColAlignment = "Left" 'New Port Added in the last should be left alignment.
                 tempCol.IsDesignProperty = True
 
 
@@ -338,7 +338,7 @@ Partial Public Class ListsCtl
             PopulatePortsListSettingsValues(formatIndex)
 
             PortListDataGridView.Rows(0).Selected = False
-            PortListDataGridView.Rows(2).Selected = False
+            If PortListDataGridView.Rows.Count > 2 Then PortListDataGridView.Rows(2).Selected = False
             PortListDataGridView.Rows(index + 1).Selected = True
         End If
     End Sub
