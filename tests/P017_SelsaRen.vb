@@ -278,6 +278,42 @@ Public Class P017_SelsaRen
         Click(f, "ButCancel")
     End Sub
 
+    ''' <summary>
+    ''' A net named with an ampersand is stored in its symbols' XML and read back under that name.
+    ''' </summary>
+    <Fact>
+    Public Sub ANetNameWithAnAmpersandIsReadBack()
+        Dim doc As Document = NewDrawing()
+        Dim l1, l2 As ObjectId
+        Dim env As ObjectId = TwoNets(doc, l1, l2)
+        Dim f As FShowNetList = OpenNetList(env)
+        Grid(f).Rows(0).Cells("NetName").Value = "P&T"
+        Click(f, "cmdOK")
+        f = OpenNetList(env)
+        Assert.Empty(messages)
+        Assert.Equal({"NET-1: P1-A, V1-B", "P&T: P1-B, V1-A"}, Rows(f))
+        Click(f, "ButCancel")
+    End Sub
+
+    ''' <summary>
+    ''' A net list format of the user's without the pressure column: the nets are shown with their status.
+    ''' </summary>
+    <Fact>
+    Public Sub AFormatWithoutThePressureColumnShowsTheNetsAndTheirStatus()
+        Dim Lists As String = New HyDrawCAD2021_Utility.CUtility().ListsSettingsFile
+        Dim Saved As String = File.ReadAllText(Lists)
+        File.WriteAllText(Lists, Text.RegularExpressions.Regex.Replace(Saved, "<Column [^>]*InternalName=""NetPressure""[^>]*/>", ""))
+        Try
+            Dim l1, l2 As ObjectId
+            Dim f As FShowNetList = OpenNetList(TwoNets(NewDrawing(), l1, l2))
+            Assert.Equal({"NET-1: P1-B, V1-A", "NET-2: V1-B, P1-A"}, Rows(f))
+            Assert.All(Grid(f).Rows.Cast(Of DataGridViewRow), Sub(r) Assert.IsType(Of System.Drawing.Bitmap)(r.Cells("Status").Value))
+            Click(f, "ButCancel")
+        Finally
+            File.WriteAllText(Lists, Saved)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub ALineDrawnAfterTheListWasSavedIsReportedAndRecreateTakesItIn()
         Dim doc As Document = NewDrawing()
@@ -306,6 +342,9 @@ Public Class P017_SelsaRen
         ' P1's port A is free, and so is the end of the second line.
         Assert.Equal(2, ErrorDots(doc))
         Assert.Equal({"NET-1: P1-B, V1-A", "NET-2: V1-B"}, Rows(f))
+        ' Recreating the list replaces the dots instead of adding to them.
+        Click(f, "BtnRecreate")
+        Assert.Equal(2, ErrorDots(doc))
         Click(f, "cmdClearDots")
         Assert.Equal(0, ErrorDots(doc))
         Click(f, "ButCancel")
