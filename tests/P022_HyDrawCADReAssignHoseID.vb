@@ -118,6 +118,24 @@ Public Class P022_HyDrawCADReAssignHoseID
         Assert.Equal({"H80", "H80", "H81"}, hoses.Select(Function(h) ItemID(doc, h)))
     End Sub
 
+    ''' <summary>
+    ''' Grouped by component code, identical hoses of one type are numbered on, the third as the second.
+    ''' </summary>
+    <Fact>
+    Public Sub IdenticalHosesGroupedByComponentCodeAreNumberedOn()
+        ShippedSettings()
+        Dim doc As Document = NewDrawing()
+        Dim hoses() As ObjectId = {P015_HyDrawCADInsertSymbol.InsertHose("HA-08-500", "", "0,0"), P015_HyDrawCADInsertSymbol.InsertHose("HA-08-500", "", "40,0"),
+                                   P015_HyDrawCADInsertSymbol.InsertHose("HA-08-500", "", "80,0")}
+        Dim oSettings As HyDrawCAD2021_Utility.Settings = HyDrawCAD2021_Utility.CUtility.ReadData(doc)
+        oSettings.HoseItemIDSameAsComponent = False
+        oSettings.GroupByComponentCode = True
+        oSettings.HoseGroupIdenticalItems = True
+        HyDrawCAD2021_Utility.CUtility.SaveData(oSettings, doc)
+        NumberFrom80(doc, hoses)
+        Assert.Equal({"80", "81", "82"}, hoses.Select(Function(h) ItemID(doc, h)))
+    End Sub
+
     ''' <summary>The hoses numbered from 80 in FHoseID, as the command opens it.</summary>
     Friend Shared Sub NumberFrom80(ByVal doc As Document, ByVal hoses() As ObjectId)
         Dim form As Type = Part.GetType("HyDrawCAD_ReAssignHoseID.FHoseID")
