@@ -291,7 +291,7 @@ Partial Public Class FPartsList
     End Sub
 
     Private Sub BtnUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnUpdate.Click
-        If MsgBox(resManager.GetString("AreYouSureYouWantToUpdateTheChangesInTheDrawing"), vbCritical + vbYesNo + MsgBoxStyle.Question, Text) = MsgBoxResult.Yes Then UpdateDrawing()
+        If MsgBox(resManager.GetString("AreYouSureYouWantToUpdateTheChangesInTheDrawing"), vbYesNo + MsgBoxStyle.Question, Text) = MsgBoxResult.Yes Then UpdateDrawing()
     End Sub
     Private Sub DataGridPartsList_CellBeginEdit(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles DataGridPartsList.CellBeginEdit
         BtnUpdate.Enabled = True
