@@ -184,7 +184,7 @@ Partial Public Class FPartsList
                                 CurrLvlChildSearchRowL2 = partsListTable.Rows(SearchIndex)(0)
                                 If AsmPrefixSearchRow.Trim <> "" Then
                                     If partsListTable.Rows(SearchIndex).Item(0).Trim.StartsWith(AsmPrefixSearchRow) Then
-                                        CurrLvlChildSearchRowL2 = partsListTable.Rows(SearchIndex).Item(0).ToString.Replace(AsmPrefixSearchRow, "")
+                                        CurrLvlChildSearchRowL2 = partsListTable.Rows(SearchIndex).Item(0).ToString.TrimStart.Substring(AsmPrefixSearchRow.Length)
                                     End If
                                 End If
                                 If isItemNoInNumberAlphabetForm(CurrLvlChildSearchRowL2, NamingFormatPrefix, NamingFormatSuffix) Then
@@ -377,7 +377,7 @@ Partial Public Class FPartsList
                                 CurrLvlChildSearchRowL2 = partsListTable.Rows(SearchIndex)(0)
                                 If AsmPrefixSearchRow.Trim <> "" Then
                                     If partsListTable.Rows(SearchIndex).Item(0).Trim.StartsWith(AsmPrefixSearchRow) Then
-                                        CurrLvlChildSearchRowL2 = partsListTable.Rows(SearchIndex).Item(0).ToString.Replace(AsmPrefixSearchRow, "")
+                                        CurrLvlChildSearchRowL2 = partsListTable.Rows(SearchIndex).Item(0).ToString.TrimStart.Substring(AsmPrefixSearchRow.Length)
                                     End If
                                 End If
                                 If isItemNoInNamingFormat2(CurrLvlChildSearchRowL2, NamingFormatPrefix, NamingFormatSuffix) Then
