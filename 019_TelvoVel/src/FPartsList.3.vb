@@ -130,7 +130,7 @@ Partial Public Class FPartsList
                                 InsertXDataToChildEntities(acTrans, acDoc, ent, "ModelSpace")
                             End If
                         End If
-                    Catch ex As Exception
+                    Catch ex As System.Exception
                     End Try
                 Next
                 ' Everything is committed once after the loop. Abort runs only for errors outside
@@ -152,7 +152,7 @@ Partial Public Class FPartsList
     ''' is the application name and 1000 is a string value.
     ''' </summary>
     Private Sub InsertXDataToChildEntities(ByVal acTrans As Transaction, ByVal acDoc As Document, ByVal oChildEntity As Entity, ByVal ParentHandle As String)
-        Dim oResBuf As New ResultBuffer
+        Using oResBuf As New ResultBuffer
         oResBuf.Add(New TypedValue(1001, "ParentHandle"))
         oResBuf.Add(New TypedValue(1000, ParentHandle))
         Dim acRegAppTbl As RegAppTable
@@ -168,6 +168,7 @@ Partial Public Class FPartsList
         ' The entity was opened ForRead, so it has to be upgraded before its XData can be set.
         oChildEntity.UpgradeOpen()
         oChildEntity.XData = oResBuf
+        End Using
     End Sub
 
     ''' <summary>
