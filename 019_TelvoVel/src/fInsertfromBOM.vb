@@ -413,7 +413,7 @@ Friend Class fInsertfromBOM
                                         End If
                                     Next
                                     HyDrawCAD_CommonFunction.MiscMethods.acedPostCommandPrompt()
-                                Catch ex As Exception
+                                Catch ex As System.Exception
                                 Finally
                                     Me.Visible = True
                                 End Try
