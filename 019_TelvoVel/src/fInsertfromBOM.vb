@@ -541,6 +541,7 @@ Friend Class fInsertfromBOM
                                     If Not firstInserted Then
                                         If InsertSymbol(modelCode, insertX, insertY, symbolId, True, rowIndex) Then
                                             LVBOM.Items(rowIndex).BackColor = System.Drawing.Color.PaleGreen
+                                            symbolProp.UpdateAllDisplayPropertyValue(symbolId)
                                             GetSybmolInsertionData(doc, symbolId, leftCorner, maxHeight)
                                             ' xMax is the wrap limit for automatic placement: the
                                             ' first symbol's right edge plus 0.393701 in inch
