@@ -188,6 +188,29 @@ Public Class P019_TelvoVel
             Find(Of Button)(dlg, "ButtInsert").PerformClick()
             Assert.Equal(System.Drawing.Color.Red, rows.Items(1).BackColor)
             Assert.Contains("NO-SUCH-MODEL", TelvoVel.Log.LogText)
+            ' A sheet browsed next, without a quantity column, inserts its row once.
+            Using p As New ExcelPackage(New FileInfo(xlsx))
+                p.Workbook.Worksheets(1).Cells("B1:B3").Value = {{"Description"}, {"4/3 valve"}, {""}}
+                p.Save()
+            End Using
+            P011_PeldeZo.AnswerSaveDialog(xlsx, "Open")
+            Find(Of Button)(dlg, "ButtBrowse").PerformClick()
+            rows.Items(0).Selected = True
+            HostIO.In = New StringReader("110,10" & vbLf)
+            Find(Of Button)(dlg, "ButtInsert").PerformClick()
+            Assert.Equal(System.Drawing.Color.PaleGreen, rows.Items(0).BackColor)
+            ' Insert All marks a row whose quantity is no number and goes on with the next.
+            Using p As New ExcelPackage(New FileInfo(xlsx))
+                p.Workbook.Worksheets(1).Cells("A1:B3").Value = {{"Model Code", "Qty"}, {"FV-43-24DC", "two"}, {"FV-43-24DC", "1"}}
+                p.Save()
+            End Using
+            P011_PeldeZo.AnswerSaveDialog(xlsx, "Open")
+            Find(Of Button)(dlg, "ButtBrowse").PerformClick()
+            HostIO.In = New StringReader("160,10" & vbLf)
+            Find(Of Button)(dlg, "ButtInsertAll").PerformClick()
+            Assert.Equal({System.Drawing.Color.Red, System.Drawing.Color.PaleGreen}, rows.Items.Cast(Of ListViewItem).Select(Function(r) r.BackColor))
+            Assert.Contains("Row No. 1 :", TelvoVel.Log.LogText)
+            Assert.Equal(4, CType(doc.Database.CurrentSpaceId.GetObject(OpenMode.ForRead), BlockTableRecord).Cast(Of ObjectId).Count(Function(id) TypeOf id.GetObject(OpenMode.ForRead) Is BlockReference))
         Finally
             dlg.Close()
             File.Delete(xlsx)
