@@ -176,6 +176,9 @@ Partial Public Class PropertyManager
                     ' Requires at least three xdata values; the third is the port alignment code.
                     intAlignment = CType(values(2).Value, Int32)
 
+                    If Not NewSymbol.IsWriteEnabled Then
+                        NewSymbol.UpgradeOpen()
+                    End If
                     NewSymbol.XData = oPortXdata
                     Dim dbltotalRotation As Double = 0
                     ' Alignment codes map to rotations: 2 gives 90, 1 gives 180, 4 gives -90, any
