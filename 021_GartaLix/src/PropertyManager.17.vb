@@ -235,7 +235,7 @@ Partial Public Class PropertyManager
         oComM = Nothing
     End Sub
     ''' <summary>
-    ''' ITEM# keeps its alignment point while other tags keep their insertion position; any error
+    ''' A justified ITEM# keeps its alignment point while other tags keep their insertion position; any error
     ''' ends the loop silently.
     ''' </summary>
     Public Sub UpdateDisplayTextLocation(acTrans As Transaction, ByRef NewSymbol As BlockReference, ReplacedSymbolDisplayPropLocationDict As Dictionary(Of String, Point3d))
@@ -245,7 +245,7 @@ Partial Public Class PropertyManager
             For Each attId As ObjectId In attRefCol
                 Dim attRef As AttributeReference = CType(acTrans.GetObject(attId, OpenMode.ForWrite), AttributeReference)
                 If ReplacedSymbolDisplayPropLocationDict.ContainsKey(attRef.Tag.ToString) Then
-                    If attRef.Tag.ToUpperInvariant.Equals("ITEM#") Then
+                    If attRef.Tag.ToUpperInvariant.Equals("ITEM#") And Not attRef.IsDefaultAlignment Then
                         attRef.AlignmentPoint = ReplacedSymbolDisplayPropLocationDict(attRef.Tag.ToString)
                     Else
                         attRef.Position = ReplacedSymbolDisplayPropLocationDict(attRef.Tag.ToString)
