@@ -405,9 +405,10 @@ Partial Public Class FGenerateItem
                         Next
                         CurTransaction.Commit()
                     Catch ex As Exception
-                        ' Any failure discards all changes to this envelope. The error is not
-                        ' raised, and the loop goes on with the next symbol.
+                        ' Any failure discards all changes to this envelope and is shown in a
+                        ' message, and the loop goes on with the next symbol.
                         CurTransaction.Abort()
+                        MessageBox.Show(ex.Message)
                     Finally
                         CurrDocLock.Dispose()
                         CurTransaction.Dispose()
