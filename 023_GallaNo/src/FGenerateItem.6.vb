@@ -8,8 +8,7 @@ Partial Public Class FGenerateItem
     Inherits System.Windows.Forms.Form
 
     Private Sub AddChildComponent(ByVal acTrans As Transaction, ByVal oSubSystem As BlockReference)
-        ' Any exception ends the walk without a message; entries added before it stay in both
-        ' arrays.
+        ' Any exception ends the walk and is rethrown to the caller's collection, which aborts.
         Try
             Dim oBtr As BlockTableRecord = acTrans.GetObject(oSubSystem.BlockTableRecord, OpenMode.ForRead)
             Dim oBtrEnumerate As BlockTableRecordEnumerator = oBtr.GetEnumerator
@@ -124,7 +123,7 @@ Partial Public Class FGenerateItem
                 End If
             End While
         Catch ex As System.Exception
-
+            Throw
         End Try
     End Sub
 End Class
