@@ -138,7 +138,7 @@ Public Class frmRereshProperties
                 Me.Text = resMgr.GetString("PurgeProperties")
             End If
             ' Runs the Next logic at once using the preset flags in place of the check boxes.
-            ButtSelectNext.PerformClick()
+            ButtSelectNext_Click(ButtSelectNext, EventArgs.Empty)
         End If
         ' Sets every list row to the font height plus 4 scaled pixels, giving the check boxes more
         ' room.
