@@ -1021,10 +1021,9 @@ Public Class frmRereshProperties
     End Sub
 
     ''' <summary>
-    ''' Handles three of the boxes; chkSubSystems changes do not trigger it. Next stays enabled
-    ''' while any of the four boxes is checked.
+    ''' Next stays enabled while any of the four boxes is checked.
     ''' </summary>
-    Private Sub chkComponents_CheckedChanged(sender As Object, e As EventArgs) Handles chkComponents.CheckedChanged, chkSystemAccessories.CheckedChanged, chkCompAccessories.CheckedChanged
+    Private Sub chkComponents_CheckedChanged(sender As Object, e As EventArgs) Handles chkComponents.CheckedChanged, chkSystemAccessories.CheckedChanged, chkCompAccessories.CheckedChanged, chkSubSystems.CheckedChanged
         If chkComponents.Checked Or chkCompAccessories.Checked Or chkSystemAccessories.Checked Or chkSubSystems.Checked Then
             ButtSelectNext.Enabled = True
         Else
