@@ -125,7 +125,7 @@ Public Class frmUpdateProperties
 
         'Trigger the next\selection button click event, if items are selected. 
         If ItemsSelected = True Then
-            ButtSelectNext.PerformClick()
+            ButtSelectNext_Click(ButtSelectNext, EventArgs.Empty)
         End If
     End Sub
 
