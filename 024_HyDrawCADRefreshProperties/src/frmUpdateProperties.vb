@@ -860,6 +860,7 @@ Public Class frmUpdateProperties
                 End If
                 'Delete unused properties
                 Dim inp1 As HyDrawSystem.PropertySpec
+                ComponentUnusedDesignProp = New Collection
                 For cntr As Integer = 0 To hydComponent.DesignData.Count - 1
                     inp1 = hydComponent.DesignData.Item(cntr)
                     'This code identifies the list of properties to remove.
@@ -1021,6 +1022,7 @@ Public Class frmUpdateProperties
 
             If ChkDelUnUsedProp.Checked = True Then
                 'Delete unused properties
+                Dim ItemUnusedModelProp As New Collection
                 For cntr As Integer = 0 To hydConnection.ModelData.Count - 1
                     Dim inp As HyDrawSystem.PropertySpec = hydConnection.ModelData(cntr)
                     If PropsFromLibrary.PropertyExists(inp.InternalName) = False Then
@@ -1028,6 +1030,9 @@ Public Class frmUpdateProperties
                             ' Passing oConnProp makes the display-link check use the connection's
                             ' formats.
                             If IsPropertyLinkedToDisplayFormat(oEntity, inp.InternalName, oSymbolProperty, oConnProp) = False Then
+                                If Not ItemUnusedModelProp.Contains(String.Concat("Key", inp.InternalName)) Then
+                                    ItemUnusedModelProp.Add(inp.InternalName, String.Concat("Key", inp.InternalName))
+                                End If
                                 If Not ComponentUnusedModelProp.Contains(String.Concat("Key", inp.InternalName)) Then
                                     ComponentUnusedModelProp.Add(inp.InternalName, String.Concat("Key", inp.InternalName))
                                 End If
@@ -1035,15 +1040,16 @@ Public Class frmUpdateProperties
                         End If
                     End If
                 Next
-                If ComponentUnusedModelProp.Count > 0 Then
-                    For i As Integer = 1 To ComponentUnusedModelProp.Count
-                        If hydConnection.ModelData.PropertyExists(ComponentUnusedModelProp.Item(i)) = True Then
-                            hydConnection.ModelData.RemoveProperty(ComponentUnusedModelProp.Item(i))
+                If ItemUnusedModelProp.Count > 0 Then
+                    For i As Integer = 1 To ItemUnusedModelProp.Count
+                        If hydConnection.ModelData.PropertyExists(ItemUnusedModelProp.Item(i)) = True Then
+                            hydConnection.ModelData.RemoveProperty(ItemUnusedModelProp.Item(i))
                         End If
                     Next
                 End If
 
                 'Delete unused properties
+                ComponentUnusedDesignProp = New Collection
                 For cntr As Integer = 0 To hydConnection.DesignData.Count - 1
                     Dim inp As HyDrawSystem.PropertySpec = hydConnection.DesignData(cntr)
                     If DesignPropsFromLibrary.PropertyExists(inp.InternalName) = False Then
