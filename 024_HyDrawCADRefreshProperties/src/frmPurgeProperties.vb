@@ -322,9 +322,9 @@ Public Class frmPurgeProperties
         Dim acEnt As Entity
         acTrans = acdoc.Database.TransactionManager.StartTransaction
         Try
-            ' The selected symbols are walked only when components or their accessories are
-            ' included. Child items are collected only inside this branch.
-            If IncludeComponents Or IncludeCompAccessories Then
+            ' The selected symbols are walked when components, their accessories or child items
+            ' are included. Child items are collected only inside this branch.
+            If IncludeComponents Or IncludeCompAccessories Or IncludeSubItems Then
                 For Each acObjId As ObjectId In SelectedSymbolsID
                     acEnt = acTrans.GetObject(acObjId, OpenMode.ForRead)
                     ' For a subsystem block the reference itself becomes a component. With
