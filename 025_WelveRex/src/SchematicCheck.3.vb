@@ -209,8 +209,8 @@ Partial Public Class SchematicCheck
                 Dim sPortNameObjectID As String = sObjIDSplit(0)
                 Dim PortNameObjectID As ObjectId = GetObjectIDFromHandle(sPortNameObjectID)
                 Dim IsTerminated As Boolean = False
-                Dim oBlockRef As BlockReference = acTrans.GetObject(oBlockRefID, OpenMode.ForWrite)
-                Dim oPortNamedetectBlockRef As BlockReference = acTrans.GetObject(PortNameObjectID, OpenMode.ForWrite)
+                Dim oBlockRef As BlockReference = acTrans.GetObject(oBlockRefID, OpenMode.ForRead)
+                Dim oPortNamedetectBlockRef As BlockReference = acTrans.GetObject(PortNameObjectID, OpenMode.ForRead)
                 Dim oPortNameResult As Object = GetPortName(acTrans, oBlockRefID, SymbolPortHandle.Keys(count), IsTerminated)
                 IsTerminated = TypeOf oPortNameResult Is Boolean
                 Dim sPortName1 As String = oPortNameResult
@@ -266,7 +266,7 @@ Partial Public Class SchematicCheck
     ''' Nothing otherwise. IsTerminated is ByVal, so setting it here does not reach the caller.
     ''' </summary>
     Private Function GetPortName(ByVal acTrans As Transaction, ByVal objid As ObjectId, ByVal PortNameObjectID As String, ByVal IsTerminated As Boolean)
-        Dim oBlockRef As BlockReference = acTrans.GetObject(objid, OpenMode.ForWrite)
+        Dim oBlockRef As BlockReference = acTrans.GetObject(objid, OpenMode.ForRead)
         Dim bt As BlockTableRecord = acTrans.GetObject(oBlockRef.BlockTableRecord, OpenMode.ForRead)
         For Each entId As ObjectId In bt
             Dim dbobj As DBObject = acTrans.GetObject(entId, OpenMode.ForRead)
