@@ -66,15 +66,19 @@ Public Class P024_HyDrawCADRefreshProperties
                                          md.AddProperty(New HyDrawSystem.PropertySpec("Obsolete", "Obsolete", ""))
                                          md.AddProperty(New HyDrawSystem.PropertySpec("Kept", "Kept", "7"))
                                      End Sub)
+        Dim Other As ObjectId = Valve(doc)
+        SaveModelData(doc, Other, Sub(md) md.AddProperty(New HyDrawSystem.PropertySpec("Kept", "Kept", "")))
         Dim tm As Timer = Stepping.Drive(ClickNext("frmUpdateProperties"),
                                          Stepping.Stepping("frmUpdateProperties", Sub(f) Stepping.Find(Of Button)(f, "ButtUpdate").PerformClick()))
-        Run("UpdateProperties", SymbolID.Handle.ToString())
+        Run("UpdateProperties", Other.Handle.ToString() & " " & SymbolID.Handle.ToString())
         tm.Stop()
         Dim md2 As HyDrawSystem.Properties = ModelData(doc, SymbolID)
         Assert.True(md2.PropertyExists("Voltage"))
         Assert.False(md2.PropertyExists("Obsolete"))
-        ' A property the library does not list stays while it has a value.
+        ' A property the library does not list stays while it has a value, though the item updated
+        ' before it lost its empty one.
         Assert.Equal("7", md2("Kept").Value)
+        Assert.False(ModelData(doc, Other).PropertyExists("Kept"))
     End Sub
 
     <Fact>
