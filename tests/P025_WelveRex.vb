@@ -168,6 +168,29 @@ Public Class P025_WelveRex
         Assert.Empty(Report(f, "ComponentsUC"))
     End Sub
 
+    ''' <summary>
+    ''' A line within a longer one, or drawn back over another, overlaps it; a line whose segments'
+    ''' lines meet beyond the end of a vertical segment, or at the mirror image of an end, does not
+    ''' cross itself.
+    ''' </summary>
+    <Fact>
+    Public Sub OnlyLinesThatReallyMeetAreListedAsOverlappingOrSelfCrossing()
+        Dim doc As Document = NewDrawing()
+        Dim outer As ObjectId = AddLine(doc, "Tank", New Point2d(100, 20), New Point2d(130, 20))
+        Dim inner As ObjectId = AddLine(doc, "Tank", New Point2d(110, 20), New Point2d(120, 20))
+        Dim there As ObjectId = AddLine(doc, "Tank", New Point2d(100, 60), New Point2d(100, 90))
+        Dim back As ObjectId = AddLine(doc, "Tank", New Point2d(100, 90), New Point2d(100, 60))
+        Dim bent As ObjectId = AddLine(doc, "Pressure", New Point2d(50, 0), New Point2d(50, 10), New Point2d(55, 5), New Point2d(45, 20))
+        Dim zigzag As ObjectId = AddLine(doc, "Pressure", New Point2d(-10, -5), New Point2d(6, 11), New Point2d(10, 0), New Point2d(5, 0))
+        Dim f As SchematicCheck = Check()
+        Assert.Equal({"Connection 1: Hanging connection,Overlapping connection" & Handle(outer),
+                      "Connection 2: Hanging connection" & Handle(bent),
+                      "Connection 3: Hanging connection" & Handle(zigzag),
+                      "Connection 4: Overlapping connection" & Handle(inner),
+                      "Connection 5: Overlapping connection" & Handle(there),
+                      "Connection 6: Overlapping connection" & Handle(back)}, Report(f, "ConUC"))
+    End Sub
+
     <Fact>
     Public Sub PortSymbolsAndEnvelopesAreCheckedForTheirNamesSizesAndData()
         Dim doc As Document = NewDrawing()
