@@ -318,10 +318,7 @@ Partial Public Class HyDrawObjectsManager
                                                 If ValueExists1 Then
                                                     If ColumnName.ToUpperInvariant = "QTY" Or ColumnName.ToUpperInvariant = "QUANTITY" Then
                                                         Dim oContents As CellContent = tbl.Cells(Row, i).Contents(0)
-                                                        ' There is no Try here, so an error on this cell
-                                                        ' reaches the outer Catch and aborts the whole
-                                                        ' transaction, dropping the marks made on every
-                                                        ' table.
+                                                        Try
                                                         If tbl.Cells(Row, i).GetCustomData("CellColor") Is Nothing = False Then
                                                             Dim CellColor As Integer = tbl.Cells(Row, i).GetCustomData("CellColor")
                                                             If oContents.ContentColor.ColorIndex <> CellColor And tbl.Cells(0, 0).Contents(0).ContentColor.ColorIndex <> CellColor Then
@@ -335,6 +332,8 @@ Partial Public Class HyDrawObjectsManager
                                                             End If
                                                         End If
                                                         Exit For                                'Dont check for columns
+                                                        Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                                                        End Try
                                                     End If
                                                 End If
                                             Next
