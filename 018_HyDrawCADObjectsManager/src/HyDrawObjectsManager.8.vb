@@ -183,6 +183,16 @@ Partial Public Class HyDrawObjectsManager
                                                 ' oSymbolHandle. Unlike the match above, this test
                                                 ' is case-sensitive.
                                                 If PartList_Handle.Contains(oSymbolHandle) = True Then
+                                                    ItemQty = 0
+                                                    For icol = 0 To oTable.Columns.Count - 1
+                                                        Try
+                                                            sColName = CStr(oTable.Columns(icol).GetCustomData("ColumnName"))
+                                                            If sColName.ToUpperInvariant = "QTY" Or sColName.ToUpperInvariant = "QUANTITY" Then
+                                                                ItemQty = CInt(oTable.Cells(irow, icol).Value)
+                                                            End If
+                                                        Catch ex As System.Exception
+                                                        End Try
+                                                    Next
                                                     For icol = 0 To oTable.Columns.Count - 1
                                                         Dim IsSuccess_Col As Boolean
                                                         IsSuccess_Col = True
@@ -335,10 +345,8 @@ Partial Public Class HyDrawObjectsManager
 
                                                             Else
 
-                                                                ' Same column-order rule as the SYS branch: ItemQty
-                                                                ' holds this row's quantity only if that column
-                                                                ' comes before the property column. Otherwise it
-                                                                ' holds the previous row's value, or 0.
+                                                                ' As in the SYS branch, ItemQty is read for this row
+                                                                ' before the columns are walked.
                                                                 If sColName.ToUpperInvariant = "QTY" Or sColName.ToUpperInvariant = "QUANTITY" Then
                                                                     ItemQty = CInt(oTable.Cells(irow, icol).Value)
                                                                 End If
