@@ -230,7 +230,13 @@ Partial Public Class HyDrawObjectsManager
             Dim AssemblyID As String = SymProp.GetAssemblyID(SymbolID)
             If Not AssemblyID = "" Then
                 If RepalcedItemID.Contains(AssemblyID) Then
-                    RepalcedItemID = RepalcedItemID.Replace(AssemblyID, "")
+                    If RepalcedItemID.StartsWith(AssemblyID) Then
+                        RepalcedItemID = RepalcedItemID.Substring(AssemblyID.Length)
+                    ElseIf RepalcedItemID.EndsWith(AssemblyID) Then
+                        RepalcedItemID = RepalcedItemID.Remove(RepalcedItemID.Length - AssemblyID.Length)
+                    Else
+                        RepalcedItemID = RepalcedItemID.Remove(RepalcedItemID.IndexOf(AssemblyID), AssemblyID.Length)
+                    End If
                     If RepalcedItemID.StartsWith(".") Or RepalcedItemID.StartsWith("-") Then
                         RepalcedItemID = RepalcedItemID.Remove(0, 1)
                     End If
