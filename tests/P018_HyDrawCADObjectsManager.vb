@@ -176,6 +176,35 @@ Public Class P018_HyDrawCADObjectsManager
         Assert.Equal("1.1", sp.GetItemID(doc.Database.GetObjectId(False, first.Handle, 0)))
     End Sub
 
+    ''' <summary>
+    ''' A new symbol never takes a number in use: with start-with 5 and 1, 2, 6, 7 used it gets 5, and a
+    ''' component shown with the No1 suffix ("3.1") holds number 3.
+    ''' </summary>
+    <Fact>
+    Public Sub NewItemIDsSkipNumbersInUse()
+        ShippedSettings()
+        Dim Used() As String = {"1", "2", "6", "7"}
+        Dim doc As Document = OpenDrawing(Sub(d) Array.ForEach(Used, Sub(u) AddSymbol(d, "Valve" & u, "V-" & u, u, 20 * CInt(u))))
+        Dim settings As Settings = CUtility.ReadData(doc)
+        settings.CompGroupIdenticalItems = False
+        settings.CompItemIDStartWith = "5"
+        CUtility.SaveData(settings, doc)
+        Dim fresh As ObjectId = AddSymbol(doc, "Pump", "P-1", "", 200)
+        HyDrawObjectsManager.UpdateActiveHyDrawSystem(fresh)
+        HyDrawObjectsManager.AssignItemID(fresh)
+        Assert.Equal("5", New SymbolProperty(doc).GetItemID(fresh))
+        doc = OpenDrawing(Sub(d) Array.ForEach({"1", "2", "3.1"}, Sub(u) AddSymbol(d, "Valve" & u, "V-" & u, u, 20 * CDbl(u))))
+        settings.CompItemIDStartWith = "1"
+        settings.DisplayItemIDAsNo1 = True
+        settings.ItemIDSeparator = Settings.EnumItemIDSeparator.kDot
+        CUtility.SaveData(settings, doc)
+        fresh = AddSymbol(doc, "Pump", "P-1", "", 200)
+        HyDrawObjectsManager.UpdateActiveHyDrawSystem(fresh)
+        HyDrawObjectsManager.AssignItemID(fresh)
+        Assert.Equal("4", New SymbolProperty(doc).GetItemID(fresh))
+        ShippedSettings()
+    End Sub
+
     <Fact>
     Public Sub ErasingASymbolMarksItsPartsListRow()
         Dim ids As New List(Of ObjectId)
