@@ -251,6 +251,11 @@ Public Class P018_HyDrawCADObjectsManager
             Assert.Equal(AcColor.FromColor(System.Drawing.Color.Red), t.Cells(1, 2).ContentColor)
             Assert.Equal("True", t.Rows(1).GetCustomData("IsChanged"))
         End Using
+        ' A second change keeps the cell's saved colour, not the red it now shows.
+        relief.ModelData("Weight").Value = "4"
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Assert.Equal(0, CInt(CType(tr.GetObject(tableId, OpenMode.ForRead), Table).Cells(1, 2).GetCustomData("CellColor")))
+        End Using
     End Sub
 
     ''' <summary>
