@@ -837,7 +837,7 @@ Public Class FConnectorList
         If DataGridConnectorList.SelectedRows.Count = 0 Then
             Exit Sub
         End If
-        If MsgBox(resManager.GetString("AreYouSureYouWantToDeleteTheSelectedItem"), MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.Question, oCaption) = MsgBoxResult.Yes Then
+        If MsgBox(resManager.GetString("AreYouSureYouWantToDeleteTheSelectedItem"), MsgBoxStyle.YesNo + MsgBoxStyle.Question, oCaption) = MsgBoxResult.Yes Then
             DataGridConnectorList.Rows.RemoveAt(DataGridConnectorList.SelectedRows(0).Index)
         End If
         If DataGridConnectorList.RowCount = 0 Then
@@ -1736,7 +1736,7 @@ Public Class FConnectorList
     End Sub
 
     Private Sub BtnUpdate_Click(sender As Object, e As EventArgs) Handles BtnUpdate.Click
-        If MsgBox(resManager.GetString("AreYouSureYouWantToUpdateTheChangesInTheDrawing"), vbYesNo + vbCritical + vbQuestion, oCaption) = vbYes Then
+        If MsgBox(resManager.GetString("AreYouSureYouWantToUpdateTheChangesInTheDrawing"), vbYesNo + vbQuestion, oCaption) = vbYes Then
             UpdateDrawing()
         End If
 

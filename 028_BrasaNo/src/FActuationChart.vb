@@ -1793,7 +1793,7 @@ Public Class FActuationChart
     ''' </summary>
     Private Sub ButnDelete_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ButnDelete.Click
         Dim Answer As MsgBoxResult
-        Answer = MsgBox(resManager.GetString("AreYouSureYouWantToDeleteTheSelectedItem"), MsgBoxStyle.YesNo + MsgBoxStyle.Question + MsgBoxStyle.Critical, Me.Text)
+        Answer = MsgBox(resManager.GetString("AreYouSureYouWantToDeleteTheSelectedItem"), MsgBoxStyle.YesNo + MsgBoxStyle.Question, Me.Text)
         If Answer = MsgBoxResult.Yes Then
             ' Delete selected row
             DataGridSolenoidList.Rows.RemoveAt(DataGridSolenoidList.SelectedRows(0).Index)
