@@ -267,7 +267,7 @@ Partial Public Class FPartsList
             RegisterXDataApp(acDoc, myT, "VESTHyDrawPartsList")
             Dim oBuffer As ResultBuffer = New ResultBuffer
             oBuffer.Add(New TypedValue(1001, "VESTHyDrawPartsList"))
-            oBuffer.Add(New TypedValue(1040, True))
+            oBuffer.Add(New TypedValue(1040, 1.0))
             oPartsListTable.XData = oBuffer
             myT.Commit()
         Catch ex As Exception

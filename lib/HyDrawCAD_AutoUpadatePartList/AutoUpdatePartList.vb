@@ -62,7 +62,7 @@ Public Class AutoUpdatePartList
                 ' Up to date, as the parts-list command leaves a new table.
                 Dim oBuffer As New ResultBuffer
                 oBuffer.Add(New TypedValue(1001, "VESTHyDrawPartsList"))
-                oBuffer.Add(New TypedValue(1040, True))
+                oBuffer.Add(New TypedValue(1040, 1.0))
                 oTable.XData = oBuffer
             Next
             If LastTable IsNot Nothing Then
