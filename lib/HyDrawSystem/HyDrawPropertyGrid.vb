@@ -57,7 +57,8 @@ Public Class HyDrawPropertyGrid
         AddButton("AccessoryNew", "New", Sub() If IsSystem Then RaiseEvent SystemAccessoryNewFetchButtonClick(Me, EventArgs.Empty) Else RaiseEvent AccessoryNewButtonClick(Me, EventArgs.Empty))
         AddButton("AccessoryDelete", "Delete", Sub() If IsSystem Then RaiseEvent SystemAccessoryDeleteButtonClick(Me, EventArgs.Empty, AccessoryList.SelectedItem) Else RaiseEvent AccessoryDeleteButtonClick(Me, EventArgs.Empty, AccessoryList.SelectedItem))
         Dim Include As New CheckBox With {.Name = "IncludeInPartList", .Text = "In parts list", .AutoSize = True, .Checked = True}
-        AddHandler Include.Click, Sub() RaiseEvent IncludeInPartListClick(Include.Checked)
+        ' 021 reads True as the item taken out of the parts list.
+        AddHandler Include.Click, Sub() RaiseEvent IncludeInPartListClick(Not Include.Checked)
         Buttons.Controls.Add(Include)
         AddButton("ConfigureCartridge", "Configure", Sub() RaiseEvent ModelDataConfigureCartridge(Me, EventArgs.Empty))
         AddButton("CompleteCartrigeInfo", "Cartridge", Sub() RaiseEvent ModelDataConfigureCartridge(Me, EventArgs.Empty))
