@@ -513,7 +513,7 @@ Public Class ConnectionAppCtl
 
                         ' Uses the same tail-of-description preview as PopulateLayerAndLineType,
                         ' starting from a zero width.
-                        While txtWidth.Width <= FontWidth.Width
+                        While txtWidth.Width <= FontWidth.Width AndAlso i >= 0
 
                             txt = CStr(acLineTypeTblRec.Comments.Chars(i)) & txt
                             i = i - 1
@@ -1714,7 +1714,7 @@ Public Class ConnectionAppCtl
                             Dim i As Integer = acLineTypeTblRec.Comments.Length - 1
                             Dim txt As String = String.Empty
 
-                            While txtWidth.Width <= FontWidth.Width
+                            While txtWidth.Width <= FontWidth.Width AndAlso i >= 0
 
                                 txt = CStr(acLineTypeTblRec.Comments.Chars(i)) & txt
                                 i = i - 1
