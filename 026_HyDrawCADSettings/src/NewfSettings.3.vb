@@ -47,7 +47,7 @@ Partial Public Class NewfSettings
             Me.ConnectionDocCtl1.TxtDotSize.Text = CommonFunc.oConfig.ConnectorSizeIN
             Me.ConnectionDocCtl1.TxtJumperSize.Text = CommonFunc.oConfig.JumperRadiusIN
             Me.ConnectionDocCtl1.TxtMinLength.Text = CommonFunc.oConfig.ConnectionLengthDispTextIN
-            Me.ConnectionDocCtl1.Distancebwlines.Value = CommonFunc.oConfig.DistanceBwLinesIN
+            Me.ConnectionDocCtl1.Distancebwlines.Value = Math.Max(Me.ConnectionDocCtl1.Distancebwlines.Minimum, Math.Min(Me.ConnectionDocCtl1.Distancebwlines.Maximum, CDec(CommonFunc.oConfig.DistanceBwLinesIN)))
 
             ' A failed lookup or an out-of-range size throws here. The sizes after the failing one
             ' keep their old values, while the unit labels below are still updated.
@@ -119,7 +119,7 @@ Partial Public Class NewfSettings
             Me.ConnectionDocCtl1.TxtDotSize.Text = CommonFunc.oConfig.ConnectorSizeMM
             Me.ConnectionDocCtl1.TxtJumperSize.Text = CommonFunc.oConfig.JumperRadiusMM
             Me.ConnectionDocCtl1.TxtMinLength.Text = CommonFunc.oConfig.ConnectionLengthDispTextMM
-            Me.ConnectionDocCtl1.Distancebwlines.Value = CommonFunc.oConfig.DistanceBwLinesMM
+            Me.ConnectionDocCtl1.Distancebwlines.Value = Math.Max(Me.ConnectionDocCtl1.Distancebwlines.Minimum, Math.Min(Me.ConnectionDocCtl1.Distancebwlines.Maximum, CDec(CommonFunc.oConfig.DistanceBwLinesMM)))
 
             ' The list text-size ceilings are raised to 25 mm before their metric values are
             ' assigned, for the same range reason as above.
