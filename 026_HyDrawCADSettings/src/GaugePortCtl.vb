@@ -65,7 +65,11 @@ Public Class GaugePortCtl
         With CmbOpenPort
             .DrawMode = DrawMode.OwnerDrawVariable
             .ItemHeight = 50
+            Dim oldImages As List(Of ComboImage) = .Items.Cast(Of ComboImage).ToList()
             .Items.Clear()
+            For Each oldImage As ComboImage In oldImages
+                oldImage.Image.Dispose()
+            Next
             ' Substring match on the upper-cased text. Any CheckedPorts value containing CIRCLE
             ' matches, and CheckedPorts must not be Nothing. Items is cleared first, so each
             ' call starts from an empty list.
@@ -177,7 +181,11 @@ Public Class GaugePortCtl
         With CmbClosePort
             .DrawMode = DrawMode.OwnerDrawVariable
             .ItemHeight = 50
+            Dim oldImages As List(Of ComboImage) = .Items.Cast(Of ComboImage).ToList()
             .Items.Clear()
+            For Each oldImage As ComboImage In oldImages
+                oldImage.Image.Dispose()
+            Next
             If CheckedPorts.ToUpperInvariant.Contains("CIRCLE") Then
                 ' Plugged-port symbols use the files with the 1 suffix, a separate set from the
                 ' open-port symbols.
