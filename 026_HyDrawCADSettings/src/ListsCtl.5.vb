@@ -395,7 +395,7 @@ Partial Public Class ListsCtl
         PopulatePartsListSettingsValues(iFormatIndex)
 
         PartListDataGridColumnView.Rows(0).Selected = False
-        PartListDataGridColumnView.Rows(2).Selected = False
+        If PartListDataGridColumnView.Rows.Count > 2 Then PartListDataGridColumnView.Rows(2).Selected = False
         PartListDataGridColumnView.Rows(SelectedRowIndex + 1).Selected = True
 
     End Sub
