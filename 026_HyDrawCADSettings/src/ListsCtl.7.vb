@@ -306,7 +306,7 @@ Partial Public Class ListsCtl
             PopulateHoseAssemblyListSettingsValues(iListIndex)
 
             Me.HoseAssemblyListDataGridView.Rows(0).Selected = False
-            Me.HoseAssemblyListDataGridView.Rows(2).Selected = False
+            If Me.HoseAssemblyListDataGridView.Rows.Count > 2 Then Me.HoseAssemblyListDataGridView.Rows(2).Selected = False
             Me.HoseAssemblyListDataGridView.Rows(iSelectedRow + 1).Selected = True
 
         End If
@@ -638,7 +638,7 @@ Partial Public Class ListsCtl
             PopulateNetsListSettingsValues(iListIndex)
 
             Me.NetListDataGridView.Rows(0).Selected = False
-            Me.NetListDataGridView.Rows(2).Selected = False
+            If Me.NetListDataGridView.Rows.Count > 2 Then Me.NetListDataGridView.Rows(2).Selected = False
             Me.NetListDataGridView.Rows(iSelectedRow + 1).Selected = True
 
         End If
