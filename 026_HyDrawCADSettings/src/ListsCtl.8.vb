@@ -332,7 +332,7 @@ Partial Public Class ListsCtl
             PopulateActuationListSettingsValues(nMoveRowIndex)
 
             ActuationDataGridView.Rows(0).Selected = False
-            ActuationDataGridView.Rows(2).Selected = False
+            If ActuationDataGridView.Rows.Count > 2 Then ActuationDataGridView.Rows(2).Selected = False
             ActuationDataGridView.Rows(nSnapRowIndex + 1).Selected = True
         End If
     End Sub
@@ -633,7 +633,7 @@ Partial Public Class ListsCtl
             PopulateDesignsListSettingsValues(nMoveRowIndex)
 
             DesignListDataGridView.Rows(0).Selected = False
-            DesignListDataGridView.Rows(2).Selected = False
+            If DesignListDataGridView.Rows.Count > 2 Then DesignListDataGridView.Rows(2).Selected = False
             DesignListDataGridView.Rows(nSnapRowIndex + 1).Selected = True
         End If
     End Sub
