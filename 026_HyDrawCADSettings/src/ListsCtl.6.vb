@@ -223,9 +223,14 @@ Partial Public Class ListsCtl
                 tempCol.IsDesignProperty = True
 
 
-                ' Here the carried-over settings are applied before the width estimate. A
-                ' design-property column keeps its name and alignment, but its width is recomputed
-                ' from the name length.
+                If tempCol.Name.Length * descTextSize > unitsSubset Then
+                    tempCol.SetWidthInCurrentUnit(enUnit, unitsSubset)
+                Else
+                    tempCol.SetWidthInCurrentUnit(enUnit, tempCol.Name.Length * descTextSize)
+                End If
+
+                ' As above, a design-property column already in the format keeps its name,
+                ' alignment and width.
                 For Count As Integer = 0 To ActualFormat.Length - 1
                     If tempCol.InternalName = ActualFormat(Count).InternalName Then
                         tempCol.ColAlignment = ActualFormat(Count).ColAlignment
@@ -233,13 +238,6 @@ Partial Public Class ListsCtl
                         tempCol.SetWidthInCurrentUnit(enUnit, ActualFormat(Count).GetWidthinCurrentUnit(enUnit))
                     End If
                 Next
-
-
-                If tempCol.Name.Length * descTextSize > unitsSubset Then
-                    tempCol.SetWidthInCurrentUnit(enUnit, unitsSubset)
-                Else
-                    tempCol.SetWidthInCurrentUnit(enUnit, tempCol.Name.Length * descTextSize)
-                End If
 
                 availableportColumns(selectedportColumnscount) = tempCol
                 selectedportColumnscount = selectedportColumnscount + 1
