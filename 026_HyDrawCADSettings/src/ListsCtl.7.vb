@@ -189,6 +189,12 @@ Partial Public Class ListsCtl
                 oCol.ColAlignment = resManager.GetString("Left")
                 oCol.IsDesignProperty = True
 
+                If oCol.Name.Length * dTextFactor > dWidth Then
+                    oCol.SetWidthInCurrentUnit(eUnit, dWidth)
+                Else
+                    oCol.SetWidthInCurrentUnit(eUnit, oCol.Name.Length * dTextFactor)
+                End If
+                ' As above, a matched design property keeps its name, alignment and width.
                 Dim j As Integer = 0
                 For j = 0 To oCols.Length - 1
                     If oCol.InternalName = oCols(j).InternalName Then
@@ -197,14 +203,6 @@ Partial Public Class ListsCtl
                         oCol.SetWidthInCurrentUnit(eUnit, oCols(j).GetWidthinCurrentUnit(eUnit))
                     End If
                 Next
-                ' Here the estimate runs after the copy from the existing column, so a matched
-                ' design property keeps its name and alignment but its width is recomputed from
-                ' the name length.
-                If oCol.Name.Length * dTextFactor > dWidth Then
-                    oCol.SetWidthInCurrentUnit(eUnit, dWidth)
-                Else
-                    oCol.SetWidthInCurrentUnit(eUnit, oCol.Name.Length * dTextFactor)
-                End If
 
                 oColsArray(iColIndex) = oCol
                 iColIndex = iColIndex + 1
