@@ -170,6 +170,28 @@ Public Class P026_HyDrawCADSettings
         Assert.Equal(Color.Blue.ToArgb(), CType(shown, Color).ToArgb())
     End Sub
 
+    ''' <summary>
+    ''' A line type that the drawing holds with no description is listed by its name, and Others stays last.
+    ''' </summary>
+    <Fact>
+    Public Sub ALineTypeWithoutADescriptionIsListedBeforeOthers()
+        Using tr As Transaction = doc.Database.TransactionManager.StartTransaction()
+            Dim table As LinetypeTable = CType(tr.GetObject(doc.Database.LinetypeTableId, OpenMode.ForWrite), LinetypeTable)
+            Dim plain As New LinetypeTableRecord With {.Name = "PLAIN"}
+            table.Add(plain)
+            tr.AddNewlyCreatedDBObject(plain, True)
+            tr.Commit()
+        End Using
+        Dim listed As String() = Nothing
+        Options(1, "Connections", Stepping("NewfSettings", Sub(f)
+                                                               Dim column As DataGridViewColumn = Find(Of DataGridView)(f, "DGVConnections").Columns("ConnectionLineType")
+                                                               listed = CType(column, DataGridViewComboBoxColumn).Items.Cast(Of String).ToArray()
+                                                               Click(f, "BtnCancel")
+                                                           End Sub))
+        Assert.Contains("  PLAIN", listed)
+        Assert.Equal("Others", listed.Last())
+    End Sub
+
     <Fact>
     Public Sub AListFormatIsAddedRenamedAndGivenItsColumns()
         Dim lists As Object = Nothing
