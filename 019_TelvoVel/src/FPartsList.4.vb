@@ -108,6 +108,8 @@ Partial Public Class FPartsList
         Catch ex As System.Exception
             MsgBox(resManager.GetString("NoPartsListFormatExistsCreateAPartsListFormatAndTryAgain"))
             Exit Sub
+        Finally
+            ReadStream.Close()
         End Try
 
         ' A PartsList entry without formats also leaves the combo box empty.
@@ -163,7 +165,7 @@ Partial Public Class FPartsList
                     ' The assembly prefix is removed from the item number before the format test.
                     ' For AssemblyID "A1" and item "A12B", the test sees "2B".
                     If partsListTable.Rows(currentIndex).Item(0).Trim.StartsWith(AsmPrefixString) Then
-                        CurrentItemNo = partsListTable.Rows(currentIndex).Item(0).ToString.Replace(AsmPrefixString, "")
+                        CurrentItemNo = partsListTable.Rows(currentIndex).Item(0).ToString.TrimStart.Substring(AsmPrefixString.Length)
                     End If
                 End If
                 If isItemNoInNumberAlphabetForm(CurrentItemNo, NamingFormatPrefix, NamingFormatSuffix) Then
@@ -182,7 +184,7 @@ Partial Public Class FPartsList
                                 CurrLvlChildSearchRowL2 = partsListTable.Rows(SearchIndex)(0)
                                 If AsmPrefixSearchRow.Trim <> "" Then
                                     If partsListTable.Rows(SearchIndex).Item(0).Trim.StartsWith(AsmPrefixSearchRow) Then
-                                        CurrLvlChildSearchRowL2 = partsListTable.Rows(SearchIndex).Item(0).ToString.Replace(AsmPrefixSearchRow, "")
+                                        CurrLvlChildSearchRowL2 = partsListTable.Rows(SearchIndex).Item(0).ToString.TrimStart.Substring(AsmPrefixSearchRow.Length)
                                     End If
                                 End If
                                 If isItemNoInNumberAlphabetForm(CurrLvlChildSearchRowL2, NamingFormatPrefix, NamingFormatSuffix) Then
@@ -360,7 +362,7 @@ Partial Public Class FPartsList
                 CurrentItemNo = partsListTable.Rows(currentIndex).Item(0)
                 If AsmPrefixString.Trim <> "" Then
                     If partsListTable.Rows(currentIndex).Item(0).Trim.StartsWith(AsmPrefixString) Then
-                        CurrentItemNo = partsListTable.Rows(currentIndex).Item(0).ToString.Replace(AsmPrefixString, "")
+                        CurrentItemNo = partsListTable.Rows(currentIndex).Item(0).ToString.TrimStart.Substring(AsmPrefixString.Length)
                     End If
                 End If
                 ' Grouping here follows NamingFormatOption1; only the item number format test
@@ -375,7 +377,7 @@ Partial Public Class FPartsList
                                 CurrLvlChildSearchRowL2 = partsListTable.Rows(SearchIndex)(0)
                                 If AsmPrefixSearchRow.Trim <> "" Then
                                     If partsListTable.Rows(SearchIndex).Item(0).Trim.StartsWith(AsmPrefixSearchRow) Then
-                                        CurrLvlChildSearchRowL2 = partsListTable.Rows(SearchIndex).Item(0).ToString.Replace(AsmPrefixSearchRow, "")
+                                        CurrLvlChildSearchRowL2 = partsListTable.Rows(SearchIndex).Item(0).ToString.TrimStart.Substring(AsmPrefixSearchRow.Length)
                                     End If
                                 End If
                                 If isItemNoInNamingFormat2(CurrLvlChildSearchRowL2, NamingFormatPrefix, NamingFormatSuffix) Then

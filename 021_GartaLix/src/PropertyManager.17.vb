@@ -176,6 +176,9 @@ Partial Public Class PropertyManager
                     ' Requires at least three xdata values; the third is the port alignment code.
                     intAlignment = CType(values(2).Value, Int32)
 
+                    If Not NewSymbol.IsWriteEnabled Then
+                        NewSymbol.UpgradeOpen()
+                    End If
                     NewSymbol.XData = oPortXdata
                     Dim dbltotalRotation As Double = 0
                     ' Alignment codes map to rotations: 2 gives 90, 1 gives 180, 4 gives -90, any
@@ -232,7 +235,7 @@ Partial Public Class PropertyManager
         oComM = Nothing
     End Sub
     ''' <summary>
-    ''' ITEM# keeps its alignment point while other tags keep their insertion position; any error
+    ''' A justified ITEM# keeps its alignment point while other tags keep their insertion position; any error
     ''' ends the loop silently.
     ''' </summary>
     Public Sub UpdateDisplayTextLocation(acTrans As Transaction, ByRef NewSymbol As BlockReference, ReplacedSymbolDisplayPropLocationDict As Dictionary(Of String, Point3d))
@@ -242,7 +245,7 @@ Partial Public Class PropertyManager
             For Each attId As ObjectId In attRefCol
                 Dim attRef As AttributeReference = CType(acTrans.GetObject(attId, OpenMode.ForWrite), AttributeReference)
                 If ReplacedSymbolDisplayPropLocationDict.ContainsKey(attRef.Tag.ToString) Then
-                    If attRef.Tag.ToUpperInvariant.Equals("ITEM#") Then
+                    If attRef.Tag.ToUpperInvariant.Equals("ITEM#") And Not attRef.IsDefaultAlignment Then
                         attRef.AlignmentPoint = ReplacedSymbolDisplayPropLocationDict(attRef.Tag.ToString)
                     Else
                         attRef.Position = ReplacedSymbolDisplayPropLocationDict(attRef.Tag.ToString)

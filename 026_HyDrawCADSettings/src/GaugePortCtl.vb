@@ -65,9 +65,14 @@ Public Class GaugePortCtl
         With CmbOpenPort
             .DrawMode = DrawMode.OwnerDrawVariable
             .ItemHeight = 50
+            Dim oldImages As List(Of ComboImage) = .Items.Cast(Of ComboImage).ToList()
+            .Items.Clear()
+            For Each oldImage As ComboImage In oldImages
+                oldImage.Image.Dispose()
+            Next
             ' Substring match on the upper-cased text. Any CheckedPorts value containing CIRCLE
-            ' matches, and CheckedPorts must not be Nothing. Nothing clears Items here, so each
-            ' call appends to the existing entries.
+            ' matches, and CheckedPorts must not be Nothing. Items is cleared first, so each
+            ' call starts from an empty list.
             If CheckedPorts.ToUpperInvariant.Contains("CIRCLE") Then
                 ' The file only gates whether the entry appears. The picture comes from the
                 ' embedded resource, while FullPaths records the library path. Items and FullPaths
@@ -79,6 +84,7 @@ Public Class GaugePortCtl
                     bmp = New Bitmap(ImageWidth, ImageHeight)
                     myGraphics = Graphics.FromImage(bmp)
                     myGraphics.DrawImage(img, New Point(0, 0))
+                    myGraphics.Dispose()
                     bmp.MakeTransparent()
                     myCombo = New ComboImage("00148Circle", bmp)
                     .Items.Add(myCombo)
@@ -91,6 +97,7 @@ Public Class GaugePortCtl
                     bmp = New Bitmap(ImageWidth, ImageHeight)
                     gr = Graphics.FromImage(bmp)
                     gr.DrawImage(img, New Point(0, 0))
+                    gr.Dispose()
                     bmp.MakeTransparent()
                     myCombo = New ComboImage("00148Elipse", bmp)
                     .Items.Add(myCombo)
@@ -103,6 +110,7 @@ Public Class GaugePortCtl
                     bmp = New Bitmap(ImageWidth, ImageHeight)
                     gr = Graphics.FromImage(bmp)
                     gr.DrawImage(img, New Point(0, 0))
+                    gr.Dispose()
                     bmp.MakeTransparent()
                     myCombo = New ComboImage("00148Rectangle", bmp)
                     .Items.Add(myCombo)
@@ -115,6 +123,7 @@ Public Class GaugePortCtl
                     bmp = New Bitmap(ImageWidth, ImageHeight)
                     gr = Graphics.FromImage(bmp)
                     gr.DrawImage(img, New Point(0, 0))
+                    gr.Dispose()
                     bmp.MakeTransparent()
                     myCombo = New ComboImage("00148Square", bmp)
                     .Items.Add(myCombo)
@@ -127,6 +136,7 @@ Public Class GaugePortCtl
                     bmp = New Bitmap(ImageWidth, ImageHeight)
                     gr = Graphics.FromImage(bmp)
                     gr.DrawImage(img, New Point(0, 0))
+                    gr.Dispose()
                     bmp.MakeTransparent()
                     myCombo = New ComboImage("00148D Line", bmp)
                     .Items.Add(myCombo)
@@ -145,6 +155,8 @@ Public Class GaugePortCtl
                         bmp = New Bitmap(ImageWidth, ImageHeight)
                         gr = Graphics.FromImage(bmp)
                         gr.DrawImage(img, New Point(0, 0))
+                        gr.Dispose()
+                        img.Dispose()
                         bmp.MakeTransparent()
                         ' GetFiles("*.gif") also returns names ending in ".GIF", but Replace is
                         ' case-sensitive, so such names keep their extension. Replace also removes
@@ -169,6 +181,11 @@ Public Class GaugePortCtl
         With CmbClosePort
             .DrawMode = DrawMode.OwnerDrawVariable
             .ItemHeight = 50
+            Dim oldImages As List(Of ComboImage) = .Items.Cast(Of ComboImage).ToList()
+            .Items.Clear()
+            For Each oldImage As ComboImage In oldImages
+                oldImage.Image.Dispose()
+            Next
             If CheckedPorts.ToUpperInvariant.Contains("CIRCLE") Then
                 ' Plugged-port symbols use the files with the 1 suffix, a separate set from the
                 ' open-port symbols.
@@ -177,6 +194,7 @@ Public Class GaugePortCtl
                     bmp = New Bitmap(ImageWidth, ImageHeight)
                     myGraphics = Graphics.FromImage(bmp)
                     myGraphics.DrawImage(img, New Point(0, 0))
+                    myGraphics.Dispose()
                     bmp.MakeTransparent()
                     myCombo = New ComboImage("00148Circle1", bmp)
                     .Items.Add(myCombo)
@@ -189,6 +207,7 @@ Public Class GaugePortCtl
                     bmp = New Bitmap(ImageWidth, ImageHeight)
                     gr = Graphics.FromImage(bmp)
                     gr.DrawImage(img, New Point(0, 0))
+                    gr.Dispose()
                     bmp.MakeTransparent()
                     myCombo = New ComboImage("00148Elipse1", bmp)
                     .Items.Add(myCombo)
@@ -201,6 +220,7 @@ Public Class GaugePortCtl
                     bmp = New Bitmap(ImageWidth, ImageHeight)
                     gr = Graphics.FromImage(bmp)
                     gr.DrawImage(img, New Point(0, 0))
+                    gr.Dispose()
                     bmp.MakeTransparent()
                     myCombo = New ComboImage("00148Rectangle1", bmp)
                     .Items.Add(myCombo)
@@ -213,6 +233,7 @@ Public Class GaugePortCtl
                     bmp = New Bitmap(ImageWidth, ImageHeight)
                     gr = Graphics.FromImage(bmp)
                     gr.DrawImage(img, New Point(0, 0))
+                    gr.Dispose()
                     bmp.MakeTransparent()
                     myCombo = New ComboImage("00148Square1", bmp)
                     .Items.Add(myCombo)
@@ -225,6 +246,7 @@ Public Class GaugePortCtl
                     bmp = New Bitmap(ImageWidth, ImageHeight)
                     gr = Graphics.FromImage(bmp)
                     gr.DrawImage(img, New Point(0, 0))
+                    gr.Dispose()
                     bmp.MakeTransparent()
                     myCombo = New ComboImage("00148D Line1", bmp)
                     .Items.Add(myCombo)
@@ -240,6 +262,8 @@ Public Class GaugePortCtl
                         bmp = New Bitmap(ImageWidth, ImageHeight)
                         gr = Graphics.FromImage(bmp)
                         gr.DrawImage(img, New Point(0, 0))
+                        gr.Dispose()
+                        img.Dispose()
                         bmp.MakeTransparent()
                         myCombo = New ComboImage(FileInfos(i).Name.Replace(".gif", ""), bmp)
                         .Items.Add(myCombo)
@@ -278,7 +302,7 @@ Public Class GaugePortCtl
     End Sub
 
     Private Sub CmbClosePort_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmbClosePort.MouseLeave
-        PanelOpen.Focus()
+        PanelClose.Focus()
     End Sub
 
     Private Sub CmbOpenPort_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmbOpenPort.SelectionChangeCommitted
@@ -328,6 +352,7 @@ Public Class GaugePortCtl
         Try
             Dim g As Graphics = CreateGraphics()
             Dim scale As Single = g.DpiX / 96
+            g.Dispose()
 
             ' Scale the size.
             Dim size As Size = ScaleSizeDown(image.Size, scale)

@@ -184,7 +184,7 @@ Partial Public Class ListsCtl
                 tempCol.Name = colItem.Item(2).ToString()
                 tempCol.InternalName = colItem.Item(1).ToString()
 
-                tempCol.ColAlignment = resManager.GetString("Left") 'New Port Added in the last should be left alignment.
+                tempCol.ColAlignment = "Left" 'New Port Added in the last should be left alignment.
 
                 ' The width is estimated as name length × text size and capped at unitsSubset. For
                 ' example, 10 characters at 0.125 in gives 1.25 in, while 30 characters would give
@@ -219,20 +219,8 @@ Partial Public Class ListsCtl
                 tempCol.Name = designcolItem.Item(2).ToString()
                 tempCol.InternalName = designcolItem.Item(1).ToString()
 
-                tempCol.ColAlignment = resManager.GetString("Left") 'New Port Added in the last should be left alignment.
+                tempCol.ColAlignment = "Left" 'New Port Added in the last should be left alignment.
                 tempCol.IsDesignProperty = True
-
-
-                ' Here the carried-over settings are applied before the width estimate. A
-                ' design-property column keeps its name and alignment, but its width is recomputed
-                ' from the name length.
-                For Count As Integer = 0 To ActualFormat.Length - 1
-                    If tempCol.InternalName = ActualFormat(Count).InternalName Then
-                        tempCol.ColAlignment = ActualFormat(Count).ColAlignment
-                        tempCol.Name = ActualFormat(Count).Name
-                        tempCol.SetWidthInCurrentUnit(enUnit, ActualFormat(Count).GetWidthinCurrentUnit(enUnit))
-                    End If
-                Next
 
 
                 If tempCol.Name.Length * descTextSize > unitsSubset Then
@@ -240,6 +228,16 @@ Partial Public Class ListsCtl
                 Else
                     tempCol.SetWidthInCurrentUnit(enUnit, tempCol.Name.Length * descTextSize)
                 End If
+
+                ' As above, a design-property column already in the format keeps its name,
+                ' alignment and width.
+                For Count As Integer = 0 To ActualFormat.Length - 1
+                    If tempCol.InternalName = ActualFormat(Count).InternalName Then
+                        tempCol.ColAlignment = ActualFormat(Count).ColAlignment
+                        tempCol.Name = ActualFormat(Count).Name
+                        tempCol.SetWidthInCurrentUnit(enUnit, ActualFormat(Count).GetWidthinCurrentUnit(enUnit))
+                    End If
+                Next
 
                 availableportColumns(selectedportColumnscount) = tempCol
                 selectedportColumnscount = selectedportColumnscount + 1
@@ -338,7 +336,7 @@ Partial Public Class ListsCtl
             PopulatePortsListSettingsValues(formatIndex)
 
             PortListDataGridView.Rows(0).Selected = False
-            PortListDataGridView.Rows(2).Selected = False
+            If PortListDataGridView.Rows.Count > 2 Then PortListDataGridView.Rows(2).Selected = False
             PortListDataGridView.Rows(index + 1).Selected = True
         End If
     End Sub

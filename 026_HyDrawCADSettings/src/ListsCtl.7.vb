@@ -189,6 +189,12 @@ Partial Public Class ListsCtl
                 oCol.ColAlignment = resManager.GetString("Left")
                 oCol.IsDesignProperty = True
 
+                If oCol.Name.Length * dTextFactor > dWidth Then
+                    oCol.SetWidthInCurrentUnit(eUnit, dWidth)
+                Else
+                    oCol.SetWidthInCurrentUnit(eUnit, oCol.Name.Length * dTextFactor)
+                End If
+                ' As above, a matched design property keeps its name, alignment and width.
                 Dim j As Integer = 0
                 For j = 0 To oCols.Length - 1
                     If oCol.InternalName = oCols(j).InternalName Then
@@ -197,14 +203,6 @@ Partial Public Class ListsCtl
                         oCol.SetWidthInCurrentUnit(eUnit, oCols(j).GetWidthinCurrentUnit(eUnit))
                     End If
                 Next
-                ' Here the estimate runs after the copy from the existing column, so a matched
-                ' design property keeps its name and alignment but its width is recomputed from
-                ' the name length.
-                If oCol.Name.Length * dTextFactor > dWidth Then
-                    oCol.SetWidthInCurrentUnit(eUnit, dWidth)
-                Else
-                    oCol.SetWidthInCurrentUnit(eUnit, oCol.Name.Length * dTextFactor)
-                End If
 
                 oColsArray(iColIndex) = oCol
                 iColIndex = iColIndex + 1
@@ -306,7 +304,7 @@ Partial Public Class ListsCtl
             PopulateHoseAssemblyListSettingsValues(iListIndex)
 
             Me.HoseAssemblyListDataGridView.Rows(0).Selected = False
-            Me.HoseAssemblyListDataGridView.Rows(2).Selected = False
+            If Me.HoseAssemblyListDataGridView.Rows.Count > 2 Then Me.HoseAssemblyListDataGridView.Rows(2).Selected = False
             Me.HoseAssemblyListDataGridView.Rows(iSelectedRow + 1).Selected = True
 
         End If
@@ -638,7 +636,7 @@ Partial Public Class ListsCtl
             PopulateNetsListSettingsValues(iListIndex)
 
             Me.NetListDataGridView.Rows(0).Selected = False
-            Me.NetListDataGridView.Rows(2).Selected = False
+            If Me.NetListDataGridView.Rows.Count > 2 Then Me.NetListDataGridView.Rows(2).Selected = False
             Me.NetListDataGridView.Rows(iSelectedRow + 1).Selected = True
 
         End If
