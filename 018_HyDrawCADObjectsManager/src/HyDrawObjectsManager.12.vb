@@ -38,13 +38,7 @@ Partial Public Class HyDrawObjectsManager
                 Dim AssemblyID As String = SymProp.GetAssemblyID(SymbolID)
                 If Not AssemblyID = "" Then
                     If RepalcedItemID.Contains(AssemblyID) Then
-                        If RepalcedItemID.StartsWith(AssemblyID) Then
-                            RepalcedItemID = RepalcedItemID.Substring(AssemblyID.Length)
-                        ElseIf RepalcedItemID.EndsWith(AssemblyID) Then
-                            RepalcedItemID = RepalcedItemID.Remove(RepalcedItemID.Length - AssemblyID.Length)
-                        Else
-                            RepalcedItemID = RepalcedItemID.Remove(RepalcedItemID.IndexOf(AssemblyID), AssemblyID.Length)
-                        End If
+                        RepalcedItemID = RemoveAssemblyID(RepalcedItemID, AssemblyID)
                         If RepalcedItemID.StartsWith(".") Or RepalcedItemID.StartsWith("-") Then
                             RepalcedItemID = RepalcedItemID.Remove(0, 1)
                         End If
@@ -209,6 +203,19 @@ Partial Public Class HyDrawObjectsManager
         SymProp2 = Nothing
     End Sub
 
+    ''' <summary>
+    ''' The item ID with one occurrence of the assembly ID cut out: a leading one, else a trailing
+    ''' one, else the first.
+    ''' </summary>
+    Private Shared Function RemoveAssemblyID(ByVal ItemID As String, ByVal AssemblyID As String) As String
+        If ItemID.StartsWith(AssemblyID) Then
+            Return ItemID.Substring(AssemblyID.Length)
+        ElseIf ItemID.EndsWith(AssemblyID) Then
+            Return ItemID.Remove(ItemID.Length - AssemblyID.Length)
+        End If
+        Return ItemID.Remove(ItemID.IndexOf(AssemblyID), AssemblyID.Length)
+    End Function
+
 
     ''' <summary>
     ''' This overload works on the HydrwComp already in memory rather than reading it from the
@@ -230,13 +237,7 @@ Partial Public Class HyDrawObjectsManager
             Dim AssemblyID As String = SymProp.GetAssemblyID(SymbolID)
             If Not AssemblyID = "" Then
                 If RepalcedItemID.Contains(AssemblyID) Then
-                    If RepalcedItemID.StartsWith(AssemblyID) Then
-                        RepalcedItemID = RepalcedItemID.Substring(AssemblyID.Length)
-                    ElseIf RepalcedItemID.EndsWith(AssemblyID) Then
-                        RepalcedItemID = RepalcedItemID.Remove(RepalcedItemID.Length - AssemblyID.Length)
-                    Else
-                        RepalcedItemID = RepalcedItemID.Remove(RepalcedItemID.IndexOf(AssemblyID), AssemblyID.Length)
-                    End If
+                    RepalcedItemID = RemoveAssemblyID(RepalcedItemID, AssemblyID)
                     If RepalcedItemID.StartsWith(".") Or RepalcedItemID.StartsWith("-") Then
                         RepalcedItemID = RepalcedItemID.Remove(0, 1)
                     End If
