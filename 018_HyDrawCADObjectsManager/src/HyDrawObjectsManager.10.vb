@@ -120,18 +120,7 @@ Partial Public Class HyDrawObjectsManager
                                         ' Components not in the edited collection keep their row
                                         ' values unchanged.
                                         If oSymbolCol.Contains(oCompId) Then
-                                            For nq As Integer = 0 To oTable.Columns.Count - 1
-                                                Dim ColumnNameQ As String = ""
-                                                Try
-                                                    ColumnNameQ = oTable.Columns(nq).GetCustomData("ColumnName")
-                                                Catch ex As Exception
-
-                                                End Try
-                                                If ColumnNameQ.ToUpperInvariant = "QTY" Or ColumnNameQ.ToUpperInvariant = "QUANTITY" Then
-                                                    Qty = oTable.Cells(j, nq).Value
-                                                    Exit For
-                                                End If
-                                            Next
+                                            Qty = RowQuantity(oTable, j)
                                             Dim TableChangedBefore As Boolean = TableChanged
                                             TableChanged = False
                                             For n As Integer = 0 To oTable.Columns.Count - 1

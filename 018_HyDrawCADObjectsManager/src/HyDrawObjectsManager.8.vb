@@ -98,16 +98,7 @@ Partial Public Class HyDrawObjectsManager
                                             ' A changed item whose id contains "SYS" updates
                                             ' matching rows without checking oSymbolHandle.
                                             If ItemChanged.ToUpperInvariant.Contains("SYS") Then
-                                                QTY = 0
-                                                For icol = 0 To oTable.Columns.Count - 1
-                                                    Try
-                                                        sColName = CStr(oTable.Columns(icol).GetCustomData("ColumnName"))
-                                                        If sColName.ToUpperInvariant = "QTY" Or sColName.ToUpperInvariant = "QUANTITY" Then
-                                                            QTY = CInt(oTable.Cells(irow, icol).Value)
-                                                        End If
-                                                    Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                                                    End Try
-                                                Next
+                                                QTY = RowQuantity(oTable, irow)
                                                 For icol = 0 To oTable.Columns.Count - 1
                                                     Dim IsSuccess_Col As Boolean
                                                     IsSuccess_Col = True
@@ -183,16 +174,7 @@ Partial Public Class HyDrawObjectsManager
                                                 ' oSymbolHandle. Unlike the match above, this test
                                                 ' is case-sensitive.
                                                 If PartList_Handle.Contains(oSymbolHandle) = True Then
-                                                    ItemQty = 0
-                                                    For icol = 0 To oTable.Columns.Count - 1
-                                                        Try
-                                                            sColName = CStr(oTable.Columns(icol).GetCustomData("ColumnName"))
-                                                            If sColName.ToUpperInvariant = "QTY" Or sColName.ToUpperInvariant = "QUANTITY" Then
-                                                                ItemQty = CInt(oTable.Cells(irow, icol).Value)
-                                                            End If
-                                                        Catch ex As System.Exception
-                                                        End Try
-                                                    Next
+                                                    ItemQty = RowQuantity(oTable, irow)
                                                     For icol = 0 To oTable.Columns.Count - 1
                                                         Dim IsSuccess_Col As Boolean
                                                         IsSuccess_Col = True

@@ -19,6 +19,23 @@ Partial Public Class HyDrawObjectsManager
 
 #Region "Misc Sub & Function"
 
+    ''' <summary>
+    ''' The row's quantity, from the column named QTY or QUANTITY; 0 in a table without one.
+    ''' </summary>
+    Private Shared Function RowQuantity(ByVal oTable As Table, ByVal row As Integer) As Integer
+        For col As Integer = 0 To oTable.Columns.Count - 1
+            Dim ColumnName As String = ""
+            Try
+                ColumnName = oTable.Columns(col).GetCustomData("ColumnName")
+            Catch ex As System.Exception
+            End Try
+            If ColumnName.ToUpperInvariant = "QTY" Or ColumnName.ToUpperInvariant = "QUANTITY" Then
+                Return CInt(oTable.Cells(row, col).Value)
+            End If
+        Next
+        Return 0
+    End Function
+
 #Region "Common Function"
 
 #Region "System Management"
@@ -94,16 +111,7 @@ Partial Public Class HyDrawObjectsManager
                                     For Each elem As String In PartList.Split(";").ToArray()
                                         Dim accItem As Accessory = ActiveHydrawSystem.Accessories.Item(elem)
                                         If Not accItem Is Nothing Then
-                                            For qcol As Integer = 0 To aTable.Columns.Count - 1
-                                                Dim qName As String = ""
-                                                Try
-                                                    qName = aTable.Columns(qcol).GetCustomData("ColumnName")
-                                                Catch
-                                                End Try
-                                                If String.Equals(qName, "QTY", StringComparison.OrdinalIgnoreCase) Or String.Equals(qName, "QUANTITY", StringComparison.OrdinalIgnoreCase) Then
-                                                    PartsQty = CInt(aTable.Cells(row, qcol).Value)
-                                                End If
-                                            Next
+                                            PartsQty = RowQuantity(aTable, row)
                                             For col As Integer = 0 To aTable.Columns.Count - 1
                                                 Dim columnName As String = ""
                                                 Try
