@@ -26,7 +26,7 @@ Public Class P029_RenneRen
     Public Sub LicenceServerSetInTheSettingsDialogIsSavedAndShownAgain()
         Dim messages As Integer = 0
         Try
-            Answer(Sub() Call New FLicenseSettings().ShowDialog(),
+            P009_HyDrawCADDataInterface.Answer(Sub() Call New FLicenseSettings().ShowDialog(),
                    Sub(f)
                        If TypeOf f Is FLicenseSettings Then
                            CType(Find(f, "RadioButtonNetwork"), RadioButton).Checked = True
@@ -50,7 +50,7 @@ Public Class P029_RenneRen
 
             ' Opened again it shows the server; the licences it asks the server for can't be had.
             Dim host As String = Nothing, port As String = Nothing
-            Answer(Sub() Call New FLicenseSettings().ShowDialog(),
+            P009_HyDrawCADDataInterface.Answer(Sub() Call New FLicenseSettings().ShowDialog(),
                    Sub(f)
                        If TypeOf f Is FLicenseSettings Then
                            host = Find(f, "TextBoxServerIPAddress").Text
@@ -74,7 +74,7 @@ Public Class P029_RenneRen
         Dim tryEnabled As Boolean = True, finish As Boolean = False, finishText As String = Nothing
         Dim strMsg As String = String.Empty
         Dim authorized As Boolean = True
-        Answer(Sub() authorized = New CLicenseCheck().AuthorizationRequired(strMsg),
+        P009_HyDrawCADDataInterface.Answer(Sub() authorized = New CLicenseCheck().AuthorizationRequired(strMsg),
                Sub(f)
                    ' No trial can be activated without the licensing library.
                    tryEnabled = Find(f, "RunHyDraw").Enabled
@@ -103,35 +103,5 @@ Public Class P029_RenneRen
     Private Shared Function Find(ByVal f As Form, ByVal name As String) As Control
         Return f.Controls.Find(name, True)(0)
     End Function
-
-    ''' <summary>
-    ''' Runs show, which opens a dialog as the code does, and hands each window that comes on top
-    ''' (the dialog, a message box) once to answer, on the UI thread.
-    ''' </summary>
-    Private Shared Sub Answer(ByVal show As Action, ByVal answerForm As Action(Of Form))
-        Dim seen As New HashSet(Of Form)
-        Dim failure As Exception = Nothing
-        Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick, Sub()
-                                   Dim forms = System.Windows.Forms.Application.OpenForms
-                                   If forms.Count = 0 Then Return
-                                   Dim f As Form = forms(forms.Count - 1)
-                                   If seen.Add(f) Then f.BeginInvoke(New Action(Sub()
-                                                                                    Try
-                                                                                        answerForm(f)
-                                                                                    Catch ex As Exception
-                                                                                        failure = ex
-                                                                                        f.Close()
-                                                                                    End Try
-                                                                                End Sub))
-                               End Sub
-        timer.Start()
-        Try
-            show()
-        Finally
-            timer.Stop()
-        End Try
-        If failure IsNot Nothing Then Throw New Exception("answering a dialog", failure)
-    End Sub
 
 End Class
