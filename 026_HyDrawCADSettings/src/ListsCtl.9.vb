@@ -610,7 +610,7 @@ Partial Public Class ListsCtl
                     ' The new text is compared, ignoring case, with every format in the list,
                     ' including the one being renamed. A change that only alters letter case is
                     ' therefore rejected as a duplicate.
-                    If (Me.TreeViewListsNode.Nodes("ConnectorList").Nodes(FormatName).Nodes(lInt).Text.ToUpperInvariant() = TxtFormat.Text.ToUpperInvariant) Then
+                    If (Me.TreeViewListsNode.Nodes("ConnectorList").Nodes(FormatName).Nodes(lInt).Text.ToUpperInvariant() = TxtFormat.Text.Trim().ToUpperInvariant) Then
                         MsgBox(resManager.GetString("FormatNameAlreadyExistsEnterADifferentName"), MsgBoxStyle.OkOnly, msgCaption)
                         Return
                     ElseIf (Me.TreeViewListsNode.Nodes("ConnectorList").Nodes(FormatName).Nodes(lInt).Name.ToUpperInvariant = nodeNames.ToUpperInvariant) Then
@@ -620,8 +620,8 @@ Partial Public Class ListsCtl
                     End If
                 Next
                 If nodekey <> String.Empty Then
-                    ' The stored name is trimmed, but the duplicate check above compared the
-                    ' untrimmed text.
+                    ' The stored name is trimmed, as is the text the duplicate check above
+                    ' compared.
                     ListSettings.Lists(FormatName).Format(CInt(nodekey)).Name = Me.TxtFormat.Text.Trim()
                     ' If the renamed format was the default, DefaultFormat is updated too, so it
                     ' does not keep pointing at the old name.
@@ -643,7 +643,7 @@ Partial Public Class ListsCtl
                 For lInt As Integer = 0 To Me.TreeViewListsNode.Nodes(FormatName).Nodes.Count - 1
                     ' This has the same rules as the ConnectorList branch, but the list node sits
                     ' at the top level of the tree.
-                    If (Me.TreeViewListsNode.Nodes(FormatName).Nodes(lInt).Text.ToUpperInvariant() = TxtFormat.Text.ToUpperInvariant) Then
+                    If (Me.TreeViewListsNode.Nodes(FormatName).Nodes(lInt).Text.ToUpperInvariant() = TxtFormat.Text.Trim().ToUpperInvariant) Then
                         MsgBox(resManager.GetString("FormatNameAlreadyExistsEnterADifferentName"), MsgBoxStyle.OkOnly, msgCaption)
                         Return
                     ElseIf (Me.TreeViewListsNode.Nodes(FormatName).Nodes(lInt).Name.ToUpperInvariant = nodeNames.ToUpperInvariant) Then
