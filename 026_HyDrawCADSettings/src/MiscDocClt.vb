@@ -192,7 +192,7 @@ Public Class MiscDocClt
                 ' Check the layer name exists 
                 For Each acLyrTblID In acLyrTbl
                     acLyrTblRec = acTrans.GetObject(acLyrTblID, OpenMode.ForRead)
-                    If acLyrTblRec.Name = LayerName Then
+                    If acLyrTblRec.Name.ToUpper = LayerName.ToUpper Then
                         LayerExist = True
                         Exit For
                     End If
@@ -240,6 +240,10 @@ Public Class MiscDocClt
             ' gives 255, Num 2 gives 128 and Num 3 gives 0, which is red, green and blue in OLE
             ' order.
             Return (RGBVal \ 256 ^ (Num - 1)) And 255
+        ElseIf RGBVal < 0 Then
+            ' A negative value is an OLE system colour, such as the button's default background;
+            ' its RGB is taken as the button shows it.
+            Return GetRGB(System.Drawing.ColorTranslator.ToWin32(System.Drawing.ColorTranslator.FromOle(RGBVal)), Num)
         Else
             ' Values of 16777216 or more are brought down by 16777216 per call until they fit in
             ' 24 bits.
