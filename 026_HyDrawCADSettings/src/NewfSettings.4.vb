@@ -59,6 +59,8 @@ Partial Public Class NewfSettings
 
             ElseIf Directory.Exists(DataPathCtl1.TextLibraryDataPath.Text.Trim & "\Miscellaneous Symbols") = False Then
                 MsgBox(resManager.GetString("InvalidSymbolLibraryFolderHyDrawSymbolsFolderDoesNotExist"), MsgBoxStyle.OkOnly, msgCaption)
+                Me.TabHyDrawOption.SelectedIndex = 1
+                TreeAppSetting.SelectedNode = TreeAppSetting.Nodes("LibraryPath")
                 DataPathCtl1.TextLibraryDataPath.Focus()
                 Return False
 
@@ -337,7 +339,7 @@ Partial Public Class NewfSettings
                 End If
                 ' The decimal check above must stay first, or CInt would silently round input such
                 ' as "2.7" to 3.
-                If CInt(ListsCtl1.PartListStartColTxt.Text) <= 0 Then
+                If Math.Abs(CDbl(ListsCtl1.PartListStartColTxt.Text)) > Integer.MaxValue OrElse CInt(ListsCtl1.PartListStartColTxt.Text) <= 0 Then
                     MsgBox(resManager.GetString("ColumnNumberCanOnlyBeGreaterThanZero"), MsgBoxStyle.OkOnly, msgCaption)
                     ListsCtl1.PartListStartColTxt.Focus()
                     Return False
@@ -370,7 +372,7 @@ Partial Public Class NewfSettings
                 ListsCtl1.PartListStartRowTxt.Focus()
                 Return False
             End If
-            If CInt(ListsCtl1.PartListStartRowTxt.Text) <= 0 Then
+            If Math.Abs(CDbl(ListsCtl1.PartListStartRowTxt.Text)) > Integer.MaxValue OrElse CInt(ListsCtl1.PartListStartRowTxt.Text) <= 0 Then
                 MsgBox(resManager.GetString("RowNumberCanOnlyBeGreaterThanZero"), MsgBoxStyle.OkOnly, msgCaption)
                 ListsCtl1.PartListStartRowTxt.Focus()
                 Return False
