@@ -420,15 +420,19 @@ Partial Public Class NewfSettings
 
     Private Sub SaveGaugePortSettings()
         Try
-            ' CDbl throws on non-numeric text. In that case the prefix, type, size and shape names
-            ' below are not saved.
-            If UnitsCtl1.RadImperial.Checked Then
-                oConfig.PortDistanceIN = CDbl(GaugePortCtl1.TxtDstfrmPort.Text)
-                oConfig.ConnectionDistanceIN = CDbl(GaugePortCtl1.TxtConnDist.Text)
-            Else
-                oConfig.PortDistanceMM = CDbl(GaugePortCtl1.TxtDstfrmPort.Text)
-                oConfig.ConnectionDistanceMM = CDbl(GaugePortCtl1.TxtConnDist.Text)
-            End If
+            ' CDbl throws on non-numeric text. In that case a message is shown, the distances not
+            ' yet assigned keep their earlier values, and the names below are still saved.
+            Try
+                If UnitsCtl1.RadImperial.Checked Then
+                    oConfig.PortDistanceIN = CDbl(GaugePortCtl1.TxtDstfrmPort.Text)
+                    oConfig.ConnectionDistanceIN = CDbl(GaugePortCtl1.TxtConnDist.Text)
+                Else
+                    oConfig.PortDistanceMM = CDbl(GaugePortCtl1.TxtDstfrmPort.Text)
+                    oConfig.ConnectionDistanceMM = CDbl(GaugePortCtl1.TxtConnDist.Text)
+                End If
+            Catch exDist As System.Exception
+                MsgBox(exDist.Message, MsgBoxStyle.OkOnly, msgCaption)
+            End Try
             oConfig.GaugePortPrefix = GaugePortCtl1.TxtGaugePrefix.Text
             oConfig.GaugePortType = GaugePortCtl1.cmbGaugePortType.Text
             oConfig.GaugePortSize = GaugePortCtl1.cmbGaugePortSize.Text
