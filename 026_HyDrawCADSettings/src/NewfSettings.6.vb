@@ -129,11 +129,15 @@ Partial Public Class NewfSettings
             Dim oConfigXML As New ConnectionConfig
             Dim oConfigTypes As ConnectionConfig.Connections = oConfigXML.ConnectionLines
             ConnectionAppCtl1.SaveConnectionLines(oConfigTypes)
-            ' CInt throws on blank or non-numeric text. The empty Catch then skips every later
-            ' assignment in this method, so the jumper, dot, spacing and checkbox settings keep
-            ' their old values without any message.
-            oConfig.PressureLineVelocity = CInt(ConnectionDocCtl1.TxtPressureLineVelocity.Text.Trim)
-            oConfig.ReturnLineVelocity = CInt(ConnectionDocCtl1.TxtReturnLineVelocity.Text.Trim)
+            ' CInt throws on blank or non-numeric text. The user is then shown the message, the
+            ' velocities not yet assigned keep their old values, and the settings below are still
+            ' saved.
+            Try
+                oConfig.PressureLineVelocity = CInt(ConnectionDocCtl1.TxtPressureLineVelocity.Text.Trim)
+                oConfig.ReturnLineVelocity = CInt(ConnectionDocCtl1.TxtReturnLineVelocity.Text.Trim)
+            Catch ex As Exception
+                MessageBox.Show(ex.Message)
+            End Try
             oConfigXML.ConnectionLines = oConfigTypes
             oConfigXML = Nothing
             ' The Units page decides whether the values go to the inch or the millimetre fields.
