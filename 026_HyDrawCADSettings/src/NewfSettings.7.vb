@@ -116,6 +116,8 @@ Partial Public Class NewfSettings
         Try
             SaveSettings()
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, CommonFunc.msgCaption)
+            Exit Sub
         End Try
         DialogResult = Windows.Forms.DialogResult.OK
         Me.Close()
