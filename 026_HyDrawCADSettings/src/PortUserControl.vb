@@ -84,7 +84,9 @@ Public Class PortUserControl
             RadBtn.TabStop = True
 
             If num <> imgList.Count Then
-                RadBtn.BackgroundImage = ScaleImage(Image.FromFile(imgList.Item(num)))
+                Using srcImg As Image = Image.FromFile(imgList.Item(num))
+                    RadBtn.BackgroundImage = ScaleImage(srcImg)
+                End Using
 
                 RadBtn.BackgroundImageLayout = ImageLayout.Center
 
@@ -142,6 +144,7 @@ Public Class PortUserControl
             Dim g As Graphics = Me.CreateGraphics
             ' At 144 DPI, dx is 1.5, so a 40x30 image becomes 60x45.
             Dim dx As Single = g.DpiX / 96
+            g.Dispose()
             Dim sz = ScaleSize(image.Size, dx)
             Dim bmp As New Bitmap(sz.Width, sz.Height)
             Using bmpGraphics = Graphics.FromImage(bmp)
