@@ -22,7 +22,7 @@ Public Class PropertyDisplayCtl
         'reads the xml file defined in the Utility class and loads into the display settings structure
         '------------------------------------------------------------------------------------------------
         'create a new serializer
-        Dim reader As System.IO.StreamReader
+        Dim reader As System.IO.StreamReader = Nothing
         Try
             Dim x As New XmlSerializer(GetType(DisplaySettings))
             'Open the document
@@ -47,6 +47,8 @@ Public Class PropertyDisplayCtl
 
         Catch ex As Exception
 
+        Finally
+            If reader IsNot Nothing Then reader.Close()
         End Try
 
     End Sub
@@ -186,11 +188,12 @@ Public Class PropertyDisplayCtl
         'create a new serializer
         Dim x As New XmlSerializer(GetType(DisplaySettings))
         'define the file to write the settings
-        Dim writer As New System.IO.StreamWriter(CommonFunc.oUtility.DispSettingsFile)
-        ' This writes dispSettings as it stands. Checkbox changes made in the grids are not copied
-        ' into it here. Exceptions reach the caller, unlike the load methods.
-        x.Serialize(writer, dispSettings)
-        writer.Close()
+        Using writer As New System.IO.StreamWriter(CommonFunc.oUtility.DispSettingsFile)
+            ' This writes dispSettings as it stands. Checkbox changes made in the grids are not copied
+            ' into it here. Exceptions reach the caller, unlike the load methods.
+            x.Serialize(writer, dispSettings)
+            writer.Close()
+        End Using
     End Sub
 
 
