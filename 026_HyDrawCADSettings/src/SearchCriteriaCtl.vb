@@ -63,6 +63,8 @@ Public Class SearchCriteriaCtl
     End Sub
     Private Sub SearchCriteriaDataGridColumnView_EditingControlShowing(sender As Object, e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) _
 Handles SearchCriteriaDataGridColumnView.EditingControlShowing
+        Dim tbPrev As TextBox = TryCast(e.Control, TextBox)
+        If tbPrev IsNot Nothing Then RemoveHandler tbPrev.KeyPress, AddressOf TextBox_keyPress
         If SearchCriteriaDataGridColumnView.CurrentCell.ColumnIndex = 2 Then ' Index of oRange
             Dim tb As TextBox = CType(e.Control, TextBox)
             AddHandler tb.KeyPress, AddressOf TextBox_keyPress
@@ -127,9 +129,8 @@ Handles SearchCriteriaDataGridColumnView.EditingControlShowing
     End Sub
 
     Private Function IsExistinDGV(ByVal InternalName As String) As Boolean
-        ' This is a substring test on one string. The four listed names, any name found inside
-        ' this text, and an empty name all count as existing and are never added.
-        If "ModelCode,BaseFamily,Manufacturer,PartNumber".Contains(InternalName) = False Then
+        ' The four listed names count as existing and are never added.
+        If Array.IndexOf("ModelCode,BaseFamily,Manufacturer,PartNumber".Split(","c), InternalName) < 0 Then
             For iRow As Integer = 0 To SearchCriteriaDataGridColumnView.RowCount - 1
                 If SearchCriteriaDataGridColumnView.Rows(iRow).Cells(0).Tag = InternalName Then
                     Return True
@@ -172,9 +173,12 @@ Handles SearchCriteriaDataGridColumnView.EditingControlShowing
             Dim myFileStream As StreamReader = Nothing
             myFileStream = New StreamReader(sFileName)
 
-            ' Call the Deserialize method and cast to the object type.
-            SearchCriteriaSettings = DirectCast(mySerializer.Deserialize(myFileStream), SearchCriteria)
-            myFileStream.Close()
+            Try
+                ' Call the Deserialize method and cast to the object type.
+                SearchCriteriaSettings = DirectCast(mySerializer.Deserialize(myFileStream), SearchCriteria)
+            Finally
+                myFileStream.Close()
+            End Try
         Catch ex As Exception
         End Try
         PopulateSearchCriteriaDGV()
