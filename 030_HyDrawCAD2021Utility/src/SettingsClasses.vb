@@ -51,8 +51,8 @@ Public Class Lists
         <XmlAttribute()> _
         Default Public Property Item(ByVal oListName As String) As ListFormats
             Get
-                ' Needs Formats to already hold an array. With none loaded, Length is read from
-                ' Nothing.
+                ' With no Formats loaded, no list matches and Nothing is returned.
+                If itemsLists Is Nothing Then Return Nothing
                 For i = 0 To itemsLists.Length - 1
                     If itemsLists(i).ListName.ToUpperInvariant = oListName.ToUpperInvariant Then
                         Item = itemsLists(i)
