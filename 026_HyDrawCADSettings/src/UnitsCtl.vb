@@ -80,8 +80,8 @@ Public Class UnitsCtl
                         If oComboBoxCell.Items.Count > 0 Then DataGridViewUnit.Rows(oRow).Cells(1).Value = oComboBoxCell.Items(0)
                     Else
                         Try
-                            If (oComboBoxCell.Items.Count > 0) And (oComboBoxCell.Items.Contains(oLngUnits.UnitCategories(i).UnitByInternalName(oPrimaryUnit).DisplayName.Trim)) Then
-                                DataGridViewUnit.Rows(oRow).Cells(1).Value = oLngUnits.UnitCategories(i).UnitByInternalName(oPrimaryUnit).DisplayName.Trim
+                            If (oComboBoxCell.Items.Count > 0) And (oComboBoxCell.Items.Contains(ReplaceCharatersFromXmlString(oLngUnits.UnitCategories(i).UnitByInternalName(oPrimaryUnit).DisplayName.Trim))) Then
+                                DataGridViewUnit.Rows(oRow).Cells(1).Value = ReplaceCharatersFromXmlString(oLngUnits.UnitCategories(i).UnitByInternalName(oPrimaryUnit).DisplayName.Trim)
                             Else
                                 If oComboBoxCell.Items.Count > 0 Then DataGridViewUnit.Rows(oRow).Cells(1).Value = oComboBoxCell.Items(0)
                             End If
@@ -102,7 +102,7 @@ Public Class UnitsCtl
                         If ReplaceCharatersFromXmlString(oLngUnits.UnitCategories(i).Units(j).DisplayName.Trim) <> DataGridViewUnit.Rows(oRow).Cells(1).Value Then
                             oComboBoxUnits.Items.Add(ReplaceCharatersFromXmlString(oLngUnits.UnitCategories(i).Units(j).DisplayName.Trim))
                         Else
-                            DataGridViewUnit.Rows(oRow).Cells(2).Tag = oLngUnits.UnitCategories(i).Units(j).DisplayName.Trim
+                            DataGridViewUnit.Rows(oRow).Cells(2).Tag = ReplaceCharatersFromXmlString(oLngUnits.UnitCategories(i).Units(j).DisplayName.Trim)
                         End If
                     Next
                     oComboBoxUnits.Sorted = True
@@ -110,8 +110,8 @@ Public Class UnitsCtl
                         DataGridViewUnit.Rows(oRow).Cells(2).Value = ""
                     Else
                         Try
-                            If (oComboBoxUnits.Items.Count > 0) And (oComboBoxUnits.Items.Contains(oLngUnits.UnitCategories(i).UnitByInternalName(oAlternateUnit).DisplayName.Trim)) Then
-                                DataGridViewUnit.Rows(oRow).Cells(2).Value = oLngUnits.UnitCategories(i).UnitByInternalName(oAlternateUnit).DisplayName.Trim
+                            If (oComboBoxUnits.Items.Count > 0) And (oComboBoxUnits.Items.Contains(ReplaceCharatersFromXmlString(oLngUnits.UnitCategories(i).UnitByInternalName(oAlternateUnit).DisplayName.Trim))) Then
+                                DataGridViewUnit.Rows(oRow).Cells(2).Value = ReplaceCharatersFromXmlString(oLngUnits.UnitCategories(i).UnitByInternalName(oAlternateUnit).DisplayName.Trim)
                             Else
                                 DataGridViewUnit.Rows(oRow).Cells(2).Value = ""
                             End If
@@ -212,7 +212,7 @@ Public Class UnitsCtl
                 ' cells are left without a value.
                 oReset = True
             Catch ex As Exception
-
+                MsgBox(ex.Message, MsgBoxStyle.Critical, msgCaption)
             End Try
         End If
     End Sub
