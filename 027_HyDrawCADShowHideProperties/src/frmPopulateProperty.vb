@@ -228,6 +228,7 @@ Public Class frmPopulateProperty
             acTrans.Commit()
         Catch ex As System.Exception
             acTrans.Abort()
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, Me.Text)
 
         Finally
             acTrans.Dispose()
@@ -467,6 +468,7 @@ Public Class frmPopulateProperty
             acTrans.Commit()
         Catch ex As System.Exception
             acTrans.Abort()
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, Me.Text)
 
         Finally
             ' The transaction is disposed before the document lock is released.
