@@ -95,6 +95,10 @@ Public Class FActuationChart
         ' oActuationListSetting. Both must run before CurrentFormat is used for the text height
         ' below.
         LoadActuationlistFormats()
+        If oActuationListSetting Is Nothing Then
+            Me.Close()
+            Exit Sub
+        End If
         ReadActuationChartSettings()
         acDoc = Core.Application.DocumentManager.MdiActiveDocument
         Dim DrawingInfo As New HyDrawCAD2021_Utility.Settings()
@@ -205,6 +209,9 @@ Public Class FActuationChart
                         DataGridSolenoidList.Rows(rowIndex).Cells(columnIndex).Value = DataGridSolenoidList.Rows(i).Cells(columnIndex).Value
                         DataGridSolenoidList.Rows(i).Cells(columnIndex).Value = temp
                     Next
+                    Dim tempTag As Object = DataGridSolenoidList.Rows(rowIndex).Tag
+                    DataGridSolenoidList.Rows(rowIndex).Tag = DataGridSolenoidList.Rows(i).Tag
+                    DataGridSolenoidList.Rows(i).Tag = tempTag
 
                 End If
             Next
@@ -673,6 +680,9 @@ Public Class FActuationChart
 
         Next
         iCnt = 0
+        If solID.Count = 0 Then
+            Exit Sub
+        End If
         ' Second pass. Function attributes are paired with IDs by position: the n-th function
         ' attribute gets the n-th ID collected above. solID(iCnt) needs an ID for each function
         ' attribute reached. The loop stops once every ID is paired, and any remaining function
@@ -798,7 +808,7 @@ Public Class FActuationChart
                                         If Not (CStr(oAtt.TextString) = String.Empty) Then
                                             Dim SolID As String = CStr(oAtt.TextString)
                                             Dim NewSolID As String = prefix & SolID
-                                            tagString = tagString.Replace(SolID, NewSolID)
+                                            tagString = "Solenoid" & NewSolID & "ID"
                                         End If
                                     End If
                                 End If
@@ -1147,9 +1157,8 @@ Public Class FActuationChart
 
     ''' <summary>
     ''' Splits off a leading or a trailing run of digits. Example: "12AB" gives ("12","AB") and
-    ''' "Y10" gives ("Y","10"). A wholly numeric string goes entirely into FirstPart. The text must
-    ''' hold at least one character after trimming, because Substring(0, 1) is read before any other
-    ''' check.
+    ''' "Y10" gives ("Y","10"). A wholly numeric string goes entirely into FirstPart. A text that is
+    ''' empty after trimming leaves both parts empty.
     ''' </summary>
     Private Sub SplitToTextAndNumberPart(ByVal TextToSplit As String, ByRef FirstPart As String, ByRef SecondPart As String)
         FirstPart = String.Empty
@@ -1157,6 +1166,9 @@ Public Class FActuationChart
         TextToSplit = TextToSplit.Trim()
         Dim i As Integer
         Dim Length As Integer = TextToSplit.Length
+        If Length = 0 Then
+            Exit Sub
+        End If
         If IsNumeric(TextToSplit) Then
             FirstPart = TextToSplit
         ElseIf IsNumeric(TextToSplit.Substring(0, 1)) Then
@@ -1359,7 +1371,7 @@ Public Class FActuationChart
             Dim acBlkTbl As BlockTable
             acBlkTbl = DirectCast(acTrans.GetObject(acCurDb.BlockTableId, OpenMode.ForWrite), BlockTable)
             Dim tableID As ObjectId
-            Dim acTblDict As DBDictionary = DirectCast(acTrans.GetObject(acDoc.Database.TableStyleDictionaryId, OpenMode.ForWrite), DBDictionary)
+            Dim acTblDict As DBDictionary = DirectCast(acTrans.GetObject(acDoc.Database.TableStyleDictionaryId, OpenMode.ForRead), DBDictionary)
             Dim acStdTableStyle As TableStyle
             Try
                 ' GetAt throws when the style is missing, and the Catch then creates it.
@@ -1837,6 +1849,9 @@ Public Class FActuationChart
                 DataGridSolenoidList.Rows(RowIndex).Cells(j).Value = DataGridSolenoidList.Rows(RowIndex - 1).Cells(j).Value
                 DataGridSolenoidList.Rows(RowIndex - 1).Cells(j).Value = temp
             Next
+            Dim tempTag As Object = DataGridSolenoidList.Rows(RowIndex).Tag
+            DataGridSolenoidList.Rows(RowIndex).Tag = DataGridSolenoidList.Rows(RowIndex - 1).Tag
+            DataGridSolenoidList.Rows(RowIndex - 1).Tag = tempTag
             DataGridSolenoidList.Rows(0).Selected = False
             DataGridSolenoidList.Rows(RowIndex - 1).Selected = True
         End If
@@ -1858,6 +1873,9 @@ Public Class FActuationChart
                 DataGridSolenoidList.Rows(RowIndex).Cells(j).Value = DataGridSolenoidList.Rows(RowIndex + 1).Cells(j).Value
                 DataGridSolenoidList.Rows(RowIndex + 1).Cells(j).Value = temp
             Next
+            Dim tempTag As Object = DataGridSolenoidList.Rows(RowIndex).Tag
+            DataGridSolenoidList.Rows(RowIndex).Tag = DataGridSolenoidList.Rows(RowIndex + 1).Tag
+            DataGridSolenoidList.Rows(RowIndex + 1).Tag = tempTag
             DataGridSolenoidList.Rows(0).Selected = False
             DataGridSolenoidList.Rows(RowIndex + 1).Selected = True
         End If
@@ -2040,9 +2058,13 @@ Public Class FActuationChart
             sReader = New StreamReader(Settingspath)
             oActuationListSetting = DirectCast(oSerializer.Deserialize(sReader), ListSettings)
             sReader.Close()
-        Catch ex As Autodesk.AutoCAD.Runtime.Exception
+        Catch ex As System.Exception
             MsgBox(resManager.GetString("NoActuationListFormatExistsCreateAPartsListFormatAndTryAgain"))
             Exit Sub
+        Finally
+            If sReader IsNot Nothing Then
+                sReader.Close()
+            End If
         End Try
         If oActuationListSetting.Lists.Formats Is Nothing Then
             MsgBox(resManager.GetString("NoActuationListFormatExistsCreateAPartsListFormatAndTryAgain"))
