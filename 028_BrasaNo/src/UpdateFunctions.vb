@@ -56,7 +56,12 @@ Partial Public Class UpdateFunctions
         Next
         ' The list is saved even when no symbol changed, so the dictionary always holds the
         ' current names.
-        WriteMasterFunction()
+        Try
+            WriteMasterFunction()
+        Catch ex As System.Exception
+            System.Windows.Forms.MessageBox.Show(ex.Message)
+            Exit Sub
+        End Try
 
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()
@@ -113,12 +118,13 @@ Partial Public Class UpdateFunctions
         acTrans = acDoc.TransactionManager.StartTransaction
         Try
             ' Writing to the drawing from a dialog needs a document lock.
-            Dim acLckDoc As DocumentLock = acDoc.LockDocument(DocumentLockMode.ProtectedAutoWrite, Nothing, Nothing, False)
-            AddToExtDictionary(acTrans, acDoc.Database.NamedObjectsDictionaryId, "HyDraw_SolenoidInfo", rb)
-            acLckDoc.Dispose()
+            Using acLckDoc As DocumentLock = acDoc.LockDocument(DocumentLockMode.ProtectedAutoWrite, Nothing, Nothing, False)
+                AddToExtDictionary(acTrans, acDoc.Database.NamedObjectsDictionaryId, "HyDraw_SolenoidInfo", rb)
+            End Using
             acTrans.Commit()
         Catch ex As System.Exception
             acTrans.Abort()
+            Throw
         Finally
             acTrans.Dispose()
         End Try
@@ -159,7 +165,7 @@ Partial Public Class UpdateFunctions
                 acTrans.AddNewlyCreatedDBObject(myXrecord, True)
             End Try
         Catch
-            acTrans.Abort()
+            Throw
         End Try
     End Sub
 
