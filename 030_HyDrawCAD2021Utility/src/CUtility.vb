@@ -180,7 +180,7 @@ Public Class CUtility
         Try
             Dim fioperm As New System.Security.PermissionSet(System.Security.Permissions.PermissionState.None)
             Dim appath As String
-            appath = System.Environment.SpecialFolder.CommonApplicationData & "\Northwind"
+            appath = System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonApplicationData) & "\Northwind"
             Try
                 fioperm.AddPermission(New System.Security.Permissions.FileIOPermission _
             (System.Security.Permissions.FileIOPermissionAccess.Write, appath))
@@ -395,7 +395,6 @@ Public Class CUtility
             Else
                 PathConfiguration.IsLocalDataPermission = value
             End If
-            PathConfiguration.IsLocalDataPermission = value
             SaveConfigFile()
         End Set
     End Property
@@ -484,7 +483,7 @@ Public Class CUtility
 
     Public ReadOnly Property PI() As String
         Get
-            Return 3.14285714285714
+            Return System.Math.PI
         End Get
     End Property
 
@@ -538,7 +537,11 @@ Public Class CUtility
             End If
         End Get
         Set(ByVal value As String)
-            PathConfiguration.DataLibraryPath = value
+            If UseSQLLibrary Then
+                PathConfiguration.SQLServerName = value
+            Else
+                PathConfiguration.DataLibraryPath = value
+            End If
             SaveConfigFile()
         End Set
     End Property
@@ -903,6 +906,7 @@ Public Class CUtility
             MystreamR = Nothing
             myXMLSerializer = Nothing
         Catch ex As Exception
+            If MystreamR IsNot Nothing Then MystreamR.Close()
             obj = New Settings
         End Try
         obj.ShowDesignNote = True
@@ -1441,9 +1445,10 @@ Public Class CUtility
             Dim xrec As Autodesk.AutoCAD.DatabaseServices.Xrecord = CType(AcTr.GetObject(DictionaryIn.GetAt(XRecordName), Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead), Autodesk.AutoCAD.DatabaseServices.Xrecord)
             Dim TypedBinArray As Autodesk.AutoCAD.DatabaseServices.ResultBuffer = xrec.Data
             RetVal = GetStrFromBuffer(TypedBinArray, XRecordName)
+            AcTr.Commit()
         Catch ex As System.Exception
         Finally
-
+            AcTr.Dispose()
         End Try
         Return RetVal
     End Function
@@ -1480,7 +1485,13 @@ Public Class CUtility
         Dim fi As New System.IO.FileInfo(DocSettingsPath)
         Dim rb As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1, fi.Name))
         rb.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(102, "{"))
-        Dim br As New System.IO.BinaryReader(fi.Open(System.IO.FileMode.Open))
+        Dim ms As New System.IO.MemoryStream
+        Dim sw As New System.IO.StreamWriter(ms)
+        Dim myXMLSerializer As New System.Xml.Serialization.XmlSerializer(GetType(Settings))
+        myXMLSerializer.Serialize(sw, obj)
+        sw.Flush()
+        ms.Position = 0
+        Dim br As New System.IO.BinaryReader(ms)
         Dim byDat As Byte() = br.ReadBytes(127)
         Do While byDat.Length > 0
             rb.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(310, byDat))
@@ -1635,8 +1646,8 @@ Public Class CUtility
 
     End Sub
     Public Shared Function ByteArrayToStr(ByVal dBytes() As Byte) As String
-        Dim strText As New System.Text.ASCIIEncoding
-        Dim RetVal As String = strText.GetString(dBytes)
+        Dim strText As New System.Text.UTF8Encoding
+        Dim RetVal As String = strText.GetString(dBytes).TrimStart(ChrW(&HFEFF))
 
         Return RetVal
     End Function
@@ -1780,7 +1791,7 @@ Public Class CUtility
         Dim ComponentNodeFound As Boolean = False
         componentType = componentType.Replace(" ", "")
         TempStr = "<" & componentType
-        TempStr = TempStr & " ComponentCode = " & Chr(34) & ComponentCode & Chr(34)
+        TempStr = TempStr & " ComponentCode = " & Chr(34) & System.Security.SecurityElement.Escape(ComponentCode) & Chr(34)
         TempStr = TempStr & " LastUsedID = " & Chr(34) & itemID & Chr(34)
         TempStr = TempStr & ">" & "</"
         TempStr = TempStr & componentType & ">"
@@ -2140,6 +2151,7 @@ Public Class CUtility
                 PathConfiguration = CType(myXMLSerializer.Deserialize(MystreamR), PathConfig)
                 MystreamR.Close()
             Catch ex As Exception
+                MystreamR.Close()
                 PathConfiguration = New PathConfig
             End Try
             myXMLSerializer = Nothing
