@@ -146,9 +146,11 @@ Public Class ConnectionConfig
 
         Dim filename As String = mvarConnectionLineFile
         Dim xmler As StreamWriter = New StreamWriter(filename)
-        reader.Serialize(xmler, mvarConnLineProps)
-
-        xmler.Close()
+        Try
+            reader.Serialize(xmler, mvarConnLineProps)
+        Finally
+            xmler.Close()
+        End Try
         reader = Nothing
         xmler = Nothing
 
@@ -252,7 +254,7 @@ Microsoft.VisualBasic.ComClass("035268E1-F2FA-4A6D-A7CE-70FD1EA1F08A", "A70DD193
                         Return mvrConnectionTypes(i).ConnectionType
                     End If
                 Next
-                Return False
+                Return String.Empty
             End Get
 
         End Property
@@ -412,9 +414,9 @@ Microsoft.VisualBasic.ComClass("035268E1-F2FA-4A6D-A7CE-70FD1EA1F08A", "A70DD193
                 End If
             End Get
             Set(ByVal value As Integer)
-                ' Stores the integer as digits, so ConnectionLineColor then returns that number as
-                ' text.
-                mvrLineColor = value
+                ' Stores the colour index as packed RGB digits, so ConnectionLineColor then returns
+                ' that packed number as text.
+                mvrLineColor = ColorTranslator.ToOle(Autodesk.AutoCAD.Colors.Color.FromColorIndex(ColorMethod.ByAci, CShort(value)).ColorValue)
             End Set
         End Property
         ''' <summary>
