@@ -23,9 +23,9 @@ Public Class HyDrawUnits
 
     Public Sub New(ByVal acDoc As Autodesk.AutoCAD.ApplicationServices.Document, Optional ResetUnit As Boolean = False)
         Dim hyUtil As New CUtility
-        ' oDoc is always the active document, not acDoc. The reset and the Categories setter act
-        ' on oDoc, while the read uses acDoc.
-        oDoc = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument
+        ' oDoc is acDoc, or the active document when acDoc is Nothing. The reset and the
+        ' Categories setter act on oDoc, while the read uses acDoc.
+        oDoc = If(acDoc, Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument)
         mvarUnitCategoriesFile = hyUtil.LocalSettingsPath + "\HyDrawUnits.xml"
         ' The reset runs before the read so that the read sees the freshly stored drawing copy.
         If ResetUnit Then ResetDocSettings(oDoc) ' read the xml file, return content and save in the settings file for the document.
@@ -140,8 +140,8 @@ Public Class HyDrawUnits
         Try
             If XRecordName = "HyDrawUnitSettings" Then
                 If Not strResults.StartsWith("<?") Then
-                    ' A UTF-8 byte order mark is three non-ASCII bytes and decodes as "???". It is
-                    ' dropped so the text starts at the XML declaration.
+                    ' A leading "???" left by an ASCII-decoded byte order mark is dropped so the
+                    ' text starts at the XML declaration.
                     If strResults.StartsWith("???") Then strResults = strResults.Remove(0, 3)
                 End If
             End If
@@ -152,10 +152,9 @@ Public Class HyDrawUnits
     End Function
     Public Shared Function ByteArrayToStr(ByVal dBytes() As Byte) As String
         'Convert the byte data to a string
-        Dim strTemp As New System.Text.ASCIIEncoding()
-        ' ASCII decoding turns every byte above 127 into "?", while the drawing copy is written as
-        ' UTF-8. A "°" is two UTF-8 bytes and so reads back as "??". Unit.DisplayName maps these
-        ' back.
+        Dim strTemp As New System.Text.UTF8Encoding()
+        ' The drawing copy is written as UTF-8, so it is decoded as UTF-8. Unit.DisplayName still
+        ' maps "??" left by older ASCII decoding back.
         Dim strContents As String = strTemp.GetString(dBytes)
         Return strContents
     End Function
@@ -202,15 +201,16 @@ Public Class HyDrawUnits
         Dim mvrUnitCategoriesProp As Units = Nothing
         Dim x As System.Xml.Serialization.XmlSerializer = _
             New System.Xml.Serialization.XmlSerializer(GetType(Units))
+        Dim toX As IO.StreamReader = Nothing
         Try
-            Dim toX As IO.StreamReader = New IO.StreamReader(mvarUnitCategoriesFile)
+            toX = New IO.StreamReader(mvarUnitCategoriesFile)
             mvrUnitCategoriesProp = New Units
             mvrUnitCategoriesProp = x.Deserialize(toX)
             toX.Close()
             x = Nothing
             toX = Nothing
         Catch ex As Exception
-
+            If toX IsNot Nothing Then toX.Close()
         End Try
         SaveDocUnitSetting(mvrUnitCategoriesProp, acDoc)
     End Sub
@@ -222,14 +222,16 @@ Public Class HyDrawUnits
         Dim x As System.Xml.Serialization.XmlSerializer = _
            New System.Xml.Serialization.XmlSerializer(GetType(Units))
         Dim tSelectedFile As String = mvarUnitCategoriesFile
+        Dim toX As IO.StreamReader = Nothing
         Try
-            Dim toX As IO.StreamReader = New IO.StreamReader(tSelectedFile)
+            toX = New IO.StreamReader(tSelectedFile)
             dUnitCategoriesProps = New Units
             dUnitCategoriesProps = x.Deserialize(toX)
             toX.Close()
             x = Nothing
             toX = Nothing
         Catch ex As Exception
+            If toX IsNot Nothing Then toX.Close()
             MsgBox(ex.Message)
             mvarUnitCategoriesProp = New Units
         End Try
@@ -256,10 +258,10 @@ Public Class HyDrawUnits
             mvarUnitCategoriesProp = New Units
             mvarUnitCategoriesProp = dUnitCategoriesProps
         Else
-            ' This requires at least two categories. When the category at index 1 has no Units,
+            ' With at least two categories, when the category at index 1 has no Units,
             ' units are filled in from the local file by InternalName before SaveDocUnitSetting
             ' runs for the drawing.
-            If mvrDocUnitCategoriesProp.UnitCategories(1).Units Is Nothing Then
+            If mvrDocUnitCategoriesProp.UnitCategories IsNot Nothing AndAlso mvrDocUnitCategoriesProp.UnitCategories.Length > 1 AndAlso mvrDocUnitCategoriesProp.UnitCategories(1).Units Is Nothing Then
                 UpdateDocUnits(mvrDocUnitCategoriesProp, dUnitCategoriesProps)
                 SaveDocUnitSetting(mvrDocUnitCategoriesProp, acDoc)
             End If
@@ -293,8 +295,7 @@ Public Class HyDrawUnits
         Dim toFile As String = mvarUnitCategoriesFile
         x = New System.Xml.Serialization.XmlSerializer(GetType(Units))
         Dim tox As New IO.StreamWriter(toFile)
-        ' The file is written before SaveDocUnitSetting runs, since the drawing copy is taken from
-        ' this file.
+        ' The file is written before SaveDocUnitSetting runs, which stores obj in the drawing.
         x.Serialize(tox, obj)
         tox.Close()
         x = Nothing
@@ -305,6 +306,7 @@ Public Class HyDrawUnits
         ' PushDbmod and PopDbmod leave the drawing's modified flag (DBMOD) as it was, so storing
         ' the settings alone does not prompt a save.
         Doc.PushDbmod()
+        Try
         Dim acLckDoc As DocumentLock
         Dim tUTF8Encoding As Encoding
         Dim xmlString As String
@@ -312,8 +314,8 @@ Public Class HyDrawUnits
         Dim bytesRead() As Byte
 
         Dim hyUtil As New CUtility
-        ' The stored record is the text of the local HyDrawUnits.xml as it is on disk, so that
-        ' file has to hold the wanted values before this runs.
+        ' The stored record is obj serialized as XML; only when obj is Nothing is the text of
+        ' the local HyDrawUnits.xml on disk stored instead.
         Dim dest As String = hyUtil.LocalSettingsPath + "\HyDrawUnits.xml"
         hyUtil = Nothing
         Dim fi As New System.IO.FileInfo(dest)
@@ -323,7 +325,18 @@ Public Class HyDrawUnits
         myResbuf.Add(New TypedValue(102, "{"))
 
         Dim xmldoc As New System.Xml.XmlDocument
-        xmldoc.Load(dest)
+        If obj Is Nothing Then
+            xmldoc.Load(dest)
+        Else
+            Dim ms As New System.IO.MemoryStream
+            Dim sw As New System.IO.StreamWriter(ms)
+            Dim xs As New System.Xml.Serialization.XmlSerializer(GetType(Units))
+            xs.Serialize(sw, obj)
+            sw.Flush()
+            ms.Position = 0
+            xmldoc.Load(ms)
+            sw.Close()
+        End If
         xmlString = xmldoc.InnerXml
         tUTF8Encoding = New System.Text.UTF8Encoding
         ' Each 1004 binary chunk holds at most 127 bytes, hence the fixed slice size.
@@ -360,7 +373,9 @@ Public Class HyDrawUnits
         'Adds the specified resultbuffer to the extension dictionary.
         AddToExtDictionary(Doc.Database.NamedObjectsDictionaryId, "HyDrawUnitSettings", myResbuf)
         acLckDoc.Dispose()
-        Doc.PopDbmod()
+        Finally
+            Doc.PopDbmod()
+        End Try
     End Sub
 
     ''' <summary>
@@ -687,7 +702,7 @@ Public Class HyDrawUnits
         Private mvrUnitInternalName As String = String.Empty
         Property DisplayName() As String
             Get
-                ' Text read from the drawing turns each "°", "μ" or "Ω" into "??", so "??" alone
+                ' Text decoded as ASCII turns each "°", "μ" or "Ω" into "??", so "??" alone
                 ' cannot tell them apart. Here the internal name picks the symbol. These checks
                 ' must stay ahead of the generic "??" case below, which assumes "°".
                 If mvrUnitInternalName = "microns" And (mvrUnitName = "°" Or mvrUnitName = "??") Then
