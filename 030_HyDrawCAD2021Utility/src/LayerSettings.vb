@@ -74,7 +74,7 @@ Public Class LayerSettings
                     ' layer falls through to the isadded = False branch and stores its current
                     ' values.
                     If acLyrTblRec.Color.ColorIndex = 7 Then
-                        Dim Node As Xml.XmlNode = xd.SelectSingleNode("/Layers/Layer[@Name='" & acLyrTblRec.Name & "']")
+                        Dim Node As Xml.XmlNode = xd.SelectSingleNode("/Layers/Layer[@Name=" & If(acLyrTblRec.Name.Contains("'"), """" & acLyrTblRec.Name & """", "'" & acLyrTblRec.Name & "'") & "]")
 
                         If Node IsNot Nothing Then
 
@@ -242,7 +242,7 @@ Public Class LayerSettings
                             myResBuffer.Add(New TypedValue(1000, acLyrTblRec.Color.ColorIndex.ToString))
                             'Lineweight
                             myResBuffer.Add(New TypedValue(1000, acLyrTblRec.LineWeight.ToString))
-                            myResBuffer.Add(New TypedValue(1000, acLyrTblRec.LinetypeObjectId()))
+                            myResBuffer.Add(New TypedValue(1000, acLyrTblRec.LinetypeObjectId.Handle.ToString()))
                             acLyrTblRec.XData = myResBuffer
                         End If
 
@@ -253,7 +253,7 @@ Public Class LayerSettings
                         myResBuffer.Add(New TypedValue(1000, acLyrTblRec.Color.ColorIndex.ToString))
                         'Lineweight
                         myResBuffer.Add(New TypedValue(1000, acLyrTblRec.LineWeight.ToString))
-                        myResBuffer.Add(New TypedValue(1000, acLyrTblRec.LinetypeObjectId()))
+                        myResBuffer.Add(New TypedValue(1000, acLyrTblRec.LinetypeObjectId.Handle.ToString()))
                         acLyrTblRec.XData = myResBuffer
                     End If
 
@@ -327,7 +327,7 @@ Public Class LayerSettings
                     pts = myResBuffer.AsArray
                     ' Index 3 is the fourth entry, the linetype, after app name, color and
                     ' lineweight.
-                    LinetypeId = pts(3).Value
+                    LinetypeId = acDoc.Database.GetObjectId(False, New Handle(Convert.ToInt64(pts(3).Value.ToString(), 16)), 0)
                     lyrlinetype = acTrans.GetObject(LinetypeId, OpenMode.ForRead)
                     color = lyrlinetype.Name
                     Return color
@@ -638,10 +638,11 @@ Public Class LayerSettings
                     acLyrTblRec = acTrans.GetObject(acObjId, OpenMode.ForWrite)
 
                     LayerColl.Add(acLyrTblRec.Name)
-                    ' Each call rescans the whole layer table by name, using this same
-                    ' transaction. An empty result means the layer has no XData, and its color is
+                    ' The color is read from this layer's own XData, at index 1 after the
+                    ' application name. An empty result means the layer has no XData, and its color is
                     ' left unchanged.
-                    colorstr = ReadLayerColorFromLayerXData(acDoc, acTrans, acLyrTblRec.Name)
+                    Dim layerXData As ResultBuffer = acLyrTblRec.GetXDataForApplication("HyDrawLayerData")
+                    colorstr = If(layerXData IsNot Nothing, layerXData.AsArray()(1).Value.ToString, "")
                     If colorstr <> "" Then
                         ' A stored color that is not a number throws here, which aborts the whole
                         ' transaction, so no layer is recolored.
@@ -800,9 +801,11 @@ Public Class LayerSettings
             XRecord = acTrans.GetObject(DictionaryIn.GetAt(XRecordName), OpenMode.ForRead)
             resbuf = XRecord.Data
             FileString = GetStrFromBufferLayerSettings(resbuf)
+            acTrans.Commit()
 
         Catch ex As Exception
         Finally
+            acTrans.Dispose()
         End Try
         Return FileString
     End Function
