@@ -30,7 +30,7 @@ Module MUtility
     Public Const CHyDrawPaymentPage As String = "http://www.fluidco.example/HyDrawA500Buy.asp"
 
     'Constants
-    Public Const CPI As Double = 3.14285714285714
+    Public Const CPI As Double = Math.PI
 
     'SettingsDialog_1
     'Company Setup
