@@ -281,7 +281,7 @@ Partial Public Class ConnectionLineData
         ElseIf (System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator = "."c And RatedPressure.Contains(",")) Then
             sqlSpec = "Select count (*) From PipesNTubes where LineTypeID =" & LineTypeID & " and RatedPressure ='" & Replace(RatedPressure, "'", "''") & "' and NominalSize =" & MiscFunctions.AddQuotes(NominalSize) & ""
         Else
-            sqlSpec = "Select count (*) From PipesNTubes where LineTypeID =" & LineTypeID & " and RatedPressure =" & NumericLiteral(RatedPressure) & " and NominalSize =" & MiscFunctions.AddQuotes(NominalSize) & ""
+            sqlSpec = "Select count (*) From PipesNTubes where LineTypeID =" & LineTypeID & " and " & If(NumericLiteral(RatedPressure) = "Null", "RatedPressure Is Null", "RatedPressure =" & NumericLiteral(RatedPressure)) & " and NominalSize =" & MiscFunctions.AddQuotes(NominalSize) & ""
         End If
         Return GetBooleanValueUsingCommandExecuteScalar(sqlSpec)
     End Function
@@ -406,7 +406,7 @@ Partial Public Class ConnectionLineData
         ElseIf (System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator = "."c And RatedPressure.Contains(",")) Then
             sqlSpec = "Select LineID From PipesNTubes where LineTypeID =" & LineTypeID & " and NominalSize =" & MiscFunctions.AddQuotes(NominalSize) & " and RatedPressure ='" & Replace(RatedPressure, "'", "''") & "'"
         Else
-            sqlSpec = "Select LineID From PipesNTubes where LineTypeID =" & LineTypeID & " and NominalSize =" & MiscFunctions.AddQuotes(NominalSize) & " and RatedPressure =" & NumericLiteral(RatedPressure) & ""
+            sqlSpec = "Select LineID From PipesNTubes where LineTypeID =" & LineTypeID & " and NominalSize =" & MiscFunctions.AddQuotes(NominalSize) & " and " & If(NumericLiteral(RatedPressure) = "Null", "RatedPressure Is Null", "RatedPressure =" & NumericLiteral(RatedPressure)) & ""
         End If
         Return GetIntegerValueUsingCommandExecuteScalar(sqlSpec)
     End Function
