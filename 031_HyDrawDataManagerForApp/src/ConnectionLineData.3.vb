@@ -193,8 +193,10 @@ Partial Public Class ConnectionLineData
     End Function
     Private Function SqlNumberText(ByVal Text As String) As String
         Dim dNumber As Double
-        If Text Is Nothing OrElse Text.Trim() = "" OrElse _
-            Double.TryParse(Text, NumberStyles.Float, CultureInfo.InvariantCulture, dNumber) Then
+        If Text Is Nothing OrElse Text.Trim() = "" Then
+            Return "Null"
+        End If
+        If Double.TryParse(Text, NumberStyles.Float, CultureInfo.InvariantCulture, dNumber) Then
             Return Text
         End If
         Return "'" + Text.Replace("'", "''") + "'"
