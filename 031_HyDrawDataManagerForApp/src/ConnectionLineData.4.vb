@@ -99,7 +99,7 @@ Partial Public Class ConnectionLineData
     End Function
 
     Private Shared Function NumericSqlLiteral(ByVal value As String) As String
-        If String.IsNullOrWhiteSpace(value) Then Return value
+        If String.IsNullOrWhiteSpace(value) Then Return "Null"
         Dim d As Double
         If Double.TryParse(value, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, d) AndAlso Not Double.IsNaN(d) AndAlso Not Double.IsInfinity(d) Then
             Return value
