@@ -478,6 +478,9 @@ Partial Public Class ConnectionLineData
             ' skipped.
             CmdString = CmdString & ")"
         End If
+        If CmdString.EndsWith(" where") Then
+            CmdString = CmdString & " 1=0"
+        End If
         Return FillUsingAdapterAndReturnDataTable(CmdString, "Unitcategory")
     End Function
 End Class
