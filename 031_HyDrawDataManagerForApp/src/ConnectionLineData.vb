@@ -82,7 +82,7 @@ Partial Public Class ConnectionLineData
                 ID = Round(ID * dDefUnittoCurUnitFact, iSigDigits)
             End If
             ' A value of zero or less adds no ID filter at all.
-            sSql = sSql & " and  PipesNTubes.ID >= " & ID
+            sSql = sSql & " and  PipesNTubes.ID >= " & ID.ToString(System.Globalization.CultureInfo.InvariantCulture)
         End If
 
         If pressure > 0 Then
@@ -90,7 +90,7 @@ Partial Public Class ConnectionLineData
                 Dim dDefUnittoCurUnitFact As Double = GetCurntUnitToDBUnitConFactor(mvarHyDrawGenData, iSigDigits, "RatedPressure", UnitType)
                 pressure = Round(pressure * dDefUnittoCurUnitFact, iSigDigits)
             End If
-            sSql = sSql & " and  PipesNTubes.RatedPressure >= " & pressure
+            sSql = sSql & " and  PipesNTubes.RatedPressure >= " & pressure.ToString(System.Globalization.CultureInfo.InvariantCulture)
         End If
 
 
@@ -115,10 +115,10 @@ Partial Public Class ConnectionLineData
             sSql = sSql & " and  PipesNTubes.MaterialID = " & itmppipeormaterialID
         End If
         If ID > 0 Then
-            sSql = sSql & " and  PipesNTubes.ID >= " & ID
+            sSql = sSql & " and  PipesNTubes.ID >= " & ID.ToString(System.Globalization.CultureInfo.InvariantCulture)
         End If
         If pressure > 0 Then
-            sSql = sSql & " and  PipesNTubes.RatedPressure >= " & pressure
+            sSql = sSql & " and  PipesNTubes.RatedPressure >= " & pressure.ToString(System.Globalization.CultureInfo.InvariantCulture)
         End If
         sSql = sSql & " order by ID,RatedPressure"
         Dim oDatatABLE As DataTable = FillUsingAdapterAndReturnDataTable(sSql, "LineType")
@@ -394,7 +394,7 @@ Partial Public Class ConnectionLineData
             strConnTypeID = GetConnectionTypeID(IntName)
             InsertConnectionType = CShort(strConnTypeID)
         Else
-            Return String.Empty
+            Return 0
         End If
     End Function
 
