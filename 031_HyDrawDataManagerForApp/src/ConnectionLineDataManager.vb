@@ -47,7 +47,7 @@ Partial Public Class ConnectionLineData
             End If
             ' check for Multiple values
             For iCount = 1 To oProperties.Length - 1
-                If oProperties(iCount) <> "RatedPressure" Or oProperties(iCount) <> "NominalSize" Then
+                If oProperties(iCount) <> "RatedPressure" AndAlso oProperties(iCount) <> "NominalSize" Then
                     TableName = "TableName" + oProperties(iCount)
                     If CheckIfTableExists("TableName" + oProperties(iCount)) = True Then
                         sSelect = sSelect + "," + TableName + "." + oProperties(iCount)
@@ -130,7 +130,7 @@ Partial Public Class ConnectionLineData
             End If
             ' check for Multiple values
             For iCount = 1 To oProperties.Length - 1
-                If oProperties(iCount) <> "RatedPressure" Or oProperties(iCount) <> "NominalSize" Then
+                If oProperties(iCount) <> "RatedPressure" AndAlso oProperties(iCount) <> "NominalSize" Then
                     TableName = "TableName" + oProperties(iCount)
                     If CheckIfTableExists("TableName" + oProperties(iCount)) = True Then
                         sSelect = sSelect + "," + TableName + "." + oProperties(iCount)
