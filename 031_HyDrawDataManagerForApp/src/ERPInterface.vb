@@ -37,14 +37,15 @@ Public Class ERPInterface
         Dim dtModelProperty As DataTable = Nothing
         Try
 
-            ' A Nothing or empty query returns Nothing. A failed Fill returns the table
-            ' "ModelProperties" with whatever rows were loaded before the failure.
+            ' A Nothing or empty query returns Nothing. A failed Fill passes its exception
+            ' on to the caller.
             If sqlReadExcel <> Nothing Then
                 dtModelProperty = New DataTable(("ModelProperties"))
                 Dim oAdapter As OleDbDataAdapter = New OleDbDataAdapter(sqlReadExcel, ODbConnection)
                 Try
                     oAdapter.Fill(dtModelProperty)
                 Catch ex As Exception
+                    Throw
                 Finally
                     oAdapter.Dispose()
                     oAdapter = Nothing
@@ -52,7 +53,7 @@ Public Class ERPInterface
 
             End If
         Catch ex As Exception
-
+            Throw
         End Try
         Return dtModelProperty
     End Function
@@ -65,9 +66,10 @@ Public Class ERPInterface
             ' enlistment. ERPPath is placed into the string unchanged.
             Dim strConnectionString As String = "Provider=Microsoft.ACE.OLEDB.16.0;OLE DB Services = -4;Data Source=" & ERPPath & ";Extended Properties=excel 8.0;"
             ODbConnection = New OleDbConnection(strConnectionString)
-            ' Any exception raised while opening is caught, so construction always completes.
+            ' Any exception raised while opening is passed on to the caller.
             ODbConnection.Open()
         Catch ex As Exception
+            Throw
 
         End Try
 
