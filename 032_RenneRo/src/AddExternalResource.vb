@@ -15,18 +15,19 @@ Public Class AddExternalResource
         Dim counter As Int32 = 0
         Try
             Dim path As String = "D:\HyDraw V600 Series\SourceCode\RenneRo\RenneRo\HyDrawV600Localization.resx"
-            ' File.Copy does not overwrite, so the fixed backup name must not already exist; the
-            ' rename below moves it aside.
-            File.Copy(path, "D:\HyDraw V600 Series\SourceCode\HyDraw ResourceBackup\HyDrawV600Localization.resx")
-            ' At 14:05:09 this gives HyDrawV600Localization_14_5_9.resx, with no zero padding.
-            Dim BackupName As String = "HyDrawV600Localization_" & Now.Hour & "_" & Now.Minute & "_" & Now.Second & ".resx"
+            ' File.Copy overwrites a fixed-name copy that a failed rename left behind; the rename
+            ' below moves it aside.
+            File.Copy(path, "D:\HyDraw V600 Series\SourceCode\HyDraw ResourceBackup\HyDrawV600Localization.resx", True)
+            ' On 3 May 2024 at 14:05:09 this gives HyDrawV600Localization_20240503_14_5_9.resx; the time has no zero padding.
+            Dim BackupName As String = "HyDrawV600Localization_" & Now.ToString("yyyyMMdd") & "_" & Now.Hour & "_" & Now.Minute & "_" & Now.Second & ".resx"
             My.Computer.FileSystem.RenameFile("D:\HyDraw V600 Series\SourceCode\HyDraw ResourceBackup\HyDrawV600Localization.resx", BackupName)
-            Dim resWriter As ResXResourceWriter = New ResXResourceWriter(path)
+            Dim resBuffer As MemoryStream = New MemoryStream()
+            Dim resWriter As ResXResourceWriter = New ResXResourceWriter(resBuffer)
             Dim keyValues As Collection = Nothing
+            ' The main file is read here before the merged result rewrites that same path.
+            Dim rSXResourceReader As ResXResourceReader = New ResXResourceReader(path)
             Try
                 keyValues = New Collection
-                ' The main file is read here before Generate rewrites that same path.
-                Dim rSXResourceReader As ResXResourceReader = New ResXResourceReader(path)
                 Dim counterValue As IDictionaryEnumerator = rSXResourceReader.GetEnumerator()
                 While (counterValue.MoveNext())
                     'Dismiss encoded data such as the icon
@@ -39,21 +40,27 @@ Public Class AddExternalResource
                         keyValues.Add(counterValue.Value, CType(counterValue.Key, String))
                     End If
                 End While
-                rSXResourceReader.Close()
             Catch ex As Exception
                 MsgBox(ex.Message)
+                Exit Sub
+            Finally
+                rSXResourceReader.Close()
             End Try
             Dim recenrnfile As String = TextBox1.Text
             Dim rxReader As ResXResourceReader = New ResXResourceReader(recenrnfile)
-            Dim FileEnumrator As IDictionaryEnumerator = rxReader.GetEnumerator
-            While (FileEnumrator.MoveNext)
-                If (Not (keyValues.Contains(FileEnumrator.Key)) And FileEnumrator.Key <> String.Empty) Then
-                    resWriter.AddResource(FileEnumrator.Key, FileEnumrator.Value)
-                End If
-            End While
-            rxReader.Close()
+            Try
+                Dim FileEnumrator As IDictionaryEnumerator = rxReader.GetEnumerator
+                While (FileEnumrator.MoveNext)
+                    If (Not (keyValues.Contains(FileEnumrator.Key)) And FileEnumrator.Key <> String.Empty) Then
+                        resWriter.AddResource(FileEnumrator.Key, FileEnumrator.Value)
+                    End If
+                End While
+            Finally
+                rxReader.Close()
+            End Try
             resWriter.Generate()
             resWriter.Close()
+            File.WriteAllBytes(path, resBuffer.ToArray())
             resWriter = Nothing
         Catch ex As Exception
             MsgBox(ex.Message)
