@@ -20,7 +20,7 @@ Public Class ResWriter
     ''' <summary>
     ''' Walks controlsColl and every nested control; count rises once per control whose Text is not
     ''' Nothing, at any depth. A caption is skipped when its key is among the keys loaded from the
-    ''' file.
+    ''' file or already written.
     ''' </summary>
     Private Sub FetchTextFromAllControls(ByVal controlsColl As Control.ControlCollection, ByRef count As Integer, ByVal KeyValueCollection As Collection)
         For Each ctrl As Control In controlsColl
@@ -35,7 +35,7 @@ Public Class ResWriter
                         'added write to resource file
                         If Not KeyValueCollection.Contains(mvarUtil.CreateKey(ctrl.Text)) Then
                             m_ResourceWriter.AddResource(mvarUtil.CreateKey(ctrl.Text), ctrl.Text)
-
+                            KeyValueCollection.Add(ctrl.Text, mvarUtil.CreateKey(ctrl.Text))
                         End If
                     End If
                 End If
@@ -185,12 +185,13 @@ Public Class ResWriter
         Try
 
             Dim filename As String = "E:\HyDraw CAD2019 Series\SourceCode\RenneRo\RenneRo\HyDrawCADLocalization.resx"
-            ' File.Copy does not overwrite, so the fixed-name copy must not exist yet; it is
-            ' renamed away just below. If one is left behind, this throws and nothing is saved.
-            File.Copy(filename, "E:\HyDraw CAD2019 Series\SourceCode\HyDraw ResourceBackup\HyDrawCADLocalization.resx")
-            ' Time parts are not padded: at 14:05:09 the suffix is "_14_5_9.resx". Two saves in
-            ' the same second give the same name and the rename throws.
-            Dim resourceFilePath_backup As String = "HyDrawCADLocalization_" & Now.Hour & "_" & Now.Minute & "_" & Now.Second & ".resx"
+            ' File.Copy overwrites any fixed-name copy left behind; it is renamed away just
+            ' below.
+            File.Copy(filename, "E:\HyDraw CAD2019 Series\SourceCode\HyDraw ResourceBackup\HyDrawCADLocalization.resx", True)
+            ' Time parts are not padded: on 3 May 2024 at 14:05:09 the suffix is
+            ' "_20240503_14_5_9.resx". Two saves in the same second give the same name, and the
+            ' rename throws and stops that save.
+            Dim resourceFilePath_backup As String = "HyDrawCADLocalization_" & Now.ToString("yyyyMMdd") & "_" & Now.Hour & "_" & Now.Minute & "_" & Now.Second & ".resx"
             My.Computer.FileSystem.RenameFile("E:\HyDraw CAD2019 Series\SourceCode\HyDraw ResourceBackup\HyDrawCADLocalization.resx", resourceFilePath_backup)
 
 
@@ -213,7 +214,7 @@ Public Class ResWriter
         Catch ex As Exception
             MsgBox(ex.Message)
         Finally
-
+            If m_ResourceWriter IsNot Nothing Then m_ResourceWriter.Close()
             m_ResourceWriter = Nothing
         End Try
 
@@ -229,10 +230,12 @@ Public Class ResWriter
             Do While dictEnumerator.MoveNext
                 ' Only string values are copied; other entry types are neither collected nor
                 ' re-added.
-                If dictEnumerator.Value.GetType() Is GetType(String) Then
+                If dictEnumerator.Value IsNot Nothing AndAlso dictEnumerator.Value.GetType() Is GetType(String) Then
                     m_ResourceWriter.AddResource(dictEnumerator.Key, dictEnumerator.Value)
                     ' Collection.Add takes the item first and the key second.
-                    KeyValueCollection.Add(dictEnumerator.Value, dictEnumerator.Key)
+                    If Not KeyValueCollection.Contains(dictEnumerator.Key) Then
+                        KeyValueCollection.Add(dictEnumerator.Value, dictEnumerator.Key)
+                    End If
                 End If
             Loop
 
