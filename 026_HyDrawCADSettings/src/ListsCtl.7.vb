@@ -567,8 +567,8 @@ Partial Public Class ListsCtl
 
     Private Sub NetListDataGridView_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NetListDataGridView.SelectionChanged
         If Me.NetListDataGridView.SelectedRows.Count = 0 Then Return
-        ' Unlike the hose list, the row at index 1 may move up here.
-        If Me.NetListDataGridView.SelectedRows(0).Index > 0 Then
+        ' As in the hose list, the row at index 1 cannot move up, so the key row stays first.
+        If Me.NetListDataGridView.SelectedRows(0).Index > 1 Then
             Me.NetListMoveUpBtn.Enabled = True
         Else
             Me.NetListMoveUpBtn.Enabled = False
