@@ -333,6 +333,10 @@ CommitTrans:
             ' Num picks a byte from the low end: the value is divided by 1, 256 or 65536, then
             ' only the low 8 bits are kept.
             Return ((RGBVal \ CLng(256 ^ (Num - 1))) And 255)
+        ElseIf RGBVal < 0 Then
+            ' A negative value is an OLE system colour, such as a stored envelope colour saved from
+            ' the settings button's default background; its RGB is taken as that button shows it.
+            Return GetRGB(System.Drawing.ColorTranslator.ToWin32(System.Drawing.ColorTranslator.FromOle(RGBVal)), Num)
         Else
             ' For Num 1 to 3, values of 2^24 and above are reduced by 2^24 until they fit, which
             ' drops the top byte. For example, 16777729 gives the same parts as 513.
