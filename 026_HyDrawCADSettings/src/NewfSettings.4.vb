@@ -114,6 +114,8 @@ Partial Public Class NewfSettings
                     Return False
                 ElseIf Directory.Exists(DataPathCtl1.TextLibraryDataPath.Text.Trim & "\Miscellaneous Symbols") = False Then
                     MsgBox(resManager.GetString("InvalidSymbolLibraryFolderHyDrawSymbolsFolderDoesNotExist"), MsgBoxStyle.OkOnly, msgCaption)
+                    Me.TabHyDrawOption.SelectedIndex = 1
+                    TreeAppSetting.SelectedNode = TreeAppSetting.Nodes("LibraryPath")
                     DataPathCtl1.TextLibraryDataPath.Focus()
                     Return False
                 ElseIf File.Exists(DataPathCtl1.TextStackDataPath.Text.Trim & "\MenuData\SubsystemData.mdb") = False Then
@@ -166,6 +168,8 @@ Partial Public Class NewfSettings
                     Return False
                 ElseIf Directory.Exists(DataPathCtl1.TextCorporateSymLibPath.Text.Trim & "\Miscellaneous Symbols") = False Then
                     MsgBox(resManager.GetString("InvalidSymbolLibraryFolderHyDrawSymbolsFolderDoesNotExist"), MsgBoxStyle.OkOnly, msgCaption)
+                    Me.TabHyDrawOption.SelectedIndex = 1
+                    TreeAppSetting.SelectedNode = TreeAppSetting.Nodes("LibraryPath")
                     DataPathCtl1.TextCorporateSymLibPath.Focus()
                     Return False
                 ElseIf File.Exists(DataPathCtl1.TextCorporateSubSysPath.Text.Trim & "\MenuData\SubsystemData.mdb") = False Then
