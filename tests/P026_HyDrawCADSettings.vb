@@ -195,6 +195,7 @@ Public Class P026_HyDrawCADSettings
     <Fact>
     Public Sub AListFormatIsAddedRenamedAndGivenItsColumns()
         Dim lists As Object = Nothing
+        Dim keyRowMoves As Boolean = True
         Dim result As DialogResult = Options(1, "ListsANDCharts",
             Stepping("NewfSettings", Sub(f)
                                          lists = Find(Of Control)(f, "ListsCtl1")
@@ -227,9 +228,19 @@ Public Class P026_HyDrawCADSettings
                                                Next
                                                Click(f, "OK_Button")
                                            End Sub),
-            Stepping("NewfSettings", Sub(f) Click(f, "BtnOK")))
+            Stepping("NewfSettings", Sub(f)
+                                         ' The row below the nets list's key row NetName cannot move up.
+                                         Dim tree As TreeView = Find(Of TreeView)(f, "TreeViewListsNode")
+                                         tree.SelectedNode = tree.Nodes("NetsList").Nodes(0)
+                                         Dim nets As DataGridView = Find(Of DataGridView)(f, "NetListDataGridView")
+                                         nets.ClearSelection()
+                                         nets.Rows(1).Selected = True
+                                         keyRowMoves = Find(Of Button)(f, "NetListMoveUpBtn").Enabled
+                                         Click(f, "BtnOK")
+                                     End Sub))
         Assert.Equal(DialogResult.OK, result)
         Assert.Empty(P003_HyDrawAddNewDisplayFormat.Messages)
+        Assert.False(keyRowMoves)
         Dim saved As ListSettings
         Using reader As New StreamReader(New CUtility().ListsSettingsFile)
             saved = CType(New Xml.Serialization.XmlSerializer(GetType(ListSettings)).Deserialize(reader), ListSettings)
@@ -237,6 +248,62 @@ Public Class P026_HyDrawCADSettings
         Dim pumps As Formats = saved.Lists("PartsList").Format.Single(Function(x) x.Name = "Pump List")
         Assert.Contains("Pressure", pumps.Columns.Select(Function(c) c.InternalName))
         Assert.DoesNotContain("Pressure", saved.Lists("PartsList").Format(0).Columns.Select(Function(c) c.InternalName))
+    End Sub
+
+    ''' <summary>
+    ''' OK refuses, with a message, a start row too large for a number, and from the document tab a symbol
+    ''' library without its symbols folder, whose page it then shows. Then a velocity or gauge port distance
+    ''' left blank is reported on OK, and the settings saved after it are still saved.
+    ''' </summary>
+    <Fact>
+    Public Sub OKRefusesWhatItCannotSaveAndReportsABlankVelocityOrPortDistance()
+        Dim library As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+        Dim installed As String = Nothing
+        Dim shown As Boolean
+        Dim grid As Boolean = CUtility.ReadData(doc).GridSquare
+        Dim result As DialogResult = Options(1, "ListsANDCharts",
+            Stepping("NewfSettings", Sub(f)
+                                         Find(Of TextBox)(f, "PartListStartRowTxt").Text = "99999999999"
+                                         Click(f, "BtnOK")
+                                     End Sub),
+            Stepping("NewfSettings", Sub(f)
+                                         Find(Of TextBox)(f, "PartListStartRowTxt").Text = "1"
+                                         installed = Find(Of TextBox)(f, "TextLibraryDataPath").Text
+                                         Find(Of TextBox)(f, "TextLibraryDataPath").Text = library
+                                         Find(Of TabControl)(f, "TabHyDrawOption").SelectedIndex = 0
+                                         Click(f, "BtnOK")
+                                     End Sub),
+            Stepping("NewfSettings", Sub(f)
+                                         shown = Find(Of TextBox)(f, "TextLibraryDataPath").Visible
+                                         Find(Of TextBox)(f, "TextLibraryDataPath").Text = installed
+                                         Find(Of TextBox)(f, "TxtPressureLineVelocity").Text = ""
+                                         Find(Of CheckBox)(f, "chkGridSquare").Checked = Not grid
+                                         Find(Of TextBox)(f, "TxtDstfrmPort").Text = ""
+                                         Find(Of TextBox)(f, "TxtGaugePrefix").Text = "GP"
+                                         Click(f, "BtnOK")
+                                     End Sub))
+        Assert.Equal(DialogResult.OK, result)
+        Assert.Equal(4, P003_HyDrawAddNewDisplayFormat.Messages.Count)
+        Assert.True(shown)
+        Dim saved As Settings = CUtility.ReadData(doc)
+        Assert.Equal(Not grid, saved.GridSquare)
+        Assert.Equal("GP", saved.GaugePortPrefix)
+    End Sub
+
+    ''' <summary>
+    ''' The envelope layer that the drawing's settings name is made when the dialog opens, also when the
+    ''' stored colour is an OLE system colour, as the colour button's default background is saved.
+    ''' </summary>
+    <Fact>
+    Public Sub TheEnvelopeLayerIsMadeWhenItsColourIsASystemColour()
+        Dim config As Settings = CUtility.ReadData(doc)
+        config.EnvelopeLineLayer = "ENVELOPE"
+        config.EnvelopeLineColor = &H80000009
+        CUtility.SaveData(config, doc)
+        Options(0, "Misc", Stepping("NewfSettings", Sub(f) Click(f, "BtnCancel")))
+        Using tr As Transaction = doc.Database.TransactionManager.StartTransaction()
+            Assert.True(CType(tr.GetObject(doc.Database.LayerTableId, OpenMode.ForRead), LayerTable).Has("ENVELOPE"))
+        End Using
     End Sub
 
 End Class
