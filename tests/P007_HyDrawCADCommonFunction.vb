@@ -250,6 +250,25 @@ Public Class P007_HyDrawCADCommonFunction
         End Using
     End Function
 
+    ''' <summary>
+    ''' Env draws the envelope also when the drawing's envelope colour is stored as an OLE system colour,
+    ''' as the settings dialog's colour button saves its default background.
+    ''' </summary>
+    <Fact>
+    Public Sub EnvDrawsTheEnvelopeWhenItsColourIsASystemColour()
+        LoadPlugIn()
+        Host.Load(GetType(HyDrawCAD_ObjectsManager.HyDrawObjectsManager).Assembly.Location)
+        Dim doc As Document = NewDrawing()
+        Dim config As HyDrawCAD2021_Utility.Settings = HyDrawCAD2021_Utility.CUtility.ReadData(doc)
+        config.EnvelopeLineColor = &H80000009
+        HyDrawCAD2021_Utility.CUtility.SaveData(config, doc)
+        Run("Env", "0,0", "10,5")
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim ms As BlockTableRecord = tr.GetObject(CType(tr.GetObject(doc.Database.BlockTableId, OpenMode.ForRead), BlockTable)(BlockTableRecord.ModelSpace), OpenMode.ForRead)
+            Assert.Single(ms.Cast(Of ObjectId).Select(Function(id) tr.GetObject(id, OpenMode.ForRead)).OfType(Of Polyline).Where(Function(p) p.GetXDataForApplication("VESTHyDrawEnv") IsNot Nothing))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub EnvPutsAPortWhereALineCrossesTheEnvelopeAndJoinsTheLineToItsPorts()
         LoadPlugIn()
