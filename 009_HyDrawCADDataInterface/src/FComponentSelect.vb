@@ -206,9 +206,8 @@ Public Class FComponentSelect
             oModelFamily = oModelData.GetPropertyByInternalName("BaseModel").Value
             TxtModelFamily.Text = oModelFamily
             For Each PropSpec As PropertySpec In oModelData
-                ' This is a substring test on a single string, so any internal name that occurs
-                ' inside it is skipped as well, not just the four whole names.
-                If Not ("ModelCode,BaseModel,Manufaturer,PartNumber".Contains(PropSpec.InternalName)) Then
+                ' The four listed names are skipped.
+                If Array.IndexOf("ModelCode,BaseModel,Manufaturer,PartNumber".Split(","c), PropSpec.InternalName) < 0 Then
 
                     If SearchCriteriaSettings.IsContains(PropSpec.InternalName) Then
                         If SetDesignSearchParameter(index, PropSpec, SearchCriteriaSettings) Then
