@@ -150,9 +150,9 @@ Handles SearchCriteriaDataGridColumnView.EditingControlShowing
         Dim mySerializer As XmlSerializer = _
           New XmlSerializer(GetType(SearchCriteria))
         ' To write to a file, create a StreamWriter object.
-        Dim myWriter As New StreamWriter(oUtility.SearchCriteriaSettingsFile)
-        mySerializer.Serialize(myWriter, oSearchCriteriaProp)
-        myWriter.Close()
+        Using myWriter As New StreamWriter(oUtility.SearchCriteriaSettingsFile)
+            mySerializer.Serialize(myWriter, oSearchCriteriaProp)
+        End Using
     End Sub
 
     Public Sub LoadSearchCriteriaSettings()
