@@ -247,6 +247,9 @@ Public Class FActuationChart
                         DataGridSolenoidList.Rows(rowIndex).Cells(columnIndex).Value = DataGridSolenoidList.Rows(i).Cells(columnIndex).Value
                         DataGridSolenoidList.Rows(i).Cells(columnIndex).Value = temp
                     Next
+                    Dim tempTag As Object = DataGridSolenoidList.Rows(rowIndex).Tag
+                    DataGridSolenoidList.Rows(rowIndex).Tag = DataGridSolenoidList.Rows(i).Tag
+                    DataGridSolenoidList.Rows(i).Tag = tempTag
 
                 End If
             Next
