@@ -891,7 +891,7 @@ Public Class FActuationChart
                                     ' function key "SolenoidV2-AFunction" matches the tag that
                                     ' ChangeTagString wrote.
                                     Dim NewSolID As String = ParentPrefix & oItem & "-" & CStr(oAtt.TextString)
-                                    oTagString = oTagString.Replace(SolID, NewSolID)
+                                    oTagString = "Solenoid" & NewSolID & "ID"
                                 End If
                             End If
                         Else
@@ -902,7 +902,7 @@ Public Class FActuationChart
                                     ' so two children with the same solenoid letter stay apart.
                                     ' Example: "V2-A" and "V3-A".
                                     Dim NewSolID As String = oItem & "-" & CStr(oAtt.TextString)
-                                    oTagString = oTagString.Replace(SolID, NewSolID)
+                                    oTagString = "Solenoid" & NewSolID & "ID"
                                 End If
                             End If
                         End If
