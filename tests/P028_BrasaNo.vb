@@ -97,6 +97,13 @@ Public Class P028_BrasaNo
         Dim rows() As String = Chart(form)
         form.Close()
         Assert.Equal({"Function|Y1|Y2|Y3|Y4", "Clamp|x|-|-|-", "Extend|x|-|x|-", "Retract|-|x|-|-"}, rows)
+        ' A stored list that ends with a line break.
+        Dim doc As Document = NewDrawing()
+        form = OpenChart(doc, False, NewValve(doc, "V1", {"Y1", "Retract" & vbCrLf}, {"Y2", "Extend"}))
+        rows = Chart(form)
+        form.Close()
+        Assert.Contains("Extend|-|x", rows)
+        Assert.Contains("Retract|x|-", rows)
     End Sub
 
     ''' <summary>
@@ -115,6 +122,11 @@ Public Class P028_BrasaNo
         Dim rows() As String = Chart(form)
         form.Close()
         Assert.Equal({"Function|V1-Y1|V1-Y2|V2-Y1|V2-Y2", "Extend|x|-|-|-", "Retract|-|-|x|-"}, rows)
+        ' Solenoid IDs that are letters of the attribute's tag.
+        form = OpenChart(doc, True, NewValve(doc, "V3", {"D", "Lift"}, {"S", "Lower"}))
+        rows = Chart(form)
+        form.Close()
+        Assert.Equal({"Function|V3-D|V3-S", "Lift|x|-", "Lower|-|x"}, rows)
     End Sub
 
     ''' <summary>
@@ -135,6 +147,22 @@ Public Class P028_BrasaNo
         Dim mark = Function(r As Integer, c As Integer) CType(table.Cells(r, c).Contents(0).BlockTableRecordId.GetObject(OpenMode.ForRead), BlockTableRecord).Name
         Assert.Equal({"SolEnergized", "SolDeEnergized", "SolEnergized"}, {mark(2, 1), mark(2, 2), mark(2, 3)})
         Assert.False(table.Cells(2, 1).Contents(0).IsAutoScale)
+    End Sub
+
+    ''' <summary>A list settings file that cannot be read ends the chart with the message.</summary>
+    <Fact>
+    Public Sub UnreadableListSettingsEndTheChartWithAMessage()
+        Dim Lists As String = New HyDrawCAD2021_Utility.CUtility().ListsSettingsFile
+        Dim Saved As String = File.ReadAllText(Lists)
+        File.WriteAllText(Lists, Saved.Substring(0, Saved.Length \ 2))
+        Try
+            Dim seen As List(Of String) = AnswerMessage()
+            OpenChart(NewDrawing(), False)
+            Assert.Equal({"No actuation list format exists create a parts list format and try again"}, seen)
+            Assert.All(System.Windows.Forms.Application.OpenForms.OfType(Of BrasaNo.FActuationChart), Sub(f) Assert.True(f.IsDisposed))
+        Finally
+            File.WriteAllText(Lists, Saved)
+        End Try
     End Sub
 
     <Fact>
@@ -190,6 +218,36 @@ Public Class P028_BrasaNo
         End Using
         Assert.Equal("Lift Up" & vbCrLf & "Clamp", CStr(CType(v1.GetObject(OpenMode.ForRead), BlockReference).AttributeCollection.Cast(Of ObjectId).
             Select(Function(a) CType(a.GetObject(OpenMode.ForRead), AttributeReference)).First(Function(a) a.Tag = "SOLENOIDY1FUNCTION").GetXDataForApplication("SOLENOIDY1FUNCTION").AsArray()(1).Value))
+    End Sub
+
+    ''' <summary>
+    ''' Rows put in natural order on load ("Step9" before "Step10") and a row moved down keep their
+    ''' functions: a renamed function is renamed in its own row.
+    ''' </summary>
+    <Fact>
+    Public Sub RenamedFunctionKeepsItsRowAfterTheSortAndAMove()
+        Dim doc As Document = NewDrawing()
+        Dim form As BrasaNo.FActuationChart = OpenChart(doc, False, NewValve(doc, "V1", {"Y1", "Step10" & vbCrLf & "Clamp"}, {"Y2", "Step9"}))
+        Dim grid As DataGridView = P014_HyDrawCADHoseList.Find(Of DataGridView)(form, "DataGridSolenoidList")
+        grid.ClearSelection()
+        grid.Rows(0).Selected = True
+        P014_HyDrawCADHoseList.Find(Of Button)(form, "ButnMoveDown").PerformClick()
+        Dim tm As New Timer() With {.Interval = 100}
+        AddHandler tm.Tick, Sub()
+                                Dim f As Form = System.Windows.Forms.Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Name = "UpdateFunctions" AndAlso x.Visible)
+                                If f Is Nothing Then Return
+                                tm.Stop()
+                                Dim lb As ListBox = P014_HyDrawCADHoseList.Find(Of ListBox)(f, "LbFunctions")
+                                lb.SelectedIndex = lb.Items.Cast(Of Object).ToList().FindIndex(Function(o) o.ToString() = "Step9")
+                                P014_HyDrawCADHoseList.Find(Of TextBox)(f, "TxtfuncName").Text = "Lift"
+                                P014_HyDrawCADHoseList.Find(Of Button)(f, "ButtModifyFunc").PerformClick()
+                                P014_HyDrawCADHoseList.Find(Of Button)(f, "ButtOK").PerformClick()
+                            End Sub
+        tm.Start()
+        P014_HyDrawCADHoseList.Find(Of Button)(form, "BtnUpdateFunction").PerformClick()
+        Dim rows() As String = Chart(form)
+        form.Close()
+        Assert.Equal({"Function|Y1|Y2", "Lift|-|x", "Clamp|x|-", "Step10|x|-"}, rows)
     End Sub
 
 End Class
