@@ -674,9 +674,13 @@ Public Class FDesignNoteList
             oDesignNoteListSetting = serializer.Deserialize(reader)
             reader.Close()
 
-        Catch ex As Autodesk.AutoCAD.Runtime.Exception
+        Catch ex As System.Exception
             MsgBox(resManager.GetString("NoDesignNoteFormatExistsCreateADesignNoteListFormatAndTryAgain"))
             Exit Sub
+        Finally
+            If reader IsNot Nothing Then
+                reader.Close()
+            End If
         End Try
 
         If oDesignNoteListSetting.Lists.Formats Is Nothing Then
@@ -770,6 +774,10 @@ Public Class FDesignNoteList
         Dim acDoc As Document = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument
         ' ReadDesignNoteSettings uses the settings loaded here, so this order must stay.
         LoadDesignNoteFormats()
+        If oDesignNoteListSetting Is Nothing Then
+            Me.Close()
+            Exit Sub
+        End If
         ReadDesignNoteSettings()
 
         oSymbolProperty = New SymbolProperty(acDoc)
