@@ -1094,6 +1094,7 @@ Public Class CUtility
                     End If
                 End If
             Catch ex As Exception
+                If MystreamR IsNot Nothing Then MystreamR.Close()
             End Try
             myXMLSerializer = Nothing
             MystreamR = Nothing
