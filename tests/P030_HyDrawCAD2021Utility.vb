@@ -8,11 +8,13 @@ Public Class P030_HyDrawCAD2021Utility
         Dim doc As Document = NewDrawing()
         Dim settings As Settings = CUtility.ReadData(doc)
         settings.JumperRadius = 7.5
+        settings.EnvelopeLineLayer = "HÜLLE"
         CUtility.SaveData(settings, doc)
         ' The user's settings file changes alone; the drawing keeps its own copy.
         settings.JumperRadius = 1.25
         CUtility.SaveData(settings, Nothing)
         Assert.Equal(7.5, CUtility.ReadData(doc).JumperRadius)
+        Assert.Equal("HÜLLE", CUtility.ReadData(doc).EnvelopeLineLayer)
         Assert.Equal(1.25, CUtility.ReadData(Nothing).JumperRadius)
     End Sub
 
@@ -24,6 +26,9 @@ Public Class P030_HyDrawCAD2021Utility
         Assert.Equal("A10", CUtility.GetNewItemID(doc))
         Assert.Equal("AB", CUtility.GetNewItemID("AA"))
         Assert.Equal("BA", CUtility.GetNewItemID("AZ"))
+        ' A component code may hold an ampersand.
+        CUtility.SaveLastComponentCodeItemIDUsed(doc, "Hose Fitting", "A&B-12", "3")
+        Assert.Equal("4", CUtility.GetNewItemIDComponentCode(doc, "Hose Fitting", "A&B-12"))
     End Sub
 
     <Fact>
@@ -76,6 +81,7 @@ Public Class P030_HyDrawCAD2021Utility
         Using tr As OpenCloseTransaction = doc.TransactionManager.StartOpenCloseTransaction()
             Assert.Equal("1", layers.ReadLayerColorFromLayerXData(doc, tr, "HYD_PRESSURE"))
             Assert.Equal("", layers.ReadLayerColorFromLayerXData(doc, tr, "NOSUCHLAYER"))
+            Assert.Equal("Continuous", layers.ReadLayerLineTypeLayerXData(doc, tr, "ISO_LIN_CON"))
         End Using
     End Sub
 
@@ -109,11 +115,13 @@ Public Class P030_HyDrawCAD2021Utility
             Dim units As New HyDrawUnits(second)
             Dim categories As HyDrawUnits.Units = units.Categories
             categories.UnitByInternalName("Pressure").PrimaryUnitMetric = "kilopascal"
+            categories.UnitByInternalName("Velocity").Name = "Velocità"
             units.Categories = categories
             Assert.Equal("kilopascal", New HyDrawUnits(second).Categories.UnitCategory(2).PrimaryUnitMetric)
+            Assert.Equal("Velocità", New HyDrawUnits(second).Categories.UnitByInternalName("Velocity").Name)
             Dim fromFirst As HyDrawUnits.Units = New HyDrawUnits(first).Categories
             Assert.Equal("bar", fromFirst.UnitCategory(2).PrimaryUnitMetric)
-            ' The drawing's copy reads back as ASCII, and the degree sign is restored.
+            ' The drawing's copy reads back with its degree sign.
             Assert.Equal("°C", fromFirst.UnitByInternalName("Temperature").UnitByInternalName("degreecelsius").DisplayName)
         Finally
             IO.File.Delete(file)
