@@ -236,7 +236,7 @@ Partial Public Class ConnectionLineData
         ' the separator test fails.
         If (System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator = ","c And MiscFunctions.UseSQLLibrary) Then
             RatedPressure = RatedPressure.Replace(",", ".")
-            sqlSpec = "Select count (*) From PipesNTubes where LineTypeID =" & LineTypeID & " and MaterialID =" & MaterialID & " and RatedPressure =" & NumericLiteral(RatedPressure) & " and NominalSize =" & MiscFunctions.AddQuotes(NominalSize) & ""
+            sqlSpec = "Select count (*) From PipesNTubes where LineTypeID =" & LineTypeID & " and MaterialID =" & MaterialID & " and " & If(NumericLiteral(RatedPressure) = "Null", "RatedPressure Is Null", "RatedPressure =" & NumericLiteral(RatedPressure)) & " and NominalSize =" & MiscFunctions.AddQuotes(NominalSize) & ""
         ElseIf (System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator = ","c) Then
             ' Without the SQL library the pressure is matched as text. Dots become commas
             ' ("2.5" to "2,5"), and the column is compared through CStr because a comma cannot
@@ -251,8 +251,8 @@ Partial Public Class ConnectionLineData
             sqlSpec = "Select count (*) From PipesNTubes where LineTypeID =" & LineTypeID & " and MaterialID =" & MaterialID & " and RatedPressure ='" & Replace(RatedPressure, "'", "''") & "' and NominalSize =" & MiscFunctions.AddQuotes(NominalSize) & ""
         Else
             ' NumericLiteral sends a value such as "2.5" as it is, and an empty or non-numeric
-            ' pressure becomes Null.
-            sqlSpec = "Select count (*) From PipesNTubes where LineTypeID =" & LineTypeID & " and MaterialID =" & MaterialID & " and RatedPressure =" & NumericLiteral(RatedPressure) & " and NominalSize =" & MiscFunctions.AddQuotes(NominalSize) & ""
+            ' pressure becomes Null, which matches the rows stored with a Null pressure.
+            sqlSpec = "Select count (*) From PipesNTubes where LineTypeID =" & LineTypeID & " and MaterialID =" & MaterialID & " and " & If(NumericLiteral(RatedPressure) = "Null", "RatedPressure Is Null", "RatedPressure =" & NumericLiteral(RatedPressure)) & " and NominalSize =" & MiscFunctions.AddQuotes(NominalSize) & ""
         End If
         Return GetBooleanValueUsingCommandExecuteScalar(sqlSpec)
     End Function
@@ -274,7 +274,7 @@ Partial Public Class ConnectionLineData
         ' come before the plain comma branch.
         If (System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator = ","c And MiscFunctions.UseSQLLibrary) Then
             RatedPressure = RatedPressure.Replace(",", ".")
-            sqlSpec = "Select count (*) From PipesNTubes where LineTypeID =" & LineTypeID & " and RatedPressure =" & NumericLiteral(RatedPressure) & " and NominalSize =" & MiscFunctions.AddQuotes(NominalSize) & ""
+            sqlSpec = "Select count (*) From PipesNTubes where LineTypeID =" & LineTypeID & " and " & If(NumericLiteral(RatedPressure) = "Null", "RatedPressure Is Null", "RatedPressure =" & NumericLiteral(RatedPressure)) & " and NominalSize =" & MiscFunctions.AddQuotes(NominalSize) & ""
         ElseIf (System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator = ","c) Then
             RatedPressure = RatedPressure.Replace(".", ",")
             sqlSpec = "Select count (*) From PipesNTubes where LineTypeID =" & LineTypeID & " and CStr(RatedPressure) ='" & Replace(RatedPressure, "'", "''") & "' and NominalSize =" & MiscFunctions.AddQuotes(NominalSize) & ""
@@ -373,14 +373,14 @@ Partial Public Class ConnectionLineData
         Dim sqlSpec As String = String.Empty
         If (System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator = ","c And MiscFunctions.UseSQLLibrary) Then
             RatedPressure = RatedPressure.Replace(",", ".")
-            sqlSpec = "Select LineID From PipesNTubes where LineTypeID =" & LineTypeID & " and MaterialID =" & MaterialID & " and NominalSize =" & MiscFunctions.AddQuotes(NominalSize) & " and RatedPressure =" & NumericLiteral(RatedPressure) & ""
+            sqlSpec = "Select LineID From PipesNTubes where LineTypeID =" & LineTypeID & " and MaterialID =" & MaterialID & " and NominalSize =" & MiscFunctions.AddQuotes(NominalSize) & " and " & If(NumericLiteral(RatedPressure) = "Null", "RatedPressure Is Null", "RatedPressure =" & NumericLiteral(RatedPressure)) & ""
         ElseIf (System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator = ","c) Then
             RatedPressure = RatedPressure.Replace(".", ",")
             sqlSpec = "Select LineID From PipesNTubes where LineTypeID =" & LineTypeID & " and MaterialID =" & MaterialID & " and NominalSize =" & MiscFunctions.AddQuotes(NominalSize) & " and CStr(RatedPressure) = '" & Replace(RatedPressure, "'", "''") & "' "
         ElseIf (System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator = "."c And RatedPressure.Contains(",")) Then
             sqlSpec = "Select LineID From PipesNTubes where LineTypeID =" & LineTypeID & " and MaterialID =" & MaterialID & " and NominalSize =" & MiscFunctions.AddQuotes(NominalSize) & " and RatedPressure ='" & Replace(RatedPressure, "'", "''") & "'"
         Else
-            sqlSpec = "Select LineID From PipesNTubes where LineTypeID =" & LineTypeID & " and MaterialID =" & MaterialID & " and NominalSize =" & MiscFunctions.AddQuotes(NominalSize) & " and RatedPressure =" & NumericLiteral(RatedPressure) & ""
+            sqlSpec = "Select LineID From PipesNTubes where LineTypeID =" & LineTypeID & " and MaterialID =" & MaterialID & " and NominalSize =" & MiscFunctions.AddQuotes(NominalSize) & " and " & If(NumericLiteral(RatedPressure) = "Null", "RatedPressure Is Null", "RatedPressure =" & NumericLiteral(RatedPressure)) & ""
         End If
         Return GetIntegerValueUsingCommandExecuteScalar(sqlSpec)
     End Function
@@ -399,7 +399,7 @@ Partial Public Class ConnectionLineData
         Dim sqlSpec As String = String.Empty
         If (System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator = ","c And MiscFunctions.UseSQLLibrary) Then
             RatedPressure = RatedPressure.Replace(",", ".")
-            sqlSpec = "Select LineID From PipesNTubes where LineTypeID =" & LineTypeID & " and NominalSize =" & MiscFunctions.AddQuotes(NominalSize) & " and RatedPressure =" & NumericLiteral(RatedPressure) & ""
+            sqlSpec = "Select LineID From PipesNTubes where LineTypeID =" & LineTypeID & " and NominalSize =" & MiscFunctions.AddQuotes(NominalSize) & " and " & If(NumericLiteral(RatedPressure) = "Null", "RatedPressure Is Null", "RatedPressure =" & NumericLiteral(RatedPressure)) & ""
         ElseIf (System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator = ","c) Then
             RatedPressure = RatedPressure.Replace(".", ",")
             sqlSpec = "Select LineID From PipesNTubes where LineTypeID =" & LineTypeID & " and NominalSize =" & MiscFunctions.AddQuotes(NominalSize) & " and CStr(RatedPressure) ='" & Replace(RatedPressure, "'", "''") & "'"
