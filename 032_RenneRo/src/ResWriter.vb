@@ -48,7 +48,7 @@ Public Class ResWriter
                         If st <> String.Empty Then
                             If Not KeyValueCollection.Contains(st) Then
                                 m_ResourceWriter.AddResource(st, dg.Columns(i).HeaderText)
-
+                                KeyValueCollection.Add(dg.Columns(i).HeaderText, st)
                             End If
                         End If
                     Next
@@ -60,7 +60,7 @@ Public Class ResWriter
                         If st <> String.Empty Then
                             If Not KeyValueCollection.Contains(st) Then
                                 m_ResourceWriter.AddResource(st, cms.Items(i).Text)
-
+                                KeyValueCollection.Add(cms.Items(i).Text, st)
                             End If
                         End If
                     Next
@@ -78,14 +78,14 @@ Public Class ResWriter
                             If _textkey <> String.Empty Then
                                 If Not KeyValueCollection.Contains(_textkey) Then
                                     m_ResourceWriter.AddResource(_textkey, tsb.Text)
-
+                                    KeyValueCollection.Add(tsb.Text, _textkey)
                                 End If
                             End If
                             Dim _TooltipKey As String = mvarUtil.CreateKey(tsb.ToolTipText)
                             If _TooltipKey <> String.Empty Then
                                 If Not KeyValueCollection.Contains(_TooltipKey) Then
                                     m_ResourceWriter.AddResource(_TooltipKey, tsb.ToolTipText)
-
+                                    KeyValueCollection.Add(tsb.ToolTipText, _TooltipKey)
                                 End If
                             End If
                         End If
@@ -96,14 +96,14 @@ Public Class ResWriter
                             If _textkey <> String.Empty Then
                                 If Not KeyValueCollection.Contains(_textkey) Then
                                     m_ResourceWriter.AddResource(_textkey, tsb.Text)
-
+                                    KeyValueCollection.Add(tsb.Text, _textkey)
                                 End If
                             End If
                             Dim _TooltipKey As String = mvarUtil.CreateKey(tsb.ToolTipText)
                             If _TooltipKey <> String.Empty Then
                                 If Not KeyValueCollection.Contains(_TooltipKey) Then
                                     m_ResourceWriter.AddResource(_TooltipKey, tsb.ToolTipText)
-
+                                    KeyValueCollection.Add(tsb.ToolTipText, _TooltipKey)
                                 End If
                             End If
 
@@ -114,14 +114,14 @@ Public Class ResWriter
                                 If _textkey <> String.Empty Then
                                     If Not KeyValueCollection.Contains(_textkey) Then
                                         m_ResourceWriter.AddResource(_textkey, tsb.DropDownItems(j).Text)
-
+                                        KeyValueCollection.Add(tsb.DropDownItems(j).Text, _textkey)
                                     End If
                                 End If
                                 _TooltipKey = mvarUtil.CreateKey(tsb.DropDownItems(j).ToolTipText)
                                 If _TooltipKey <> String.Empty Then
                                     If Not KeyValueCollection.Contains(_TooltipKey) Then
                                         m_ResourceWriter.AddResource(_TooltipKey, tsb.DropDownItems(j).ToolTipText)
-
+                                        KeyValueCollection.Add(tsb.DropDownItems(j).ToolTipText, _TooltipKey)
 
                                     End If
                                 End If
@@ -134,14 +134,14 @@ Public Class ResWriter
                             If _textkey <> String.Empty Then
                                 If Not KeyValueCollection.Contains(_textkey) Then
                                     m_ResourceWriter.AddResource(_textkey, tsb.Text)
-
+                                    KeyValueCollection.Add(tsb.Text, _textkey)
                                 End If
                             End If
                             Dim _TooltipKey As String = mvarUtil.CreateKey(tsb.ToolTipText)
                             If _TooltipKey <> String.Empty Then
                                 If Not KeyValueCollection.Contains(_TooltipKey) Then
                                     m_ResourceWriter.AddResource(_TooltipKey, tsb.ToolTipText)
-
+                                    KeyValueCollection.Add(tsb.ToolTipText, _TooltipKey)
                                 End If
                             End If
 
@@ -152,14 +152,14 @@ Public Class ResWriter
                                 If _textkey <> String.Empty Then
                                     If Not KeyValueCollection.Contains(_textkey) Then
                                         m_ResourceWriter.AddResource(_textkey, tsb.DropDownItems(j).Text)
-
+                                        KeyValueCollection.Add(tsb.DropDownItems(j).Text, _textkey)
                                     End If
                                 End If
                                 _TooltipKey = mvarUtil.CreateKey(tsb.DropDownItems(j).ToolTipText)
                                 If _TooltipKey <> String.Empty Then
                                     If Not KeyValueCollection.Contains(_TooltipKey) Then
                                         m_ResourceWriter.AddResource(_TooltipKey, tsb.DropDownItems(j).ToolTipText)
-
+                                        KeyValueCollection.Add(tsb.DropDownItems(j).ToolTipText, _TooltipKey)
 
                                     End If
                                 End If
