@@ -31,13 +31,13 @@ Public Class AddExternalResource
                 Dim counterValue As IDictionaryEnumerator = rSXResourceReader.GetEnumerator()
                 While (counterValue.MoveNext())
                     'Dismiss encoded data such as the icon
-                    If (counterValue.Value.GetType() Is GetType(String)) Then
+                    If (counterValue.Value IsNot Nothing AndAlso counterValue.Value.GetType() Is GetType(String)) Then
                         ' Only string entries are rewritten; non-string entries are absent from
                         ' the regenerated file, and their keys stay out of keyValues.
                         resWriter.AddResource(counterValue.Key, counterValue.Value)
                         ' Collection keys compare without regard to case, so an external key
                         ' differing only in case from a kept key is skipped below.
-                        keyValues.Add(counterValue.Value, CType(counterValue.Key, String))
+                        If Not keyValues.Contains(CType(counterValue.Key, String)) Then keyValues.Add(counterValue.Value, CType(counterValue.Key, String))
                     End If
                 End While
             Catch ex As Exception
