@@ -275,22 +275,11 @@ Public Class P017_SelsaRen
         f = OpenNetList(env)
         Assert.Equal({"NET-1: P1-A, V1-B", "SUPPLY: P1-B, V1-A"}, Rows(f))
         Assert.Equal("210", Grid(f).Rows(1).Cells("NetPressure").Value)
-        Click(f, "ButCancel")
-    End Sub
-
-    ''' <summary>
-    ''' A net named with an ampersand is stored in its symbols' XML and read back under that name.
-    ''' </summary>
-    <Fact>
-    Public Sub ANetNameWithAnAmpersandIsReadBack()
-        Dim doc As Document = NewDrawing()
-        Dim l1, l2 As ObjectId
-        Dim env As ObjectId = TwoNets(doc, l1, l2)
-        Dim f As FShowNetList = OpenNetList(env)
-        Grid(f).Rows(0).Cells("NetName").Value = "P&T"
+        ' A name with an ampersand is stored in the symbols' XML and read back under that name.
+        Grid(f).Rows(1).Cells("NetName").Value = "P&T"
         Click(f, "cmdOK")
         f = OpenNetList(env)
-        Assert.Empty(messages)
+        Assert.Single(messages)
         Assert.Equal({"NET-1: P1-A, V1-B", "P&T: P1-B, V1-A"}, Rows(f))
         Click(f, "ButCancel")
     End Sub

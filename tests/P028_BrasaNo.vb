@@ -81,6 +81,23 @@ Public Class P028_BrasaNo
         Return seen
     End Function
 
+    ''' <summary>Renames a function in the functions dialog that the chart's Update Function button opens.</summary>
+    Private Shared Sub RenameFunction(ByVal form As BrasaNo.FActuationChart, ByVal oldName As String, ByVal newName As String)
+        Dim tm As New Timer() With {.Interval = 100}
+        AddHandler tm.Tick, Sub()
+                                Dim f As Form = System.Windows.Forms.Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Name = "UpdateFunctions" AndAlso x.Visible)
+                                If f Is Nothing Then Return
+                                tm.Stop()
+                                Dim lb As ListBox = P014_HyDrawCADHoseList.Find(Of ListBox)(f, "LbFunctions")
+                                lb.SelectedIndex = lb.Items.Cast(Of Object).ToList().FindIndex(Function(o) o.ToString() = oldName)
+                                P014_HyDrawCADHoseList.Find(Of TextBox)(f, "TxtfuncName").Text = newName
+                                P014_HyDrawCADHoseList.Find(Of Button)(f, "ButtModifyFunc").PerformClick()
+                                P014_HyDrawCADHoseList.Find(Of Button)(f, "ButtOK").PerformClick()
+                            End Sub
+        tm.Start()
+        P014_HyDrawCADHoseList.Find(Of Button)(form, "BtnUpdateFunction").PerformClick()
+    End Sub
+
     <Fact>
     Public Sub SolenoidListIsRefusedWithoutALicence()
         NewValve(NewDrawing(), "V1", {"Y1", "Extend"})
@@ -192,19 +209,7 @@ Public Class P028_BrasaNo
         Dim v1 As ObjectId = NewValve(doc, "V1", {"Y1", "Extend" & vbCrLf & "Clamp"}, {"Y2", "Retract"})
         Dim v2 As ObjectId = NewValve(doc, "V2", {"Y3", "Extend"}, {"Y4", ""})
         Dim form As BrasaNo.FActuationChart = OpenChart(doc, False, v1, v2)
-        Dim tm As New Timer() With {.Interval = 100}
-        AddHandler tm.Tick, Sub()
-                                Dim f As Form = System.Windows.Forms.Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Name = "UpdateFunctions" AndAlso x.Visible)
-                                If f Is Nothing Then Return
-                                tm.Stop()
-                                Dim lb As ListBox = P014_HyDrawCADHoseList.Find(Of ListBox)(f, "LbFunctions")
-                                lb.SelectedIndex = lb.Items.Cast(Of Object).ToList().FindIndex(Function(o) o.ToString() = "Extend")
-                                P014_HyDrawCADHoseList.Find(Of TextBox)(f, "TxtfuncName").Text = "Lift Up"
-                                P014_HyDrawCADHoseList.Find(Of Button)(f, "ButtModifyFunc").PerformClick()
-                                P014_HyDrawCADHoseList.Find(Of Button)(f, "ButtOK").PerformClick()
-                            End Sub
-        tm.Start()
-        P014_HyDrawCADHoseList.Find(Of Button)(form, "BtnUpdateFunction").PerformClick()
+        RenameFunction(form, "Extend", "Lift Up")
         Dim rows() As String = Chart(form)
         form.Close()
         Assert.Equal("Lift Up|x|-|x|-", rows(2))
@@ -232,19 +237,7 @@ Public Class P028_BrasaNo
         grid.ClearSelection()
         grid.Rows(0).Selected = True
         P014_HyDrawCADHoseList.Find(Of Button)(form, "ButnMoveDown").PerformClick()
-        Dim tm As New Timer() With {.Interval = 100}
-        AddHandler tm.Tick, Sub()
-                                Dim f As Form = System.Windows.Forms.Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Name = "UpdateFunctions" AndAlso x.Visible)
-                                If f Is Nothing Then Return
-                                tm.Stop()
-                                Dim lb As ListBox = P014_HyDrawCADHoseList.Find(Of ListBox)(f, "LbFunctions")
-                                lb.SelectedIndex = lb.Items.Cast(Of Object).ToList().FindIndex(Function(o) o.ToString() = "Step9")
-                                P014_HyDrawCADHoseList.Find(Of TextBox)(f, "TxtfuncName").Text = "Lift"
-                                P014_HyDrawCADHoseList.Find(Of Button)(f, "ButtModifyFunc").PerformClick()
-                                P014_HyDrawCADHoseList.Find(Of Button)(f, "ButtOK").PerformClick()
-                            End Sub
-        tm.Start()
-        P014_HyDrawCADHoseList.Find(Of Button)(form, "BtnUpdateFunction").PerformClick()
+        RenameFunction(form, "Step9", "Lift")
         Dim rows() As String = Chart(form)
         form.Close()
         Assert.Equal({"Function|Y1|Y2", "Lift|-|x", "Clamp|x|-", "Step10|x|-"}, rows)

@@ -45,18 +45,9 @@ Public Class P032_RenneRo
     ''' </summary>
     Private Shared Function InDrives(ByVal Action As Action) As List(Of String)
         Dim shown As New List(Of String)
-        Dim tm As New Timer() With {.Interval = 100}
-        AddHandler tm.Tick, Sub()
-                                For Each f As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form).ToList()
-                                    If f.Visible AndAlso f.GetType().Name = "MessageBoxForm" Then
-                                        shown.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f)))
-                                        f.Close()
-                                    End If
-                                Next
-                            End Sub
         Dim was As String = Environment.CurrentDirectory
         Environment.CurrentDirectory = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName
-        tm.Start()
+        Dim tm As Timer = P017_SelsaRen.CloseMessages(shown)
         Try
             Action()
         Finally
