@@ -97,10 +97,10 @@ Partial Friend Class FStatus
                 If oAccessories.Count > 0 Then
                     For AccessIndex As Integer = 0 To oAccessories.Count - 1
                         For PropIndex As Integer = 0 To oAccessories(AccessIndex).ModelData.Count - 1
-                            If CType(oAccessories(AccessIndex).ModelData, HyDrawSystem.Properties)(PropIndex).InternalName = "Price" Then
-                                CType(oAccessories(AccessIndex).ModelData, HyDrawSystem.Properties)(PropIndex).Value = String.Empty
-                            ElseIf CType(oAccessories(AccessIndex).ModelData, HyDrawSystem.Properties)(PropIndex).Datatype = HyDrawSystem.PropertySpec.EnumDataType.YesNo Then
-                                CType(oAccessories(AccessIndex).ModelData, HyDrawSystem.Properties)(PropIndex).Value = String.Empty
+                            If oAccessories(AccessIndex).ModelData(PropIndex).InternalName = "Price" Then
+                                oAccessories(AccessIndex).ModelData(PropIndex).Value = String.Empty
+                            ElseIf oAccessories(AccessIndex).ModelData(PropIndex).Datatype = HyDrawSystem.PropertySpec.EnumDataType.YesNo Then
+                                oAccessories(AccessIndex).ModelData(PropIndex).Value = String.Empty
                             End If
                         Next
                     Next
@@ -155,10 +155,10 @@ Partial Friend Class FStatus
                             If oAccessories.Count > 0 Then
                                 For AccessIndex As Integer = 0 To oAccessories.Count - 1
                                     For PropIndex As Integer = 0 To oAccessories(AccessIndex).ModelData.Count - 1
-                                        If CType(oAccessories(AccessIndex).ModelData, HyDrawSystem.Properties)(PropIndex).InternalName = "Price" Then
-                                            CType(oAccessories(AccessIndex).ModelData, HyDrawSystem.Properties)(PropIndex).Value = String.Empty
-                                        ElseIf CType(oAccessories(AccessIndex).ModelData, HyDrawSystem.Properties)(PropIndex).Datatype = HyDrawSystem.PropertySpec.EnumDataType.YesNo Then
-                                            CType(oAccessories(AccessIndex).ModelData, HyDrawSystem.Properties)(PropIndex).Value = String.Empty
+                                        If oAccessories(AccessIndex).ModelData(PropIndex).InternalName = "Price" Then
+                                            oAccessories(AccessIndex).ModelData(PropIndex).Value = String.Empty
+                                        ElseIf oAccessories(AccessIndex).ModelData(PropIndex).Datatype = HyDrawSystem.PropertySpec.EnumDataType.YesNo Then
+                                            oAccessories(AccessIndex).ModelData(PropIndex).Value = String.Empty
                                         End If
                                     Next
                                 Next
@@ -198,10 +198,10 @@ Partial Friend Class FStatus
                             If oAccessories.Count > 0 Then
                                 For AccessIndex As Integer = 0 To oAccessories.Count - 1
                                     For PropIndex As Integer = 0 To oAccessories(AccessIndex).ModelData.Count - 1
-                                        If CType(oAccessories(AccessIndex).ModelData, HyDrawSystem.Properties)(PropIndex).InternalName = "Price" Then
-                                            CType(oAccessories(AccessIndex).ModelData, HyDrawSystem.Properties)(PropIndex).Value = String.Empty
-                                        ElseIf CType(oAccessories(AccessIndex).ModelData, HyDrawSystem.Properties)(PropIndex).Datatype = HyDrawSystem.PropertySpec.EnumDataType.YesNo Then
-                                            CType(oAccessories(AccessIndex).ModelData, HyDrawSystem.Properties)(PropIndex).Value = String.Empty
+                                        If oAccessories(AccessIndex).ModelData(PropIndex).InternalName = "Price" Then
+                                            oAccessories(AccessIndex).ModelData(PropIndex).Value = String.Empty
+                                        ElseIf oAccessories(AccessIndex).ModelData(PropIndex).Datatype = HyDrawSystem.PropertySpec.EnumDataType.YesNo Then
+                                            oAccessories(AccessIndex).ModelData(PropIndex).Value = String.Empty
                                         End If
                                     Next
                                 Next
@@ -227,10 +227,10 @@ Partial Friend Class FStatus
                         System.Windows.Forms.Application.DoEvents()
                         System.Windows.Forms.Application.DoEvents()
                         System.Windows.Forms.Application.DoEvents()
-                        If CType(oAccessories(AccessoryIndex).ModelData, HyDrawSystem.Properties)(APIndex).InternalName = "Price" Then
-                            CType(oAccessories(AccessoryIndex).ModelData, HyDrawSystem.Properties)(APIndex).Value = String.Empty
-                        ElseIf CType(oAccessories(AccessoryIndex).ModelData, HyDrawSystem.Properties)(APIndex).Datatype = HyDrawSystem.PropertySpec.EnumDataType.YesNo Then
-                            CType(oAccessories(AccessoryIndex).ModelData, HyDrawSystem.Properties)(APIndex).Value = String.Empty
+                        If oAccessories(AccessoryIndex).ModelData(APIndex).InternalName = "Price" Then
+                            oAccessories(AccessoryIndex).ModelData(APIndex).Value = String.Empty
+                        ElseIf oAccessories(AccessoryIndex).ModelData(APIndex).Datatype = HyDrawSystem.PropertySpec.EnumDataType.YesNo Then
+                            oAccessories(AccessoryIndex).ModelData(APIndex).Value = String.Empty
                         End If
                     Next
                 Next
