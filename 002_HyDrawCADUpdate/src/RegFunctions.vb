@@ -112,8 +112,7 @@ Error_Renamed:
         Get
             ' The "" default applies when the value is missing; if the key itself is absent,
             ' GetValue returns Nothing.
-            Dim strPath As String = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\HyDraw CAD 2021", "InstallLocation", "")
-            Return strPath
+            Return My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\HyDraw CAD 2021", "InstallLocation", "")
         End Get
     End Property
     Public ReadOnly Property InstallPath1() As String
