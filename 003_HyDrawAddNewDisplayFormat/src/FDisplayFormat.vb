@@ -926,7 +926,7 @@ Public Class FDisplayFormat
     ''' </summary>
     Friend Shared Function GetBufferFromString(ByVal Str As String, ByVal AppName As String) As ResultBuffer
         Dim ResBuf As New ResultBuffer
-        ResBuf.Add(New TypedValue(1001, AppName))
+        ResBuf.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, AppName))
         Dim utf8Enc As New System.Text.UTF8Encoding()
         Dim bytes As Byte()
         Dim len As Integer
@@ -945,14 +945,14 @@ Public Class FDisplayFormat
             ' n = 127 skips this branch and copies k = 127 below.
             If len < bytes.Length - 127 Then
                 Array.Copy(bytes, len, part, 0, 127)
-                ResBuf.Add(New TypedValue(1004, part))
+                ResBuf.Add(New TypedValue(DxfCode.ExtendedDataBinaryChunk, part))
                 len = len + 127
             ElseIf (len < bytes.Length) Then
                 Dim k As Integer
                 k = bytes.Length - len
                 ReDim part(k - 1)
                 Array.Copy(bytes, len, part, 0, k)
-                ResBuf.Add(New TypedValue(1004, part))
+                ResBuf.Add(New TypedValue(DxfCode.ExtendedDataBinaryChunk, part))
                 len = len + 127
             End If
         Next
@@ -962,11 +962,9 @@ Public Class FDisplayFormat
     End Function
 
     Public Shared Function ByteArrayToStr(ByVal dBytes As Byte()) As String
-        Dim retVal As String
         Dim utf8Enc As New System.Text.UTF8Encoding()
-        retVal = utf8Enc.GetString(dBytes)
 
-        Return retVal
+        Return utf8Enc.GetString(dBytes)
 
     End Function
 
@@ -990,7 +988,7 @@ Public Class FDisplayFormat
         ' across a 127-byte boundary and would not decode chunk by chunk.
         For Each value As TypedValue In myResBuffer
             Try
-                If value.TypeCode = 1004 Then
+                If value.TypeCode = DxfCode.ExtendedDataBinaryChunk Then
                     Dim a() As Byte
                     a = CType(value.Value, Byte())
 
