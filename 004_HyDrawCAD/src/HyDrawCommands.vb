@@ -422,7 +422,7 @@ Public Class HyDrawCommands
                                         ' XData for that application and keeps the name
                                         ' registered. Other applications' XData on the block is
                                         ' untouched.
-                                        rbEnts.Add(New TypedValue(1001, strApplicationName))
+                                        rbEnts.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, strApplicationName))
                                         AddXData(oEntId, rbEnts)
                                         rbEnts = Nothing
                                     End If
@@ -1380,7 +1380,7 @@ Public Class HyDrawCommands
                                     If rbEnts IsNot Nothing Then
                                         oEnt_X.UpgradeOpen()
                                         rbEnts = New ResultBuffer()
-                                        rbEnts.Add(New TypedValue(1001, strApplicationName))
+                                        rbEnts.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, strApplicationName))
                                         AddXData(oEntId, rbEnts)
                                         rbEnts = Nothing
                                     End If
@@ -1735,7 +1735,7 @@ Public Class HyDrawCommands
             Return False
         Else
             Try
-                HelpLink = CType(oConfig.AppSettings.Settings.Item("UserManual").Value, String)
+                HelpLink = oConfig.AppSettings.Settings.Item("UserManual").Value
             Catch e As Autodesk.AutoCAD.Runtime.Exception
                 HelpLink = String.Empty
                 Return False

@@ -670,7 +670,6 @@ Public Class HyDrawContextMenu
     ''' </summary>
     Private Function GetColorByLayer(ByVal LayerName As String) As Integer
         Dim Layerclr As New System.Drawing.Color
-        Dim trColor As Integer
         Dim oTrans As Transaction
         acDoc = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument
         oTrans = acDoc.Database.TransactionManager.StartTransaction
@@ -694,8 +693,7 @@ Public Class HyDrawContextMenu
 
         ' ToOle packs the colour as 0x00BBGGRR. For example, RGB(0, 128, 255) gives 255*65536 +
         ' 128*256 = 16744448, which FromOle reverses when the icon is painted.
-        trColor = System.Drawing.ColorTranslator.ToOle(Layerclr)
-        Return trColor
+        Return System.Drawing.ColorTranslator.ToOle(Layerclr)
     End Function
     Private Function GetButtonImageforDASH(ByVal ColorNumber As Integer) As Bitmap
         Dim FromImage As Image

@@ -140,9 +140,7 @@ Module PublicModule
 
         Dim MyUTF As New UTF8Encoding()
 
-        Dim MyStr = MyUTF.GetString(dBytes)
-
-        Return MyStr
+        Return MyUTF.GetString(dBytes)
 
     End Function
 
@@ -374,16 +372,16 @@ Module PublicModule
             Dim local As New RenneRo.ResManager
             Dim ribbonControl As Autodesk.Windows.RibbonControl = Autodesk.Windows.ComponentManager.Ribbon
             Dim Line2DButtonCombo As Autodesk.Windows.RibbonCombo
-            Dim fal As Autodesk.Windows.RibbonPanel
-            Dim lartif As Autodesk.Windows.RibbonTab
+            Dim ribPanel As Autodesk.Windows.RibbonPanel
+            Dim ribTab As Autodesk.Windows.RibbonTab
             If local.GetCurrentCulture().ToString() = "en-US" Then
-                lartif = ribbonControl.FindTab("HYDRAWCAD.RBNU_240_62CB5")
+                ribTab = ribbonControl.FindTab("HYDRAWCAD.RBNU_240_62CB5")
             Else
-                lartif = ribbonControl.FindTab("HYDRAWCAD.RBNU_240_7B877")
+                ribTab = ribbonControl.FindTab("HYDRAWCAD.RBNU_240_7B877")
 
             End If
-            fal = lartif.FindPanel("ID_ModifyProperty")
-            Line2DButtonCombo = fal.FindItem("ID_ComponentType")
+            ribPanel = ribTab.FindPanel("ID_ModifyProperty")
+            Line2DButtonCombo = ribPanel.FindItem("ID_ComponentType")
             ComponentType = Line2DButtonCombo.Current.text
         Catch ex As System.Exception
 

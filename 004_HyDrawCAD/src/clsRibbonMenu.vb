@@ -1373,7 +1373,7 @@ Public Class clsRibbonMenu
                 ' index 7, so the buffer needs at least eight entries. A value of "1" or "3"
                 ' selects the symbol editor tabs; any other value selects the block editor
                 ' tabs.
-                If CBool(Not oResultBuf Is Nothing) AndAlso CBool(oResultBuf.AsArray()(7).Value = "1" Or oResultBuf.AsArray()(7).Value = "3") Then
+                If Not oResultBuf Is Nothing AndAlso CBool(oResultBuf.AsArray()(7).Value = "1" Or oResultBuf.AsArray()(7).Value = "3") Then
                     'Selecte tab depends on Editor
                     'Disable Save new for existing symbol
 
@@ -2486,8 +2486,7 @@ Public Class clsRibbonMenu
     Protected Shared Function GetEmbeddedResourceStream(ByVal ImageName As String) As Stream
         Dim names As String() = _
             Assembly.GetExecutingAssembly().GetManifestResourceNames()
-        Dim stream As System.IO.Stream = Assembly.GetExecutingAssembly().GetManifestResourceStream(names(0) + "." + ImageName)
-        Return stream
+        Return Assembly.GetExecutingAssembly().GetManifestResourceStream(names(0) + "." + ImageName)
     End Function
 
     ''' <summary>
