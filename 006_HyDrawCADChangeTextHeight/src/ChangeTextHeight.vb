@@ -641,7 +641,7 @@ Public Class ChangeTextHeight
         Try
             Dim d_scale As Double = Math.Abs(blkRef.ScaleFactors.X)
             rsltTextHeight = CStr(CDbl(rsltTextHeight) / d_scale)
-            If oHydwUtility.DrawingUnit = 0 Then
+            If oHydwUtility.DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumUnitType.kMetric Then
                 rsltTextHeight = Math.Round(Decimal.Parse(rsltTextHeight), 2)
             End If
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
