@@ -1429,7 +1429,7 @@ Public Class FConnectorList
         For i As Integer = 0 To DataGridConnectorList.RowCount - 1
             For j As Integer = 0 To DataGridConnectorList.Columns.Count - 2
                 If DataGridConnectorList.Rows(i).Cells(j).Value IsNot Nothing Then
-                    ExcelApprange(RowStart + i, 1 + j) = CStr(DataGridConnectorList.Rows(i).Cells(j).Value.ToString())
+                    ExcelApprange(RowStart + i, 1 + j) = DataGridConnectorList.Rows(i).Cells(j).Value.ToString()
                 End If
             Next
         Next
