@@ -78,7 +78,7 @@ Public Class DesignNote
                     ' Code 1004 is binary-chunk xdata. The first chunk that parses is used, and
                     ' the loop then exits. If a chunk throws anywhere below, the empty Catch skips
                     ' it and the loop moves on to the next value.
-                    If result.TypeCode = 1004 Then
+                    If result.TypeCode = DxfCode.ExtendedDataBinaryChunk Then
                         Text = ByteArrayToStr(result.Value)
                         xml = XDocument.Parse(Text)
                         SymbolID = xml.Descendants("SymbolID")(0).Value
@@ -155,8 +155,7 @@ Public Class DesignNote
 
     Public Shared Function ByteArrayToStr(ByVal dBytes() As Byte) As String
         Dim enc As New UTF8Encoding
-        Dim str As String = enc.GetString(dBytes)
-        Return str
+        Return enc.GetString(dBytes)
     End Function
 
     Private Function GetEntityFromHandle(ByVal SymbolID As ObjectId) As Entity

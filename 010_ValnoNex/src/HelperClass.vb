@@ -86,7 +86,7 @@ Partial Public Class HelperClass
             ReDim filterList(0)
             ' Group code 1001 filters on the xdata application name, so every entity carrying
             ' HyDrawDesignNotes xdata is selected regardless of layer or type.
-            filterList(0) = New TypedValue(1001, "HyDrawDesignNotes")
+            filterList(0) = New TypedValue(DxfCode.ExtendedDataRegAppName, "HyDrawDesignNotes")
             sfDesignNote = New SelectionFilter(filterList)
 
             selresDesignNote = doc.Editor.SelectAll(sfDesignNote)
@@ -143,7 +143,7 @@ Partial Public Class HelperClass
 
             tValue = enumXDataResbuffer.Current
             Try
-                If tValue.TypeCode = 1004 Then
+                If tValue.TypeCode = DxfCode.ExtendedDataBinaryChunk Then
 
 
                     ' The 1004 binary chunk holds the UTF-8 XML written by AddXdataToDesignNote.
@@ -201,7 +201,7 @@ Partial Public Class HelperClass
 
                     tValue = enumRsb.Current
                     Try
-                        If tValue.TypeCode = 1000 Then
+                        If tValue.TypeCode = DxfCode.ExtendedDataAsciiString Then
 
                             sHandle = tValue.Value
 
@@ -617,10 +617,10 @@ Partial Public Class HelperClass
 
 
             Dim resbuf As ResultBuffer = New ResultBuffer()
-            resbuf.Add(New TypedValue(1001, "HyDrawDesignNotes"))
+            resbuf.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "HyDrawDesignNotes"))
 
             Dim encoding As UTF8Encoding = New UTF8Encoding()
-            resbuf.Add(New TypedValue(1004, encoding.GetBytes(xmlString)))
+            resbuf.Add(New TypedValue(DxfCode.ExtendedDataBinaryChunk, encoding.GetBytes(xmlString)))
 
             oDesignNote = acTrans.GetObject(DesignNoteObjectID, OpenMode.ForWrite)
             oDesignNote.XData = resbuf
@@ -634,9 +634,9 @@ Partial Public Class HelperClass
                 acTrans.AddNewlyCreatedDBObject(acRegAppTblRec, True)
             End If
             resbuf = New ResultBuffer()
-            resbuf.Add(New TypedValue(1001, "DesignNoteIconToEntity"))
+            resbuf.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "DesignNoteIconToEntity"))
             ' The handle is written as decimal text, matching the CLng parse in GetDesignNote.
-            resbuf.Add(New TypedValue(1000, oDesignNote.Handle.Value.ToString))
+            resbuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, oDesignNote.Handle.Value.ToString))
             ' Assigning XData replaces only the DesignNoteIconToEntity data; xdata of other
             ' applications stays.
             Symbol.XData = resbuf
