@@ -258,7 +258,7 @@ Public Class FDesignNoteList
         Dim acCurEditor As Editor = acDoc.Editor
 
         ' Define a point face
-        Dim ptStartP1 As PromptPointOptions = New PromptPointOptions(Chr(10) & resManager.GetString("SelectAreaToCreateDesignNoteListSpecifyFirstCorner"))
+        Dim ptStartP1 As PromptPointOptions = New PromptPointOptions(vbLf & resManager.GetString("SelectAreaToCreateDesignNoteListSpecifyFirstCorner"))
         Dim rPtRes1 As PromptPointResult
 
         ' Save the location of the selected point.
@@ -276,7 +276,7 @@ Public Class FDesignNoteList
         pPt1 = rPtRes1.Value
 
         ' Define a point face
-        Dim ptStartP2 As PromptCornerOptions = New PromptCornerOptions(Chr(10) & resManager.GetString("SpecifyOppositeCorner"), pPt1)
+        Dim ptStartP2 As PromptCornerOptions = New PromptCornerOptions(vbLf & resManager.GetString("SpecifyOppositeCorner"), pPt1)
         Dim rPtRes2 As PromptPointResult
 
         ' Save the location of the selected point.
@@ -313,10 +313,10 @@ Public Class FDesignNoteList
             ' SetTableStyleProperties read them; this must stay ahead of the style block.
             oSettings = CUtility.ReadData(Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument)
             If oSettings.DrawingUnit = ZalviNex2021_Utility.Settings.EnumUnitType.kImperial Then
-                textHeight = CDbl(CurrentFormat.TextSizeInch)
+                textHeight = CurrentFormat.TextSizeInch
                 DrawingUnit = ZalviNex2021_Utility.Settings.EnumDrawingLengthUnit.kInch
             Else
-                textHeight = CDbl(CurrentFormat.TextSizeMM)
+                textHeight = CurrentFormat.TextSizeMM
                 DrawingUnit = ZalviNex2021_Utility.Settings.EnumDrawingLengthUnit.kMm
             End If
 
