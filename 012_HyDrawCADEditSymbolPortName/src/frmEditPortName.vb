@@ -273,7 +273,7 @@ Public Class frmEditPortName
                 For Each rbItm As TypedValue In rbports
                     ' Order matters: the first 1000 value is the port name and any later 1000
                     ' value the other name. The 1040 value is the display mode.
-                    If rbItm.TypeCode = 1000 Then
+                    If rbItm.TypeCode = DxfCode.ExtendedDataAsciiString Then
                         If count = 0 Then
                             StoredPortName = rbItm.Value
                         Else
@@ -281,7 +281,7 @@ Public Class frmEditPortName
                         End If
                         count += 1
                     End If
-                    If rbItm.TypeCode = 1040 Then
+                    If rbItm.TypeCode = DxfCode.ExtendedDataReal Then
                         Display = rbItm.Value
                     End If
                 Next
@@ -327,12 +327,12 @@ Public Class frmEditPortName
                 End If
 
                 rbports = New ResultBuffer
-                rbports.Add(New TypedValue(1001, "DualPortName"))
+                rbports.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "DualPortName"))
                 ' First-time data stores the visible text as the port name, with an empty other
                 ' name.
-                rbports.Add(New TypedValue(1000, oattref.TextString))
-                rbports.Add(New TypedValue(1000, ""))
-                rbports.Add(New TypedValue(1040, Display))
+                rbports.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, oattref.TextString))
+                rbports.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, ""))
+                rbports.Add(New TypedValue(DxfCode.ExtendedDataReal, Display))
                 Dim oobjid As ObjectId = acDoc.Database.RegAppTableId
                 Dim oReg As RegAppTable = DirectCast(oobjid.GetObject(OpenMode.ForWrite), RegAppTable)
                 ' An XData application name must exist in the RegAppTable before XData using it
@@ -518,11 +518,11 @@ Public Class frmEditPortName
             highestport = 3
         End If
         Dim rbports As New ResultBuffer
-        rbports.Add(New TypedValue(1001, "DualPortName"))
-        rbports.Add(New TypedValue(1000, PortName))
-        rbports.Add(New TypedValue(1000, OtherName))
+        rbports.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "DualPortName"))
+        rbports.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, PortName))
+        rbports.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, OtherName))
         ' The mode is written as a 1040 real. GetPortNameOfShape reads it back as a Double.
-        rbports.Add(New TypedValue(1040, highestport))
+        rbports.Add(New TypedValue(DxfCode.ExtendedDataReal, highestport))
         Dim oobjid As ObjectId = acDoc.Database.RegAppTableId
         Dim oReg As RegAppTable = DirectCast(oobjid.GetObject(OpenMode.ForWrite), RegAppTable)
         If oReg.Has(rbports.AsArray()(0).Value) = False Then
