@@ -1618,8 +1618,7 @@ Public Class HyDrawCommands
     ''' </summary>
     Private Function getPortNameShowHideoption(ByVal PortVisible As Boolean, ByRef ShowHide As Boolean) As Boolean
         Dim MyResManager As New RenneRo.ResManager()
-        Dim rstring As String = MyResManager.GetString("EnterOption")
-        Dim getKeyword As New PromptKeywordOptions(rstring)
+        Dim getKeyword As New PromptKeywordOptions(MyResManager.GetString("EnterOption"))
 
         getKeyword.Keywords.Add(MyResManager.GetString("PromptOptionShow"))
         getKeyword.Keywords.Add(MyResManager.GetString("PromptOptionHide"))

@@ -312,8 +312,7 @@ Public Class clsRibbonMenu
                                 ribTab.IsActive = True
                             End If
 
-                            Dim ribpanel As RibbonPanel = ribTab.Panels(0)
-                            RefreshConnectionIcons(ribpanel)
+                            RefreshConnectionIcons(ribTab.Panels(0))
                         End If
                     End If
                 Next
@@ -1523,8 +1522,7 @@ Public Class clsRibbonMenu
         Try
             ' Each ID is looked up with FindTab and hidden as a contextual tab.
             For Each TabId As String In HideTabID
-                Dim ribtab As RibbonTab = ribCntrl.FindTab(TabId)
-                ribCntrl.HideContextualTab(ribtab)
+                ribCntrl.HideContextualTab(ribCntrl.FindTab(TabId))
             Next
         Catch ex As System.Exception
         End Try
