@@ -484,8 +484,7 @@ Partial Public Class HelperClass
             ' For envelopes, the center comes from the ITEMID display text linked to the polyline.
             txt = SymbolShape.GetEnvDisplayTextHandle(oPolyLine, "ITEMID")
 
-            Dim oH As Handle = New Handle(CLng(txt))
-            PolyLineTextID = Application.DocumentManager.MdiActiveDocument.Database.GetObjectId(False, oH, idx)
+            PolyLineTextID = Application.DocumentManager.MdiActiveDocument.Database.GetObjectId(False, New Handle(CLng(txt)), idx)
 
             If PolyLineTextID.IsNull = False And PolyLineTextID.IsErased = False Then
 
