@@ -399,8 +399,7 @@ Public Class frmEditPortName
                 ' hidden row's PORT reference when OK is pressed.
                 Me.DataGridViewPorts.Rows(e.RowIndex).Visible = False
                 objid = DataGridViewPorts.Rows(e.RowIndex).Tag
-                Dim port As Long = objid.Handle.Value
-                DeletePortName(port)
+                DeletePortName(objid.Handle.Value)
             End If
         End If
     End Sub
