@@ -600,7 +600,7 @@ Friend Class FAddSymbol
                                         ItemIsIdCollection = ItemAttDef.ObjectId
                                     End If
                                 Else
-                                    Dim obj As Entity = CType(oEntity, Entity)
+                                    Dim obj As Entity = oEntity
                                     If obj.Visible = True Then
                                         Dim pointExt As Extents3d
                                         Try
@@ -752,7 +752,7 @@ Friend Class FAddSymbol
                         End If
 
                     Else
-                        Dim obj As Entity = CType(oEntity, Entity)
+                        Dim obj As Entity = oEntity
                         If obj.Visible = True Then
                             Dim pointExt As Extents3d = obj.GeometricExtents()
                             If FirstBound Then
@@ -934,7 +934,7 @@ Friend Class FAddSymbol
 
             rb = blkEntity.XData
             For Each resBuf As TypedValue In rb
-                If resBuf.TypeCode = 1001 Then
+                If resBuf.TypeCode = DxfCode.ExtendedDataRegAppName Then
                     If resBuf.Value.ToString.Contains("ID") Then
                         Dim RBIDEndWith As ResultBuffer
                         RBIDEndWith = blkEntity.GetXDataForApplication(resBuf.Value.ToString)
@@ -1332,10 +1332,10 @@ Friend Class FAddSymbol
                         oDbtext.Position = oExistingPosition
 
                         Dim XDataBuffer As New ResultBuffer
-                        XDataBuffer.Add(New TypedValue(1001, oTag))
-                        XDataBuffer.Add(New TypedValue(1000, "a"))
-                        XDataBuffer.Add(New TypedValue(1000, "b"))
-                        XDataBuffer.Add(New TypedValue(1071, Convert.ToInt32(show)))
+                        XDataBuffer.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, oTag))
+                        XDataBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, "a"))
+                        XDataBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, "b"))
+                        XDataBuffer.Add(New TypedValue(DxfCode.ExtendedDataInteger32, Convert.ToInt32(show)))
                         Dim acRegAppTbl As RegAppTable = acTempDoc.Database.RegAppTableId.GetObject(OpenMode.ForWrite)
 
 

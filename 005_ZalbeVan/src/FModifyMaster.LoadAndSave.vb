@@ -582,7 +582,7 @@ Partial Friend Class FModifyMaster
             For Each arg As TypedValue In blkEntity.XData
                 ' Type code 1001 entries hold the registered application names that the XData is
                 ' grouped under.
-                If arg.TypeCode = 1001 Then     ' Application Name
+                If arg.TypeCode = DxfCode.ExtendedDataRegAppName Then     ' Application Name
                     If arg.Value.ToString.Contains("ID") Then
                         Dim objResBuff As ResultBuffer = blkEntity.GetXDataForApplication(arg.Value.ToString)
                         If objResBuff IsNot Nothing Then

@@ -21,7 +21,7 @@ Partial Friend Class FModifyMaster
             If Not resbuf Is Nothing Then
                 Dim count As Integer = 0
                 For Each item As TypedValue In resbuf
-                    If item.TypeCode = 1000 Then
+                    If item.TypeCode = DxfCode.ExtendedDataAsciiString Then
                         If count = 0 Then
                             PortName = item.Value
                         Else
@@ -29,7 +29,7 @@ Partial Friend Class FModifyMaster
                         End If
                         count += 1
                     End If
-                    If item.TypeCode = 1040 Then
+                    If item.TypeCode = DxfCode.ExtendedDataReal Then
                         Display = item.Value
                     End If
                 Next
@@ -44,10 +44,10 @@ Partial Friend Class FModifyMaster
                     Display = 3
                 End If
                 resbuf = New ResultBuffer
-                resbuf.Add(New TypedValue(1001, "DualPortName"))
-                resbuf.Add(New TypedValue(1000, oattref.TextString))
-                resbuf.Add(New TypedValue(1000, String.Empty))
-                resbuf.Add(New TypedValue(1040, Display))
+                resbuf.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "DualPortName"))
+                resbuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, oattref.TextString))
+                resbuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, String.Empty))
+                resbuf.Add(New TypedValue(DxfCode.ExtendedDataReal, Display))
 
                 ' The application name must be in the RegApp table before XData under that name
                 ' can be attached, so it is registered on first use.
@@ -308,24 +308,24 @@ Partial Friend Class FModifyMaster
                     If resBuf Is Nothing = False Then
                         oText.UpgradeOpen()
                         For Each item As TypedValue In resBuf
-                            If item.TypeCode = 1000 Then
+                            If item.TypeCode = DxfCode.ExtendedDataAsciiString Then
                                 ' A rewrite is needed if any stored string differs from the new
                                 ' lowercase name.
                                 If item.Value <> SolenoidProps.ToLower Then
                                     chkSolenoid = True
                                 End If
-                            ElseIf item.TypeCode = 1071 Then
+                            ElseIf item.TypeCode = DxfCode.ExtendedDataInteger32 Then
                                 Solenoidname = item.Value
                             End If
 
                         Next
                         If chkSolenoid = True Then
                             resBuf = New ResultBuffer
-                            resBuf.Add(New TypedValue(1001, applicationName))
-                            resBuf.Add(New TypedValue(1000, SolenoidProps.ToLower))
-                            resBuf.Add(New TypedValue(1000, SolenoidProps.ToLower))
+                            resBuf.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, applicationName))
+                            resBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, SolenoidProps.ToLower))
+                            resBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, SolenoidProps.ToLower))
                             ' The 1071 value read above is carried over unchanged.
-                            resBuf.Add(New TypedValue(1071, Solenoidname))
+                            resBuf.Add(New TypedValue(DxfCode.ExtendedDataInteger32, Solenoidname))
 
                             oText.XData = resBuf
                         End If

@@ -300,13 +300,13 @@ Partial Friend Class FModifyMaster
         ' The 1001 application name must come first in the buffer, and the 1000 and 1040 values
         ' follow in a fixed order.
         xdata = New ResultBuffer
-        xdata.Add(New TypedValue(1001, "DualPortName"))
+        xdata.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "DualPortName"))
 
-        xdata.Add(New TypedValue(1000, PortName))
+        xdata.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, PortName))
 
-        xdata.Add(New TypedValue(1000, OtherName))
+        xdata.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, OtherName))
 
-        xdata.Add(New TypedValue(1040, alignment))
+        xdata.Add(New TypedValue(DxfCode.ExtendedDataReal, alignment))
 
         ' ObjectId.GetObject opens the record through the top transaction, which is otrans here.
         Dim oRegAppTable As RegAppTable = acDoc.Database.RegAppTableId.GetObject(OpenMode.ForWrite)

@@ -45,11 +45,11 @@ Partial Friend Class FModifyMaster
                                     For Each trb As TypedValue In resBuf
                                         ' DXF 1071 is a 32-bit integer xdata value. Any nonzero
                                         ' value converts to True.
-                                        If trb.TypeCode = 1071 Then
+                                        If trb.TypeCode = DxfCode.ExtendedDataInteger32 Then
                                             Visible = trb.Value
                                         End If
                                         ' DXF 1000 is a string xdata value.
-                                        If trb.TypeCode = 1000 Then
+                                        If trb.TypeCode = DxfCode.ExtendedDataAsciiString Then
                                             ' ValueCount is shared across all matching texts. Only
                                             ' the first two 1000 entries found anywhere set
                                             ' SolNameUS and then SolNameEU, and later ones are

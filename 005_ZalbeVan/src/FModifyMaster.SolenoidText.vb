@@ -77,12 +77,12 @@ Partial Class FModifyMaster
                             ' Group code 1001 must come first and name an application that is
                             ' registered in the RegAppTable before the XData is assigned. The
                             ' block below registers it when it is missing.
-                            resBuf.Add(New TypedValue(1001, RegAppName))
-                            resBuf.Add(New TypedValue(1000, SolUSName))
-                            resBuf.Add(New TypedValue(1000, SolEUName))
+                            resBuf.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, RegAppName))
+                            resBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, SolUSName))
+                            resBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, SolEUName))
                             ' Code 1071 holds a 32-bit integer, so the Boolean is stored as a
                             ' number.
-                            resBuf.Add(New TypedValue(1071, Convert.ToInt32(show)))
+                            resBuf.Add(New TypedValue(DxfCode.ExtendedDataInteger32, Convert.ToInt32(show)))
                             Dim acRegAppTbl As RegAppTable = acDoc.Database.RegAppTableId.GetObject(OpenMode.ForWrite)
                             If Not acRegAppTbl.Has(RegAppName) Then
                                 Dim acRegAppTblRec As New RegAppTableRecord()
@@ -244,8 +244,8 @@ Partial Class FModifyMaster
                         oSolDbText.ColorIndex = 2
 
                         Dim resBuf As New ResultBuffer()
-                        resBuf.Add(New TypedValue(1001, SolenoidXData))
-                        resBuf.Add(New TypedValue(1000, FunctionText))
+                        resBuf.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, SolenoidXData))
+                        resBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, FunctionText))
                         Dim acRegAppTbl As RegAppTable = acDoc.Database.RegAppTableId.GetObject(OpenMode.ForWrite)
                         If Not acRegAppTbl.Has(RegAppName) Then
                             Dim acRegAppTblRec As New RegAppTableRecord()
@@ -377,7 +377,7 @@ Partial Class FModifyMaster
                                         rBuffers = CType(oText, DBObject).XData
 
                                         For Each rb As TypedValue In rBuffers
-                                            If rb.TypeCode = 1001 Then
+                                            If rb.TypeCode = DxfCode.ExtendedDataRegAppName Then
                                                 vValue = rb.Value
 
                                                 If vValue.Contains("Function") = False Then solenoidNum = solenoidNum + 1

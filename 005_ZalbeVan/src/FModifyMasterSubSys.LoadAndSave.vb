@@ -488,7 +488,7 @@ Partial Friend Class FModifyMasterSubSys
                 ' Group code 1001 holds a registered application name in XData. A text counts as a
                 ' solenoid label when that name contains "ID" or "Function" (case-sensitive) and
                 ' the entity has data for that application.
-                If tv.TypeCode = 1001 Then
+                If tv.TypeCode = DxfCode.ExtendedDataRegAppName Then
                     If tv.Value.ToString.Contains("ID") Then
                         Dim xdataApps As ResultBuffer = blkEntity.GetXDataForApplication(tv.Value.ToString)
                         If xdataApps IsNot Nothing Then

@@ -368,10 +368,10 @@ Partial Friend Class FModifyMasterSubSys
                         ' Xdata layout is the app name, then the US name, the EU name, and the
                         ' show flag, in that order. Anything reading this xdata depends on that
                         ' order.
-                        XB.Add(New TypedValue(1001, strXappName))                      '1001 indicates the AppName is following
-                        XB.Add(New TypedValue(1000, SolUSName))
-                        XB.Add(New TypedValue(1000, SolEUName))
-                        XB.Add(New TypedValue(1071, Convert.ToInt32(show)))
+                        XB.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, strXappName))                      '1001 indicates the AppName is following
+                        XB.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, SolUSName))
+                        XB.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, SolEUName))
+                        XB.Add(New TypedValue(DxfCode.ExtendedDataInteger32, Convert.ToInt32(show)))
 
                         'If your AppName doesn't exist in the table it must be added and commited
 
@@ -597,8 +597,8 @@ Partial Friend Class FModifyMasterSubSys
                     acTextObj.TextString = strFunction
                     acTextObj.ColorIndex = 2
                     XB = New ResultBuffer
-                    XB.Add(New TypedValue(1001, strFunXappName))                      '1001 indicates the AppName is following
-                    XB.Add(New TypedValue(1000, strFunction))
+                    XB.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, strFunXappName))                      '1001 indicates the AppName is following
+                    XB.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, strFunction))
                     'If your AppName doesn't exist in the table it must be added and commited
 
                     Dim acRegAppId As ObjectId = acDoc.Database.RegAppTableId

@@ -183,10 +183,10 @@ Partial Class FModifyMasterSubSys
         ' second is the alternate name, and the 1040 entry is the display code.
         Dim oResBuf As New ResultBuffer
 
-        oResBuf.Add(New TypedValue(1001, "DualPortName"))
-        oResBuf.Add(New TypedValue(1000, PortName))
-        oResBuf.Add(New TypedValue(1000, OtherName))
-        oResBuf.Add(New TypedValue(1040, Display))
+        oResBuf.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "DualPortName"))
+        oResBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, PortName))
+        oResBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, OtherName))
+        oResBuf.Add(New TypedValue(DxfCode.ExtendedDataReal, Display))
 
         ' AutoCAD rejects XData whose application name is not registered, so the RegApp record is
         ' created once before XData is assigned.
@@ -302,7 +302,7 @@ Partial Class FModifyMasterSubSys
                 ' Every 1000 entry after the first is assigned to OtherName, so the last one wins.
                 ' Display changes only if a 1040 entry is present.
                 For Each oTypedValue As TypedValue In oResBuf
-                    If oTypedValue.TypeCode = 1000 Then
+                    If oTypedValue.TypeCode = DxfCode.ExtendedDataAsciiString Then
                         If TypeChk = 0 Then
                             PortName = CStr(oTypedValue.Value)
                         Else
@@ -311,7 +311,7 @@ Partial Class FModifyMasterSubSys
                         TypeChk += 1
                     End If
 
-                    If oTypedValue.TypeCode = 1040 Then
+                    If oTypedValue.TypeCode = DxfCode.ExtendedDataReal Then
                         Display = CDbl(oTypedValue.Value)
                     End If
                 Next
@@ -329,10 +329,10 @@ Partial Class FModifyMasterSubSys
 
                 Dim oResBufX As New ResultBuffer
 
-                oResBufX.Add(New TypedValue(1001, "DualPortName"))
-                oResBufX.Add(New TypedValue(1000, DirectCast(oattref, DBText).TextString))
-                oResBufX.Add(New TypedValue(1000, String.Empty))
-                oResBufX.Add(New TypedValue(1040, Display))
+                oResBufX.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "DualPortName"))
+                oResBufX.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, DirectCast(oattref, DBText).TextString))
+                oResBufX.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, String.Empty))
+                oResBufX.Add(New TypedValue(DxfCode.ExtendedDataReal, Display))
 
                 Dim oRegAppTable As RegAppTable = DirectCast(acDoc.Database.RegAppTableId.GetObject(Autodesk.AutoCAD.DatabaseServices.OpenMode.ForWrite), RegAppTable)
                 If oRegAppTable.Has(oResBufX.AsArray()(0).Value) = False Then

@@ -122,7 +122,7 @@ Partial Friend Class FModifyMasterSubSys
                                         Dim oTypedValue As TypedValue, strCode As String
                                         For Each oTypedValue In oResBuf
                                             ' 1001 marks a registered application name in XData.
-                                            If oTypedValue.TypeCode = 1001 Then
+                                            If oTypedValue.TypeCode = DxfCode.ExtendedDataRegAppName Then
                                                 strCode = oTypedValue.Value
                                                 If Not strCode.Contains("Function") Then
                                                     MaxSolnum = MaxSolnum + 1
@@ -215,10 +215,10 @@ Partial Friend Class FModifyMasterSubSys
                                         For Each oTypedValue In oResBuf
                                             ' 1071 is a 32-bit integer; any nonzero value makes
                                             ' Visible True.
-                                            If oTypedValue.TypeCode = 1071 Then
+                                            If oTypedValue.TypeCode = DxfCode.ExtendedDataInteger32 Then
                                                 Visible = oTypedValue.Value
                                             End If
-                                            If oTypedValue.TypeCode = 1000 Then
+                                            If oTypedValue.TypeCode = DxfCode.ExtendedDataAsciiString Then
                                                 ' SolCount spans all matching texts, so only the
                                                 ' first two 1000 strings found are used, the US name
                                                 ' first and the EU name second.

@@ -571,7 +571,7 @@ Friend Class FModifyPort
         Dim ms As BlockTableRecord
         ms = otrans.GetObject(bt(BlockTableRecord.ModelSpace), _
             OpenMode.ForWrite, False)
-        Dim myEnumerator As BlockTableRecordEnumerator = CType(ms, BlockTableRecord).GetEnumerator()
+        Dim myEnumerator As BlockTableRecordEnumerator = ms.GetEnumerator()
         Dim bIsFirst As Boolean = True
         Try
             While myEnumerator.MoveNext
@@ -700,7 +700,7 @@ Friend Class FModifyPort
 
                     Dim btr As BlockTableRecord
                     btr = startTransaction.GetObject(bt(BlockTableRecord.ModelSpace), OpenMode.ForRead)
-                    Dim myEnumerator As BlockTableRecordEnumerator = CType(btr, BlockTableRecord).GetEnumerator()
+                    Dim myEnumerator As BlockTableRecordEnumerator = btr.GetEnumerator()
                     Dim ent As DBObject, oblkRef As BlockReference
                     While myEnumerator.MoveNext
                         ent = startTransaction.GetObject(myEnumerator.Current,
@@ -710,7 +710,7 @@ Friend Class FModifyPort
                             If oblkRef.Name.ToUpper = "PORT" Then
 
                                 Dim oAttrCollection As AttributeCollection
-                                oAttrCollection = CType(oblkRef, BlockReference).AttributeCollection
+                                oAttrCollection = oblkRef.AttributeCollection
                                 Dim oattref As AttributeReference
                                 Dim AI As Integer
                                 For AI = 0 To oAttrCollection.Count - 1
@@ -786,7 +786,7 @@ Friend Class FModifyPort
 
             Dim btr As BlockTableRecord
             btr = startTransaction.GetObject(bt(BlockTableRecord.ModelSpace), OpenMode.ForRead)
-            Dim myEnumerator As BlockTableRecordEnumerator = CType(btr, BlockTableRecord).GetEnumerator()
+            Dim myEnumerator As BlockTableRecordEnumerator = btr.GetEnumerator()
             Dim ent As DBObject, oblkRef As BlockReference
             While myEnumerator.MoveNext
                 ent = startTransaction.GetObject(myEnumerator.Current,
@@ -797,7 +797,7 @@ Friend Class FModifyPort
                     If oblkRef.Name.ToUpper = "PORT" Then
 
                         Dim oAttrCollection As AttributeCollection
-                        oAttrCollection = CType(oblkRef, BlockReference).AttributeCollection
+                        oAttrCollection = oblkRef.AttributeCollection
                         Dim oattref As AttributeReference
                         Dim AI As Integer
                         For AI = 0 To oAttrCollection.Count - 1
@@ -854,9 +854,9 @@ Friend Class FModifyPort
 
         Dim oResultBuffer1 As ResultBuffer
         oResultBuffer1 = New ResultBuffer()
-        oResultBuffer1.Add(New TypedValue(1001, "PortName"))
-        oResultBuffer1.Add(New TypedValue(1000, PortName))
-        oResultBuffer1.Add(New TypedValue(1040, Display))
+        oResultBuffer1.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "PortName"))
+        oResultBuffer1.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, PortName))
+        oResultBuffer1.Add(New TypedValue(DxfCode.ExtendedDataReal, Display))
 
         Dim RegAppId As ObjectId = acDoc.Database.RegAppTableId
         Dim acRegAppTbl As RegAppTable
@@ -907,7 +907,7 @@ Friend Class FModifyPort
                 bt = startTransaction.GetObject(acDoc.Database.BlockTableId, OpenMode.ForRead)
                 Dim btr As BlockTableRecord
                 btr = startTransaction.GetObject(bt(BlockTableRecord.ModelSpace), OpenMode.ForRead)
-                Dim myEnumerator As BlockTableRecordEnumerator = CType(btr, BlockTableRecord).GetEnumerator()
+                Dim myEnumerator As BlockTableRecordEnumerator = btr.GetEnumerator()
                 Dim ent As DBObject, oblkRef As BlockReference
                 While myEnumerator.MoveNext
                     ent = startTransaction.GetObject(myEnumerator.Current,
@@ -919,7 +919,7 @@ Friend Class FModifyPort
                             Dim RowIndex As Integer
                             RowIndex = DataGridViewPorts.Rows.Add()
                             Dim oAttrCollection As AttributeCollection
-                            oAttrCollection = CType(oblkRef, BlockReference).AttributeCollection
+                            oAttrCollection = oblkRef.AttributeCollection
                             Dim oattref As AttributeReference
                             Dim AI As Integer
                             For AI = 0 To oAttrCollection.Count - 1
@@ -979,11 +979,11 @@ Friend Class FModifyPort
                 Dim oTypeValue As TypedValue
                 Dim ctr As Integer = 0
                 For Each oTypeValue In oResultBuffer
-                    If oTypeValue.TypeCode = 1000 Then
+                    If oTypeValue.TypeCode = DxfCode.ExtendedDataAsciiString Then
                         If ctr = 0 Then PortName = oTypeValue.Value
                         ctr = ctr + 1
                     End If
-                    If oTypeValue.TypeCode = 1040 Then Display = oTypeValue.Value
+                    If oTypeValue.TypeCode = DxfCode.ExtendedDataReal Then Display = oTypeValue.Value
 
                 Next
             Else
@@ -996,10 +996,10 @@ Friend Class FModifyPort
                 End If
                 Dim oResultBuffer1 As ResultBuffer
                 oResultBuffer1 = New ResultBuffer()
-                oResultBuffer1.Add(New TypedValue(1001, "PortName"))
-                oResultBuffer1.Add(New TypedValue(1000, CType(oattref, DBText).TextString))
-                oResultBuffer1.Add(New TypedValue(1000, String.Empty))
-                oResultBuffer1.Add(New TypedValue(1040, Display))
+                oResultBuffer1.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "PortName"))
+                oResultBuffer1.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, CType(oattref, DBText).TextString))
+                oResultBuffer1.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, String.Empty))
+                oResultBuffer1.Add(New TypedValue(DxfCode.ExtendedDataReal, Display))
                 Dim RegAppId As ObjectId = acDoc.Database.RegAppTableId
                 Dim acRegAppTbl As RegAppTable
                 acRegAppTbl = RegAppId.GetObject(OpenMode.ForWrite)
@@ -1126,7 +1126,7 @@ Friend Class FModifyPort
 
             Dim btr As BlockTableRecord
             btr = startTransaction.GetObject(bt(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
-            Dim myEnumerator As BlockTableRecordEnumerator = CType(btr, BlockTableRecord).GetEnumerator()
+            Dim myEnumerator As BlockTableRecordEnumerator = btr.GetEnumerator()
             Dim ent As DBObject, oblkRef As BlockReference
             While myEnumerator.MoveNext
                 ent = startTransaction.GetObject(myEnumerator.Current,
@@ -1312,11 +1312,11 @@ Friend Class FModifyPort
                 Dim ms As BlockTableRecord
                 ms = otrans.GetObject(bt(BlockTableRecord.ModelSpace), _
                     OpenMode.ForWrite, False)
-                Dim myEnumerator As BlockTableRecordEnumerator = CType(ms, BlockTableRecord).GetEnumerator()
+                Dim myEnumerator As BlockTableRecordEnumerator = ms.GetEnumerator()
                 Dim myEnumerator1 As BlockTableRecordEnumerator = Nothing
 
                 Try
-                    myEnumerator1 = CType(ms, BlockTableRecord).GetEnumerator()
+                    myEnumerator1 = ms.GetEnumerator()
                     While myEnumerator1.MoveNext
                         Dim ent As Entity = CType(otrans.GetObject(myEnumerator1.Current, OpenMode.ForRead, False), Entity)
                         If TypeOf ent Is AttributeDefinition Then
@@ -1385,11 +1385,11 @@ Friend Class FModifyPort
             Dim ms As BlockTableRecord
             ms = otrans.GetObject(bt(BlockTableRecord.ModelSpace), _
                 OpenMode.ForWrite, False)
-            Dim myEnumerator As BlockTableRecordEnumerator = CType(ms, BlockTableRecord).GetEnumerator()
+            Dim myEnumerator As BlockTableRecordEnumerator = ms.GetEnumerator()
             Dim myEnumerator1 As BlockTableRecordEnumerator = Nothing
 
             Try
-                myEnumerator1 = CType(ms, BlockTableRecord).GetEnumerator()
+                myEnumerator1 = ms.GetEnumerator()
                 While myEnumerator1.MoveNext
                     Dim objid As ObjectId = myEnumerator1.Current
                     Dim ent As Entity = CType(otrans.GetObject(objid, OpenMode.ForRead, False), Entity)
@@ -1473,11 +1473,11 @@ Friend Class FModifyPort
             Dim ms As BlockTableRecord
             ms = otrans.GetObject(bt(BlockTableRecord.ModelSpace), _
                 OpenMode.ForWrite, False)
-            Dim myEnumerator As BlockTableRecordEnumerator = CType(ms, BlockTableRecord).GetEnumerator()
+            Dim myEnumerator As BlockTableRecordEnumerator = ms.GetEnumerator()
             Dim myEnumerator1 As BlockTableRecordEnumerator = Nothing
 
             Try
-                myEnumerator1 = CType(ms, BlockTableRecord).GetEnumerator()
+                myEnumerator1 = ms.GetEnumerator()
                 While myEnumerator1.MoveNext
                     Dim objid As ObjectId = myEnumerator1.Current
                     Dim ent As Entity = CType(otrans.GetObject(objid, OpenMode.ForRead, False), Entity)
@@ -1525,11 +1525,11 @@ Friend Class FModifyPort
                 Dim ms As BlockTableRecord
                 ms = otrans.GetObject(bt(BlockTableRecord.ModelSpace), _
                     OpenMode.ForWrite, False)
-                Dim myEnumerator As BlockTableRecordEnumerator = CType(ms, BlockTableRecord).GetEnumerator()
+                Dim myEnumerator As BlockTableRecordEnumerator = ms.GetEnumerator()
                 Dim myEnumerator1 As BlockTableRecordEnumerator = Nothing
 
                 Try
-                    myEnumerator1 = CType(ms, BlockTableRecord).GetEnumerator()
+                    myEnumerator1 = ms.GetEnumerator()
                     While myEnumerator1.MoveNext
                         Dim objid As ObjectId = myEnumerator1.Current
                         Dim ent As Entity = CType(otrans.GetObject(objid, OpenMode.ForRead, False), Entity)

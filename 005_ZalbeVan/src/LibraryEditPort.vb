@@ -318,10 +318,10 @@ Public Class LibraryEditPort
         ' XData layout: 1001 is the app name, the first 1000 is the port name, the second 1000 is
         ' the other name, and 1040 is the display code. GetPortNameOfShape depends on this order.
         Dim oResultBuffer As New ResultBuffer
-        oResultBuffer.Add(New TypedValue(1001, "DualPortName"))
-        oResultBuffer.Add(New TypedValue(1000, PortName))
-        oResultBuffer.Add(New TypedValue(1000, OtherName))
-        oResultBuffer.Add(New TypedValue(1040, Display))
+        oResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "DualPortName"))
+        oResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, PortName))
+        oResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, OtherName))
+        oResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataReal, Display))
 
         Dim id As ObjectId = acDoc.Database.RegAppTableId
         Dim rat As RegAppTable = id.GetObject(OpenMode.ForWrite)
@@ -442,12 +442,12 @@ Public Class LibraryEditPort
             If oResultBuffer IsNot Nothing Then
                 Dim i As Integer = 0
                 For Each oRData As TypedValue In oResultBuffer
-                    If oRData.TypeCode = 1000 Then
+                    If oRData.TypeCode = DxfCode.ExtendedDataAsciiString Then
                         ' The first 1000 value is the port name. Any later one is the other name.
                         If i = 0 Then PortName = oRData.Value Else OtherName = oRData.Value
                         i = i + 1
                     End If
-                    If oRData.TypeCode = 1040 Then
+                    If oRData.TypeCode = DxfCode.ExtendedDataReal Then
                         Display = oRData.Value
                     End If
                 Next
@@ -464,11 +464,11 @@ Public Class LibraryEditPort
                     Display = 3
                 End If
                 oResultBuffer = New ResultBuffer
-                oResultBuffer.Add(New TypedValue(1001, "DualPortName"))
-                oResultBuffer.Add(New TypedValue(1000, oattref.TextString))
-                oResultBuffer.Add(New TypedValue(1000, String.Empty))
+                oResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "DualPortName"))
+                oResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, oattref.TextString))
+                oResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, String.Empty))
 
-                oResultBuffer.Add(New TypedValue(1040, Display))
+                oResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataReal, Display))
                 id = acDoc.Database.RegAppTableId
                 Dim rat As RegAppTable = id.GetObject(OpenMode.ForWrite)
                 If rat.Has(oResultBuffer.AsArray()(0).Value) = False Then

@@ -631,11 +631,11 @@ Public Class SubSystemSymbol
                 Dim TV As TypedValue
                 While enumrator.MoveNext
                     TV = enumrator.Current
-                    If TV.TypeCode = 1000 Then
+                    If TV.TypeCode = DxfCode.ExtendedDataAsciiString Then
                         Posittion = TV.Value.ToString
-                    ElseIf TV.TypeCode = 1040 Then
+                    ElseIf TV.TypeCode = DxfCode.ExtendedDataReal Then
                         oCnt = TV.Value
-                    ElseIf TV.TypeCode = 1041 Then
+                    ElseIf TV.TypeCode = DxfCode.ExtendedDataDist Then
                         PortAlignment = TV.Value
                     End If
                 End While
@@ -660,10 +660,10 @@ Public Class SubSystemSymbol
             Dim objResultBuffer As ResultBuffer
             Dim oRegAppName As RegAppTableRecord
             objResultBuffer = New ResultBuffer
-            objResultBuffer.Add(New TypedValue(1001, "EnvelopeData"))
-            objResultBuffer.Add(New TypedValue(1000, oEnvelopeID.Handle.Value.ToString()))
-            objResultBuffer.Add(New TypedValue(1040, CDbl(Positon)))
-            objResultBuffer.Add(New TypedValue(1041, PortAlignment))
+            objResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "EnvelopeData"))
+            objResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, oEnvelopeID.Handle.Value.ToString()))
+            objResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataReal, CDbl(Positon)))
+            objResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataDist, PortAlignment))
             oAppTable = acTempDoc.Database.RegAppTableId.GetObject(OpenMode.ForWrite)
             ' AsArray()(0) is the 1001 group, so its value is the application name. The name must
             ' be registered in the RegAppTable before xdata using it can be attached.
