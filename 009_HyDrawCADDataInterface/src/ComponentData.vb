@@ -227,9 +227,8 @@ Public Class ComponentData
                 Dim Key2Condition As String = SearchCondition(1)
                 Dim Key3Condition As String = SearchCondition(2)
 
-                Dim oDt As DataTable = returnClientHyDraw32BitDataService().GetAcessoryList(ApplicationID, compTypeId, modelCode, manufacurer, ModelsWithSymbols, Key1Internalname, Key1value, Key2Internalname, Key2value, Key3Internalname, Key3value, Key4Internalname, Key4value, Key5Internalname, UnitType, Key1Condition, Key2Condition, Key3Condition)
+                Return returnClientHyDraw32BitDataService().GetAcessoryList(ApplicationID, compTypeId, modelCode, manufacurer, ModelsWithSymbols, Key1Internalname, Key1value, Key2Internalname, Key2value, Key3Internalname, Key3value, Key4Internalname, Key4value, Key5Internalname, UnitType, Key1Condition, Key2Condition, Key3Condition)
 
-                Return oDt
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") + ex.Message)
                 Return Nothing
@@ -2954,17 +2953,14 @@ Public Class ComponentData
     ''' mode.
     ''' </summary>
     Public Function GetCavities(Optional ByVal Definedby As String = "", Optional ByVal Name As String = "") As DataTable
-        Dim oTable As DataTable = oDataComponent.GetCavities(Definedby, Name)
-        Return oTable
+        Return oDataComponent.GetCavities(Definedby, Name)
     End Function
     Public Function GetCavitiesDefinedBy() As DataTable
-        Dim oTable As DataTable = oDataComponent.GetCavitiesDefinedBy()
-        Return oTable
+        Return oDataComponent.GetCavitiesDefinedBy()
 
     End Function
     Public Function SelectOrificeData(ByVal ApplicationID As Integer, ByVal oCompID As Integer, ByVal UnitType As HyDrawSystem.Utilities.EnumUnitType) As DataTable
-        Dim oTable As DataTable = oDataComponent.SelectOrificeData(ApplicationID, oCompID, UnitType)
-        Return oTable
+        Return oDataComponent.SelectOrificeData(ApplicationID, oCompID, UnitType)
     End Function
     Public Function GetComponentGroupInternalName(ByVal CompGroupName As String) As String
         Return oDataComponent.GetComponentTypeGroupFromCompGroupInternalName(CompGroupName)

@@ -972,7 +972,7 @@ Public Class FComponentSelect
         Dim oDataUnitName As String
         Dim oToDataBaseUnit As Integer
         Dim Convertedvalue As String
-        Dim Convmin As String
+        Dim ConvertedMax As String
         Dim CommonGenData As New HyDrawGenData
 
         For i As Integer = 0 To SearchCriteria.Length - 1 Step 3
@@ -1007,8 +1007,8 @@ Public Class FComponentSelect
 
                     If Not MaxSearchCriteria Is Nothing Then
                         If Not MaxSearchCriteria = "" Then
-                            Convmin = CommonGenData.GetConvertedValue(MaxSearchCriteria, PrimaryUnitID, oToDataBaseUnit)
-                            SearchCriteria(i + 2) = Convmin
+                            ConvertedMax = CommonGenData.GetConvertedValue(MaxSearchCriteria, PrimaryUnitID, oToDataBaseUnit)
+                            SearchCriteria(i + 2) = ConvertedMax
                         End If
                     End If
 
@@ -1036,7 +1036,7 @@ Public Class FComponentSelect
         Dim UnitUtils As New HyDrawCAD2021_Utility.HyDrawUnits(doc, False)
         Dim oToDataBaseUnit As Integer
         Dim Convertedvalue As String
-        Dim Convmin As String
+        Dim ConvertedMax As String
         Dim CommonGenData As New HyDrawGenData
         Dim oFPTUnitTable As New Collection
         MDataInterface.GetFPTUnitCollection(oFPTUnitTable)
@@ -1082,8 +1082,8 @@ Public Class FComponentSelect
 
                         If Not MaxSearchCriteria Is Nothing Then
                             If Not MaxSearchCriteria = "" Then
-                                Convmin = CommonGenData.GetConvertedValue(MaxSearchCriteria, PrimaryUnitID, oToDataBaseUnit)
-                                MaxSearchCriteria = Convmin
+                                ConvertedMax = CommonGenData.GetConvertedValue(MaxSearchCriteria, PrimaryUnitID, oToDataBaseUnit)
+                                MaxSearchCriteria = ConvertedMax
                                 SearchCriteria(i + 2) = MaxSearchCriteria
                             End If
                         End If
@@ -1261,23 +1261,23 @@ Public Class FComponentSelect
         ' before the dialog is shown.
         oFComponentSelect.dataComponent = New ComponentData()
 
-        Dim compType As String = DirectCast(Component, Component).InternalProperties("ComponentType").Value
-        Dim shapename As String = DirectCast(Component, Component).InternalProperties.Item("SymbolName").Value
-        Dim libname As String = DirectCast(Component, Component).InternalProperties.Item("LibraryName").Value
+        Dim compType As String = Component.InternalProperties("ComponentType").Value
+        Dim shapename As String = Component.InternalProperties.Item("SymbolName").Value
+        Dim libname As String = Component.InternalProperties.Item("LibraryName").Value
 
         oFComponentSelect.IsEvalVersion = IsEvalVersion
         oFComponentSelect.compType = compType
         oFComponentSelect.shapeName = shapename
         oFComponentSelect.libName = libname
-        oFComponentSelect.oDesignData = DirectCast(Component, Component).DesignData
-        oFComponentSelect.oModelData = DirectCast(Component, Component).ModelData
+        oFComponentSelect.oDesignData = Component.DesignData
+        oFComponentSelect.oModelData = Component.ModelData
         oFComponentSelect.UnitType = UnitType
         oFComponentSelect.HyDrawLicenceSerialNo = HyDrawSerialNumber
         oFComponentSelect.HyDrawVersionNumber = HyDrawVersion
         oFComponentSelect.IsSubSystem = HyDrawSubsystem
 
         Dim CGen As New HyDrawGenData()
-        oFComponentSelect.ApplicationId = CGen.GetApplicationID(DirectCast(Component, Component).Application)
+        oFComponentSelect.ApplicationId = CGen.GetApplicationID(Component.Application)
         CGen.Dispose()
         CGen = Nothing
 

@@ -1058,8 +1058,7 @@ Public Class HyDrawComponentDataService
         Try
 
             Dim strCulture As String = oResManager.GetCurrentCulture.ToString
-            Dim _datatable As DataTable = client.GetCompTypeGroup(AppID, isAccessory, isSubSystem)
-            Return _datatable
+            Return client.GetCompTypeGroup(AppID, isAccessory, isSubSystem)
         Catch ex As Exception
             ProcessServiceException(ex)
             Return Nothing
@@ -1125,8 +1124,7 @@ Public Class HyDrawComponentDataService
 
         'Call webservice method from client connection
         Try
-            Dim _dataTable As DataTable = client.GetTableData(TableName)
-            Return _dataTable
+            Return client.GetTableData(TableName)
         Catch ex As Exception
             ProcessServiceException(ex)
             Return Nothing

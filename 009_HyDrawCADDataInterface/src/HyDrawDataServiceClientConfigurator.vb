@@ -55,9 +55,8 @@ Public Class HyDrawDataServiceClientConfigurator
         Dim binding As WSHttpBinding = GetConfiguredBinding1(1)
         Dim address As EndpointAddress = New EndpointAddress( _
         serviceModelGroup.Client.Endpoints(1).Address)
-        Dim client As HyDrawCAD_DataInterface.HyDraw32BitDataService.HyDrawCAD80032BitDataServiceClient = New HyDrawCAD_DataInterface.HyDraw32BitDataService.HyDrawCAD80032BitDataServiceClient(binding, address)
+        Return New HyDrawCAD_DataInterface.HyDraw32BitDataService.HyDrawCAD80032BitDataServiceClient(binding, address)
 
-        Return client
     End Function
     ''' <summary>
     ''' Copies the settings of the configured binding at BindingIndex into a binding built in code,

@@ -190,8 +190,7 @@ Public Class SymbolLibraryData
     Public Function GetMenuData() As DataTable
         If MDataInterface.UseWCFService() Then
             Try
-                Dim rslt As DataTable = returnClientHyDraw32BitDataService().GetMenuData()
-                Return rslt
+                Return returnClientHyDraw32BitDataService().GetMenuData()
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 ' Callers must handle Nothing, which comes back when the service call fails.
