@@ -165,12 +165,12 @@ Partial Public Class HyDrawObjectsManager
                 ' updated through ByRef.
                 If CheckPortEnvelopeIntersection(oEnvLine, oPortBlockRef, iPortPosion) Then
                     oXData = New ResultBuffer
-                    oXData.Add(New TypedValue(1001, "EnvelopeData"))
+                    oXData.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "EnvelopeData"))
                     ' The envelope is stored as its handle value written as a decimal string,
                     ' followed by the side code as a real and the label flag as a distance.
-                    oXData.Add(New TypedValue(1000, oEnvLine.ObjectId.Handle.Value.ToString))
-                    oXData.Add(New TypedValue(1040, iPortPosion))
-                    oXData.Add(New TypedValue(1041, bShowLabel))
+                    oXData.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, oEnvLine.ObjectId.Handle.Value.ToString))
+                    oXData.Add(New TypedValue(DxfCode.ExtendedDataReal, iPortPosion))
+                    oXData.Add(New TypedValue(DxfCode.ExtendedDataDist, bShowLabel))
                 End If
             Next
             ' AutoCAD rejects xdata whose application name is not in the RegApp table, so the
@@ -202,7 +202,7 @@ Partial Public Class HyDrawObjectsManager
             Dim filList(0) As TypedValue
             ' The filter matches entities that carry xdata registered under this application
             ' name, anywhere in the drawing.
-            filList(0) = New TypedValue(1001, "VESTHyDrawEnv")
+            filList(0) = New TypedValue(DxfCode.ExtendedDataRegAppName, "VESTHyDrawEnv")
             Dim sFilter As New Autodesk.AutoCAD.EditorInput.SelectionFilter(filList)
             Dim acSSPrompt As PromptSelectionResult = acDoc.Editor.SelectAll(sFilter)
             Dim acSSet As SelectionSet = acSSPrompt.Value
@@ -353,7 +353,7 @@ Partial Public Class HyDrawObjectsManager
                 If Not bWasWrite Then oEntity.UpgradeOpen()
                 ' Setting XData to just the application-name group removes that application's
                 ' data from the entity. Data held under other application names is left alone.
-                oEntity.XData = New ResultBuffer(New TypedValue() {New TypedValue(1001, "HyDrawNetInfo")})
+                oEntity.XData = New ResultBuffer(New TypedValue() {New TypedValue(DxfCode.ExtendedDataRegAppName, "HyDrawNetInfo")})
                 If Not bWasWrite Then oEntity.DowngradeOpen()
             End If
         Catch ex As System.Exception

@@ -189,9 +189,9 @@ Partial Public Class HyDrawObjectsManager
 
                                 '---- Initiate X-Data to add in the BOM object ----
                                 Dim commands As Autodesk.AutoCAD.DatabaseServices.ResultBuffer = New Autodesk.AutoCAD.DatabaseServices.ResultBuffer()
-                                commands.Add(New TypedValue(1001, "VESTHyDrawPartsList")) '---- X-Data name 
+                                commands.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "VESTHyDrawPartsList")) '---- X-Data name 
                                 ' Group code 1040 is the XData real-number code.
-                                commands.Add(New TypedValue(1040, 0.0)) '----X-Data Sub-Name
+                                commands.Add(New TypedValue(DxfCode.ExtendedDataReal, 0.0)) '----X-Data Sub-Name
                                 aTable.XData = commands
                             End If
                         End If

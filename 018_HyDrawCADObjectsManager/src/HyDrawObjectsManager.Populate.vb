@@ -53,7 +53,7 @@ Partial Public Class HyDrawObjectsManager
             ' Group code 1001 is the XData application name, so this selects every entity carrying
             ' XData under that name. Symbols are read here and environment objects in a second
             ' pass below.
-            sfilterlist.SetValue(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1001, "VESTHyDraw"), 0)
+            sfilterlist.SetValue(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.ExtendedDataRegAppName, "VESTHyDraw"), 0)
             Dim obj1 As ObjectId
             Dim oEnt1 As Entity
             acSSFPoly = New SelectionFilter(sfilterlist)
@@ -87,7 +87,7 @@ Partial Public Class HyDrawObjectsManager
 
 
             Dim sfilterlistEnv(0) As Autodesk.AutoCAD.DatabaseServices.TypedValue
-            sfilterlistEnv.SetValue(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1001, "VESTHyDrawEnv"), 0)
+            sfilterlistEnv.SetValue(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.ExtendedDataRegAppName, "VESTHyDrawEnv"), 0)
             acSSFPoly = New SelectionFilter(sfilterlistEnv)
 
             acSSPrompt = acDocEdt2.SelectAll(acSSFPoly)
@@ -150,7 +150,7 @@ Partial Public Class HyDrawObjectsManager
 
             acCurDb1 = ActiveDWGDocument.Database
             acDocEdt2 = ActiveDWGDocument.Editor
-            sfilterlist.SetValue(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1001, "VESTHyDraw"), 0)
+            sfilterlist.SetValue(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.ExtendedDataRegAppName, "VESTHyDraw"), 0)
             Dim obj1 As ObjectId
             Dim oEnt1 As Entity
             acSSFPoly = New SelectionFilter(sfilterlist)
@@ -181,7 +181,7 @@ Partial Public Class HyDrawObjectsManager
 
 
             Dim sfilterlistEnv(0) As Autodesk.AutoCAD.DatabaseServices.TypedValue
-            sfilterlistEnv.SetValue(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1001, "VESTHyDrawEnv"), 0)
+            sfilterlistEnv.SetValue(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.ExtendedDataRegAppName, "VESTHyDrawEnv"), 0)
             acSSFPoly = New SelectionFilter(sfilterlistEnv)
 
             acSSPrompt = acDocEdt2.SelectAll(acSSFPoly)

@@ -42,7 +42,7 @@ Partial Public Class HyDrawObjectsManager
         '-----------------------------------------------------------------------------
 
         '-----------------------------------------------------------------------------
-        acSSetVals(0) = New TypedValue(1001, "VESTHyDrawPartsList")
+        acSSetVals(0) = New TypedValue(DxfCode.ExtendedDataRegAppName, "VESTHyDrawPartsList")
 
         '--------------------------------------------------------------------------------
         '   Crea il filtro di selezione per i biglietti e lo passa alla funzione
@@ -190,7 +190,7 @@ Partial Public Class HyDrawObjectsManager
         ' The 1001 application name must come first, followed by the 1004 binary chunks in order.
         ' A reader has to join the chunks before decoding UTF-8, because a chunk boundary can fall
         ' inside a multi-byte character.
-        rbuff.Add(New TypedValue(1001, AppName))
+        rbuff.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, AppName))
 
         Dim x As New System.Text.UTF8Encoding
         ' Each binary chunk holds at most 127 bytes.
@@ -208,7 +208,7 @@ Partial Public Class HyDrawObjectsManager
             ' chunk of that size.
             If (start < bytes.Length - 127) Then
                 Array.Copy(bytes, start, buffer, 0, 127)
-                rbuff.Add(New TypedValue(1004, buffer))
+                rbuff.Add(New TypedValue(DxfCode.ExtendedDataBinaryChunk, buffer))
                 start = start + 127
             ElseIf (start < bytes.Length) Then
                 ' We need to define a smaller buffer here
@@ -217,7 +217,7 @@ Partial Public Class HyDrawObjectsManager
                 ' left over from a full-size buffer.
                 ReDim buffer(tmpSize - 1)
                 Array.Copy(bytes, start, buffer, 0, tmpSize)
-                rbuff.Add(New TypedValue(1004, buffer))
+                rbuff.Add(New TypedValue(DxfCode.ExtendedDataBinaryChunk, buffer))
                 start = start + 127
             End If
         Next
@@ -345,7 +345,7 @@ Partial Public Class HyDrawObjectsManager
             Dim oConnectionProperty As HyDrawCAD_Connections.ConnectionProperties = New HyDrawCAD_Connections.ConnectionProperties(ActiveDWGDocument)
             ''$$$$$$$$$$$$$$end symbols$$$$$$$$$$$$$$$$$$$$$$$$$$$
 
-            acTypValAr(0) = New TypedValue(1001, "VESTHyDraw") ' si aggiunge all'array il type value che filtra le entita' aventi xdata
+            acTypValAr(0) = New TypedValue(DxfCode.ExtendedDataRegAppName, "VESTHyDraw") ' si aggiunge all'array il type value che filtra le entita' aventi xdata
             acSelFtr = New SelectionFilter(acTypValAr)
             acSSPrompt = ActiveDWGDocument.Editor.SelectAll(acSelFtr)
             If acSSPrompt.Status = PromptStatus.OK Then acSSet = acSSPrompt.Value
@@ -396,7 +396,7 @@ Partial Public Class HyDrawObjectsManager
             acTypValAr = New TypedValue(0) {}
             ' Second pass: envelope polylines tagged with the envelope application name, including
             ' those with no connections.
-            acTypValAr(0) = New TypedValue(1001, "VESTHyDrawEnv") ' si aggiunge all'array il type value che filtra le entita' aventi xdata dei buttafuori
+            acTypValAr(0) = New TypedValue(DxfCode.ExtendedDataRegAppName, "VESTHyDrawEnv") ' si aggiunge all'array il type value che filtra le entita' aventi xdata dei buttafuori
             acSelFtr = New SelectionFilter(acTypValAr)
             acSSPrompt = ActiveDWGDocument.Editor.SelectAll(acSelFtr)
             ' The set is cleared so that a failed second selection does not reprocess the first

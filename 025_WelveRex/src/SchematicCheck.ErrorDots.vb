@@ -60,7 +60,7 @@ Partial Public Class SchematicCheck
                     Dim filterList(0) As TypedValue
                     ' Group code 1001 is the xdata application name, so this selects every entity
                     ' carrying xdata registered as HyDrawTerminator.
-                    filterList(0) = New TypedValue(1001, "HyDrawTerminator")
+                    filterList(0) = New TypedValue(DxfCode.ExtendedDataRegAppName, "HyDrawTerminator")
                     Dim oSelFilter As SelectionFilter = New SelectionFilter(filterList)
                     Dim oPromptSelectionResult As PromptSelectionResult = oDoc.Editor.SelectAll(oSelFilter)
                     Dim oSelSet As SelectionSet = oPromptSelectionResult.Value
@@ -301,8 +301,8 @@ Partial Public Class SchematicCheck
 
             Dim rb1 As New ResultBuffer
             ' The 1001 entry naming the application must come before the 1000 string value.
-            rb1.Add(New TypedValue(1001, "SchematicCheckErrorDot"))
-            rb1.Add(New TypedValue(1000, "SchematicCheckErrorDot"))
+            rb1.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "SchematicCheckErrorDot"))
+            rb1.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, "SchematicCheckErrorDot"))
             ErrorDotBlkRef.XData = rb1
         Catch ex As System.Exception
         End Try

@@ -301,7 +301,7 @@ Partial Public Class SchematicCheck
             Dim oFilterValuePair(0) As TypedValue
             ' DXF code 1001 is the XData application name, so only entities that carry
             ' HyDrawTerminator XData are selected.
-            oFilterValuePair.SetValue(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1001, "HyDrawTerminator"), 0)
+            oFilterValuePair.SetValue(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.ExtendedDataRegAppName, "HyDrawTerminator"), 0)
             Dim oFilter As SelectionFilter = New SelectionFilter(oFilterValuePair)
             Dim PromptSsetRes As PromptSelectionResult = oDoc.Editor.SelectAll(oFilter)
             Dim oSset As SelectionSet = PromptSsetRes.Value

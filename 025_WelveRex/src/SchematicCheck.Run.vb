@@ -226,7 +226,7 @@ Partial Public Class SchematicCheck
             Dim pFltrVals(0) As TypedValue
             ' Group code 1001 is the xdata application name, so this selects every entity carrying
             ' xdata for SchematicCheckErrorDot.
-            pFltrVals(0) = New TypedValue(1001, "SchematicCheckErrorDot")
+            pFltrVals(0) = New TypedValue(DxfCode.ExtendedDataRegAppName, "SchematicCheckErrorDot")
             Dim pFltr As SelectionFilter = New SelectionFilter(pFltrVals)
             Dim AllselRes As PromptSelectionResult = oDoc.Editor.SelectAll(pFltr)
             If AllselRes.Status = PromptStatus.OK Then
@@ -289,7 +289,7 @@ Partial Public Class SchematicCheck
     ''' </summary>
     Private Function IsErrorDotsExists() As Boolean
         Dim pFltrVals(0) As TypedValue
-        pFltrVals(0) = New TypedValue(1001, "SchematicCheckErrorDot")
+        pFltrVals(0) = New TypedValue(DxfCode.ExtendedDataRegAppName, "SchematicCheckErrorDot")
         Dim pFltr As SelectionFilter = New SelectionFilter(pFltrVals)
         Dim AllselRes As PromptSelectionResult = oDoc.Editor.SelectAll(pFltr)
         If AllselRes.Status = PromptStatus.OK Then
