@@ -236,7 +236,7 @@ Partial Public Class HyDrawObjectsManager
         lines(3) = New Line(EnvelopeLine.GetPoint3dAt(3), EnvelopeLine.GetPoint3dAt(0))
         Dim pIntPts As Point3dCollection
 
-        Dim dismigm As IntPtr = CType(0, IntPtr)
+        Dim thisGsMarker As IntPtr = CType(0, IntPtr)
         Dim exParam As IntPtr = CType(0, IntPtr)
         Dim ptOSNAP As ObjectId = (oPortBlockRef).ObjectId
 
@@ -282,7 +282,7 @@ Partial Public Class HyDrawObjectsManager
         For Each kvp As KeyValuePair(Of String, Line) In dicEnv
             ' OnBothOperands counts only points lying on both the side segment and the circle,
             ' not on their extensions.
-            kvp.Value.IntersectWith(acCurPS, Intersect.OnBothOperands, pIntPts, dismigm, exParam)
+            kvp.Value.IntersectWith(acCurPS, Intersect.OnBothOperands, pIntPts, thisGsMarker, exParam)
             If (pIntPts.Count > 0) Then
                 If kvp.Key = "TOP" Then
                     oPosion = 0

@@ -2403,7 +2403,7 @@ Friend Class ItemIDUtility
     Private Shared Function ConvertSeqNumberToIDText(SeqNumber As Integer) As String
         If SeqNumber > 26 Then
             Dim val As String = String.Empty
-            Dim ViOvervarnished As String = String.Empty
+            Dim lastByte As String = String.Empty
             Dim quotient As Integer = 0
             quotient = SeqNumber
             ' This brings the last letter into 1 to 26 rather than 0 to 25, so an exact multiple
@@ -2411,7 +2411,7 @@ Friend Class ItemIDUtility
             Do While quotient > 26
                 quotient -= 26
             Loop
-            ViOvervarnished = Chr(quotient + 64)
+            lastByte = Chr(quotient + 64)
             ' What remains is a multiple of 26, so the divisions below come out whole. For 28 it
             ' leaves 26, and 26 / 26 gives the leading "A".
             SeqNumber -= quotient
@@ -2423,11 +2423,11 @@ Friend Class ItemIDUtility
                 Do While quotient > 676
                     quotient -= 676
                 Loop
-                ViOvervarnished = Chr(quotient / 26 + 64) & ViOvervarnished
+                lastByte = Chr(quotient / 26 + 64) & lastByte
                 SeqNumber -= quotient
-                Return Chr(SeqNumber / 676 + 64) & ViOvervarnished
+                Return Chr(SeqNumber / 676 + 64) & lastByte
             Else
-                Return Chr(SeqNumber / 26 + 64) & ViOvervarnished
+                Return Chr(SeqNumber / 26 + 64) & lastByte
             End If
         Else
             Return Chr(SeqNumber + 64)
