@@ -311,8 +311,7 @@ Partial Public Class HyDrawObjectsManager
     Private Function ReadRotationFromXData(oEntity As BlockReference) As String
         Dim Appname As String = "HyDrawRotation"
         Dim oBuffer As ResultBuffer = oEntity.GetXDataForApplication(Appname)
-        Dim Val As String = GetStrFromBuffer(oBuffer)
-        Return Val
+        Return GetStrFromBuffer(oBuffer)
     End Function
 
     Private Sub SaveRotationInXData(oSymbol As BlockReference, oRotation As String)

@@ -333,7 +333,7 @@ Partial Public Class HyDrawObjectsManager
                                                                     ItemQty = CInt(oTable.Cells(irow, icol).Value)
                                                                 End If
 
-                                                                If oProp.InternalName.ToUpperInvariant = CStr(sColName).ToUpperInvariant Then
+                                                                If oProp.InternalName.ToUpperInvariant = sColName.ToUpperInvariant Then
                                                                     If oTable.Cells(irow, icol).Value Is Nothing Then
                                                                         oTable.Cells(irow, icol).Value = ""
                                                                     End If

@@ -400,9 +400,9 @@ Friend Class ItemIDUtility
                     Dim AccryID As String = String.Empty
                     If DRGSetting.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kNumeric Then
                         If DRGSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDash Then
-                            AccryID = ParentItemID + "-" + CInt(i + 1).ToString
+                            AccryID = ParentItemID + "-" + (i + 1).ToString
                         ElseIf DRGSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then
-                            AccryID = ParentItemID + "." + CInt(i + 1).ToString
+                            AccryID = ParentItemID + "." + (i + 1).ToString
                         End If
                     Else
                         If DRGSetting.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kAlphabetic Then

@@ -107,7 +107,7 @@ Partial Public Class FGenerateItem
         Dim A() As String = s.Split("-")
 
         If A(0) <> "" Then
-            Return CType(A(0), String)
+            Return A(0)
         Else
             Return String.Empty
         End If

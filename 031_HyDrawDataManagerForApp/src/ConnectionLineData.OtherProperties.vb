@@ -43,10 +43,10 @@ Partial Public Class ConnectionLineData
                     Value = "No"
                 End If
                 sSQL = "Insert into TableName" + PropInternalName + "(LineID," + PropInternalName + ") values(" _
-                   + CStr(LineID) + "," + CStr(Value) + ")"
+                   + CStr(LineID) + "," + Value + ")"
             Else
                 sSQL = "Insert into TableName" + PropInternalName + "(LineID," + PropInternalName + ") values(" _
-                + CStr(LineID) + ",'" + CStr(Value).Replace("'", "''") + "')"
+                + CStr(LineID) + ",'" + Value.Replace("'", "''") + "')"
             End If
         ElseIf IsNumericProperty(PropInternalName) Then
             sSQL = "CREATE TABLE TableName" + PropInternalName + "(LineID " + _
@@ -85,7 +85,7 @@ Partial Public Class ConnectionLineData
             MiscFunctions.GetDataType("Number") + "," + PropInternalName + " " + MiscFunctions.GetDataType("LOGICAL") + ")"
             TransactedCommandExicuteNonQuery(sSQL)
             sSQL = "Insert into TableName" + PropInternalName + "(LineID," + PropInternalName + ") values(" _
-               + CStr(LineID) + "," + CStr(Value) + ")"
+               + CStr(LineID) + "," + Value + ")"
 
 
         Else
@@ -93,7 +93,7 @@ Partial Public Class ConnectionLineData
             MiscFunctions.GetDataType("Number") + "," + PropInternalName + " " + MiscFunctions.GetDataType("TEXT(50)") + ")"
             TransactedCommandExicuteNonQuery(sSQL)
             sSQL = "Insert into TableName" + PropInternalName + "(LineID," + PropInternalName + ") values(" _
-            + CStr(LineID) + ",'" + CStr(Value).Replace("'", "''") + "')"
+            + CStr(LineID) + ",'" + Value.Replace("'", "''") + "')"
         End If
         Return TransactedCommandExicuteNonQuery(sSQL)
     End Function

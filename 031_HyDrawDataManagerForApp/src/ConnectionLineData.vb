@@ -95,8 +95,7 @@ Partial Public Class ConnectionLineData
 
 
         sSql = sSql & " order by ID,RatedPressure"
-        Dim oDatatABLE As DataTable = FillUsingAdapterAndReturnDataTable(sSql, "LineType")
-        Return oDatatABLE
+        Return FillUsingAdapterAndReturnDataTable(sSql, "LineType")
     End Function
 
      ''' <summary>
@@ -121,8 +120,7 @@ Partial Public Class ConnectionLineData
             sSql = sSql & " and  PipesNTubes.RatedPressure >= " & pressure.ToString(System.Globalization.CultureInfo.InvariantCulture)
         End If
         sSql = sSql & " order by ID,RatedPressure"
-        Dim oDatatABLE As DataTable = FillUsingAdapterAndReturnDataTable(sSql, "LineType")
-        Return oDatatABLE
+        Return FillUsingAdapterAndReturnDataTable(sSql, "LineType")
     End Function
 
     ''' <summary>
