@@ -65,14 +65,14 @@ Partial Public Class FPartsList
         IncludeSystemAccessories = oIncludeSystemAccessories
         numberingOptions = oSettings.NamingStyle
         oSymbolProperty = New HyDrawCAD_InsertSymbol.SymbolProperty(Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument)
-        ' Only a DrawingUnit of 1 selects inch text size; every other value is treated as
-        ' millimetres (2).
-        If (oSettings.DrawingUnit = 1) Then
+        ' Only a DrawingUnit of kImperial selects inch text size; every other value is treated as
+        ' millimetres (kMm).
+        If (oSettings.DrawingUnit = Settings.EnumUnitType.kImperial) Then
             textHeight = oSettings.ListTextSizeIN
-            DrawingUnit = 1
+            DrawingUnit = Settings.EnumDrawingLengthUnit.kInch
         Else
             textHeight = oSettings.ListTextSizeMM
-            DrawingUnit = 2
+            DrawingUnit = Settings.EnumDrawingLengthUnit.kMm
         End If
         LoadPartslistFormats()
         ReadPartsListSettings(oSettings)

@@ -26,8 +26,8 @@ Partial Public Class FPartsList
         Dim objSetting As New HyDrawCAD2021_Utility.Settings
         objSetting = CUtility.ReadData(Acadapp.DocumentManager.MdiActiveDocument)
 
-        ' A setting of 1 means inches; any other value falls back to millimetres.
-        If objSetting.DrawingUnit = 1 Then
+        ' A setting of kImperial means inches; any other value falls back to millimetres.
+        If objSetting.DrawingUnit = Settings.EnumUnitType.kImperial Then
             textHeight = CurrentFormat.TextSizeInch
             DrawingUnit = Settings.EnumDrawingLengthUnit.kInch
         Else
@@ -266,8 +266,8 @@ Partial Public Class FPartsList
             ' The application must be registered before XData naming it can be assigned.
             RegisterXDataApp(acDoc, myT, "VESTHyDrawPartsList")
             Dim oBuffer As ResultBuffer = New ResultBuffer
-            oBuffer.Add(New TypedValue(1001, "VESTHyDrawPartsList"))
-            oBuffer.Add(New TypedValue(1040, 1.0))
+            oBuffer.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "VESTHyDrawPartsList"))
+            oBuffer.Add(New TypedValue(DxfCode.ExtendedDataReal, 1.0))
             oPartsListTable.XData = oBuffer
             myT.Commit()
         Catch ex As Exception
@@ -349,7 +349,7 @@ Partial Public Class FPartsList
     ''' </summary>
     Friend Shared Function GetBufferFromString(ByVal Str As String, ByVal AppName As String) As ResultBuffer
         Dim resbuf As New ResultBuffer
-        resbuf.Add(New TypedValue(1001, AppName))
+        resbuf.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, AppName))
 
         Dim utf8 As New UTF8Encoding()
 
@@ -364,14 +364,14 @@ Partial Public Class FPartsList
 
             If offset < s.Length - 127 Then
                 Array.Copy(s, offset, cha, 0, 127)
-                resbuf.Add(New TypedValue(1004, cha))
+                resbuf.Add(New TypedValue(DxfCode.ExtendedDataBinaryChunk, cha))
                 offset = offset + 127
             ElseIf offset < s.Length Then
                 Dim r As Integer = s.Length - offset
                 ' The final partial chunk gets an array of exactly the remaining length.
                 ReDim cha(r - 1)
                 Array.Copy(s, offset, cha, 0, r)
-                resbuf.Add(New TypedValue(1004, cha))
+                resbuf.Add(New TypedValue(DxfCode.ExtendedDataBinaryChunk, cha))
                 offset = offset + 127
             End If
         Next

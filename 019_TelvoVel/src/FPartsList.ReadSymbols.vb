@@ -153,8 +153,8 @@ Partial Public Class FPartsList
     ''' </summary>
     Private Sub InsertXDataToChildEntities(ByVal acTrans As Transaction, ByVal acDoc As Document, ByVal oChildEntity As Entity, ByVal ParentHandle As String)
         Using oResBuf As New ResultBuffer
-        oResBuf.Add(New TypedValue(1001, "ParentHandle"))
-        oResBuf.Add(New TypedValue(1000, ParentHandle))
+        oResBuf.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "ParentHandle"))
+        oResBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, ParentHandle))
         Dim acRegAppTbl As RegAppTable
         acRegAppTbl = acDoc.Database.RegAppTableId.GetObject(OpenMode.ForWrite)
         ' XData can only be attached once its application name is registered, so the RegApp record

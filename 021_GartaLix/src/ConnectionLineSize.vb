@@ -415,7 +415,7 @@ Public Class ConnectionLineSize
         ' straddle two chunks. Entries other than 1004, such as the 1001 app name, are skipped.
         For Each rbItem As TypedValue In myResBuffer
             Try
-                If rbItem.TypeCode = 1004 Then
+                If rbItem.TypeCode = DxfCode.ExtendedDataBinaryChunk Then
                     Dim ResValue As Byte() = CType(rbItem.Value, Byte())
                     If Index = 1 Then
                         StartIndex = 0
@@ -532,7 +532,7 @@ Public Class ConnectionLineSize
     End Sub
     Friend Function GetBufferFromString(ByVal Str As String, ByVal AppName As String) As ResultBuffer
         Dim ResBuf As New ResultBuffer
-        ResBuf.Add(New TypedValue(1001, AppName))
+        ResBuf.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, AppName))
         Dim whitebytes As Byte()
         Dim coder As New System.Text.UTF8Encoding
         whitebytes = New Byte((126)) {}
@@ -548,14 +548,14 @@ Public Class ConnectionLineSize
             ' branch, which allocates a new array of the remaining length.
             If i < (mybytee.Length - 127) Then
                 Array.Copy(mybytee, i, whitebytes, 0, 127)
-                ResBuf.Add(New TypedValue(1004, whitebytes))
+                ResBuf.Add(New TypedValue(DxfCode.ExtendedDataBinaryChunk, whitebytes))
                 i += 127
             Else
                 If i < mybytee.Length Then
                     Dim strBLen As Integer = mybytee.Length - i
                     whitebytes = New Byte((strBLen - 1)) {}
                     Array.Copy(mybytee, i, whitebytes, 0, strBLen)
-                    ResBuf.Add(New TypedValue(1004, whitebytes))
+                    ResBuf.Add(New TypedValue(DxfCode.ExtendedDataBinaryChunk, whitebytes))
                     i += 127
                 End If
             End If
@@ -939,12 +939,12 @@ Public Class ConnectionLineSize
     End Sub
     ''' <summary>
     ''' CalculateVelocity and CalculateID share the same constant for each unit type, so they invert
-    ''' each other up to rounding. For type 1, flow 10 and velocity 15 give ID 0.522, and
+    ''' each other up to rounding. For kImperial, flow 10 and velocity 15 give ID 0.522, and
     ''' 0.408498*10/0.522² gives back 15.0. For the other type, flow 100 and velocity 5 give ID 20.6
-    ''' and a velocity of 5.00. The unit type is compared against the number 1.
+    ''' and a velocity of 5.00.
     ''' </summary>
     Private Function CalculateVelocity(ByVal Flow As Double, ByVal ID As Double, ByVal unitType As Settings.EnumUnitType) As Double
-        If unitType = 1 Then
+        If unitType = Settings.EnumUnitType.kImperial Then
             Return Math.Round(0.408498 * Flow / (ID * ID), 1)
         Else
             Return Math.Round(21.22291 * Flow / (ID * ID), 2)
@@ -956,7 +956,7 @@ Public Class ConnectionLineSize
     Private Function CalculateID(ByVal Flow As Double, ByVal Velocity As Double, ByVal unitType As Settings.EnumUnitType) As Double
         ' Velocity must be greater than 0; PopulateNominalSize checks flow and velocity before
         ' calling.
-        If unitType = 1 Then
+        If unitType = Settings.EnumUnitType.kImperial Then
             Return Math.Round(Math.Sqrt(0.408498 * Flow / Velocity), 3)
         Else
             Return Math.Round(Math.Sqrt(21.22291 * Flow / Velocity), 1)

@@ -354,7 +354,7 @@ Partial Public Class PropertyManager
         While ressBufferEnumerator.MoveNext
             Dim acResBuffTV As TypedValue = ressBufferEnumerator.Current
             Try
-                If acResBuffTV.TypeCode = 1004 Then
+                If acResBuffTV.TypeCode = DxfCode.ExtendedDataBinaryChunk Then
                     elmArray = acResBuffTV.Value
                     If i = 1 Then
                         StartElm = 0
