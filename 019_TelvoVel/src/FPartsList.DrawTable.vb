@@ -130,7 +130,7 @@ Partial Public Class FPartsList
                 Next
 
                 Dim r As Integer = 1
-                For j As Integer = noOfRowsCreated To CType(Me.DataGridPartsList.RowCount - 1, Integer)
+                For j As Integer = noOfRowsCreated To Me.DataGridPartsList.RowCount - 1
                     oPartsListTable.GenerateLayout()
                     ' The layout is regenerated first so Height reflects the rows already added.
                     ' The j > noOfRowsCreated test forces at least one data row, so each area
@@ -169,7 +169,7 @@ Partial Public Class FPartsList
                 Dim r As Integer = 1
                 ' The new table's single initial row is pushed down by each insert at r. Data goes
                 ' to r - 1, and that initial row ends up last to receive the heading.
-                For j As Integer = noOfRowsCreated To CType(Me.DataGridPartsList.RowCount - 1, Integer)
+                For j As Integer = noOfRowsCreated To Me.DataGridPartsList.RowCount - 1
                     oPartsListTable.GenerateLayout()
                     If (width <= oPartsListTable.Height And j > noOfRowsCreated) Then
                         Exit For
@@ -206,7 +206,7 @@ Partial Public Class FPartsList
                 ' With no heading, the first data row reuses the table's existing row 0, so
                 ' inserts start only from the second row.
                 Dim r As Integer = 0
-                For j As Integer = noOfRowsCreated To CType(Me.DataGridPartsList.RowCount - 1, Integer)
+                For j As Integer = noOfRowsCreated To Me.DataGridPartsList.RowCount - 1
                     oPartsListTable.GenerateLayout()
                     If (width <= oPartsListTable.Height And j > noOfRowsCreated) Then
                         Exit For

@@ -50,7 +50,7 @@ Partial Public Class FPartsList
                                 partsListTable.Rows(i)(j).ToString.Contains(",")
                                 newValue = partsListTable.Rows(i)(j).ToString.Replace(",", ".")
                                 newValue = Double.Parse(newValue, Globalization.CultureInfo.InvariantCulture) * qty
-                                newValue = CType(newValue, String).Replace(".", ",")
+                                newValue = newValue.Replace(".", ",")
                             Else
                                 newValue = partsListTable.Rows(i)(j) * qty
                             End If

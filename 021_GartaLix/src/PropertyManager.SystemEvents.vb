@@ -202,7 +202,7 @@ Partial Public Class PropertyManager
                         If attributeCollection.Count > 0 Then
                             Dim attributeID As ObjectId
                             For Each attridRef As ObjectId In attributeCollection
-                                attributeID = CType(attridRef, ObjectId)
+                                attributeID = attridRef
                                 Dim attRef As AttributeReference = CType(tr.GetObject(attributeID, OpenMode.ForWrite), AttributeReference)
                                 If attRef.Tag.ToUpperInvariant() = "ITEM#" Then
                                     attRef.TextString = strng

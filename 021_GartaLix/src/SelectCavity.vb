@@ -39,7 +39,7 @@ Public Class SelectCavity
         ' The all-categories entry passes an empty category to GetCavities and disables the name
         ' box. Any other entry filters by its text.
         If cmbCategory.SelectedItem <> resManager.GetString("AllCategories") Then
-            strSelectedCategory = CStr(cmbCategory.Text)
+            strSelectedCategory = cmbCategory.Text
             txtCavityName.Enabled = True
         Else
             txtCavityName.Enabled = False
