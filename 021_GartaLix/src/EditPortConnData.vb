@@ -144,8 +144,7 @@ Public Class EditPortConnData
             acTrans.Dispose()
         End Try
         If listPorts.Items.Count = 0 Then
-            Dim oDescWndForm As Form = Me
-            MsgBox(resManager.GetString("NoPortInTheSelectedSymbol"), MsgBoxStyle.OkOnly, oDescWndForm.Text)
+            MsgBox(resManager.GetString("NoPortInTheSelectedSymbol"), MsgBoxStyle.OkOnly, Me.Text)
             Return False
         End If
         Return True

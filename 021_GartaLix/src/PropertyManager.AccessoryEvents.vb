@@ -355,8 +355,7 @@ Partial Public Class PropertyManager
                     End If
                 Else
                     If OldItemID_.StartsWith(oldAsseyID.ToString() & ".") Then
-                        Dim sOldItemIDWithoutAssyID = OldItemID_.Replace(oldAsseyID & ".", "")
-                        NewItemID = sOldItemIDWithoutAssyID
+                        NewItemID = OldItemID_.Replace(oldAsseyID & ".", "")
                     Else
                         NewItemID = OldItemID_
                     End If

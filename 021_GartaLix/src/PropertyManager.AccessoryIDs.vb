@@ -110,8 +110,7 @@ Partial Public Class PropertyManager
                 If DrgSetting.DisplayItemIDAsNo1 Then
                     If KeyValue.EndsWith(strOriginalCode & "1") Then
                         If KeyValue.Length > 2 Then
-                            Dim tmpKeyValue As String = KeyValue.Remove(KeyValue.Length - 2)
-                            KeyValue = tmpKeyValue
+                            KeyValue = KeyValue.Remove(KeyValue.Length - 2)
                             blnItemIDExit = True
                         Else
                             KeyValue = KeyValue & strOriginalCode & "A"

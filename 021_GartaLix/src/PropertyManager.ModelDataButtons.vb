@@ -77,9 +77,7 @@ Partial Public Class PropertyManager
     Private Sub HyDrawPropertyGrid_ModelDataFetchButtonClick(sender As Object, e As EventArgs) Handles _
         HyDrawPropertyGrid.ModelDataFetchButtonClick
 
-        Dim crtObj As Object = HyDrawPropertyGrid.SelectedObject
-
-        ModelDataFetch(crtObj)
+        ModelDataFetch(HyDrawPropertyGrid.SelectedObject)
 
     End Sub
 

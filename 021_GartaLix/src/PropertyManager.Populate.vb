@@ -263,8 +263,7 @@ Partial Public Class PropertyManager
                     ElseIf oSymbolProperty.IsHyDrawConnector(oEntity) Then
                         Return AddConnection(oEntity)
                     Else
-                        Dim oComponent As Component = AddComponent(oEntity)
-                        Return oComponent
+                        Return AddComponent(oEntity)
                     End If
                 End If
             ElseIf oConnectionProperty.IsValidConnectionLine(oEntity) Then
@@ -316,16 +315,14 @@ Partial Public Class PropertyManager
     ''' </summary>
     Public Overloads Shared Function ByteArrayToStr(ByVal dBytes() As Byte) As String
         Dim EC As New System.Text.ASCIIEncoding()
-        Dim S As String = EC.GetString(dBytes)
-        Return S
+        Return EC.GetString(dBytes)
     End Function
 
     Private Sub PopulateSelectionList(ByVal IgnoreSelectionMethod As Boolean)
         Try
             lblHelp.Text = ""
             HyDrawPropertyGrid.AcessoryGridVisible = True
-            Dim oCurDoc As Document = oDocument
-            Dim oEd As Editor = oCurDoc.Editor
+            Dim oEd As Editor = oDocument.Editor
             Dim oPromptSelRes As PromptSelectionResult = oEd.SelectImplied
             If oPromptSelRes.Status = PromptStatus.OK Then
                 Dim oSelectionSet As SelectionSet = oPromptSelRes.Value

@@ -205,8 +205,7 @@ Partial Public Class PropertyManager
                             Dim IsAlreadyAvailable As Boolean = portsPositionDict.ContainsValue(DirectCast(attDef, DBText).TextString.ToUpperInvariant())
                             If IsAlreadyAvailable Then
                                 For Each strVal As String In polyLineList.Values
-                                    Dim x As String = strVal
-                                    Dim values() As String = x.Split("@"c)
+                                    Dim values() As String = strVal.Split("@"c)
                                     PortText = values(1)
                                     Dim Found As Boolean = PortText.ToUpperInvariant = DirectCast(attDef, DBText).TextString.ToUpperInvariant()
                                     If Found Then

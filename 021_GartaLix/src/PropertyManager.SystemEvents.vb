@@ -173,8 +173,7 @@ Partial Public Class PropertyManager
                     ' the system and the grid.
                     oConnectionProperty.ChangeConnectionType(objid, e.PropertyChanged)
                     HyDrawObjectsManager.UpdateActiveHyDrawSystem(oEnt.ObjectId)
-                    Dim oItem = oHydrwSystem.GetItembyID(oEnt.Handle.Value)
-                    HyDrawPropertyGrid.SelectedObject = oItem
+                    HyDrawPropertyGrid.SelectedObject = oHydrwSystem.GetItembyID(oEnt.Handle.Value)
                     oTrans.Commit()
                 Catch ex As Exception
                     oTrans.Abort()

@@ -125,8 +125,7 @@ Public Class PumpMotorAdaptor
             End If
             Dim oDisplayUnitID As Integer = GenData.GetUnitIDByInternalName(oDisplayUnit)
             Dim oDataSaveUnitID As Integer = GenData.GetUnitID(oDataSaveUnit)
-            Dim oConvValue1 As String = GenData.GetConvertedValue(Ovalue1, oDisplayUnitID, oDataSaveUnitID)
-            Ovalue1 = oConvValue1
+            Ovalue1 = GenData.GetConvertedValue(Ovalue1, oDisplayUnitID, oDataSaveUnitID)
         End If
 
         If Ovalue2 <> "" Then
@@ -141,8 +140,7 @@ Public Class PumpMotorAdaptor
             End If
             Dim oDisplayUnitID As Integer = GenData.GetUnitIDByInternalName(oDisplayUnit)
             Dim oDataSaveUnitID As Integer = GenData.GetUnitID(oDataSaveUnit)
-            Dim oConvValue2 As String = GenData.GetConvertedValue(Ovalue2, oDisplayUnitID, oDataSaveUnitID)
-            Ovalue2 = oConvValue2
+            Ovalue2 = GenData.GetConvertedValue(Ovalue2, oDisplayUnitID, oDataSaveUnitID)
         End If
         If Ovalue3 <> "" Then
             Dim oDataUnitType As EnumUnitType = GenData.GetCurrentDataUnitType()
@@ -156,8 +154,7 @@ Public Class PumpMotorAdaptor
             End If
             Dim oDisplayUnitID As Integer = GenData.GetUnitIDByInternalName(oDisplayUnit)
             Dim oDataSaveUnitID As Integer = GenData.GetUnitID(oDataSaveUnit)
-            Dim oConvValue3 As String = GenData.GetConvertedValue(Ovalue3, oDisplayUnitID, oDataSaveUnitID)
-            Ovalue3 = oConvValue3
+            Ovalue3 = GenData.GetConvertedValue(Ovalue3, oDisplayUnitID, oDataSaveUnitID)
         End If
         If Not GenData Is Nothing Then
             GenData.Dispose()
