@@ -509,11 +509,11 @@ Public Class EditPortConnData
     ''' 10 and size 1 gives 0.408498×10/1 → 4.08, and metric with Flow 100 and size 20 gives
     ''' 21.22291×100/400 → 5.31. The caller guarantees size &gt; 0.
     ''' </summary>
-    Private Function CalculateVelocity(Flow As Double, Velocity As Double, unitType As EnumUnitType) As Double
+    Private Function CalculateVelocity(Flow As Double, ConnSize As Double, unitType As EnumUnitType) As Double
         If unitType = EnumUnitType.Imperial Then
-            Return Math.Round(0.408498 * Flow / (Velocity * Velocity), 2)
+            Return Math.Round(0.408498 * Flow / (ConnSize * ConnSize), 2)
         End If
-        Return Math.Round(21.22291 * Flow / (Velocity * Velocity), 2)
+        Return Math.Round(21.22291 * Flow / (ConnSize * ConnSize), 2)
     End Function
 
     Private Sub TxtPressure_TextChanged(sender As Object, e As EventArgs) Handles TxtPressure.TextChanged, TxtMaxFlow.TextChanged
@@ -527,10 +527,10 @@ Public Class EditPortConnData
             If sender Is Me.TxtConnSize Or sender Is TxtMaxFlow Then
                 Dim Flow As Double = 0
                 Double.TryParse(TxtMaxFlow.Text, Flow)
-                Dim Velo As Double = 0
-                Double.TryParse(TxtConnSize.Text, Velo)
-                If Flow > 0 And Velo > 0 Then
-                    txtVelocity.Text = CalculateVelocity(Flow, Velo, CurntUnitType)
+                Dim ConnSize As Double = 0
+                Double.TryParse(TxtConnSize.Text, ConnSize)
+                If Flow > 0 And ConnSize > 0 Then
+                    txtVelocity.Text = CalculateVelocity(Flow, ConnSize, CurntUnitType)
                 Else
                     txtVelocity.Text = String.Empty
                 End If

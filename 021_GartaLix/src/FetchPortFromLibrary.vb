@@ -314,16 +314,16 @@ Public Class FetchPortFromLibrary
         Next
 
         If ComboPortType.Text <> String.Empty Then
-            Dim L10 As Integer = 1
+            Dim sizeIndex As Integer = 1
             If sFlow <> String.Empty Then
                 ' The result is treated as a 1-based position, e.g. 3 selects Items(2); 0 or less
                 ' falls back to the first size. An empty flow looks up "0".
-                L10 = oPortSizeList(bPressureLine, sFlow)
+                sizeIndex = oPortSizeList(bPressureLine, sFlow)
             Else
-                L10 = oPortSizeList(bPressureLine, "0")
+                sizeIndex = oPortSizeList(bPressureLine, "0")
             End If
 
-            oPortSizeList.Index = L10
+            oPortSizeList.Index = sizeIndex
 
             If ComboPortSize.Items.Count > 0 Then
                 If FromLoad Then
@@ -332,15 +332,15 @@ Public Class FetchPortFromLibrary
                     If oPort.ModelData.PropertyExists("PortSize") AndAlso oPort.ModelData.Item("PortSize").Value.ToString <> String.Empty Then
                         ComboPortSize.Text = oPort.ModelData.Item("PortSize").Value
                     Else
-                        If L10 > 0 Then
-                            ComboPortSize.Text = ComboPortSize.Items(L10 - 1).ToString
+                        If sizeIndex > 0 Then
+                            ComboPortSize.Text = ComboPortSize.Items(sizeIndex - 1).ToString
                         Else
                             ComboPortSize.Text = ComboPortSize.Items(0).ToString
                         End If
                     End If
                 Else
-                    If L10 > 0 Then
-                        ComboPortSize.Text = ComboPortSize.Items(L10 - 1).ToString
+                    If sizeIndex > 0 Then
+                        ComboPortSize.Text = ComboPortSize.Items(sizeIndex - 1).ToString
                     Else
                         ComboPortSize.Text = ComboPortSize.Items(0).ToString
                     End If

@@ -285,22 +285,22 @@ Partial Public Class PropertyManager
                                          ByVal oAccessory As Accessory, _
                                          ByRef oAccColl As Microsoft.VisualBasic.Collection) As Boolean
         ' Collection.Add throws if two matching accessories share a NameID.
-        Dim oTsltCollection As New Microsoft.VisualBasic.Collection
-        For Each oTslt As Accessory In oAccessories
-            If oTslt.ModelData.item("ModelCode").Value.Trim <> "" Then
-                If UCase(oTslt.ModelData.item("ModelCode").Value.Trim) = UCase(oAccessory.ModelData.item("ModelCode").Value.Trim) Then
-                    oTsltCollection.Add(oTslt, oTslt.NameID)
+        Dim oSameModelColl As New Microsoft.VisualBasic.Collection
+        For Each oAcc As Accessory In oAccessories
+            If oAcc.ModelData.item("ModelCode").Value.Trim <> "" Then
+                If UCase(oAcc.ModelData.item("ModelCode").Value.Trim) = UCase(oAccessory.ModelData.item("ModelCode").Value.Trim) Then
+                    oSameModelColl.Add(oAcc, oAcc.NameID)
                 End If
             End If
         Next
         ' True only when more than one accessory shares the model code and at least one of them
         ' was present initially. Only then is oAccColl set to the matches. When there is at most
         ' one match, oAccColl is cleared.
-        If oTsltCollection.Count > 1 Then
-            For Each m_Tslt As Accessory In oTsltCollection
-                For Each tlt2 As Accessory In oInitialAccessories
-                    If tlt2.NameID = m_Tslt.NameID Then
-                        oAccColl = oTsltCollection
+        If oSameModelColl.Count > 1 Then
+            For Each oSameModelAcc As Accessory In oSameModelColl
+                For Each oInitialAcc As Accessory In oInitialAccessories
+                    If oInitialAcc.NameID = oSameModelAcc.NameID Then
+                        oAccColl = oSameModelColl
                         Return True
                     End If
                 Next

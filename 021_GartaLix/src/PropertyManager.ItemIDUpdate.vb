@@ -135,11 +135,11 @@ Partial Public Class PropertyManager
             End If
 
             If strSeparator <> String.Empty Then
-                Dim km As Integer = ItemID.LastIndexOf(strSeparator)
+                Dim separatorIndex As Integer = ItemID.LastIndexOf(strSeparator)
                 ' A separator that is missing or at index 0 leaves the id whole. "A.2" with a dot
                 ' gives "A".
-                If km > 0 Then
-                    Return ItemID.Substring(0, km)
+                If separatorIndex > 0 Then
+                    Return ItemID.Substring(0, separatorIndex)
                 Else
                     Return ItemID
                 End If
@@ -169,9 +169,9 @@ Partial Public Class PropertyManager
             End If
 
             If strSeparator <> String.Empty Then
-                Dim km As Integer = ItemID.LastIndexOf(strSeparator)
-                If km > 0 Then
-                    Return ItemID.Substring(0, km)
+                Dim separatorIndex As Integer = ItemID.LastIndexOf(strSeparator)
+                If separatorIndex > 0 Then
+                    Return ItemID.Substring(0, separatorIndex)
                 Else
                     Return ItemID
                 End If
