@@ -139,21 +139,19 @@ Public Class clsRefreshProperties
             If objIds.Count > 0 Then
                 Dim gsetting As Settings = CUtility.ReadData(doc)
                 Dim IncludeComponents As Boolean = True
-                Dim IncludeColor As Boolean = True
-                Dim IncludeLWeight As Boolean = False
-                Dim IncludeLType As Boolean = False
-                Dim IncludeVisiblity As Boolean = False
-                Dim IncludeThickness As Boolean = False
+                Dim IncludeExternalPorts As Boolean = True
+                Dim IncludeSubItems As Boolean = False
+                Dim IncludeComponentAccessories As Boolean = False
+                Dim IncludeConnections As Boolean = False
+                Dim IncludeSystemAccessories As Boolean = False
                 If gsetting.UseCommandLine Then
 
-                    ' Arguments bind by position. The external-ports answer lands in IncludeColor,
-                    ' connection lines in IncludeVisiblity, component accessories in IncludeLType,
-                    ' system accessories in IncludeThickness, and sub-items in IncludeLWeight.
-                    Dim bCmdAnswerExist As Boolean = GetItemsIncluded(doc, IncludeComponents, IncludeColor, IncludeVisiblity, IncludeLType, IncludeThickness, IncludeLWeight)
+                    ' Arguments bind by position.
+                    Dim bCmdAnswerExist As Boolean = GetItemsIncluded(doc, IncludeComponents, IncludeExternalPorts, IncludeConnections, IncludeComponentAccessories, IncludeSystemAccessories, IncludeSubItems)
                     If bCmdAnswerExist Then
-                        If IncludeComponents Or IncludeLType Or IncludeThickness Or IncludeColor Or IncludeVisiblity Or IncludeLWeight Then
+                        If IncludeComponents Or IncludeComponentAccessories Or IncludeSystemAccessories Or IncludeExternalPorts Or IncludeConnections Or IncludeSubItems Then
                             frmUpdateProperties.SetResourceManager(oResManager)
-                            Dim frmUpdate As New frmUpdateProperties(objIds, IncludeComponents, IncludeColor, IncludeVisiblity, IncludeLType, IncludeThickness, IncludeLWeight)
+                            Dim frmUpdate As New frmUpdateProperties(objIds, IncludeComponents, IncludeExternalPorts, IncludeConnections, IncludeComponentAccessories, IncludeSystemAccessories, IncludeSubItems)
                             acApp.ShowModalDialog(frmUpdate)
                             frmUpdate = Nothing
                         End If
@@ -173,7 +171,7 @@ Public Class clsRefreshProperties
     ''' function and returns the default False.
     ''' </summary>
     Private Function GetItemsIncluded(ByVal acDoc As Document, ByRef IncludeComponents As Boolean, ByRef IncludeExternalPorts As Boolean, ByRef IncludeConnections As Boolean, ByRef IncludeComponentAccessories As Boolean, ByRef IncludeSystemAccessories As Boolean, ByRef IncludeSubItems As Boolean) As Boolean
-        ' Every flag is cleared first, so the caller's starting values, such as IncludeColor =
+        ' Every flag is cleared first, so the caller's starting values, such as IncludeExternalPorts =
         ' True, never survive. Only the chosen answer sets flags.
         IncludeComponentAccessories = False
         IncludeSystemAccessories = False

@@ -611,7 +611,7 @@ Public Class frmRereshProperties
                         For Each display As DisplayPropertySpec In oDisplay
                             ' Each displayed value is blanked so the visible text matches the
                             ' purged data.
-                            oSymbolProperty.UpdateDisplayText(oBBKRef.ObjectId, display.DispalyName, display.InternalName, CStr(String.Empty))
+                            oSymbolProperty.UpdateDisplayText(oBBKRef.ObjectId, display.DispalyName, display.InternalName, String.Empty)
                         Next
                     End If
 
@@ -642,7 +642,7 @@ Public Class frmRereshProperties
                     oSymbolProperty.SaveEnvelopeModelProperties(oBBKRef, selHyDrawSystem.Envelopes.Item(i).ModelData)
                     Dim oDisplay As DisplayProperties = oSymbolProperty.ReadDisplayProperties(oBBKRef)
                     For Each display As DisplayPropertySpec In oDisplay
-                        oSymbolProperty.UpdateEnvelopeDisplayText(oBBKRef.ObjectId, display.InternalName, CStr(String.Empty))
+                        oSymbolProperty.UpdateEnvelopeDisplayText(oBBKRef.ObjectId, display.InternalName, String.Empty)
                     Next
                 End If
 
@@ -952,9 +952,9 @@ Public Class frmRereshProperties
     ''' </summary>
     Public Function IsPropertySelectedToUpdate(ByVal InternalName As String) As Boolean
 
-        Dim Property_Renamed As PropertySpec
-        For Each Property_Renamed In ChkProperties.CheckedItems
-            If Property_Renamed.InternalName = InternalName Then
+        Dim CheckedProperty As PropertySpec
+        For Each CheckedProperty In ChkProperties.CheckedItems
+            If CheckedProperty.InternalName = InternalName Then
                 Return True
             End If
         Next
