@@ -51,7 +51,7 @@ Partial Public Class ListsCtl
         item.hItem = node.Handle
         ' Marks only the state fields of the item as meaningful, so the message changes nothing
         ' else about the node.
-        item.mask = 8
+        item.mask = TVIF_STATE
         item.stateMask = TVIS_STATEIMAGEMASK
         ' A state image index of zero under the state-image mask means no image, which is what
         ' removes the checkbox.

@@ -151,7 +151,7 @@ Partial Public Class ListsCtl
         ' The width estimate is name length × text size, capped at MaxPixSize. For example,
         ' "Material" (8 chars) at 0.125 inch gives 1.0 inch, and 30 chars at 0.125 gives 3.75,
         ' capped to 2.5.
-        Dim g_iNumChars As Double = PartListTextSize.Text.ToString().Trim()
+        Dim dTextFactor As Double = PartListTextSize.Text.ToString().Trim()
 
         Dim UnitEnum As Settings.EnumUnitType
         Dim MaxPixSize As Double
@@ -222,10 +222,10 @@ Partial Public Class ListsCtl
                     newCol.InternalName = "Quantity"
                     newCol.ColAlignment = resManager.GetString("Left")
 
-                    If newCol.Name.Length * g_iNumChars > MaxPixSize Then
+                    If newCol.Name.Length * dTextFactor > MaxPixSize Then
                         newCol.SetWidthInCurrentUnit(UnitEnum, MaxPixSize)
                     Else
-                        newCol.SetWidthInCurrentUnit(UnitEnum, newCol.Name.Length * g_iNumChars)
+                        newCol.SetWidthInCurrentUnit(UnitEnum, newCol.Name.Length * dTextFactor)
                     End If
 
                     newList(1) = newCol
@@ -245,10 +245,10 @@ Partial Public Class ListsCtl
                 newCol.InternalName = columnObject.item(1).ToString
                 newCol.ColAlignment = resManager.GetString("Left")
 
-                If newCol.Name.Length * g_iNumChars > MaxPixSize Then
+                If newCol.Name.Length * dTextFactor > MaxPixSize Then
                     newCol.SetWidthInCurrentUnit(UnitEnum, MaxPixSize)
                 Else
-                    newCol.SetWidthInCurrentUnit(UnitEnum, newCol.Name.Length * g_iNumChars)
+                    newCol.SetWidthInCurrentUnit(UnitEnum, newCol.Name.Length * dTextFactor)
                 End If
 
                 For iCount As Integer = 0 To partsList.Length - 1
@@ -274,10 +274,10 @@ Partial Public Class ListsCtl
                 newCol.InternalName = columnObject.item(1).ToString
                 newCol.ColAlignment = resManager.GetString("Left")
                 newCol.IsDesignProperty = True
-                If newCol.Name.Length * g_iNumChars > MaxPixSize Then
+                If newCol.Name.Length * dTextFactor > MaxPixSize Then
                     newCol.SetWidthInCurrentUnit(UnitEnum, MaxPixSize)
                 Else
-                    newCol.SetWidthInCurrentUnit(UnitEnum, newCol.Name.Length * g_iNumChars)
+                    newCol.SetWidthInCurrentUnit(UnitEnum, newCol.Name.Length * dTextFactor)
                 End If
 
                 For iCount As Integer = 0 To partsList.Length - 1

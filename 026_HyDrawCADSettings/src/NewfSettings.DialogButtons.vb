@@ -226,8 +226,7 @@ Partial Public Class NewfSettings
     ''' change.
     ''' </summary>
     Private Sub ExtrnalPortCtl1_PortChanged() Handles ExtrnalPortCtl1.PortChanged
-        Dim ports As String = GetCheckedPortTypes()
-        GaugePortCtl1.LoadGaugePortSettings(ports, False)
+        GaugePortCtl1.LoadGaugePortSettings(GetCheckedPortTypes(), False)
     End Sub
     Private Sub NewfSettings_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         HyDrawCAD2021_Utility.CUtility.GetFormLocationAsPerScreen(Me)

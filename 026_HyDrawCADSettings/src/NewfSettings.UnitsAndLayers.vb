@@ -302,8 +302,7 @@ Partial Public Class NewfSettings
     Private Sub LoadConnectionLineData()
         Try
             Dim conConfig As New ConnectionConfig()
-            Dim connectionLinesConfig As ConnectionConfig.Connections = conConfig.ConnectionLines
-            ConnectionAppCtl1.LoadConnectionLines(connectionLinesConfig, acDoc)
+            ConnectionAppCtl1.LoadConnectionLines(conConfig.ConnectionLines, acDoc)
         Catch ex As System.Exception
 
         End Try
