@@ -40,15 +40,13 @@ Public Class frmPopulateProperty
         ' On an empty selection only the message is shown; the form is not closed here, and its
         ' grids stay empty.
         If SymbolsObjIDCol.Count = 0 Then
-            Dim strmsg As String = resManager.GetString("NoValidSymbolSelected")
-            MsgBox(strmsg, , Me.Text)
+            MsgBox(resManager.GetString("NoValidSymbolSelected"), , Me.Text)
         Else
             PopulateProperty()
             ' The dialog closes itself from Load when the selection has no displayable property in
             ' any grid.
             If CompDataGridView.RowCount = 0 And PortDataGridView.RowCount = 0 And ConnDataGridView.RowCount = 0 Then
-                Dim strmsg As String = resManager.GetString("ThereIsNoDisplayableProperty")
-                MsgBox(strmsg, , Me.Text)
+                MsgBox(resManager.GetString("ThereIsNoDisplayableProperty"), , Me.Text)
                 Me.Close()
             End If
         End If
