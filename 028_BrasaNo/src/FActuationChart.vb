@@ -104,14 +104,14 @@ Public Class FActuationChart
         Dim DrawingInfo As New HyDrawCAD2021_Utility.Settings()
         DrawingInfo = HyDrawCAD2021_Utility.CUtility.ReadData(Core.Application.DocumentManager.MdiActiveDocument)
         If DrawingInfo.DrawingUnit = EnumUnitType.kImperial Then
-            textHeight = CDbl(CurrentFormat.TextSizeInch)
+            textHeight = CurrentFormat.TextSizeInch
             ' 0.03937007874015748 is 1/25.4, the millimetre-to-inch ratio. It is used as the
             ' on/off symbol scale in English drawings, so a symbol 25.4 units wide is placed 1
             ' unit wide. Metric keeps 1.
             insScale = 0.03937007874015748
             DrawingUnit = EnumDrawingLengthUnit.kInch
         Else
-            textHeight = CDbl(CurrentFormat.TextSizeMM)
+            textHeight = CurrentFormat.TextSizeMM
             DrawingUnit = EnumDrawingLengthUnit.kMm
         End If
         oSymbolProperty = New SymbolProperty(Core.Application.DocumentManager.MdiActiveDocument)
@@ -190,14 +190,14 @@ Public Class FActuationChart
         For rowIndex = 0 To rowCnt - 1
             For i = rowIndex + 1 To rowCnt - 1
                 Try
-                    toCompare = CStr(DataGridSolenoidList.Rows(rowIndex).Cells(0).Value.ToString())
+                    toCompare = DataGridSolenoidList.Rows(rowIndex).Cells(0).Value.ToString()
                 Catch
                     toCompare = String.Empty
                 End Try
 
 
                 Try
-                    strToaCompare = CStr(DataGridSolenoidList.Rows(i).Cells(0).Value.ToString())
+                    strToaCompare = DataGridSolenoidList.Rows(i).Cells(0).Value.ToString()
                 Catch
                     strToaCompare = String.Empty
                 End Try
@@ -226,14 +226,14 @@ Public Class FActuationChart
         For rowIndex = 0 To rowCnt - 1
             For i = rowIndex + 1 To rowCnt - 1
                 Try
-                    toCompare = CStr(DataGridSolenoidList.Rows(rowIndex).Cells(0).Value.ToString())
+                    toCompare = DataGridSolenoidList.Rows(rowIndex).Cells(0).Value.ToString()
                 Catch
                     toCompare = String.Empty
                 End Try
 
 
                 Try
-                    strToaCompare = CStr(DataGridSolenoidList.Rows(i).Cells(0).Value.ToString())
+                    strToaCompare = DataGridSolenoidList.Rows(i).Cells(0).Value.ToString()
                 Catch
                     strToaCompare = String.Empty
                 End Try
@@ -636,7 +636,7 @@ Public Class FActuationChart
                         Dim SolFunVal As String = String.Empty
                         If Not (OldData Is Nothing) Then
                             For Each oValue As TypedValue In OldData
-                                If oValue.TypeCode = 1000 Then
+                                If oValue.TypeCode = DxfCode.ExtendedDataAsciiString Then
                                     SolFunVal = CStr(oValue.Value)
                                 End If
                             Next
@@ -644,10 +644,10 @@ Public Class FActuationChart
                         Dim NewData As New ResultBuffer()
                         oAtt.UpgradeOpen()
                         oAtt.Tag = "Solenoid" & solID & "Function"
-                        NewData.Add(New TypedValue(1001, oAtt.Tag))
-                        NewData.Add(New TypedValue(1000, SolFunVal))
+                        NewData.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, oAtt.Tag))
+                        NewData.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, SolFunVal))
                         RegisterXDataApp(acTrans, oAtt.Tag)
-                        oAtt.XData = New ResultBuffer(New TypedValue(1001, oAtt.Tag))
+                        oAtt.XData = New ResultBuffer(New TypedValue(DxfCode.ExtendedDataRegAppName, oAtt.Tag))
                         oAtt.XData = NewData
                         oAtt.DowngradeOpen()
                     End If
@@ -702,7 +702,7 @@ Public Class FActuationChart
                     Dim SolFunVal As String = String.Empty
                     If Not (OldData Is Nothing) Then
                         For Each oValue As TypedValue In OldData
-                            If oValue.TypeCode = 1000 Then
+                            If oValue.TypeCode = DxfCode.ExtendedDataAsciiString Then
                                 SolFunVal = CStr(oValue.Value)
                             End If
                         Next
@@ -710,12 +710,12 @@ Public Class FActuationChart
                     Dim NewData As New ResultBuffer()
                     oAtt.UpgradeOpen()
                     oAtt.Tag = "Solenoid" & solID(iCnt) & "Function"
-                    NewData.Add(New TypedValue(1001, oAtt.Tag))
-                    NewData.Add(New TypedValue(1000, SolFunVal))
+                    NewData.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, oAtt.Tag))
+                    NewData.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, SolFunVal))
                     ' XData can only use a registered application name, and each renamed tag
                     ' becomes its own application.
                     RegisterXDataApp(acTrans, oAtt.Tag)
-                    oAtt.XData = New ResultBuffer(New TypedValue(1001, oAtt.Tag))
+                    oAtt.XData = New ResultBuffer(New TypedValue(DxfCode.ExtendedDataRegAppName, oAtt.Tag))
                     oAtt.XData = NewData
                     oAtt.DowngradeOpen()
                 End If
@@ -808,8 +808,8 @@ Public Class FActuationChart
                                 ' the caller removes the prefix before looking them up.
                                 If UseItemIDGrouping Then
                                     If Not oAtt.Tag.ToUpperInvariant.Contains("FUNCTION") Then
-                                        If Not (CStr(oAtt.TextString) = String.Empty) Then
-                                            Dim SolID As String = CStr(oAtt.TextString)
+                                        If Not (oAtt.TextString = String.Empty) Then
+                                            Dim SolID As String = oAtt.TextString
                                             Dim NewSolID As String = prefix & SolID
                                             tagString = "Solenoid" & NewSolID & "ID"
                                         End If
@@ -821,7 +821,7 @@ Public Class FActuationChart
                                     CollSolenoidInfo = New Collection
                                     ' The ID entry stores the prefixed ID as both item and key.
                                     ' The caller reads it back as Item(1).
-                                    CollSolenoidInfo.Add(item:=prefix & CStr(oAtt.TextString), key:=prefix & CStr(oAtt.TextString))
+                                    CollSolenoidInfo.Add(item:=prefix & oAtt.TextString, key:=prefix & oAtt.TextString)
                                 End If
 
                                 ' Tags with no stored functions are skipped. When a tag repeats,
@@ -878,30 +878,30 @@ Public Class FActuationChart
                     ' oItem is used by the solenoid attributes that follow, so ITEM# must come
                     ' before them in the attribute collection.
                     If oAtt.Tag.ToUpperInvariant = "ITEM#" Then
-                        oItem = CStr(oAtt.TextString).Trim()
+                        oItem = oAtt.TextString.Trim()
                     ElseIf (oAtt.Tag.ToUpperInvariant.Contains("SOLENOID")) Then
                         oTagString = oAtt.Tag
                         If UseItemIDGrouping Then
                             If Not oAtt.Tag.ToUpperInvariant.Contains("FUNCTION") Then
-                                If Not (CStr(oAtt.TextString) = String.Empty) Then
-                                    Dim SolID As String = CStr(oAtt.TextString)
+                                If Not (oAtt.TextString = String.Empty) Then
+                                    Dim SolID As String = oAtt.TextString
                                     ' Example: parent ItemID "S1" on a subsystem gives
                                     ' ParentPrefix "S1:". Child ITEM# "V2" with solenoid "A" then
                                     ' gives key "SolenoidS1:V2-AID". After "S1:" is removed, the
                                     ' function key "SolenoidV2-AFunction" matches the tag that
                                     ' ChangeTagString wrote.
-                                    Dim NewSolID As String = ParentPrefix & oItem & "-" & CStr(oAtt.TextString)
+                                    Dim NewSolID As String = ParentPrefix & oItem & "-" & oAtt.TextString
                                     oTagString = "Solenoid" & NewSolID & "ID"
                                 End If
                             End If
                         Else
                             If Not oAtt.Tag.ToUpperInvariant.Contains("FUNCTION") Then
-                                If Not (CStr(oAtt.TextString) = String.Empty) Then
-                                    Dim SolID As String = CStr(oAtt.TextString)
+                                If Not (oAtt.TextString = String.Empty) Then
+                                    Dim SolID As String = oAtt.TextString
                                     ' Without grouping the child ID still carries its own ITEM#,
                                     ' so two children with the same solenoid letter stay apart.
                                     ' Example: "V2-A" and "V3-A".
-                                    Dim NewSolID As String = oItem & "-" & CStr(oAtt.TextString)
+                                    Dim NewSolID As String = oItem & "-" & oAtt.TextString
                                     oTagString = "Solenoid" & NewSolID & "ID"
                                 End If
                             End If
@@ -912,9 +912,9 @@ Public Class FActuationChart
                         If Not oAtt.Tag.ToUpperInvariant.Contains("FUNCTION") Then
                             CollSolInfoAllFunctions = New Collection
                             If UseItemIDGrouping Then
-                                CollSolInfoAllFunctions.Add(item:=ParentPrefix & oItem & "-" & CStr(oAtt.TextString), key:=ParentPrefix & oItem & "-" & CStr(oAtt.TextString))
+                                CollSolInfoAllFunctions.Add(item:=ParentPrefix & oItem & "-" & oAtt.TextString, key:=ParentPrefix & oItem & "-" & oAtt.TextString)
                             Else
-                                CollSolInfoAllFunctions.Add(item:=oItem & "-" & CStr(oAtt.TextString), key:=oItem & "-" & CStr(oAtt.TextString))
+                                CollSolInfoAllFunctions.Add(item:=oItem & "-" & oAtt.TextString, key:=oItem & "-" & oAtt.TextString)
                             End If
 
                         Else
@@ -974,12 +974,12 @@ Public Class FActuationChart
                         Dim SolXData As ResultBuffer = oAttRef.GetXDataForApplication(oAttRef.Tag)
                         If Not (SolXData Is Nothing) Then
                             For Each oValue As TypedValue In SolXData
-                                If oValue.TypeCode = 1000 Then
+                                If oValue.TypeCode = DxfCode.ExtendedDataAsciiString Then
                                     oStoredValue = CStr(oValue.Value)
                                 End If
                             Next
                         Else
-                            oStoredValue = CStr(oAttRef.TextString)
+                            oStoredValue = oAttRef.TextString
                         End If
                         ' oTagValue keeps the last non-blank attribute text. It is the text the
                         ' Show flags are tested against.
@@ -1019,12 +1019,12 @@ Public Class FActuationChart
                         Dim SolData As ResultBuffer = oAttRef.GetXDataForApplication(ShapeName)
                         If Not (SolData Is Nothing) Then
                             For Each oValue As TypedValue In SolData
-                                If oValue.TypeCode = 1000 Then
+                                If oValue.TypeCode = DxfCode.ExtendedDataAsciiString Then
                                     oStoredValue = CStr(oValue.Value)
                                 End If
                             Next
                         Else
-                            oStoredValue = CStr(oAttRef.TextString)
+                            oStoredValue = oAttRef.TextString
                         End If
                         If Not (oAttRef.TextString.Trim() = String.Empty) Then
                             oTagValue = oAttRef.TextString
@@ -1346,8 +1346,8 @@ Public Class FActuationChart
             Return Nothing
         End If
         Dim PtStart As Point3d = PPtRes.Value
-        Dim ypoIntOS As New PromptCornerOptions(vbLf & resManager.GetString("SpecifyOppositeCorner"), PtStart)
-        PPtRes = acEd.GetCorner(ypoIntOS)
+        Dim PCornerOptions As New PromptCornerOptions(vbLf & resManager.GetString("SpecifyOppositeCorner"), PtStart)
+        PPtRes = acEd.GetCorner(PCornerOptions)
 
         If PPtRes.Status <> PromptStatus.OK Then
             UserCancelled = True

@@ -182,7 +182,7 @@ Partial Public Class UpdateFunctions
         Dim Length As Integer
         Dim Ctr As Integer
 
-        resultBuf.Add(New TypedValue(1001, AppName))
+        resultBuf.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, AppName))
         Dim AsciiStr As New System.Text.ASCIIEncoding
         ReDim Buffer(126)
         OldPosition = 0
@@ -194,13 +194,13 @@ Partial Public Class UpdateFunctions
         For Ctr = 0 To CInt((CopyToBuffer.Length - 1) / 127)
             If OldPosition < CopyToBuffer.Length - 127 Then
                 Array.Copy(CopyToBuffer, OldPosition, Buffer, 0, 127)
-                resultBuf.Add(New TypedValue(1004, Buffer))
+                resultBuf.Add(New TypedValue(DxfCode.ExtendedDataBinaryChunk, Buffer))
                 OldPosition = OldPosition + 127
             ElseIf OldPosition < CopyToBuffer.Length Then
                 Length = CopyToBuffer.Length - OldPosition
                 ReDim Buffer(Length - 1)
                 Array.Copy(CopyToBuffer, OldPosition, Buffer, 0, Length)
-                resultBuf.Add(New TypedValue(1004, Buffer))
+                resultBuf.Add(New TypedValue(DxfCode.ExtendedDataBinaryChunk, Buffer))
                 OldPosition = OldPosition + 127
             End If
         Next
@@ -305,7 +305,7 @@ Partial Public Class UpdateFunctions
 
         For Each oRB As TypedValue In myResBuffer
             Try
-                If oRB.TypeCode = 1004 Then
+                If oRB.TypeCode = DxfCode.ExtendedDataBinaryChunk Then
                     MergedByteData = oRB.Value
 
                     If GoodValue = 1 Then
