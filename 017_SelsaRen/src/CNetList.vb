@@ -142,8 +142,7 @@ Public Class CNetList
                     TerminatorsID = New ObjectIdCollection
                     Dim oTypedValues(0) As TypedValue
                     oTypedValues.SetValue(New TypedValue(DxfCode.ExtendedDataRegAppName, "HyDrawTerminator"), 0)
-                    Dim acSelFtr As SelectionFilter = New SelectionFilter(oTypedValues)
-                    Dim acSSPrompt1 As PromptSelectionResult = acDoc.Editor.SelectAll(acSelFtr)
+                    Dim acSSPrompt1 As PromptSelectionResult = acDoc.Editor.SelectAll(New SelectionFilter(oTypedValues))
 
                     Dim acSSet1 As SelectionSet = acSSPrompt1.Value
 
@@ -445,8 +444,7 @@ Public Class CNetList
                 Dim index As Short = -1
                 Dim j As Integer = -1
                 Dim stitems As String
-                Dim tmpStr As Char = ","
-                PortList = oNetList.NetListString.Split(tmpStr)
+                PortList = oNetList.NetListString.Split(","c)
                 For Each oNetElement As NetElement In oNetList
                     If oNetElement.PortName = "" Then Continue For
 
@@ -1289,9 +1287,7 @@ Public Class CNetList
 
             Dim PortBlockRef As BlockReference = acTrans.GetObject(PortBlockObjID, OpenMode.ForRead)
 
-            Dim oPoint As Point3d = PortBlockRef.Position.TransformBy(SymbolBlk.BlockTransform)
-
-            Dim acBlockRef As BlockReference = New BlockReference(oPoint, acBlocOID)
+            Dim acBlockRef As BlockReference = New BlockReference(PortBlockRef.Position.TransformBy(SymbolBlk.BlockTransform), acBlocOID)
 
             acBlockRef.ScaleFactors = SymbolBlk.ScaleFactors
 
@@ -1445,8 +1441,7 @@ Public Class CNetList
             Dim ResBuf As ResultBuffer
             For i As Integer = 1 To varSymbols.Count
                 SymbolBlk = acTrans.GetObject(CType(varSymbols.Item(i), Entity).ObjectId, OpenMode.ForRead)
-                Dim NetinfoStr As String = SaveNetInfoInSymbol(SymbolBlk)
-                ResBuf = GetBufferFromString(NetinfoStr, AppName)
+                ResBuf = GetBufferFromString(SaveNetInfoInSymbol(SymbolBlk), AppName)
                 ' The application must be registered before XData is set; AddXDataApp commits that
                 ' in its own transaction first.
                 AddXDataApp(AppName)
@@ -1464,8 +1459,8 @@ Public Class CNetList
 
 
                             Dim ResultBuf As New ResultBuffer
-                            ResultBuf.Add(New TypedValue(1001, AppName))
-                            ResultBuf.Add(New TypedValue(1000, oNetlist.NetName))
+                            ResultBuf.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, AppName))
+                            ResultBuf.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, oNetlist.NetName))
 
                             AddXDataApp(AppName)
                             oLine.UpgradeOpen()
@@ -2535,8 +2530,7 @@ TheEnd:
 
     Private Function ByteArrayToStr(ByVal dBytes() As Byte) As String
         Dim asc As New System.Text.ASCIIEncoding
-        Dim str As String = asc.GetString(dBytes)
-        Return str
+        Return asc.GetString(dBytes)
     End Function
 
 #End Region
@@ -3117,12 +3111,12 @@ TheEnd:
 
                                         If Not ConnProperty Is Nothing Then
 
-                                            If Not ConnProperty.ModelData Is Nothing And Not CType(ConnProperty.ModelData, HyDrawSystem.Properties)("RatedPressure") Is Nothing Then
+                                            If Not ConnProperty.ModelData Is Nothing And Not ConnProperty.ModelData("RatedPressure") Is Nothing Then
 
 
-                                                If Not CType(ConnProperty.ModelData, HyDrawSystem.Properties)("RatedPressure").Value = String.Empty Then
+                                                If Not ConnProperty.ModelData("RatedPressure").Value = String.Empty Then
 
-                                                    ConnRatedPressure = CType(CType(ConnProperty.ModelData, HyDrawSystem.Properties)("RatedPressure").Value, Double)
+                                                    ConnRatedPressure = CType(ConnProperty.ModelData("RatedPressure").Value, Double)
 
                                                 End If
 
@@ -3144,11 +3138,11 @@ TheEnd:
 
                                                 If Not ConnProperty.DesignData Is Nothing Then
 
-                                                    If Not CType(ConnProperty.DesignData, HyDrawSystem.Properties)("DesignPressure") Is Nothing Then
+                                                    If Not ConnProperty.DesignData("DesignPressure") Is Nothing Then
 
-                                                        CType(ConnProperty.DesignData, HyDrawSystem.Properties)("DesignPressure").Value = oNet.NetPressure
+                                                        ConnProperty.DesignData("DesignPressure").Value = oNet.NetPressure
 
-                                                        oSymbolproperty.UpadateDesignPropertyValue(oLine, CType(ConnProperty.DesignData, HyDrawSystem.Properties)("DesignPressure"))
+                                                        oSymbolproperty.UpadateDesignPropertyValue(oLine, ConnProperty.DesignData("DesignPressure"))
 
                                                     End If
 

@@ -238,9 +238,8 @@ Public Class FShowNetList
                 Dim ErrorDot(0 To 0) As Autodesk.AutoCAD.DatabaseServices.TypedValue
                 ' Code 1001 names the xdata application, so SelectAll matches only entities that
                 ' carry that application's xdata.
-                ErrorDot.SetValue(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1001, "HyDrawNetListErrorDot"), 0)
-                Dim SelectionFilter As Autodesk.AutoCAD.EditorInput.SelectionFilter = New Autodesk.AutoCAD.EditorInput.SelectionFilter(ErrorDot)
-                Dim AcSelRes As Autodesk.AutoCAD.EditorInput.PromptSelectionResult = acDoc.Editor.SelectAll(SelectionFilter)
+                ErrorDot.SetValue(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.ExtendedDataRegAppName, "HyDrawNetListErrorDot"), 0)
+                Dim AcSelRes As Autodesk.AutoCAD.EditorInput.PromptSelectionResult = acDoc.Editor.SelectAll(New Autodesk.AutoCAD.EditorInput.SelectionFilter(ErrorDot))
                 If AcSelRes.Status = Autodesk.AutoCAD.EditorInput.PromptStatus.OK Then
                     If AcSelRes.Value.GetObjectIds.Count() > 0 Then
                         For Each ObjectId As Autodesk.AutoCAD.DatabaseServices.ObjectId In AcSelRes.Value.GetObjectIds
@@ -360,7 +359,7 @@ Public Class FShowNetList
 
         For Each TVal As Autodesk.AutoCAD.DatabaseServices.TypedValue In oResBuff
             Try
-                If (TVal.TypeCode = 1000) Then
+                If (TVal.TypeCode = DxfCode.ExtendedDataAsciiString) Then
                     Return CType(TVal.Value, String)
                 End If
             Catch ex As Exception
@@ -859,9 +858,8 @@ Public Class FShowNetList
     ''' </summary>
     Private Function IsErrorDotsExists(ByVal objectIdColl As Autodesk.AutoCAD.DatabaseServices.ObjectIdCollection) As Boolean
         Dim ErrorDot(0 To 0) As Autodesk.AutoCAD.DatabaseServices.TypedValue
-        ErrorDot.SetValue(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1001, "HyDrawNetListErrorDot"), 0)
-        Dim SelectionFilter As Autodesk.AutoCAD.EditorInput.SelectionFilter = New Autodesk.AutoCAD.EditorInput.SelectionFilter(ErrorDot)
-        Dim AcSelRes As Autodesk.AutoCAD.EditorInput.PromptSelectionResult = acDoc.Editor.SelectAll(SelectionFilter)
+        ErrorDot.SetValue(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.ExtendedDataRegAppName, "HyDrawNetListErrorDot"), 0)
+        Dim AcSelRes As Autodesk.AutoCAD.EditorInput.PromptSelectionResult = acDoc.Editor.SelectAll(New Autodesk.AutoCAD.EditorInput.SelectionFilter(ErrorDot))
         If AcSelRes.Status = Autodesk.AutoCAD.EditorInput.PromptStatus.OK Then
             If AcSelRes.Value.GetObjectIds.Count() > 0 Then
                 Return True
@@ -903,9 +901,8 @@ Public Class FShowNetList
             End If
 
             Dim ErrorDot(0 To 0) As Autodesk.AutoCAD.DatabaseServices.TypedValue
-            ErrorDot.SetValue(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1001, "HyDrawNetListErrorDot"), 0)
-            Dim SelectionFilter As Autodesk.AutoCAD.EditorInput.SelectionFilter = New Autodesk.AutoCAD.EditorInput.SelectionFilter(ErrorDot)
-            Dim AcSelRes As Autodesk.AutoCAD.EditorInput.PromptSelectionResult = acDoc.Editor.SelectAll(SelectionFilter)
+            ErrorDot.SetValue(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.ExtendedDataRegAppName, "HyDrawNetListErrorDot"), 0)
+            Dim AcSelRes As Autodesk.AutoCAD.EditorInput.PromptSelectionResult = acDoc.Editor.SelectAll(New Autodesk.AutoCAD.EditorInput.SelectionFilter(ErrorDot))
             If AcSelRes.Status = Autodesk.AutoCAD.EditorInput.PromptStatus.OK Then
                 If AcSelRes.Value.GetObjectIds.Count() > 0 Then
                     For Each ObjectId As Autodesk.AutoCAD.DatabaseServices.ObjectId In AcSelRes.Value.GetObjectIds
