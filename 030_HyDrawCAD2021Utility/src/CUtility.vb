@@ -873,9 +873,7 @@ Public Class CUtility
         Dim RetVal As Double
         RetVal = Val(strVal)
 
-        Dim RetVal1 As String = RetVal.ToString(cult.NumberFormat)
-
-        Return RetVal1
+        Return RetVal.ToString(cult.NumberFormat)
     End Function
     Public Function ReadDataFromActiveDocument() As Settings
         Dim Doc As Autodesk.AutoCAD.ApplicationServices.Document = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument
@@ -1444,8 +1442,7 @@ Public Class CUtility
         AcTr = DictionaryIn.Database.TransactionManager.StartOpenCloseTransaction()
         Try
             Dim xrec As Autodesk.AutoCAD.DatabaseServices.Xrecord = CType(AcTr.GetObject(DictionaryIn.GetAt(XRecordName), Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead), Autodesk.AutoCAD.DatabaseServices.Xrecord)
-            Dim TypedBinArray As Autodesk.AutoCAD.DatabaseServices.ResultBuffer = xrec.Data
-            RetVal = GetStrFromBuffer(TypedBinArray, XRecordName)
+            RetVal = GetStrFromBuffer(xrec.Data, XRecordName)
             AcTr.Commit()
         Catch ex As System.Exception
         Finally
@@ -1484,8 +1481,8 @@ Public Class CUtility
         Dim DocSettingsPath As String = objC.SettingsFile
         objC = Nothing
         Dim fi As New System.IO.FileInfo(DocSettingsPath)
-        Dim rb As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer(New Autodesk.AutoCAD.DatabaseServices.TypedValue(1, fi.Name))
-        rb.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(102, "{"))
+        Dim rb As New Autodesk.AutoCAD.DatabaseServices.ResultBuffer(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.Text, fi.Name))
+        rb.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.ControlString, "{"))
         Dim ms As New System.IO.MemoryStream
         Dim sw As New System.IO.StreamWriter(ms)
         Dim myXMLSerializer As New System.Xml.Serialization.XmlSerializer(GetType(Settings))
@@ -1495,11 +1492,11 @@ Public Class CUtility
         Dim br As New System.IO.BinaryReader(ms)
         Dim byDat As Byte() = br.ReadBytes(127)
         Do While byDat.Length > 0
-            rb.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(310, byDat))
+            rb.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.BinaryChunk, byDat))
             byDat = br.ReadBytes(127)
         Loop
         br.Close()
-        rb.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(102, "}"))
+        rb.Add(New Autodesk.AutoCAD.DatabaseServices.TypedValue(DxfCode.ControlString, "}"))
         Dim lock As Autodesk.AutoCAD.ApplicationServices.DocumentLock = Doc.LockDocument
         AddToExtDictionary(Doc.Database.NamedObjectsDictionaryId, "HyDrawSettings", rb)
         lock.Dispose()
@@ -1648,9 +1645,8 @@ Public Class CUtility
     End Sub
     Public Shared Function ByteArrayToStr(ByVal dBytes() As Byte) As String
         Dim strText As New System.Text.UTF8Encoding
-        Dim RetVal As String = strText.GetString(dBytes).TrimStart(ChrW(&HFEFF))
 
-        Return RetVal
+        Return strText.GetString(dBytes).TrimStart(ChrW(&HFEFF))
     End Function
 
 
@@ -2144,8 +2140,7 @@ Public Class CUtility
             If UserSpecifiedPath <> String.Empty And IsFileExist(UserSpecifiedPath) Then
                 MystreamR = New System.IO.StreamReader(UserSpecifiedPath)
             Else
-                Dim configXMLPath As String = ConfigFile.Trim
-                MystreamR = New System.IO.StreamReader(configXMLPath)
+                MystreamR = New System.IO.StreamReader(ConfigFile.Trim)
             End If
 
             Try

@@ -144,8 +144,7 @@ Public Class ConnectionConfig
     Public Sub SaveConnectionLineProperty()
         Dim reader As XmlSerializer = New XmlSerializer(GetType(Connections))
 
-        Dim filename As String = mvarConnectionLineFile
-        Dim xmler As StreamWriter = New StreamWriter(filename)
+        Dim xmler As StreamWriter = New StreamWriter(mvarConnectionLineFile)
         Try
             reader.Serialize(xmler, mvarConnLineProps)
         Finally

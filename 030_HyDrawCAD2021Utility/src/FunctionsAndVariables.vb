@@ -17,16 +17,15 @@ Public Module FunctionsAndVariables
         Dim aFilter(1) As TypedValue
         ' Only block references carrying VESTHyDraw xdata are taken, so envelopes are never
         ' part of the select-all path.
-        aFilter(0) = New TypedValue(0, "INSERT")
-        aFilter(1) = New TypedValue(1001, "VESTHyDraw")
+        aFilter(0) = New TypedValue(DxfCode.Start, "INSERT")
+        aFilter(1) = New TypedValue(DxfCode.ExtendedDataRegAppName, "VESTHyDraw")
         Dim oFilter As New SelectionFilter(aFilter)
         Dim oSelResult As PromptSelectionResult = acDoc.Editor.SelectAll(oFilter)
 
         ' Always returns a collection, empty when the selection fails or nothing qualifies.
         SelectAllSymbols = New ObjectIdCollection()
         If oSelResult.Status = PromptStatus.OK Then
-            Dim aObjectIds As ObjectId() = oSelResult.Value.GetObjectIds()
-            For Each ObjId As ObjectId In aObjectIds
+            For Each ObjId As ObjectId In oSelResult.Value.GetObjectIds()
                 If IsValidSymbolAndIncludedInPartsList(oSymbolProperty, ObjId, acDoc) Then SelectAllSymbols.Add(ObjId)
             Next
         End If
@@ -38,10 +37,10 @@ Public Module FunctionsAndVariables
         Dim aFilter(3) As TypedValue
         ' Unlike SelectAllSymbols there is no INSERT type filter here, so envelopes as well as
         ' symbols can be picked.
-        aFilter(0) = New TypedValue(-4, "<OR")
-        aFilter(1) = New TypedValue(1001, "VESTHyDraw")
-        aFilter(2) = New TypedValue(1001, "VESTHyDrawEnv")
-        aFilter(3) = New TypedValue(-4, "OR>")
+        aFilter(0) = New TypedValue(DxfCode.Operator, "<OR")
+        aFilter(1) = New TypedValue(DxfCode.ExtendedDataRegAppName, "VESTHyDraw")
+        aFilter(2) = New TypedValue(DxfCode.ExtendedDataRegAppName, "VESTHyDrawEnv")
+        aFilter(3) = New TypedValue(DxfCode.Operator, "OR>")
         Dim oFilter As New SelectionFilter(aFilter)
         Dim oPromptSelOption As New PromptSelectionOptions
         oPromptSelOption.MessageForAdding = oResMgr.GetString("SelectSymbols")

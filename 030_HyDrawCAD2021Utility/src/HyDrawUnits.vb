@@ -84,8 +84,7 @@ Public Class HyDrawUnits
                 ' GetAt throws when the entry is missing; that is caught here and the result stays
                 ' empty.
                 Dim Xrec As Xrecord = DictionaryIn.GetAt(XRecordName).GetObject(OpenMode.ForRead)
-                Dim rBuff As ResultBuffer = Xrec.Data
-                StrContents = GetUnitStrFromBuffer(rBuff, XRecordName)
+                StrContents = GetUnitStrFromBuffer(Xrec.Data, XRecordName)
                 Trans.Commit()
             Catch ex As Exception
                 Trans.Abort()
@@ -109,7 +108,7 @@ Public Class HyDrawUnits
             If XRecordName = "HyDrawUnitSettings" Then
                 ' The group 1 file name ahead of "{" is skipped. Data is collected only between
                 ' the 102 "{" and "}" markers written by SaveDocUnitSetting.
-                If rec.TypeCode = 102 Then
+                If rec.TypeCode = DxfCode.ControlString Then
                     Select Case rec.Value
                         Case "{"
                             ReadOn = True
@@ -117,7 +116,7 @@ Public Class HyDrawUnits
                             Exit While
                     End Select
                 End If
-                If ReadOn And (rec.TypeCode = 310 Or rec.TypeCode = 1004) Then
+                If ReadOn And (rec.TypeCode = DxfCode.BinaryChunk Or rec.TypeCode = DxfCode.ExtendedDataBinaryChunk) Then
                     dBytes = rec.Value
                     If rStart = 1 Then
                         rSize = 0
@@ -155,8 +154,7 @@ Public Class HyDrawUnits
         Dim strTemp As New System.Text.UTF8Encoding()
         ' The drawing copy is written as UTF-8, so it is decoded as UTF-8. Unit.DisplayName still
         ' maps "??" left by older ASCII decoding back.
-        Dim strContents As String = strTemp.GetString(dBytes)
-        Return strContents
+        Return strTemp.GetString(dBytes)
     End Function
 
     Private Shared Function GetDocUnitSetting(ByVal Doc As Autodesk.AutoCAD.ApplicationServices.Document) As Units
@@ -321,8 +319,8 @@ Public Class HyDrawUnits
         Dim fi As New System.IO.FileInfo(dest)
 
         'write property name to the buffer
-        Dim myResbuf As New ResultBuffer(New TypedValue(1, fi.Name))
-        myResbuf.Add(New TypedValue(102, "{"))
+        Dim myResbuf As New ResultBuffer(New TypedValue(DxfCode.Text, fi.Name))
+        myResbuf.Add(New TypedValue(DxfCode.ControlString, "{"))
 
         Dim xmldoc As New System.Xml.XmlDocument
         If obj Is Nothing Then
@@ -353,20 +351,20 @@ Public Class HyDrawUnits
 
             If Last < bBytes.Length - 127 Then
                 System.Array.Copy(bBytes, Last, bytesRead, 0, 127)
-                myResbuf.Add(New TypedValue(1004, bytesRead))
+                myResbuf.Add(New TypedValue(DxfCode.ExtendedDataBinaryChunk, bytesRead))
                 Last += 127
             ElseIf Last < bBytes.Length Then
                 Dim remainder As Integer = bBytes.Length - Last
                 ReDim bytesRead(remainder - 1)
                 System.Array.Copy(bBytes, Last, bytesRead, 0, remainder)
-                myResbuf.Add(New TypedValue(1004, bytesRead))
+                myResbuf.Add(New TypedValue(DxfCode.ExtendedDataBinaryChunk, bytesRead))
                 ' Advancing a full 127 after the short tail puts Last past the end, so any
                 ' remaining pass adds nothing.
                 Last += 127
             End If
         Next
 
-        myResbuf.Add(New TypedValue(102, "}"))
+        myResbuf.Add(New TypedValue(DxfCode.ControlString, "}"))
         ' The lock is needed to write to the database when this runs outside a command, for
         ' example from a COM client.
         acLckDoc = Doc.LockDocument()
@@ -387,7 +385,7 @@ Public Class HyDrawUnits
         'This function returns a resultbuffer of the specified string
 
         Dim myResbuf As New ResultBuffer
-        myResbuf.Add(New TypedValue(1001, AppName))
+        myResbuf.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, AppName))
         Dim tUTF8Encoding As New System.Text.UTF8Encoding
         Dim bytesRead(126), bBytes() As Byte
         Dim Last As Integer = 0
@@ -398,13 +396,13 @@ Public Class HyDrawUnits
             ' Read the next string into the byte array
             If Last < bBytes.Length - 127 Then
                 System.Array.Copy(bBytes, Last, bytesRead, 0, 127)
-                myResbuf.Add(New TypedValue(1004, bytesRead))
+                myResbuf.Add(New TypedValue(DxfCode.ExtendedDataBinaryChunk, bytesRead))
                 Last += 127
             ElseIf Last < bBytes.Length Then
                 Dim remainder As Integer = bBytes.Length - Last
                 ReDim bytesRead(remainder - 1)
                 System.Array.Copy(bBytes, Last, bytesRead, 0, remainder)
-                myResbuf.Add(New TypedValue(1004, bytesRead))
+                myResbuf.Add(New TypedValue(DxfCode.ExtendedDataBinaryChunk, bytesRead))
                 Last += 127
             End If
         Next

@@ -78,7 +78,7 @@ Public Class LayerSettings
 
                         If Node IsNot Nothing Then
 
-                            myResBuffer.Add(New TypedValue(1001, "HyDrawLayerData"))
+                            myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "HyDrawLayerData"))
                             ' A stored color of "7" carries no real color, so the ISO rule
                             ' supplies it instead. IncludeWeight is False because the lineweight
                             ' comes from the XML on the next line. A node without a Color or
@@ -87,20 +87,20 @@ Public Class LayerSettings
                             If Node.Attributes("Color").InnerText.ToString() = "7" Then
                                 LoadISOLayersinXData(acLyrTblRec, myResBuffer, False)
                             Else
-                                myResBuffer.Add(New TypedValue(1000, Node.Attributes("Color").InnerText.ToString()))
+                                myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, Node.Attributes("Color").InnerText.ToString()))
                             End If
 
-                            myResBuffer.Add(New TypedValue(1000, Node.Attributes("LineWeight").InnerText))
-                            myResBuffer.Add(New TypedValue(1000, acLyrTblRec.LinetypeObjectId.Handle.ToString()))
+                            myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, Node.Attributes("LineWeight").InnerText))
+                            myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, acLyrTblRec.LinetypeObjectId.Handle.ToString()))
                             ' Assigning XData replaces any earlier HyDrawLayerData group on this
                             ' layer.
                             acLyrTblRec.XData = myResBuffer
                         Else
-                            myResBuffer.Add(New TypedValue(1001, "HyDrawLayerData"))
+                            myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "HyDrawLayerData"))
                             ' The layer is not in the old XML, so the ISO rule supplies both the
                             ' color and the lineweight, and only the linetype is added after it.
                             LoadISOLayersinXData(acLyrTblRec, myResBuffer, True)
-                            myResBuffer.Add(New TypedValue(1000, acLyrTblRec.LinetypeObjectId.Handle.ToString()))
+                            myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, acLyrTblRec.LinetypeObjectId.Handle.ToString()))
                             acLyrTblRec.XData = myResBuffer
                         End If
                         isadded = True
@@ -109,13 +109,13 @@ Public Class LayerSettings
                 End If
                 log("before DoNotAddRecord")
                 If isadded = False Then
-                    myResBuffer.Add(New TypedValue(1001, "HyDrawLayerData"))
+                    myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "HyDrawLayerData"))
                     ' hinzufügen schreiben
-                    myResBuffer.Add(New TypedValue(1000, acLyrTblRec.Color.ColorIndex.ToString))
+                    myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, acLyrTblRec.Color.ColorIndex.ToString))
 
                     'Lineweight
-                    myResBuffer.Add(New TypedValue(1000, acLyrTblRec.LineWeight.ToString))
-                    myResBuffer.Add(New TypedValue(1000, acLyrTblRec.LinetypeObjectId.Handle.ToString()))
+                    myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, acLyrTblRec.LineWeight.ToString))
+                    myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, acLyrTblRec.LinetypeObjectId.Handle.ToString()))
                     acLyrTblRec.XData = myResBuffer
                 End If
 
@@ -237,23 +237,23 @@ Public Class LayerSettings
                         ' Layers of any other color get their current color, lineweight and
                         ' linetype stored.
                         If acLyrTblRec.Color.ColorIndex <> 7 Then
-                            myResBuffer.Add(New TypedValue(1001, "HyDrawLayerData"))
+                            myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "HyDrawLayerData"))
                             ' hinzufügen schreiben
-                            myResBuffer.Add(New TypedValue(1000, acLyrTblRec.Color.ColorIndex.ToString))
+                            myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, acLyrTblRec.Color.ColorIndex.ToString))
                             'Lineweight
-                            myResBuffer.Add(New TypedValue(1000, acLyrTblRec.LineWeight.ToString))
-                            myResBuffer.Add(New TypedValue(1000, acLyrTblRec.LinetypeObjectId.Handle.ToString()))
+                            myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, acLyrTblRec.LineWeight.ToString))
+                            myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, acLyrTblRec.LinetypeObjectId.Handle.ToString()))
                             acLyrTblRec.XData = myResBuffer
                         End If
 
 
                     Else
-                        myResBuffer.Add(New TypedValue(1001, "HyDrawLayerData"))
+                        myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "HyDrawLayerData"))
                         ' hinzufügen schreiben
-                        myResBuffer.Add(New TypedValue(1000, acLyrTblRec.Color.ColorIndex.ToString))
+                        myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, acLyrTblRec.Color.ColorIndex.ToString))
                         'Lineweight
-                        myResBuffer.Add(New TypedValue(1000, acLyrTblRec.LineWeight.ToString))
-                        myResBuffer.Add(New TypedValue(1000, acLyrTblRec.LinetypeObjectId.Handle.ToString()))
+                        myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, acLyrTblRec.LineWeight.ToString))
+                        myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, acLyrTblRec.LinetypeObjectId.Handle.ToString()))
                         acLyrTblRec.XData = myResBuffer
                     End If
 
@@ -681,72 +681,72 @@ Public Class LayerSettings
             pColor = Color.FromColorIndex(ColorMethod.ByColor, 30)
             If LayerTblRec.Name.Equals("ISO_LIN_ASS") Then
                 pColor = Color.FromRgb(255, 0, 255)
-                myResBuffer.Add(New TypedValue(1000, pColor.ColorIndex.ToString))
+                myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, pColor.ColorIndex.ToString))
                 If IncludeWeight = True Then
-                    myResBuffer.Add(New TypedValue(1000, LineWeight.LineWeight020.ToString))
+                    myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, LineWeight.LineWeight020.ToString))
                 End If
 
             ElseIf LayerTblRec.Name.Equals("ISO_LIN_FLU") Then
                 pColor = Color.FromColorIndex(ColorMethod.ByColor, 70)
-                myResBuffer.Add(New TypedValue(1000, pColor.ColorIndex.ToString))
+                myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, pColor.ColorIndex.ToString))
                 If IncludeWeight = True Then
-                    myResBuffer.Add(New TypedValue(1000, LineWeight.LineWeight020.ToString))
+                    myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, LineWeight.LineWeight020.ToString))
                 End If
             ElseIf LayerTblRec.Name.Equals("ISO_LIN_HAT") Then
                 pColor = Color.FromColorIndex(ColorMethod.ByColor, 9)
-                myResBuffer.Add(New TypedValue(1000, pColor.ColorIndex.ToString))
+                myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, pColor.ColorIndex.ToString))
                 If IncludeWeight = True Then
-                    myResBuffer.Add(New TypedValue(1000, LineWeight.LineWeight020.ToString))
+                    myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, LineWeight.LineWeight020.ToString))
                 End If
             ElseIf LayerTblRec.Name.Equals("ISO_LIN_UNI") Then
                 pColor = Color.FromColorIndex(ColorMethod.ByColor, 50)
-                myResBuffer.Add(New TypedValue(1000, pColor.ColorIndex.ToString))
+                myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, pColor.ColorIndex.ToString))
                 If IncludeWeight = True Then
-                    myResBuffer.Add(New TypedValue(1000, LineWeight.LineWeight020.ToString))
+                    myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, LineWeight.LineWeight020.ToString))
                 End If
             ElseIf LayerTblRec.Name.Equals("ISO_TEX_DES") Then
                 pColor = Color.FromColorIndex(ColorMethod.ByColor, 50)
-                myResBuffer.Add(New TypedValue(1000, pColor.ColorIndex.ToString))
+                myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, pColor.ColorIndex.ToString))
                 If IncludeWeight = True Then
-                    myResBuffer.Add(New TypedValue(1000, LineWeight.LineWeight025.ToString))
+                    myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, LineWeight.LineWeight025.ToString))
                 End If
             ElseIf LayerTblRec.Name.Equals("ISO_TEX_DES_EU") Then
                 pColor = Color.FromColorIndex(ColorMethod.ByColor, 50)
-                myResBuffer.Add(New TypedValue(1000, pColor.ColorIndex.ToString))
+                myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, pColor.ColorIndex.ToString))
                 If IncludeWeight = True Then
-                    myResBuffer.Add(New TypedValue(1000, LineWeight.LineWeight025.ToString))
+                    myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, LineWeight.LineWeight025.ToString))
                 End If
             ElseIf LayerTblRec.Name.Equals("ISO_TEX_DES_US") Then
                 pColor = Color.FromColorIndex(ColorMethod.ByColor, 50)
-                myResBuffer.Add(New TypedValue(1000, pColor.ColorIndex.ToString))
+                myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, pColor.ColorIndex.ToString))
                 If IncludeWeight = True Then
-                    myResBuffer.Add(New TypedValue(1000, LineWeight.LineWeight025.ToString))
+                    myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, LineWeight.LineWeight025.ToString))
                 End If
             ElseIf LayerTblRec.Name.Equals("ISO_TEX_IDE") Then
                 pColor = Color.FromColorIndex(ColorMethod.ByColor, 70)
-                myResBuffer.Add(New TypedValue(1000, pColor.ColorIndex.ToString))
+                myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, pColor.ColorIndex.ToString))
                 If IncludeWeight = True Then
-                    myResBuffer.Add(New TypedValue(1000, LineWeight.LineWeight025.ToString))
+                    myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, LineWeight.LineWeight025.ToString))
                 End If
             ElseIf LayerTblRec.Name.Equals("ISO_TEX_POS") Then
                 pColor = Color.FromRgb(0, 255, 255)
-                myResBuffer.Add(New TypedValue(1000, pColor.ColorIndex.ToString))
+                myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, pColor.ColorIndex.ToString))
                 If IncludeWeight = True Then
-                    myResBuffer.Add(New TypedValue(1000, LineWeight.LineWeight025.ToString))
+                    myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, LineWeight.LineWeight025.ToString))
                 End If
             ElseIf LayerTblRec.Name.Equals("ISO_LIN_CON") Then
 
                 pColor = Color.FromColorIndex(ColorMethod.ByColor, 30)
-                myResBuffer.Add(New TypedValue(1000, pColor.ColorIndex.ToString))
+                myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, pColor.ColorIndex.ToString))
                 If IncludeWeight = True Then
-                    myResBuffer.Add(New TypedValue(1000, LineWeight.LineWeight025.ToString))
+                    myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, LineWeight.LineWeight025.ToString))
                 End If
 
             Else
                 ' Layers without an ISO rule keep their own color and lineweight.
-                myResBuffer.Add(New TypedValue(1000, LayerTblRec.Color.ColorIndex.ToString))
+                myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, LayerTblRec.Color.ColorIndex.ToString))
                 If IncludeWeight = True Then
-                    myResBuffer.Add(New TypedValue(1000, LayerTblRec.LineWeight.ToString))
+                    myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, LayerTblRec.LineWeight.ToString))
                 End If
             End If
 
@@ -820,7 +820,7 @@ Public Class LayerSettings
         Dim FileString As String = String.Empty
         ' Iterate thru the result buffer until begin of binary object
         For Each TV As TypedValue In myResBuffer
-            If TV.TypeCode = 102 Then
+            If TV.TypeCode = DxfCode.ControlString Then
                 Select Case TV.Value
                     Case "{"
                         readbinary = True
@@ -829,7 +829,7 @@ Public Class LayerSettings
                 End Select
             End If
 
-            If readbinary And TV.TypeCode = 310 Then ' Binary is always 310
+            If readbinary And TV.TypeCode = DxfCode.BinaryChunk Then ' Binary is always 310
                 CPArray = TV.Value
                 If counter = 1 Then
                     startIndex = 0

@@ -165,8 +165,7 @@ Namespace Global.HyDrawCAD_InsertSymbol
         ''' in its "ComponentHandleStr" XData.
         ''' </summary>
         Public Sub AddXDataToChildComponent(ByVal oEntity As Entity)
-            Dim rb As ResultBuffer = GetBufferFromString(New XElement("SymbolID", oEntity.Handle.Value.ToString).ToString, "ComponentHandleStr")
-            AddXDataToEntity(acDocument, acDocument.Database.TransactionManager.TopTransaction, oEntity, rb, "ComponentHandleStr")
+            AddXDataToEntity(acDocument, acDocument.Database.TransactionManager.TopTransaction, oEntity, GetBufferFromString(New XElement("SymbolID", oEntity.Handle.Value.ToString).ToString, "ComponentHandleStr"), "ComponentHandleStr")
         End Sub
 
 #End Region
