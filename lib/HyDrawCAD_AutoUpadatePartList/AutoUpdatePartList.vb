@@ -61,8 +61,8 @@ Public Class AutoUpdatePartList
                 Next
                 ' Up to date, as the parts-list command leaves a new table.
                 Dim oBuffer As New ResultBuffer
-                oBuffer.Add(New TypedValue(1001, "VESTHyDrawPartsList"))
-                oBuffer.Add(New TypedValue(1040, 1.0))
+                oBuffer.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "VESTHyDrawPartsList"))
+                oBuffer.Add(New TypedValue(DxfCode.ExtendedDataReal, 1.0))
                 oTable.XData = oBuffer
             Next
             If LastTable IsNot Nothing Then
