@@ -541,7 +541,7 @@ namespace HyDrawCAD_HoseList
 			string PrefixPart = string.Empty;
 			string NumberPart = string.Empty;
 			int loopTo = (short) HoseListTable.Rows.Count - 1;
-			for (i = 0; i <= (int) loopTo; i++)
+			for (i = 0; i <= loopTo; i++)
 			{
 				if (Operators.ConditionalCompareObjectNotEqual(HoseListTable.Rows[i]["Quantity"], "NA", false))
 				{
@@ -550,7 +550,7 @@ namespace HyDrawCAD_HoseList
 					{
 						string ComparePrefix = PrefixPart;
 						int loopTo1 = (short) HoseListTable.Rows.Count - 1;
-						for (j = (short) (i + 1); j <= (int) loopTo1; j++)
+						for (j = (short) (i + 1); j <= loopTo1; j++)
 						{
 							if (!(Operators.CompareString(HoseListTable.Rows[j]["Quantity"].ToString(), "NA", false) == 0))
 							{
@@ -592,7 +592,7 @@ namespace HyDrawCAD_HoseList
 			string PrefixPart = string.Empty;
 			string NumberPart = string.Empty;
 			int loopTo = (short) HoseListTable.Rows.Count - 1;
-			for (i = 0; i <= (int) loopTo; i++)
+			for (i = 0; i <= loopTo; i++)
 			{
 				if (Operators.ConditionalCompareObjectNotEqual(HoseListTable.Rows[i]["Quantity"], "NA", false))
 				{
@@ -614,7 +614,7 @@ namespace HyDrawCAD_HoseList
 						string newItemNo;
 						ComparePrefix = PrefixPart;
 						int loopTo1 = (short) HoseListTable.Rows.Count - 1;
-						for (j = (short) (i + 1); j <= (int) loopTo1; j++)
+						for (j = (short) (i + 1); j <= loopTo1; j++)
 						{
 							if (Operators.CompareString(HoseListTable.Rows[j]["Quantity"].ToString(), "NA", false) == 0)
 							{
@@ -720,7 +720,7 @@ namespace HyDrawCAD_HoseList
 			string PrefixPart = string.Empty;
 			string NumberPart = string.Empty;
 			int loopTo = (short) HoseListTable.Rows.Count - 1;
-			for (i = 0; i <= (int) loopTo; i++)
+			for (i = 0; i <= loopTo; i++)
 			{
 				if (Operators.ConditionalCompareObjectNotEqual(HoseListTable.Rows[i]["Quantity"], "NA", false))
 				{
@@ -729,7 +729,7 @@ namespace HyDrawCAD_HoseList
 					{
 						string ComparePrefix = PrefixPart;
 						int loopTo1 = (short) HoseListTable.Rows.Count - 1;
-						for (j = (short) (i + 1); j <= (int) loopTo1; j++)
+						for (j = (short) (i + 1); j <= loopTo1; j++)
 						{
 							if (!(Operators.CompareString(HoseListTable.Rows[j]["Quantity"].ToString(), "NA", false) == 0))
 							{
@@ -768,7 +768,7 @@ namespace HyDrawCAD_HoseList
 			string PrefixPart = string.Empty;
 			string NumberPart = string.Empty;
 			int loopTo = (short) HoseListTable.Rows.Count - 1;
-			for (i = 0; i <= (int) loopTo; i++)
+			for (i = 0; i <= loopTo; i++)
 			{
 				if (Operators.ConditionalCompareObjectNotEqual(HoseListTable.Rows[i]["Quantity"], "NA", false))
 				{
@@ -788,7 +788,7 @@ namespace HyDrawCAD_HoseList
 						string newItemNo;
 						ComparePrefix = PrefixPart;
 						int loopTo1 = (short) HoseListTable.Rows.Count - 1;
-						for (j = (short) (i + 1); j <= (int) loopTo1; j++)
+						for (j = (short) (i + 1); j <= loopTo1; j++)
 						{
 							if (Operators.CompareString(HoseListTable.Rows[j]["Quantity"].ToString(), "NA", false) == 0)
 							{
@@ -875,7 +875,7 @@ namespace HyDrawCAD_HoseList
 			string NumberPart = string.Empty;
 			CompareAssemblyID = string.Empty;
 			int loopTo = (short) HoseListTable.Rows.Count - 1;
-			for (i = 0; i <= (int) loopTo; i++)
+			for (i = 0; i <= loopTo; i++)
 			{
 				if (Operators.ConditionalCompareObjectNotEqual(HoseListTable.Rows[i]["Quantity"], "NA", false))
 				{
@@ -884,7 +884,7 @@ namespace HyDrawCAD_HoseList
 					{
 						string ComparePrefix = PrefixPart;
 						int loopTo1 = (short) HoseListTable.Rows.Count - 1;
-						for (j = (short) (i + 1); j <= (int) loopTo1; j++)
+						for (j = (short) (i + 1); j <= loopTo1; j++)
 						{
 							if (!(Operators.CompareString(HoseListTable.Rows[j]["Quantity"].ToString(), "NA", false) == 0))
 							{
@@ -922,7 +922,7 @@ namespace HyDrawCAD_HoseList
 			string NumberPart = string.Empty;
 			var CompareItemNo = string.Empty;
 			int loopTo = (short) HoseListTable.Rows.Count - 1;
-			for (i = 0; i <= (int) loopTo; i++)
+			for (i = 0; i <= loopTo; i++)
 			{
 				if (Operators.ConditionalCompareObjectNotEqual(HoseListTable.Rows[i]["Quantity"], "NA", false))
 				{
@@ -942,7 +942,7 @@ namespace HyDrawCAD_HoseList
 						string newItemNo;
 						ComparePrefix = PrefixPart;
 						int loopTo1 = (short) HoseListTable.Rows.Count - 1;
-						for (j = (short) (i + 1); j <= (int) loopTo1; j++)
+						for (j = (short) (i + 1); j <= loopTo1; j++)
 						{
 							if (Operators.CompareString(HoseListTable.Rows[j]["Quantity"].ToString(), "NA", false) == 0)
 							{
@@ -986,7 +986,7 @@ namespace HyDrawCAD_HoseList
 					else if (isChildEntity(Conversions.ToString(HoseListTable.Rows[i]["Name"])))
 					{
 						int loopTo2 = (short) HoseListTable.Rows.Count - 1;
-						for (j = (short) (i + 1); j <= (int) loopTo2; j++)
+						for (j = (short) (i + 1); j <= loopTo2; j++)
 						{
 							if (Operators.CompareString(HoseListTable.Rows[j]["Quantity"].ToString(), "NA", false) != 0)
 							{
@@ -1029,14 +1029,14 @@ namespace HyDrawCAD_HoseList
 			string NumberPart = string.Empty;
 			ComparePrefix = string.Empty;
 			int loopTo = (short) HoseListTable.Rows.Count - 1;
-			for (i = 0; i <= (int) loopTo; i++)
+			for (i = 0; i <= loopTo; i++)
 			{
 				if (Operators.ConditionalCompareObjectNotEqual(HoseListTable.Rows[i]["Quantity"], "NA", false))
 				{
 					HoseListTable.Rows[i]["Quantity"] = 1;
 					ComparePrefix = Conversions.ToString(HoseListTable.Rows[i][0]);
 					int loopTo1 = (short) HoseListTable.Rows.Count - 1;
-					for (j = (short) (i + 1); j <= (int) loopTo1; j++)
+					for (j = (short) (i + 1); j <= loopTo1; j++)
 					{
 						if (!(Operators.CompareString(HoseListTable.Rows[j]["Quantity"].ToString(), "NA", false) == 0))
 						{
@@ -1067,13 +1067,13 @@ namespace HyDrawCAD_HoseList
 			}
 			short i, j;
 			int loopTo = (short) HoseListTable.Rows.Count - 1;
-			for (i = 0; i <= (int) loopTo; i++)
+			for (i = 0; i <= loopTo; i++)
 			{
 				if (Operators.ConditionalCompareObjectNotEqual(HoseListTable.Rows[i]["Quantity"], "NA", false))
 				{
 					HoseListTable.Rows[i]["Quantity"] = 1;
 					int loopTo1 = (short) HoseListTable.Rows.Count - 1;
-					for (j = (short) (i + 1); j <= (int) loopTo1; j++)
+					for (j = (short) (i + 1); j <= loopTo1; j++)
 					{
 						if (!(Operators.CompareString(HoseListTable.Rows[j]["Quantity"].ToString(), "NA", false) == 0))
 						{
@@ -1830,12 +1830,12 @@ namespace HyDrawCAD_HoseList
 			oAppSettings = CUtility.ReadData(Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument);
 			if (oAppSettings.DrawingUnit == Settings.EnumUnitType.kImperial)
 			{
-				textHeight = Conversions.ToDouble(CurrentFormat.TextSizeInch);
+				textHeight = CurrentFormat.TextSizeInch;
 				DrawingUnit = Settings.EnumDrawingLengthUnit.kInch;
 			}
 			else
 			{
-				textHeight = Conversions.ToDouble(CurrentFormat.TextSizeMM);
+				textHeight = CurrentFormat.TextSizeMM;
 				DrawingUnit = Settings.EnumDrawingLengthUnit.kMm;
 			}
 			oDwg = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument;
