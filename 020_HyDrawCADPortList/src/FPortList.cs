@@ -18,7 +18,7 @@ using RenneRo;
 using System.Xml.Serialization;
 using System.IO;
 using Application = System.Windows.Forms.Application;
-using Application1 = Autodesk.AutoCAD.ApplicationServices.Core.Application;
+using ACADApp = Autodesk.AutoCAD.ApplicationServices.Core.Application;
 using System.Text;
 
 namespace HyDrawCAD_PortList
@@ -105,7 +105,6 @@ namespace HyDrawCAD_PortList
             catch (Autodesk.AutoCAD.Runtime.Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Autodesk.AutoCAD.Runtime.Exception Err = ex;
                 ProjectData.ClearProjectError();
             }
 
@@ -114,7 +113,7 @@ namespace HyDrawCAD_PortList
 
         private void FPortList_Load(object sender, EventArgs e)
         {
-            this.oSymbolProperty = new SymbolProperty(Application1.DocumentManager.MdiActiveDocument);
+            this.oSymbolProperty = new SymbolProperty(ACADApp.DocumentManager.MdiActiveDocument);
             PanelTop.Visible = true;
             PanelBottom.Visible = false;
             PanelBottom.Dock = DockStyle.None;
@@ -122,7 +121,7 @@ namespace HyDrawCAD_PortList
             this.Height = (int)Math.Round(PanelTop.Height + ChangeDimValueAccordingToDPI(30d, this));
             PanelTop.Dock = DockStyle.Top;
             var oSettings = new Settings();
-            oSettings = CUtility.ReadData(Application1.DocumentManager.MdiActiveDocument);
+            oSettings = CUtility.ReadData(ACADApp.DocumentManager.MdiActiveDocument);
             if (oSettings.DrawingUnit == Settings.EnumUnitType.kImperial)
             {
                 textHeight = oSettings.ListTextSizeIN;
@@ -151,7 +150,7 @@ namespace HyDrawCAD_PortList
             IsGroupIdentical = isQuantity;
             // Read Data From Settings File
             ReadPortListSettings();
-            var pDoc = Application1.DocumentManager.MdiActiveDocument;
+            var pDoc = ACADApp.DocumentManager.MdiActiveDocument;
             var pDB = pDoc.Database;
             lblStatus.Visible = true;
             // Refresh forces lblStatus to paint before the database read blocks the UI thread.
@@ -196,7 +195,7 @@ namespace HyDrawCAD_PortList
         {
             DataColumn oDataColumn;
             var oSettings = new Settings();
-            oSettings = CUtility.ReadData(Application1.DocumentManager.MdiActiveDocument);
+            oSettings = CUtility.ReadData(ACADApp.DocumentManager.MdiActiveDocument);
             string formatName = this.cmbFormats.Text;
             var formats = this.oPortList.Lists["PortsList"].Format;
             int i;
@@ -208,8 +207,7 @@ namespace HyDrawCAD_PortList
                 if (Operators.CompareString(formats[i].Name.Trim(), formatName.Trim(), false) == 0)
                 {
                     {
-                        var withBlock = formats[i];
-                        this.selectedColumns = withBlock.Columns;
+                        this.selectedColumns = formats[i].Columns;
                     }
 
                     break;
@@ -291,7 +289,6 @@ namespace HyDrawCAD_PortList
             catch (Autodesk.AutoCAD.Runtime.Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Autodesk.AutoCAD.Runtime.Exception Err = ex;
                 Interaction.MsgBox(resManager.GetString("NoPortListFormatExistsCreateAFormatBeforeRunningThisCommand"), MsgBoxStyle.OkOnly, this.Text);
                 ProjectData.ClearProjectError();
                 return;
@@ -552,8 +549,8 @@ namespace HyDrawCAD_PortList
             oExtPortData = new ExternalPortData();
             this.DataGridPortList.Columns.Clear();
             oSettings = new Settings();
-            oSettings = CUtility.ReadData(Application1.DocumentManager.MdiActiveDocument);
-            oHyDrawUnits = new HyDrawUnits(Application1.DocumentManager.MdiActiveDocument, false);
+            oSettings = CUtility.ReadData(ACADApp.DocumentManager.MdiActiveDocument);
+            oHyDrawUnits = new HyDrawUnits(ACADApp.DocumentManager.MdiActiveDocument, false);
             units = oHyDrawUnits.Categories;
             int i;
             Columns[] formatColumns;
@@ -712,7 +709,6 @@ namespace HyDrawCAD_PortList
             catch (Autodesk.AutoCAD.Runtime.Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Autodesk.AutoCAD.Runtime.Exception Err = ex;
                 ProjectData.ClearProjectError();
             }
 
@@ -1082,7 +1078,6 @@ namespace HyDrawCAD_PortList
             catch (Autodesk.AutoCAD.Runtime.Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Autodesk.AutoCAD.Runtime.Exception Err = ex;
                 ProjectData.ClearProjectError();
             }
 
@@ -1339,21 +1334,21 @@ namespace HyDrawCAD_PortList
         private void DrawPortsList(ref bool UserCancelled)
         {
             var oSettings = new Settings();
-            oSettings = CUtility.ReadData(Application1.DocumentManager.MdiActiveDocument);
+            oSettings = CUtility.ReadData(ACADApp.DocumentManager.MdiActiveDocument);
             // The text height comes from the format's size for the drawing's unit, which overrides
             // the value read in FPortList_Load.
             if (oSettings.DrawingUnit == Settings.EnumUnitType.kImperial)
             {
-                textHeight = Conversions.ToDouble(CurrentFormat.TextSizeInch);
+                textHeight = CurrentFormat.TextSizeInch;
                 DrawingUnit = Settings.EnumDrawingLengthUnit.kInch;
             }
             else
             {
-                textHeight = Conversions.ToDouble(CurrentFormat.TextSizeMM);
+                textHeight = CurrentFormat.TextSizeMM;
                 DrawingUnit = Settings.EnumDrawingLengthUnit.kMm;
             }
 
-            var doc = Application1.DocumentManager.MdiActiveDocument;
+            var doc = ACADApp.DocumentManager.MdiActiveDocument;
             var edt = doc.Editor;
             Point3d topLeftCorner;
             var i2Options = new PromptPointOptions("\n" + resManager.GetString("SelectAreaToCreatePortsListSpecifyFirstCorner"));
@@ -1416,7 +1411,6 @@ namespace HyDrawCAD_PortList
                             catch (Autodesk.AutoCAD.Runtime.Exception ex)
                             {
                                 ProjectData.SetProjectError(ex);
-                                Autodesk.AutoCAD.Runtime.Exception ex1 = ex;
                                 tableStyleDictionary.UpgradeOpen();
 
                                 // do something if the entry does not exist
@@ -1444,7 +1438,6 @@ namespace HyDrawCAD_PortList
                             catch (Autodesk.AutoCAD.Runtime.Exception ex)
                             {
                                 ProjectData.SetProjectError(ex);
-                                Autodesk.AutoCAD.Runtime.Exception e = ex;
                                 ProjectData.ClearProjectError();
                             }
 
@@ -1650,7 +1643,6 @@ namespace HyDrawCAD_PortList
                         catch (Autodesk.AutoCAD.Runtime.Exception ex)
                         {
                             ProjectData.SetProjectError(ex);
-                            Autodesk.AutoCAD.Runtime.Exception ex1 = ex;
                             trans.Abort();
                             ProjectData.ClearProjectError();
                         }
@@ -1762,8 +1754,7 @@ namespace HyDrawCAD_PortList
             catch (Autodesk.AutoCAD.Runtime.Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                Exception ex1 = ex;
-                Interaction.MsgBox(ex1.Message, MsgBoxStyle.OkOnly);
+                Interaction.MsgBox(ex.Message, MsgBoxStyle.OkOnly);
                 ProjectData.ClearProjectError();
             }
         }
@@ -1842,8 +1833,7 @@ namespace HyDrawCAD_PortList
                 catch (Autodesk.AutoCAD.Runtime.Exception ex)
                 {
                     ProjectData.SetProjectError(ex);
-                    Autodesk.AutoCAD.Runtime.Exception Err = ex;
-                    Interaction.MsgBox(Err.Message, MsgBoxStyle.OkOnly, this.Text);
+                    Interaction.MsgBox(ex.Message, MsgBoxStyle.OkOnly, this.Text);
                     ProjectData.ClearProjectError();
                     return;
                 }
@@ -1961,8 +1951,7 @@ namespace HyDrawCAD_PortList
                 catch (Exception ex)
                 {
                     ProjectData.SetProjectError(ex);
-                    Exception Err = ex;
-                    Interaction.MsgBox(Err.Message + Environment.NewLine + resManager.GetString("ItMayBeOpenInAnotherApplication"), MsgBoxStyle.OkOnly, this.Text);
+                    Interaction.MsgBox(ex.Message + Environment.NewLine + resManager.GetString("ItMayBeOpenInAnotherApplication"), MsgBoxStyle.OkOnly, this.Text);
                     ProjectData.ClearProjectError();
                 }
 
