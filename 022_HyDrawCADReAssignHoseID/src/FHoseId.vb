@@ -772,7 +772,7 @@ Friend Class FHoseID
                                 ' The sub-ID is "1" when IsAccerySubIDNumeric is set, otherwise
                                 ' the letter A from GetSuffixChar(1).
                                 If Not IsAccerySubIDNumeric Then
-                                    IncremnetValue = GetSuffixChar(CInt("1"))
+                                    IncremnetValue = GetSuffixChar(1)
                                 End If
                                 strChildItemID += ReferCount(I) + GetSuffixChar(CInt(CheckIdenticalCount(I))) + ItemIdSeparator + IncremnetValue
                             Else
@@ -785,7 +785,7 @@ Friend Class FHoseID
                             If oHyDwSetting.DisplayItemIDAsNo1 And IsAccessoryPresent(oSymbolID) Then
                                 Dim IncremnetValue As String = "1"
                                 If Not IsAccerySubIDNumeric Then
-                                    IncremnetValue = GetSuffixChar(CInt("1"))
+                                    IncremnetValue = GetSuffixChar(1)
                                 End If
                                 strChildItemID += ReferCount(I) + "." + CheckIdenticalCount(I) + ItemIdSeparator + IncremnetValue
                             Else
@@ -798,7 +798,7 @@ Friend Class FHoseID
                             If oHyDwSetting.DisplayItemIDAsNo1 And IsAccessoryPresent(oSymbolID) Then
                                 Dim IncremnetValue As String = "1"
                                 If Not IsAccerySubIDNumeric Then
-                                    IncremnetValue = GetSuffixChar(CInt("1"))
+                                    IncremnetValue = GetSuffixChar(1)
                                 End If
                                 strChildItemID += ReferCount(I) + "-" + CheckIdenticalCount(I) + ItemIdSeparator + IncremnetValue
                             Else
@@ -812,7 +812,7 @@ Friend Class FHoseID
                                 If oHyDwSetting.DisplayItemIDAsNo1 And isSymbolAttachedAccessory Then
                                     Dim IncremnetValue As String = "1"
                                     If Not IsAccerySubIDNumeric Then
-                                        IncremnetValue = GetSuffixChar(CInt("1"))
+                                        IncremnetValue = GetSuffixChar(1)
                                     End If
                                     strChildItemID += ReferCount(I) + GetSuffixChar(CInt(CheckIdenticalCount(I))) +
                                         ItemIdSeparator + IncremnetValue
@@ -826,7 +826,7 @@ Friend Class FHoseID
                                 If oHyDwSetting.DisplayItemIDAsNo1 And isSymbolAttachedAccessory Then
                                     Dim IncremnetValue As String = "1"
                                     If Not IsAccerySubIDNumeric Then
-                                        IncremnetValue = GetSuffixChar(CInt("1"))
+                                        IncremnetValue = GetSuffixChar(1)
                                     End If
                                     strChildItemID += ReferCount(I) + "." + CheckIdenticalCount(I) +
                                         ItemIdSeparator + IncremnetValue
@@ -840,7 +840,7 @@ Friend Class FHoseID
                                 If oHyDwSetting.DisplayItemIDAsNo1 And isSymbolAttachedAccessory Then
                                     Dim IncremnetValue As String = "1"
                                     If Not IsAccerySubIDNumeric Then
-                                        IncremnetValue = GetSuffixChar(CInt("1"))
+                                        IncremnetValue = GetSuffixChar(1)
                                     End If
                                     strChildItemID += ReferCount(I) + "-" + CheckIdenticalCount(I) + ItemIdSeparator + IncremnetValue
                                 Else
@@ -876,7 +876,7 @@ Friend Class FHoseID
                         If oHyDwSetting.DisplayItemIDAsNo1 And isSymbolAttachedAccessory Then
                             Dim IncremnetValue As String = "1"
                             If Not IsAccerySubIDNumeric Then
-                                IncremnetValue = GetSuffixChar(CInt("1"))
+                                IncremnetValue = GetSuffixChar(1)
                             End If
                             strChildItemID += ReferCount(I) + ItemIdSeparator + IncremnetValue
                         Else
@@ -885,7 +885,7 @@ Friend Class FHoseID
                             If oHyDwSetting.DisplayItemIDAsNo1 Then
                                 Dim IncremnetValue As String = "1"
                                 If Not IsAccerySubIDNumeric Then
-                                    IncremnetValue = GetSuffixChar(CInt("1"))
+                                    IncremnetValue = GetSuffixChar(1)
                                 End If
                                 strChildItemID += ReferCount(I) + ItemIdSeparator + IncremnetValue
                             Else
