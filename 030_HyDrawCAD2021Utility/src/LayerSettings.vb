@@ -84,10 +84,10 @@ Public Class LayerSettings
                             ' comes from the XML on the next line. A node without a Color or
                             ' LineWeight attribute throws, and the outer Catch then aborts the
                             ' whole transaction.
-                            If Node.Attributes("Color").InnerText.ToString() = "7" Then
+                            If Node.Attributes("Color").InnerText = "7" Then
                                 LoadISOLayersinXData(acLyrTblRec, myResBuffer, False)
                             Else
-                                myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, Node.Attributes("Color").InnerText.ToString()))
+                                myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, Node.Attributes("Color").InnerText))
                             End If
 
                             myResBuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, Node.Attributes("LineWeight").InnerText))
