@@ -84,7 +84,7 @@ Public Class P017_SelsaRen
             Dim ms As BlockTableRecord = tr.GetObject(doc.Database.CurrentSpaceId, OpenMode.ForWrite)
             ms.AppendEntity(line)
             tr.AddNewlyCreatedDBObject(line, True)
-            SymbolProperty.AddXDataToEntity(doc, tr, line, New ResultBuffer(New TypedValue(1001, "VESTHyDraw"), New TypedValue(1000, "Connection")), "VESTHyDraw")
+            SymbolProperty.AddXDataToEntity(doc, tr, line, New ResultBuffer(New TypedValue(DxfCode.ExtendedDataRegAppName, "VESTHyDraw"), New TypedValue(DxfCode.ExtendedDataAsciiString, "Connection")), "VESTHyDraw")
             SymbolProperty.AddXRecordData(tr, line, SymbolProperty.GetBufferFromString("<Connection><InternalProperties>" & Prop("Connection", "Pressure") &
                                           "</InternalProperties><ModelData></ModelData><DesignData>" & Prop("DesignPressure", "") & "</DesignData></Connection>", "VESTHyDraw"))
             tr.Commit()
