@@ -142,13 +142,13 @@ Partial Public Class CCommand
                     Dim PortNameAttrib As AttributeReference = Nothing
                     Dim existingPortHeight As Double = GetExistingPortHeight(SymBlockTableRecord, acTrans)
 
-                    Dim abc As Entity
+                    Dim acEnt As Entity
                     ' A new block reference gets no attributes by itself, so one reference is
                     ' created for each attribute definition in the port block.
                     For Each Id As ObjectId In symBlkdef
-                        abc = acTrans.GetObject(Id, OpenMode.ForWrite)
-                        If TypeOf abc Is AttributeDefinition Then
-                            Dim attDef As AttributeDefinition = CType(abc, AttributeDefinition)
+                        acEnt = acTrans.GetObject(Id, OpenMode.ForWrite)
+                        If TypeOf acEnt Is AttributeDefinition Then
+                            Dim attDef As AttributeDefinition = CType(acEnt, AttributeDefinition)
                             Dim attRef As New AttributeReference
                             attRef.SetAttributeFromBlock(attDef, PortBlockRef.BlockTransform)
                             Dim attributeID As ObjectId = PortBlockRef.AttributeCollection.AppendAttribute(attRef)
@@ -240,13 +240,13 @@ Partial Public Class CCommand
     Public Function GetExistingPortHeight(ByVal symBlkdef As BlockTableRecord, ByVal acTrans As Transaction) As Double
 
         Try
-            Dim abc As Entity
+            Dim acEnt As Entity
             For Each Id As ObjectId In symBlkdef
-                abc = acTrans.GetObject(Id, OpenMode.ForRead)
+                acEnt = acTrans.GetObject(Id, OpenMode.ForRead)
                 Dim blkRef As BlockReference
 
-                If (TypeOf (abc) Is BlockReference) Then
-                    blkRef = CType(abc, BlockReference)
+                If (TypeOf (acEnt) Is BlockReference) Then
+                    blkRef = CType(acEnt, BlockReference)
                     Dim blkName As String = ""
                     ' A dynamic block reference points to an anonymous definition, so the name is
                     ' read from the dynamic definition instead.

@@ -199,36 +199,35 @@ Partial Public Class CCommand
                 End If
                 ' These are the extents of the deleted symbol. Max minus min gives its size along
                 ' the stack axis.
-                Dim bla As BlockReference = acTrans.GetObject(SymbolIDsColl(ExistingSymbolIndex), OpenMode.ForRead)
+                Dim acDeletedSym As BlockReference = acTrans.GetObject(SymbolIDsColl(ExistingSymbolIndex), OpenMode.ForRead)
                 Dim ExtentActive As Extents3d
-                ExtentActive = bla.GeometryExtentsBestFit()
+                ExtentActive = acDeletedSym.GeometryExtentsBestFit()
                 Dim acSymNewMax As Point3d
                 acSymNewMax = ExtentActive.MaxPoint
                 Dim ActiveSymNewMaxY As Double = acSymNewMax.Y
-                ExtentActive = bla.GeometryExtentsBestFit()
+                ExtentActive = acDeletedSym.GeometryExtentsBestFit()
                 acSymNewMax = ExtentActive.MaxPoint
                 Dim ActiveSymNewMaxX As Double = acSymNewMax.X
-                ExtentActive = bla.GeometryExtentsBestFit()
+                ExtentActive = acDeletedSym.GeometryExtentsBestFit()
                 Dim acSymMin As Point3d
                 acSymMin = ExtentActive.MinPoint
                 Dim ActiveSymNewMinY As Double = acSymMin.Y
-                ExtentActive = bla.GeometryExtentsBestFit()
+                ExtentActive = acDeletedSym.GeometryExtentsBestFit()
                 acSymMin = ExtentActive.MinPoint
                 Dim ActiveSymNewMinX As Double = acSymMin.X
 
                 Dim ExtentPreMin As Extents3d
-                ExtentPreMin = bla.GeometryExtentsBestFit()
-                Dim acSymCurrentNewMin As Point3d
-                ' Despite its name, this holds the deleted symbol's MaxPoint, which is passed on
-                ' as GNextMax.
-                acSymCurrentNewMin = ExtentPreMin.MaxPoint
+                ExtentPreMin = acDeletedSym.GeometryExtentsBestFit()
+                Dim acSymCurrentNewMax As Point3d
+                ' This holds the deleted symbol's MaxPoint, which is passed on as GNextMax.
+                acSymCurrentNewMax = ExtentPreMin.MaxPoint
 
-                PortGapFillingInStack(SideStack, CountRotation, SymbolIDsColl, ExistingSymbolIndex, acTrans, acSymCurrentNewMin, ExtraDisplacementY, ExtraDisplacementX)
+                PortGapFillingInStack(SideStack, CountRotation, SymbolIDsColl, ExistingSymbolIndex, acTrans, acSymCurrentNewMax, ExtraDisplacementY, ExtraDisplacementX)
 
                 ' Only symbols after the deleted one move; those before it keep their place.
                 For k As Integer = ExistingSymbolIndex + 1 To SymbolIDsColl.Count - 1
-                    Dim wec As Matrix3d
-                    wec = New Matrix3d()
+                    Dim MoveMatrix As Matrix3d
+                    MoveMatrix = New Matrix3d()
                     If CountRotation > 0 Then
                         If (SideStack = 1 And CountRotation Mod 2 = 0) Or (SideStack = 3 And CountRotation Mod 2 = 1) Then
                             ' The array is a row-major 4x4 matrix: element 3 is the X shift and
@@ -236,37 +235,37 @@ Partial Public Class CCommand
                             ' 20 and ExtraDisplacementY is 2, each later symbol moves up by 10 - 2
                             ' = 8.
                             Dim matoffset() As Double = {1.0, 0.0, 0.0, 0.0, 0.0, 1.0, 0.0, ActiveSymNewMaxY - ActiveSymNewMinY - ExtraDisplacementY, 0.0, 0.0, 1.0, 0.0, 0.0, 0.0, 0.0, 1.0}
-                            wec = New Matrix3d(matoffset)
+                            MoveMatrix = New Matrix3d(matoffset)
                         ElseIf (SideStack = 2 And CountRotation Mod 2 = 0) Or (SideStack = 4 And CountRotation Mod 2 = 1) Then
                             ' This is the mirrored case. The negated size moves later symbols
                             ' down, and the X form below moves them toward smaller X.
                             Dim matoffset() As Double = {1.0, 0.0, 0.0, 0.0, 0.0, 1.0, 0.0, ActiveSymNewMinY - ActiveSymNewMaxY + ExtraDisplacementY, 0.0, 0.0, 1.0, 0.0, 0.0, 0.0, 0.0, 1.0}
-                            wec = New Matrix3d(matoffset)
+                            MoveMatrix = New Matrix3d(matoffset)
                         ElseIf (SideStack = 1 And CountRotation Mod 2 = 1) Or (SideStack = 3 And CountRotation Mod 2 = 0) Then
                             Dim matoffset() As Double = {1.0, 0.0, 0.0, ActiveSymNewMaxX - ActiveSymNewMinX - ExtraDisplacementX, 0.0, 1.0, 0.0, 0.0, 0.0, 0.0, 1.0, 0.0, 0.0, 0.0, 0.0, 1.0}
-                            wec = New Matrix3d(matoffset)
+                            MoveMatrix = New Matrix3d(matoffset)
                         ElseIf (SideStack = 2 And CountRotation Mod 2 = 1) Or (SideStack = 4 And CountRotation Mod 2 = 0) Then
                             Dim matoffset() As Double = {1.0, 0.0, 0.0, ActiveSymNewMinX - ActiveSymNewMaxX + ExtraDisplacementX, 0.0, 1.0, 0.0, 0.0, 0.0, 0.0, 1.0, 0.0, 0.0, 0.0, 0.0, 1.0}
-                            wec = New Matrix3d(matoffset)
+                            MoveMatrix = New Matrix3d(matoffset)
                         End If
                     Else
                         ' With no rotation, the side alone picks the direction: 1 up, 2 down, 3
                         ' toward larger X, 4 toward smaller X.
                         If SideStack = 1 Then
                             Dim matoffset() As Double = {1.0, 0.0, 0.0, 0.0, 0.0, 1.0, 0.0, ActiveSymNewMaxY - ActiveSymNewMinY - ExtraDisplacementY, 0.0, 0.0, 1.0, 0.0, 0.0, 0.0, 0.0, 1.0}
-                            wec = New Matrix3d(matoffset)
+                            MoveMatrix = New Matrix3d(matoffset)
                         ElseIf SideStack = 2 Then
                             Dim matoffset() As Double = {1.0, 0.0, 0.0, 0.0, 0.0, 1.0, 0.0, ActiveSymNewMinY - ActiveSymNewMaxY + ExtraDisplacementY, 0.0, 0.0, 1.0, 0.0, 0.0, 0.0, 0.0, 1.0}
-                            wec = New Matrix3d(matoffset)
+                            MoveMatrix = New Matrix3d(matoffset)
                         ElseIf SideStack = 3 Then
                             Dim matoffset() As Double = {1.0, 0.0, 0.0, ActiveSymNewMaxX - ActiveSymNewMinX - ExtraDisplacementX, 0.0, 1.0, 0.0, 0.0, 0.0, 0.0, 1.0, 0.0, 0.0, 0.0, 0.0, 1.0}
-                            wec = New Matrix3d(matoffset)
+                            MoveMatrix = New Matrix3d(matoffset)
                         ElseIf SideStack = 4 Then
                             Dim matoffset() As Double = {1.0, 0.0, 0.0, ActiveSymNewMinX - ActiveSymNewMaxX + ExtraDisplacementX, 0.0, 1.0, 0.0, 0.0, 0.0, 0.0, 1.0, 0.0, 0.0, 0.0, 0.0, 1.0}
-                            wec = New Matrix3d(matoffset)
+                            MoveMatrix = New Matrix3d(matoffset)
                         End If
                     End If
-                    MoveSelectedSymbolPart(SymbolIDsColl(k), wec, acTrans, False)
+                    MoveSelectedSymbolPart(SymbolIDsColl(k), MoveMatrix, acTrans, False)
                 Next
                 ' This runs after the moves, and the new stack list comes from the deleted
                 ' symbol's own StackData.

@@ -339,13 +339,13 @@ Partial Public Class CCommand
             If IsManualExit Then
                 If Not Orifice_BlkRef Is Nothing Then
                     Dim acrifice_BlkRef As BlockReference = ParentBlkRef
-                    Dim getings As Settings = CUtility.ReadData(acDoc)
+                    Dim oSettings As Settings = CUtility.ReadData(acDoc)
                     Dim points As Point3d, Os As ObjectId
                     GetDesignNoteGeometryData(Os, points, "ITEM#", ParentBlkRef, acTrans)
                     Dim newPPnt As Point3d
                     ' The offset above the ITEM# note point depends on the drawing unit: 0.152 for
                     ' metric, 3.4 otherwise.
-                    If getings.DrawingUnit = Settings.EnumUnitType.kMetric Then
+                    If oSettings.DrawingUnit = Settings.EnumUnitType.kMetric Then
                         newPPnt = New Point3d(points.X, points.Y + 0.152, points.Z)
                     Else
                         newPPnt = New Point3d(points.X, points.Y + 3.4, points.Z)

@@ -60,8 +60,8 @@ Partial Public Class CCommand
                 Dim PtrIntegerTwo As New IntPtr
                 Dim PointCollection As New Point3dCollection
                 Dim acBlkTblRecToGetPort As BlockTableRecord = acTransSym.GetObject(SymbolblkRef.BlockTableRecord, OpenMode.ForWrite) 'Open the BlockTableRecord with openmode=acForWrite
-                For Each ObjectIdisae As ObjectId In acBlkTblRecToGetPort
-                    Dim acPortLine As DBObject = acTransSym.GetObject(ObjectIdisae, OpenMode.ForRead)
+                For Each ObjId As ObjectId In acBlkTblRecToGetPort
+                    Dim acPortLine As DBObject = acTransSym.GetObject(ObjId, OpenMode.ForRead)
                     If TypeOf acPortLine Is Line Then
                         Dim acPortLine2d As Line = acPortLine
                         ' ExtendArgument extends the definition line, so a line pointing at the

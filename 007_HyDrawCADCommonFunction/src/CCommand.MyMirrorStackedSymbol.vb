@@ -97,40 +97,40 @@ Partial Public Class CCommand
             ' Step through the Block table record
             For Each idObj As ObjectId In acSSrcBlkTblRec
                 ' Open the Entity in the Block for write
-                Dim asdfW As Entity = CType(acTrans.GetObject(idObj, OpenMode.ForWrite), Entity)
+                Dim oEnt As Entity = CType(acTrans.GetObject(idObj, OpenMode.ForWrite), Entity)
                 If bIsPump Then
-                    If TypeOf asdfW Is BlockReference Then
-                        Dim oBr As BlockReference = CType(asdfW, BlockReference)
-                        asdfW.TransformBy(MirrorNormalFilpHzn)
+                    If TypeOf oEnt Is BlockReference Then
+                        Dim oBr As BlockReference = CType(oEnt, BlockReference)
+                        oEnt.TransformBy(MirrorNormalFilpHzn)
                         If oBr.IsDynamicBlock And (oBr.Name.StartsWith("*U") Or oBr.Name.StartsWith("RotationArrow")) Then
                             Dim properties As DynamicBlockReferencePropertyCollection
                             properties = oBr.DynamicBlockReferencePropertyCollection
-                            Dim objdgfhh As DynamicBlockReferenceProperty
-                            For Each objdgfhh In properties
-                                If objdgfhh.PropertyName.Equals("Rotation") Then
+                            Dim prop As DynamicBlockReferenceProperty
+                            For Each prop In properties
+                                If prop.PropertyName.Equals("Rotation") Then
                                     ' Mirroring reverses the drawn turning direction, so the
                                     ' pump's rotation label is swapped to match.
-                                    If objdgfhh.Value = "LH (CCW)" Then
-                                        objdgfhh.Value = "RH (CW)"
-                                    ElseIf objdgfhh.Value = "RH (CW)" Then
-                                        objdgfhh.Value = "LH (CCW)"
+                                    If prop.Value = "LH (CCW)" Then
+                                        prop.Value = "RH (CW)"
+                                    ElseIf prop.Value = "RH (CW)" Then
+                                        prop.Value = "LH (CCW)"
                                     End If
                                 End If
-                            Next objdgfhh
+                            Next prop
                         End If
-                    ElseIf TypeOf asdfW Is AttributeDefinition Then
+                    ElseIf TypeOf oEnt Is AttributeDefinition Then
                     Else
-                        asdfW.TransformBy(MirrorNormalFilpHzn)
+                        oEnt.TransformBy(MirrorNormalFilpHzn)
                     End If
                 Else
-                    If TypeOf asdfW Is BlockReference Then
-                        Dim oBlockReference As BlockReference = CType(asdfW, BlockReference)
+                    If TypeOf oEnt Is BlockReference Then
+                        Dim oBlockReference As BlockReference = CType(oEnt, BlockReference)
                         ' Design note blocks are left unmirrored outside pumps. Pumps mirror every
                         ' nested block.
-                        If oBlockReference.Name.Contains("HyDrawDesignNotes") = False Then asdfW.TransformBy(MirrorNormalFilpHzn)
-                    ElseIf TypeOf asdfW Is AttributeDefinition Then
+                        If oBlockReference.Name.Contains("HyDrawDesignNotes") = False Then oEnt.TransformBy(MirrorNormalFilpHzn)
+                    ElseIf TypeOf oEnt Is AttributeDefinition Then
                     Else
-                        asdfW.TransformBy(MirrorNormalFilpHzn)
+                        oEnt.TransformBy(MirrorNormalFilpHzn)
                     End If
                 End If
                 ' Builds a second mirror about the entity's own centreline, applied to text to
@@ -138,7 +138,7 @@ Partial Public Class CCommand
                 ' previous entity stays in use.
                 Try
                     Dim tempext As Extents3d
-                    tempext = asdfW.GeometricExtents
+                    tempext = oEnt.GeometricExtents
                     Dim ptMidLocation As Point3d
                     Dim ptTop As Point3d
                     Dim ptEnd As Point3d
@@ -154,8 +154,8 @@ Partial Public Class CCommand
                 End Try
 
                 ' If the Entity is a Block Reference
-                If TypeOf asdfW Is BlockReference Then
-                    Dim OBR As BlockReference = CType(asdfW, BlockReference)
+                If TypeOf oEnt Is BlockReference Then
+                    Dim OBR As BlockReference = CType(oEnt, BlockReference)
                     Dim Name As String = ""
                     If OBR.IsDynamicBlock Then
                         Dim btrP As BlockTableRecord
@@ -189,21 +189,21 @@ Partial Public Class CCommand
                         Next
                     End If
                 Else
-                    If TypeOf asdfW Is AttributeDefinition Then
+                    If TypeOf oEnt Is AttributeDefinition Then
 
-                        Dim oAttdef As AttributeDefinition = CType(asdfW, AttributeDefinition)
+                        Dim oAttdef As AttributeDefinition = CType(oEnt, AttributeDefinition)
                         TranslateItemidINBE(oAttdef, FlipHorizontal, BinDirection)
                     Else
-                        If TypeOf asdfW Is DBText Then
+                        If TypeOf oEnt Is DBText Then
 
-                            Dim TempText As DBText = CType(asdfW, DBText)
+                            Dim TempText As DBText = CType(oEnt, DBText)
                             If TempText.TextString.Trim <> String.Empty Then
                                 Try
                                     Dim newPt As Point3d
                                     Dim tempext As Extents3d
-                                    tempext = asdfW.GeometricExtents
-                                    asdfW.TransformBy(TempTrainsformation)
-                                    newPt = GetLocationAfterReset(TempText.Position, tempext, asdfW.GeometricExtents)
+                                    tempext = oEnt.GeometricExtents
+                                    oEnt.TransformBy(TempTrainsformation)
+                                    newPt = GetLocationAfterReset(TempText.Position, tempext, oEnt.GeometricExtents)
                                     TempText.Position = newPt
                                 Catch ex As System.Exception
                                 End Try
