@@ -198,7 +198,7 @@ Partial Public Class CCommand
         Dim retStr As String = String.Empty
         For Each tv As TypedValue In myResBuffer
             Try
-                If tv.TypeCode = 1004 Then
+                If tv.TypeCode = DxfCode.ExtendedDataBinaryChunk Then
                     Dim chunk() As Byte = CType(tv.Value, Byte())
                     ' The index only marks the first chunk, which starts at offset 0. Every later
                     ' chunk is appended at the current end of the array.

@@ -19,8 +19,8 @@ Partial Public Class CCommand
         ' lightweight polylines carrying that application's xdata count as connections.
         Dim AcSelFilter(1) As TypedValue
 
-        AcSelFilter.SetValue(New TypedValue(0, "LWPOLYLINE"), 0)
-        AcSelFilter.SetValue(New TypedValue(1001, "VESTHyDraw"), 1)
+        AcSelFilter.SetValue(New TypedValue(DxfCode.Start, "LWPOLYLINE"), 0)
+        AcSelFilter.SetValue(New TypedValue(DxfCode.ExtendedDataRegAppName, "VESTHyDraw"), 1)
 
         Dim AcSelFilt As New SelectionFilter(AcSelFilter)
         Dim AcSelRes As PromptSelectionResult = ActiveDoc.Editor.

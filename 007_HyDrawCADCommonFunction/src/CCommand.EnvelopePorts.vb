@@ -320,10 +320,10 @@ Partial Public Class CCommand
             Dim oRb As ResultBuffer = New ResultBuffer
             ' The group codes are stored in this order: application name, envelope handle,
             ' position, alignment flag, then rotation.
-            oRb.Add(New TypedValue(1001, EnvName))
-            oRb.Add(New TypedValue(CInt(1000), oEnvelopeID.Handle.Value.ToString()))
-            oRb.Add(New TypedValue(CInt(1040), CDbl(Positon)))
-            oRb.Add(New TypedValue(CInt(1041), PortAlignment))
+            oRb.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, EnvName))
+            oRb.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, oEnvelopeID.Handle.Value.ToString()))
+            oRb.Add(New TypedValue(DxfCode.ExtendedDataReal, CDbl(Positon)))
+            oRb.Add(New TypedValue(DxfCode.ExtendedDataDist, PortAlignment))
 
             ' CDbl requires Positon to be numeric text. 2 gives 90, 4 gives -90, 1 gives 180, and
             ' any other value gives 0. These codes differ from the ones SetAttibuteAlignment uses.
@@ -335,7 +335,7 @@ Partial Public Class CCommand
                 rot = 180
             End If
 
-            oRb.Add(New TypedValue(CInt(1042), rot)) ' rotation
+            oRb.Add(New TypedValue(DxfCode.ExtendedDataScale, rot)) ' rotation
 
             Dim oTable As SymbolTable
             Dim regId As ObjectId = acDoc.Database.RegAppTableId

@@ -492,7 +492,7 @@ Partial Public Class CCommand
         For Each rb As TypedValue In xDataResBuffer
             Try
                 ' 1004 is the binary chunk code; the first such chunk decides the result.
-                If rb.TypeCode = 1004 Then
+                If rb.TypeCode = DxfCode.ExtendedDataBinaryChunk Then
                     ' convert back from byte
                     Dim TextString As String = ByteArrayToStr(CType(rb.Value, System.Byte()))
                     ' Only AutoCAD runtime exceptions are caught in this loop. A malformed chunk

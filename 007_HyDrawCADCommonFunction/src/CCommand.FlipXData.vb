@@ -39,7 +39,7 @@ Partial Public Class CCommand
             ' vertical and rotation flags in that order, and later ones are ignored. The last 1070
             ' entry becomes the rotation count.
             For Each tV As TypedValue In rb
-                If tV.TypeCode = 1040 Then
+                If tV.TypeCode = DxfCode.ExtendedDataReal Then
                     If SearchIdx = 0 Then
                         IsHflip = tV.Value
                     ElseIf SearchIdx = 1 Then
@@ -49,7 +49,7 @@ Partial Public Class CCommand
                     End If
                     SearchIdx += 1
                 End If
-                If tV.TypeCode = 1070 Then RotCount = tV.Value
+                If tV.TypeCode = DxfCode.ExtendedDataInteger16 Then RotCount = tV.Value
 
             Next
 
@@ -60,70 +60,70 @@ Partial Public Class CCommand
             ' The XData is rebuilt from scratch. Each true argument appends its own full set of
             ' three flags and one count after the application name.
             rb = New ResultBuffer
-            rb.Add(New TypedValue(1001, "FlipAndRotate"))
+            rb.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "FlipAndRotate"))
             ' A horizontal flip toggles the horizontal flag, but a set flag stays set while the
             ' vertical or rotation flag is set. For example, H=True, V=False, R=False gives False,
             ' while H=True, V=True keeps True.
             If IsFHorizontal Then
                 If IsHflip Then
                     If IsVflip Or IsRflip Then
-                        rb.Add(New TypedValue(1040, True))
+                        rb.Add(New TypedValue(DxfCode.ExtendedDataReal, True))
                     Else
-                        rb.Add(New TypedValue(1040, False))
+                        rb.Add(New TypedValue(DxfCode.ExtendedDataReal, False))
                     End If
                 Else
-                    rb.Add(New TypedValue(1040, True))
+                    rb.Add(New TypedValue(DxfCode.ExtendedDataReal, True))
                 End If
-                rb.Add(New TypedValue(1040, IsVflip))
-                rb.Add(New TypedValue(1040, IsRflip))
-                rb.Add(New TypedValue(1070, RotCount))
+                rb.Add(New TypedValue(DxfCode.ExtendedDataReal, IsVflip))
+                rb.Add(New TypedValue(DxfCode.ExtendedDataReal, IsRflip))
+                rb.Add(New TypedValue(DxfCode.ExtendedDataInteger16, RotCount))
             End If
 
             ' The vertical flag follows the same rule and stays set while the horizontal or
             ' rotation flag is set.
             If IsFvertical Then
-                rb.Add(New TypedValue(1040, IsHflip))
+                rb.Add(New TypedValue(DxfCode.ExtendedDataReal, IsHflip))
                 If IsVflip Then
                     If IsHflip Or IsRflip Then
-                        rb.Add(New TypedValue(1040, True))
+                        rb.Add(New TypedValue(DxfCode.ExtendedDataReal, True))
                     Else
-                        rb.Add(New TypedValue(1040, False))
+                        rb.Add(New TypedValue(DxfCode.ExtendedDataReal, False))
                     End If
                 Else
-                    rb.Add(New TypedValue(1040, True))
+                    rb.Add(New TypedValue(DxfCode.ExtendedDataReal, True))
                 End If
-                rb.Add(New TypedValue(1040, IsRflip))
-                rb.Add(New TypedValue(1070, RotCount))
+                rb.Add(New TypedValue(DxfCode.ExtendedDataReal, IsRflip))
+                rb.Add(New TypedValue(DxfCode.ExtendedDataInteger16, RotCount))
             End If
 
             If IsRotation Then
-                rb.Add(New TypedValue(1040, IsHflip))
-                rb.Add(New TypedValue(1040, IsVflip))
+                rb.Add(New TypedValue(DxfCode.ExtendedDataReal, IsHflip))
+                rb.Add(New TypedValue(DxfCode.ExtendedDataReal, IsVflip))
 
                 ' The rotation flag follows the same rule. When "StackData" is present, the count
                 ' goes up by one, so 2 becomes 3.
                 If IsRflip Then
                     If IsHflip Or IsVflip Then
-                        rb.Add(New TypedValue(1040, True))
+                        rb.Add(New TypedValue(DxfCode.ExtendedDataReal, True))
                         If IsFlip_rotCount Then
-                            rb.Add(New TypedValue(1070, RotCount + 1))
+                            rb.Add(New TypedValue(DxfCode.ExtendedDataInteger16, RotCount + 1))
                         Else
-                            rb.Add(New TypedValue(1070, 0))
+                            rb.Add(New TypedValue(DxfCode.ExtendedDataInteger16, 0))
                         End If
                     Else
-                        rb.Add(New TypedValue(1040, False))
+                        rb.Add(New TypedValue(DxfCode.ExtendedDataReal, False))
                         If IsFlip_rotCount Then
-                            rb.Add(New TypedValue(1070, RotCount + 1))
+                            rb.Add(New TypedValue(DxfCode.ExtendedDataInteger16, RotCount + 1))
                         Else
-                            rb.Add(New TypedValue(1070, 0))
+                            rb.Add(New TypedValue(DxfCode.ExtendedDataInteger16, 0))
                         End If
                     End If
                 Else
-                    rb.Add(New TypedValue(1040, True))
+                    rb.Add(New TypedValue(DxfCode.ExtendedDataReal, True))
                     If IsFlip_rotCount Then
-                        rb.Add(New TypedValue(1070, RotCount + 1))
+                        rb.Add(New TypedValue(DxfCode.ExtendedDataInteger16, RotCount + 1))
                     Else
-                        rb.Add(New TypedValue(1070, 0))
+                        rb.Add(New TypedValue(DxfCode.ExtendedDataInteger16, 0))
                     End If
                 End If
             End If
@@ -132,17 +132,17 @@ Partial Public Class CCommand
             ' This is the first write for this block, so the flags are the arguments themselves. A
             ' rotation starts the count at 1 only when "StackData" is present.
             rb = New ResultBuffer
-            rb.Add(New TypedValue(1001, "FlipAndRotate"))
-            rb.Add(New TypedValue(1040, IsFHorizontal))
-            rb.Add(New TypedValue(1040, IsFvertical))
-            rb.Add(New TypedValue(1040, IsRotation))
+            rb.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "FlipAndRotate"))
+            rb.Add(New TypedValue(DxfCode.ExtendedDataReal, IsFHorizontal))
+            rb.Add(New TypedValue(DxfCode.ExtendedDataReal, IsFvertical))
+            rb.Add(New TypedValue(DxfCode.ExtendedDataReal, IsRotation))
             If IsRotation Then
                 RotCount = 1
             Else
                 RotCount = 0
             End If
             If Not IsFlip_rotCount Then RotCount = 0
-            rb.Add(New TypedValue(1070, RotCount))
+            rb.Add(New TypedValue(DxfCode.ExtendedDataInteger16, RotCount))
         End If
 
         ' XData may only name an application registered in the RegAppTable, so "FlipAndRotate" is

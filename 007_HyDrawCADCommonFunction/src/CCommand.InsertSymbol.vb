@@ -125,7 +125,7 @@ Partial Public Class CCommand
             ' Writing only the application name drops the existing StackData before the filtered
             ' list is written. Every symbol gets the same list, including the removed one if it is
             ' still in SymbolIDs.
-            acSym.XData = New ResultBuffer(New TypedValue(1001, StackXData))
+            acSym.XData = New ResultBuffer(New TypedValue(DxfCode.ExtendedDataRegAppName, StackXData))
             acSym.XData = SymbolDatarb
         Next
     End Sub
@@ -139,14 +139,14 @@ Partial Public Class CCommand
             Dim acSymbolScr As BlockReference
             acSymbolScr = acTrans.GetObject(SymID, OpenMode.ForRead)
             Dim SymbolDatarb As ResultBuffer = acSymbolScr.GetXDataForApplication(StackXData)
-            SymbolDatarb.Add(New TypedValue(1000, SymbolIdToAdd.Handle.Value))
+            SymbolDatarb.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, SymbolIdToAdd.Handle.Value))
             ' Only the first symbol's list, with the new handle appended, is kept. Every symbol
             ' and the added one receive that same list.
             If acNewSdnPN Is Nothing Then
                 acNewSdnPN = SymbolDatarb
             End If
             acSymbolScr.UpgradeOpen()
-            acSymbolScr.XData = New ResultBuffer(New TypedValue(1001, StackXData))
+            acSymbolScr.XData = New ResultBuffer(New TypedValue(DxfCode.ExtendedDataRegAppName, StackXData))
             acSymbolScr.XData = acNewSdnPN
         Next
         'set added symbol xdata

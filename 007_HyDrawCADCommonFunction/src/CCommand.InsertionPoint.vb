@@ -202,11 +202,11 @@ Partial Public Class CCommand
         Dim acResBuf As New ResultBuffer()
         ' The 1001 group naming the application must lead the buffer, and the 1040 groups hold
         ' reals.
-        acResBuf.Add(New TypedValue(1001, "InsertionPoint"))
+        acResBuf.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "InsertionPoint"))
         ' Pdmode and Pdsize are recorded as they stand before the caller sets them after this
         ' call, not the new values.
-        acResBuf.Add(New TypedValue(1040, acDoc.Database.Pdmode))
-        acResBuf.Add(New TypedValue(1040, acDoc.Database.Pdsize))
+        acResBuf.Add(New TypedValue(DxfCode.ExtendedDataReal, acDoc.Database.Pdmode))
+        acResBuf.Add(New TypedValue(DxfCode.ExtendedDataReal, acDoc.Database.Pdsize))
         ' A newly appended point is already write-enabled, and the check only matters for a point
         ' opened for read.
         If acPoint.IsWriteEnabled = False Then

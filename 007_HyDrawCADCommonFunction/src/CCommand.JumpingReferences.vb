@@ -309,14 +309,14 @@ Partial Public Class CCommand
             rb = New ResultBuffer
             ' Group code 1001 holds the application name and 1000 holds a string. Setting XData
             ' replaces this application's existing data on the entity.
-            rb.Add(New TypedValue(1001, sAppName))
-            rb.Add(New TypedValue(1000, ReferenceMark))
-            rb.Add(New TypedValue(1000, DestinationSheet))
-            rb.Add(New TypedValue(1000, GridPath))
-            rb.Add(New TypedValue(1000, CircuitType))
-            rb.Add(New TypedValue(1000, btrnamejr))
-            rb.Add(New TypedValue(1000, NewConnHandle))
-            rb.Add(New TypedValue(1000, Alignment))
+            rb.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, sAppName))
+            rb.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, ReferenceMark))
+            rb.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, DestinationSheet))
+            rb.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, GridPath))
+            rb.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, CircuitType))
+            rb.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, btrnamejr))
+            rb.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, NewConnHandle))
+            rb.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, Alignment))
             JRblkRef.UpgradeOpen()
             ' An AutoCAD exception here is swallowed, and the entity keeps its old data.
             JRblkRef.XData = rb

@@ -309,7 +309,7 @@ Partial Public Class CCommand
             Dim Data As ResultBuffer = ent.GetXDataForApplication("OrificeDisk")
             If Not Data Is Nothing Then
                 For Each orifTv As TypedValue In Data
-                    If orifTv.TypeCode = 1040 Then
+                    If orifTv.TypeCode = DxfCode.ExtendedDataReal Then
                         If orifTv.Value = 1 Then IsOrificeDisk = True
                     End If
                 Next
@@ -355,7 +355,7 @@ Partial Public Class CCommand
                 Dim EnvelopAllHandler As String = ""
                 If Not data Is Nothing Then
                     For Each dataTv As TypedValue In data
-                        If dataTv.TypeCode = 1000 Then EnvelopAllHandler = CStr(dataTv.Value)
+                        If dataTv.TypeCode = DxfCode.ExtendedDataAsciiString Then EnvelopAllHandler = CStr(dataTv.Value)
                     Next
                 End If
                 If EnvelopAllHandler.Trim <> "" Then

@@ -158,7 +158,7 @@ Partial Public Class CCommand
                 Try
                     ' 1004 is the DXF group code for a binary chunk. A chunk that fails to parse
                     ' is skipped and the next one is tried.
-                    If TV.TypeCode = 1004 Then
+                    If TV.TypeCode = DxfCode.ExtendedDataBinaryChunk Then
                         Dim strXMLBlkName As String = ByteArrayToStr(TV.Value)
                         Dim xmlDoc As XDocument = XDocument.Parse(strXMLBlkName)
                         Return xmlDoc.Descendants("IntName")(0).Value

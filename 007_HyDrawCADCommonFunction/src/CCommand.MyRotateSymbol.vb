@@ -376,8 +376,8 @@ Partial Public Class CCommand
     Private Sub updatedisplayPropertyXdata(ByVal RotationAngleINDegree As Double, ByVal actrans As Autodesk.AutoCAD.DatabaseServices.Transaction,
                                             ByVal Attref As Autodesk.AutoCAD.DatabaseServices.AttributeReference, ByVal PropertyName As String, ByVal IsDPInside As Boolean)
         Dim DPResultBuffer As New ResultBuffer
-        DPResultBuffer.Add(New TypedValue(1001, PropertyName))
-        DPResultBuffer.Add(New TypedValue(1040, RotationAngleINDegree))
+        DPResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, PropertyName))
+        DPResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataReal, RotationAngleINDegree))
         RegisterXData(actrans, DPResultBuffer)
 
 
@@ -511,7 +511,7 @@ Partial Public Class CCommand
                         If Not (ResultBuffer Is Nothing) Then
                             ' A buffer holding only the application name removes that
                             ' application's XData from the entity.
-                            entity.XData = New ResultBuffer(New TypedValue(1001, "ComponentHandleStr"))
+                            entity.XData = New ResultBuffer(New TypedValue(DxfCode.ExtendedDataRegAppName, "ComponentHandleStr"))
                             ResultBuffer.Dispose()
                             oSymbolProperty.AddXDataToChildComponent(entity)
                             entity.DowngradeOpen()

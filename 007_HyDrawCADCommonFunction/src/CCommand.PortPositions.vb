@@ -444,10 +444,10 @@ Partial Public Class CCommand
                         ' The xdata layout is the app name "DualPortName", the first name, the
                         ' second name (possibly empty), then the code as a real.
                         Dim oResbuffer As New ResultBuffer
-                        oResbuffer.Add(New TypedValue(Convert.ToInt16(1001), "DualPortName"))
-                        oResbuffer.Add(New TypedValue(Convert.ToInt16(1000), PortNameOriginal))
-                        oResbuffer.Add(New TypedValue(Convert.ToInt16(1000), PortName))
-                        oResbuffer.Add(New TypedValue(Convert.ToInt16(1040), PortNameCode))
+                        oResbuffer.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "DualPortName"))
+                        oResbuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, PortNameOriginal))
+                        oResbuffer.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, PortName))
+                        oResbuffer.Add(New TypedValue(DxfCode.ExtendedDataReal, PortNameCode))
 
                         ' The app name must be registered before XData is assigned, or the
                         ' assignment fails.
@@ -459,8 +459,8 @@ Partial Public Class CCommand
             End While
 
             Dim oResBuffer1 As New ResultBuffer
-            oResBuffer1.Add(New TypedValue(Convert.ToInt16(1001), SymbolPortBlockName))
-            oResBuffer1.Add(New TypedValue(Convert.ToInt16(1000), ""))
+            oResBuffer1.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, SymbolPortBlockName))
+            oResBuffer1.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, ""))
             RegisterXData(acTrans, oResBuffer1)
 
             SymbolblkRef.UpgradeOpen()

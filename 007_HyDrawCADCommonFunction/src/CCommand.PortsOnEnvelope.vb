@@ -33,7 +33,7 @@ Partial Public Class CCommand
     ''' </summary>
     Public Shared Function SelectAllHyDrawEnvelope(ByVal acDocument As Document) As ObjectId()
         Dim aEnvFilter(0) As TypedValue
-        aEnvFilter.SetValue(New TypedValue(1001, EnvelopeXdataAppName), 0)
+        aEnvFilter.SetValue(New TypedValue(DxfCode.ExtendedDataRegAppName, EnvelopeXdataAppName), 0)
 
         Dim oEnvFilter As New SelectionFilter(aEnvFilter)
         Dim oEnvSelRes As PromptSelectionResult = acDocument.Editor.SelectAll(oEnvFilter)
@@ -98,11 +98,11 @@ Partial Public Class CCommand
                     ' RemoveXdataFromPort reads it; readers that take the last real as the position
                     ' pass it by.
                     With oResBuf
-                        .Add(New TypedValue(1001, strEnvAppName))
-                        .Add(New TypedValue(1000, EnvObjID.Handle.Value.ToString))
-                        .Add(New TypedValue(1040, oPosition))
-                        .Add(New TypedValue(1041, True))
-                        .Add(New TypedValue(1070, CShort(oRotationAngle)))
+                        .Add(New TypedValue(DxfCode.ExtendedDataRegAppName, strEnvAppName))
+                        .Add(New TypedValue(DxfCode.ExtendedDataAsciiString, EnvObjID.Handle.Value.ToString))
+                        .Add(New TypedValue(DxfCode.ExtendedDataReal, oPosition))
+                        .Add(New TypedValue(DxfCode.ExtendedDataDist, True))
+                        .Add(New TypedValue(DxfCode.ExtendedDataInteger16, CShort(oRotationAngle)))
                     End With
                     blkRef.XData = oResBuf
 

@@ -152,7 +152,7 @@ Partial Public Class CCommand
             iCount = 0
             oResValue = oResult.GetEnumerator
             Do While oResValue.MoveNext
-                If oResValue.Current.TypeCode = 1040 Then
+                If oResValue.Current.TypeCode = DxfCode.ExtendedDataReal Then
                     If iCount = 0 Then
                         IsFHorizontalBlock = oResValue.Current.Value
                     ElseIf iCount = 1 Then
@@ -166,64 +166,64 @@ Partial Public Class CCommand
                 End If
             Loop
             FlipResultBuffer = New ResultBuffer
-            FlipResultBuffer.Add(New TypedValue(1001, "FlipAndRotate"))
+            FlipResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "FlipAndRotate"))
             ' Each true flag appends a full set of four values, so callers pass exactly one of the
             ' three as True. Otherwise the record grows past four values.
             If IsFHorizontal = True Then
                 If IsFHorizontalBlock = True Then
                     If IsFverticalBlock = True Or IsFHorizontalBlockDuplicated = True Then
-                        FlipResultBuffer.Add(New TypedValue(1040, True))
+                        FlipResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataReal, True))
                     Else
-                        FlipResultBuffer.Add(New TypedValue(1040, False))
+                        FlipResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataReal, False))
                     End If
                 Else
-                    FlipResultBuffer.Add(New TypedValue(1040, True))
+                    FlipResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataReal, True))
                 End If
-                FlipResultBuffer.Add(New TypedValue(1040, IsFverticalBlock))
-                FlipResultBuffer.Add(New TypedValue(1040, IsFHorizontalBlockDuplicated))
-                FlipResultBuffer.Add(New TypedValue(1040, RotationAngleDone))
+                FlipResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataReal, IsFverticalBlock))
+                FlipResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataReal, IsFHorizontalBlockDuplicated))
+                FlipResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataReal, RotationAngleDone))
             End If
             If IsFvertical = True Then
-                FlipResultBuffer.Add(New TypedValue(1040, IsFHorizontalBlock))
+                FlipResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataReal, IsFHorizontalBlock))
                 If IsFverticalBlock = True Then
                     If IsFHorizontalBlock = True Or IsFHorizontalBlockDuplicated = True Then
-                        FlipResultBuffer.Add(New TypedValue(1040, True))
+                        FlipResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataReal, True))
                     Else
-                        FlipResultBuffer.Add(New TypedValue(1040, False))
+                        FlipResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataReal, False))
                     End If
                 Else
-                    FlipResultBuffer.Add(New TypedValue(1040, True))
+                    FlipResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataReal, True))
                 End If
-                FlipResultBuffer.Add(New TypedValue(1040, IsFHorizontalBlockDuplicated))
-                FlipResultBuffer.Add(New TypedValue(1040, RotationAngleDone))
+                FlipResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataReal, IsFHorizontalBlockDuplicated))
+                FlipResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataReal, RotationAngleDone))
             End If
             If IsRotation = True Then
-                FlipResultBuffer.Add(New TypedValue(1040, IsFHorizontalBlock))
-                FlipResultBuffer.Add(New TypedValue(1040, IsFverticalBlock))
+                FlipResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataReal, IsFHorizontalBlock))
+                FlipResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataReal, IsFverticalBlock))
                 ' The third flag becomes True unless it was already True and neither flip flag is
                 ' set, in which case it becomes False.
                 If IsFHorizontalBlockDuplicated = True Then
                     If IsFHorizontalBlock = True Or IsFverticalBlock = True Then
-                        FlipResultBuffer.Add(New TypedValue(1040, True))
+                        FlipResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataReal, True))
                     Else
-                        FlipResultBuffer.Add(New TypedValue(1040, False))
+                        FlipResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataReal, False))
                     End If
                 Else
-                    FlipResultBuffer.Add(New TypedValue(1040, True))
+                    FlipResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataReal, True))
                 End If
                 ' The angle accumulates in degrees without wrapping, so 270 followed by 180 stores
                 ' 450.
-                FlipResultBuffer.Add(New TypedValue(1040, RotationAngleDone + RotationAngle))
+                FlipResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataReal, RotationAngleDone + RotationAngle))
             End If
         Else
             ' On the first write the three flags are stored as passed, followed by this call's
             ' angle.
             FlipResultBuffer = New ResultBuffer
-            FlipResultBuffer.Add(New TypedValue(1001, "FlipAndRotate"))
-            FlipResultBuffer.Add(New TypedValue(1040, IsFHorizontal))
-            FlipResultBuffer.Add(New TypedValue(1040, IsFvertical))
-            FlipResultBuffer.Add(New TypedValue(1040, IsRotation))
-            FlipResultBuffer.Add(New TypedValue(1040, RotationAngle))
+            FlipResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "FlipAndRotate"))
+            FlipResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataReal, IsFHorizontal))
+            FlipResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataReal, IsFvertical))
+            FlipResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataReal, IsRotation))
+            FlipResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataReal, RotationAngle))
         End If
         Dim reAppTblId As ObjectId = acDoc.Database.RegAppTableId
         Dim acReAppTbl As RegAppTable

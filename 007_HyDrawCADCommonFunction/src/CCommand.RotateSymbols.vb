@@ -352,7 +352,7 @@ Partial Public Class CCommand
                 For Each oTypedValue As TypedValue In oRBEnvelope
                     ' 1040 is the DXF group code for a real value. The first such value in the
                     ' EnvelopeData xdata is read as the direction code, and CInt rounds it.
-                    If oTypedValue.TypeCode = 1040 Then
+                    If oTypedValue.TypeCode = DxfCode.ExtendedDataReal Then
                         PortDirection = CInt(oTypedValue.Value)
                         Exit For
                     End If

@@ -167,7 +167,7 @@ Partial Public Class CCommand
             oBlockRef.UpgradeOpen()
             ' A buffer that holds only the application name clears that application's data on this
             ' block.
-            oBlockRef.XData = New ResultBuffer(New TypedValue() {New TypedValue(1001, StackXData)})
+            oBlockRef.XData = New ResultBuffer(New TypedValue() {New TypedValue(DxfCode.ExtendedDataRegAppName, StackXData)})
             oBlockRef.DowngradeOpen()
         End If
     End Sub
@@ -280,7 +280,7 @@ Partial Public Class CCommand
             For Each item As TypedValue In xdataForPort
                 ' The first value with type code 1070 is used as the angle. If there is none,
                 ' zero is passed to RotateSymbol.
-                If item.TypeCode = 1070 Then
+                If item.TypeCode = DxfCode.ExtendedDataInteger16 Then
                     thisDouble = CType(item.Value(), Double)
                     Exit For
                 End If
@@ -288,7 +288,7 @@ Partial Public Class CCommand
             ' The block stays open for write after this; it is not lowered again.
             blkRef.UpgradeOpen()
             RotateSymbol(tr, blkRef, -thisDouble)
-            blkRef.XData = New ResultBuffer(New TypedValue() {New TypedValue(1001, "EnvelopeData")})
+            blkRef.XData = New ResultBuffer(New TypedValue() {New TypedValue(DxfCode.ExtendedDataRegAppName, "EnvelopeData")})
         End If
     End Sub
 

@@ -335,8 +335,8 @@ Partial Public Class CCommand
                     End If
                     Dim rb As ResultBuffer
                     rb = New ResultBuffer
-                    rb.Add(New TypedValue(1001, TerminatorHandleRegAppName))
-                    rb.Add(New TypedValue(1000, TerminatorBlkRef.Handle.Value))
+                    rb.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, TerminatorHandleRegAppName))
+                    rb.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, TerminatorBlkRef.Handle.Value))
                     ' Save XData to entity 
                     PortBlkRef.XData = rb
                     PortBlkRef.DowngradeOpen()
@@ -474,10 +474,10 @@ Partial Public Class CCommand
             xDoc.Add(RootElement)
             Dim xmlString As String = xDoc.ToString()
             oResultBuffer = New ResultBuffer()
-            oResultBuffer.Add(New TypedValue(1001, TerminatorXdataAppName))
+            oResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, TerminatorXdataAppName))
 
             Dim enc As New System.Text.ASCIIEncoding()
-            oResultBuffer.Add(New TypedValue(1004, enc.GetBytes(xmlString)))
+            oResultBuffer.Add(New TypedValue(DxfCode.ExtendedDataBinaryChunk, enc.GetBytes(xmlString)))
             TerminBlkRef.XData = oResultBuffer
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             Exit Sub
