@@ -512,8 +512,7 @@ Partial Public Class CCommand
 
     Public Shared Function ByteArrayToStr(dBytes As Byte()) As String
         Dim asciiEncoding As ASCIIEncoding = New ASCIIEncoding()
-        Dim str As String = asciiEncoding.GetString(dBytes)
-        Return str
+        Return asciiEncoding.GetString(dBytes)
     End Function
 
     ''' <summary>

@@ -88,8 +88,7 @@ NormalizeAngle:
             ydir = New Vector3d((endPoint.X - startPoint.X) / 2, (endPoint.Y - startPoint.Y) / 2, (endPoint.Z - startPoint.Z) / 2)
             Dim xd As Double = ydir.DotProduct(xdir)
             Dim yd As Double = ydir.DotProduct(Vector3d.ZAxis.CrossProduct(xdir))
-            Dim angle As Double = Atan(yd, xd)
-            Return angle
+            Return Atan(yd, xd)
         End Function
         Public Sub New(ByVal startPoint As Point3d)
             Envelopeline = New Polyline

@@ -442,8 +442,7 @@ Partial Public Class CCommand
         ' returns False, the default Boolean.
         Try
 
-            Dim promptMsg As String = ResMgr.GetString("SelectASymbol")
-            Return SelectAValidSymbol(acDoc, SymbolObjID, promptMsg, True, True)
+            Return SelectAValidSymbol(acDoc, SymbolObjID, ResMgr.GetString("SelectASymbol"), True, True)
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
         End Try
