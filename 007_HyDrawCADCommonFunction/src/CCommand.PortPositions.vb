@@ -263,7 +263,7 @@ Partial Public Class CCommand
     ''' The "Port" command only forwards to InsertPortInEdit.
     ''' </summary>
     <Autodesk.AutoCAD.Runtime.CommandMethod("Port")> _
-    Public Sub test()
+    Public Sub PortCommand()
         InsertPortInEdit()
     End Sub
 
