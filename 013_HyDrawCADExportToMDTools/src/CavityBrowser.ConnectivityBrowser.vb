@@ -540,10 +540,8 @@ CheckNextPortCC1:
         System.Threading.Thread.CurrentThread.CurrentCulture = cultInfo
         System.Threading.Thread.CurrentThread.CurrentUICulture = cultInfo
 
-        Dim NewdecimalSeparator As String = System.Threading.Thread.CurrentThread.CurrentCulture.NumberFormat.NumberDecimalSeparator
-
         ' Output numbers always use "," as decimal separator, whatever the user's culture.
-        objManifoldHI.DecimalSeparatorForOutPut = NewdecimalSeparator
+        objManifoldHI.DecimalSeparatorForOutPut = System.Threading.Thread.CurrentThread.CurrentCulture.NumberFormat.NumberDecimalSeparator
 
         System.Threading.Thread.CurrentThread.CurrentCulture = oldCi
         System.Threading.Thread.CurrentThread.CurrentUICulture = oldCiu

@@ -285,9 +285,8 @@ Partial Public Class CavityBrowser
         ' GetAt throws when the named Xrecord is absent. ReadManifoldProperties catches this and
         ' returns an empty string, and PopulateManifoldProperties then skips the XML.
         Dim myXrecord As Xrecord = DictionaryIn.GetAt(XRecordName).GetObject(OpenMode.ForRead)
-        Dim itemBuffer As ResultBuffer = myXrecord.Data
 
-        myString = GetStrFromBuffer(itemBuffer)
+        myString = GetStrFromBuffer(myXrecord.Data)
 
         Return myString
 
@@ -301,7 +300,7 @@ Partial Public Class CavityBrowser
         For Each Tv In myResBuffer
             ' 1004 is DxfCode.ExtendedDataBinaryChunk, the code GetBufferFromString writes. The
             ' leading application-name entry is skipped.
-            If Tv.TypeCode = 1004 Then
+            If Tv.TypeCode = DxfCode.ExtendedDataBinaryChunk Then
                 strRet = strRet & ByteArrayToStr(Tv.Value)
             End If
         Next
@@ -417,8 +416,7 @@ Partial Public Class CavityBrowser
                 Try
                     ' GetAt throws when the key is missing, so the Catch branch is the path that
                     ' creates a new Xrecord.
-                    Dim tmpObjID As ObjectId = MainDict.GetAt(AppXDataName)
-                    myXRec = myT.GetObject(tmpObjID, OpenMode.ForRead)
+                    myXRec = myT.GetObject(MainDict.GetAt(AppXDataName), OpenMode.ForRead)
                     myXRec.UpgradeOpen()
                     myXRec.Data = DataToStore
                     myXRec.DowngradeOpen()
@@ -497,7 +495,7 @@ Partial Public Class CavityBrowser
                     Try
 
 
-                        Is_Through = CStr(xmlNode_MountingHole.Attributes.GetNamedItem("is_Through").InnerText)
+                        Is_Through = xmlNode_MountingHole.Attributes.GetNamedItem("is_Through").InnerText
                         ' "0" means no hole, "1" a through hole and "2" a threaded hole. Any other
                         ' value leaves the radio buttons unchanged.
                         If Is_Through = "0" Then

@@ -253,8 +253,7 @@ Partial Public Class CavityBrowser
 
         Dim oPolyline As Polyline = CType(oTrans.GetObject(ObjID, OpenMode.ForRead), Polyline)
 
-        Dim oResultBuffer As ResultBuffer = Me.GetXRecordData(oPolyline)
-        Dim StrNet As String = GetStrFromBuffer(oResultBuffer)
+        Dim StrNet As String = GetStrFromBuffer(Me.GetXRecordData(oPolyline))
 
         Dim xd As New XmlDocument()
 
@@ -679,8 +678,7 @@ Partial Public Class CavityBrowser
                         PrimaryUnit = oHyDrawUnits.Categories.UnitByInternalName("Pressure").PrimaryUnitMetric
                     End If
                     oHyDrawGenDataInterface = New HyDrawCAD_DataInterface.HyDrawGenData
-                    Dim UnitDisplayName As String = oHyDrawGenDataInterface.GetUnitDisplayName(PrimaryUnit)
-                    Me.lblHWNetPressureUnit.Text = UnitDisplayName
+                    Me.lblHWNetPressureUnit.Text = oHyDrawGenDataInterface.GetUnitDisplayName(PrimaryUnit)
                     ' The data interface is created per lookup and disposed as soon as the display
                     ' name is read.
                     oHyDrawGenDataInterface.Dispose()

@@ -109,9 +109,7 @@ Partial Public Class CavityBrowser
             QMdataXDoc.Add(oParentDataElem)
 
             'Get the data in string format from the xml document
-            Dim Qmdata As String = QMdataXDoc.ToString
-
-            Dim oResBuff As ResultBuffer = GetBufferFromString(Qmdata, QMsymbolDataAppName)
+            Dim oResBuff As ResultBuffer = GetBufferFromString(QMdataXDoc.ToString, QMsymbolDataAppName)
 
             ' The reference is opened for write only around the XData assignment.
             oBlkRef.UpgradeOpen()

@@ -169,8 +169,7 @@ Partial Public Class CavityBrowser
             Dim previousStamptext As String = DGVCavityInfo.Rows(0).Cells(1).Tag
             DGVCavityInfo.Rows(0).Cells(1).Tag = cavityStamptext
             DGVCavityInfo.Rows(0).Cells(1).Value = cavityStamptext
-            Dim SelectdCavity As VESTManifoldObject.Cavity = objManifoldHI.GetCavity(PreferaedFace.Tag)
-            UpdateStampInHyDrawComponent(SelectdCavity, cavityStamptext)
+            UpdateStampInHyDrawComponent(objManifoldHI.GetCavity(PreferaedFace.Tag), cavityStamptext)
 
             ' Collection indexes start at 1. Matching ignores case, skips entries whose text is
             ' Nothing, and stops after the first entry renamed.
