@@ -106,8 +106,7 @@ Partial Public Class CInsertSymbol
                             attdef1.Position = oPosition
                             attdef1.Tag = attrb
 
-                            Dim layerId1 As ObjectId = GetLayer(oDocument, oTrans, "ISO_TEX_DES")
-                            attdef1.LayerId = layerId1
+                            attdef1.LayerId = GetLayer(oDocument, oTrans, "ISO_TEX_DES")
 
                             ow.AppendEntity(attdef1)
                             oTrans.AddNewlyCreatedDBObject(attdef1, True)
@@ -122,10 +121,10 @@ Partial Public Class CInsertSymbol
                             ' The tag is the xdata application name. It carries both solenoid
                             ' names and the visibility flag with the label.
                             Dim rbAttributes As ResultBuffer = New ResultBuffer()
-                            rbAttributes.Add(New TypedValue(1001, attrb))
-                            rbAttributes.Add(New TypedValue(1000, SolUSName))
-                            rbAttributes.Add(New TypedValue(1000, SolEUName))
-                            rbAttributes.Add(New TypedValue(1071, Convert.ToInt32(show)))
+                            rbAttributes.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, attrb))
+                            rbAttributes.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, SolUSName))
+                            rbAttributes.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, SolEUName))
+                            rbAttributes.Add(New TypedValue(DxfCode.ExtendedDataInteger32, Convert.ToInt32(show)))
 
                             SymbolProperty.AddXDataToEntity(oDocument, oTrans, attref1, rbAttributes, attrb)
 
@@ -280,8 +279,7 @@ Partial Public Class CInsertSymbol
                         Dim cP As New Point3d(minP.X + (maxP.X - minP.X) / 2,
                                               minP.Y + (maxP.Y - minP.Y) / 2, 0)
                         Dim pt1 = cP.TransformBy(mirr)
-                        Dim disMatrix = Matrix3d.Displacement(cP.GetVectorTo(pt1))
-                        attrRef.TransformBy(disMatrix)
+                        attrRef.TransformBy(Matrix3d.Displacement(cP.GetVectorTo(pt1)))
                     End If
 
                 Next
@@ -302,8 +300,7 @@ Partial Public Class CInsertSymbol
 
                         MyRotateSymbol(trans, thisBlkRef, angleR)
 
-                        Dim disMatrix1 = Matrix3d.Displacement(thisBlkRef.Position.GetVectorTo(pt1))
-                        thisBlkRef.TransformBy(disMatrix1)
+                        thisBlkRef.TransformBy(Matrix3d.Displacement(thisBlkRef.Position.GetVectorTo(pt1)))
 
                     ElseIf TypeOf oEnt Is AttributeDefinition Then
                         Dim atrDef As AttributeDefinition = DirectCast(oEnt, AttributeDefinition)

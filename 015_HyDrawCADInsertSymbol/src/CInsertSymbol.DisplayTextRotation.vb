@@ -151,8 +151,8 @@ Partial Public Class CInsertSymbol
     ''' </summary>
     Private Sub updatedisplayPropertyXdata(ByVal RotationAngleINDegree As Double, ByVal actrans As Transaction, ByVal Attref As Entity, ByVal PropertyName As String)
         Dim rbXData As ResultBuffer = New ResultBuffer()
-        rbXData.Add(New TypedValue(CInt(1001), PropertyName))
-        rbXData.Add(New TypedValue(CInt(1040), RotationAngleINDegree))
+        rbXData.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, PropertyName))
+        rbXData.Add(New TypedValue(DxfCode.ExtendedDataReal, RotationAngleINDegree))
         RegisterXData(actrans, rbXData)
         Attref.XData = rbXData
     End Sub

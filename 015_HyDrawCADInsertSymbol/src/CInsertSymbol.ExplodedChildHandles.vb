@@ -45,7 +45,7 @@ Partial Public Class CInsertSymbol
                                 If resultBuffer IsNot Nothing Then
                                     For Each tyVal In resultBuffer
                                         Try
-                                            If tyVal.TypeCode = 1004 Then
+                                            If tyVal.TypeCode = DxfCode.ExtendedDataBinaryChunk Then
                                                 Dim value As String = ByteArrayToStr(tyVal.Value)
                                                 Dim xdoc = XDocument.Parse(value)
                                                 strSymbolName = xdoc.Descendants("SymbolID")(0).Value
@@ -100,7 +100,7 @@ Partial Public Class CInsertSymbol
                                                     ' BalloonType must therefore be read first, and
                                                     ' UpdateHandleForBalloon then writes it back with
                                                     ' the new symbol handle.
-                                                    enumEntity.XData = New ResultBuffer(New TypedValue(1001, "HyDrawBalloon"))
+                                                    enumEntity.XData = New ResultBuffer(New TypedValue(DxfCode.ExtendedDataRegAppName, "HyDrawBalloon"))
                                                     resultEnvDisBuffer.Dispose()
                                                     symbolProp.UpdateHandleForBalloon(enumEntity, ThisEntity.Handle, balloonType, balloonTag)
                                                     enumEntity.DowngradeOpen()
@@ -120,8 +120,7 @@ Partial Public Class CInsertSymbol
                                                         If resultEnvBuffer IsNot Nothing Then
                                                             Dim strEnvDbtextHandleStr = symbolProp.GetEnvHandleOfDisplayText(envDbText)
                                                             If strSymbolName = strEnvDbtextHandleStr Then
-                                                                Dim xstr = GetStrFromBuffer(resultEnvBuffer)
-                                                                Dim xdoc = XDocument.Parse(xstr)
+                                                                Dim xdoc = XDocument.Parse(GetStrFromBuffer(resultEnvBuffer))
                                                                 Dim Xdis As XElement = xdoc.Descendants("DisplayText")(0)
                                                                 Dim disName As String
                                                                 ' The display text is matched to the DisplayText
@@ -146,7 +145,7 @@ Partial Public Class CInsertSymbol
                                                                 ' The clear-then-rewrite pattern is the same as for
                                                                 ' balloons. Any value needed from the old
                                                                 ' HyDrawEnvText XData must be read before this line.
-                                                                enumEntity.XData = New ResultBuffer(New TypedValue(1001, "HyDrawEnvText"))
+                                                                enumEntity.XData = New ResultBuffer(New TypedValue(DxfCode.ExtendedDataRegAppName, "HyDrawEnvText"))
                                                                 dbtextExstr.Dispose()
                                                                 ' dbtextPropertyName comes from the attribute match
                                                                 ' above. It stays empty when the envelope has no
@@ -166,13 +165,13 @@ Partial Public Class CInsertSymbol
                                                             ' 1040 the rotation and 1041 the flip flag. Missing
                                                             ' codes leave Nothing, 0 and False.
                                                             For Each tyVal In resultdbtextExstr
-                                                                If tyVal.TypeCode = 1000 Then
+                                                                If tyVal.TypeCode = DxfCode.ExtendedDataAsciiString Then
                                                                     envHanstr = tyVal.Value.ToString
-                                                                ElseIf tyVal.TypeCode = 1040 Then
+                                                                ElseIf tyVal.TypeCode = DxfCode.ExtendedDataReal Then
                                                                     ' CInt rounds half to even, so a stored 90.5 becomes
                                                                     ' 90 and 91.5 becomes 92.
                                                                     rotation = CInt(tyVal.Value)
-                                                                ElseIf tyVal.TypeCode = 1041 Then
+                                                                ElseIf tyVal.TypeCode = DxfCode.ExtendedDataDist Then
                                                                     isFlip = CBool(tyVal.Value)
                                                                 End If
                                                             Next
@@ -181,7 +180,7 @@ Partial Public Class CInsertSymbol
                                                                 ' Rotation and flip were read above because this
                                                                 ' line erases them. UpdatePortXDatawithEnvHandle
                                                                 ' stores them again with ThisEntity's new handle.
-                                                                enumEntity.XData = New ResultBuffer(New TypedValue(1001, "EnvelopeData"))
+                                                                enumEntity.XData = New ResultBuffer(New TypedValue(DxfCode.ExtendedDataRegAppName, "EnvelopeData"))
                                                                 resultdbtextExstr.Dispose()
                                                                 symbolProp.UpdatePortXDatawithEnvHandle(enumEntity, ThisEntity.Handle, rotation, isFlip)
                                                                 enumEntity.DowngradeOpen()
@@ -201,9 +200,8 @@ Partial Public Class CInsertSymbol
                                     Dim otherSideDisCol As New ObjectIdCollection
                                     For Each tyVal In resultLineBuffer
                                         Try
-                                            If tyVal.TypeCode = 1004 Then
-                                                Dim value As String = ByteArrayToStr(tyVal.Value)
-                                                Dim xdoc = XDocument.Parse(value)
+                                            If tyVal.TypeCode = DxfCode.ExtendedDataBinaryChunk Then
+                                                Dim xdoc = XDocument.Parse(ByteArrayToStr(tyVal.Value))
                                                 lineHandleStr = xdoc.Descendants("SymbolID")(0).Value
                                                 Exit For
                                             End If
@@ -251,7 +249,7 @@ Partial Public Class CInsertSymbol
                                                         otherMtext.UpgradeOpen()
                                                         ' HyDrawConText XData is cleared here and rebuilt
                                                         ' from the connector by AddConXdataToDisplayText.
-                                                        otherMtext.XData = New ResultBuffer(New TypedValue(1001, "HyDrawConText"))
+                                                        otherMtext.XData = New ResultBuffer(New TypedValue(DxfCode.ExtendedDataRegAppName, "HyDrawConText"))
                                                         linedbtextExstr.Dispose()
                                                         ' The connector is passed as the source whose data
                                                         ' is copied onto the display text.

@@ -54,7 +54,7 @@ Partial Public Class CInsertSymbol
                             If Not EntBuff Is Nothing Then
                                 For Each TypeV As TypedValue In EntBuff
                                     Try
-                                        If TypeV.TypeCode = 1004 Then
+                                        If TypeV.TypeCode = DxfCode.ExtendedDataBinaryChunk Then
                                             Dim oDDoc As XDocument = XDocument.Parse(ByteArrayToStr(TypeV.Value))
                                             sEnvHandlefromSymbol = oDDoc.Descendants("SymbolID")(0).Value
                                             Exit For
@@ -99,7 +99,7 @@ Partial Public Class CInsertSymbol
                                             ' that application's xdata. UpdateHandleForBalloon
                                             ' then writes it fresh with the new handle.
                                             oBalloonEnt.XData = New ResultBuffer(
-                                        New TypedValue(1001, "HyDrawBalloon"))
+                                        New TypedValue(DxfCode.ExtendedDataRegAppName, "HyDrawBalloon"))
                                             oBallBuff.Dispose()
 
                                             oBalloonManang.UpdateHandleForBalloon(oBalloonEnt, oEnt.Handle, nBalloonTypeIndex, sBalloonTag)
@@ -126,8 +126,7 @@ Partial Public Class CInsertSymbol
                                                 If Not EnvBuff Is Nothing Then
                                                     Dim sEnvHandlefromDbtext As String = oBalloonManang.GetEnvHandleOfDisplayText(oEnvehDBText)
                                                     If sEnvHandlefromSymbol = sEnvHandlefromDbtext Then
-                                                        Dim sReceivedData As String = GetStrFromBuffer(EnvBuff)
-                                                        Dim oDDoc As XDocument = XDocument.Parse(sReceivedData)
+                                                        Dim oDDoc As XDocument = XDocument.Parse(GetStrFromBuffer(EnvBuff))
                                                         Dim oDispText As XElement = oDDoc.Descendants("DisplayText")(0)
                                                         ' The attribute names of DisplayText are the
                                                         ' internal names of the envelope texts. The text is
@@ -150,7 +149,7 @@ Partial Public Class CInsertSymbol
                                                     Dim sEnvHandlefromDbtext As String = oBalloonManang.GetEnvHandleOfDisplayText(oEnvehDBText)
                                                     If sEnvHandlefromSymbol = sEnvHandlefromDbtext Then
                                                         oBalloonEnt.UpgradeOpen()
-                                                        oBalloonEnt.XData = New ResultBuffer(New TypedValue(1001, "HyDrawEnvText"))
+                                                        oBalloonEnt.XData = New ResultBuffer(New TypedValue(DxfCode.ExtendedDataRegAppName, "HyDrawEnvText"))
                                                         oEnvDisplayTextbuff.Dispose()
                                                         oBalloonManang.AddEnvXdataToDisplayText(oDocument, tr, oEnvehDBText, EnvHandle.Value.ToString, sEnvTextInternalName)
                                                         oBalloonEnt.DowngradeOpen()
@@ -167,13 +166,13 @@ Partial Public Class CInsertSymbol
                                                 Dim bEnvBox As Boolean
                                                 If Not EnvelopeDataBuffer Is Nothing Then
                                                     For Each TypeV As TypedValue In EnvelopeDataBuffer
-                                                        If TypeV.TypeCode = CInt(1000) Then
+                                                        If TypeV.TypeCode = DxfCode.ExtendedDataAsciiString Then
                                                             sEnvhandleOfPort = TypeV.Value.ToString
-                                                        ElseIf TypeV.TypeCode = CInt(1040) Then
+                                                        ElseIf TypeV.TypeCode = DxfCode.ExtendedDataReal Then
                                                             ' CInt rounds the stored real to the nearest
                                                             ' integer, with ties to even.
                                                             nEnvTextIndex = CInt(TypeV.Value)
-                                                        ElseIf TypeV.TypeCode = CInt(1041) Then
+                                                        ElseIf TypeV.TypeCode = DxfCode.ExtendedDataDist Then
                                                             bEnvBox = CBool(TypeV.Value)
                                                         End If
                                                     Next
@@ -182,7 +181,7 @@ Partial Public Class CInsertSymbol
                                                     ' needs them to rebuild it.
                                                     If sEnvHandlefromSymbol = sEnvhandleOfPort Then
                                                         oBalloonEnt.UpgradeOpen()
-                                                        oBalloonEnt.XData = New ResultBuffer(New TypedValue(1001, "EnvelopeData"))
+                                                        oBalloonEnt.XData = New ResultBuffer(New TypedValue(DxfCode.ExtendedDataRegAppName, "EnvelopeData"))
                                                         EnvelopeDataBuffer.Dispose()
                                                         oBalloonManang.UpdatePortXDatawithEnvHandle(oBalloonEnt, oEnt.Handle, nEnvTextIndex, bEnvBox)
                                                         oBalloonEnt.DowngradeOpen()
@@ -204,7 +203,7 @@ Partial Public Class CInsertSymbol
                                 Dim ObjIDCol As New ObjectIdCollection
                                 For Each TypeV As TypedValue In MPropBuff
                                     Try
-                                        If TypeV.TypeCode = 1004 Then
+                                        If TypeV.TypeCode = DxfCode.ExtendedDataBinaryChunk Then
                                             Dim oDDoc As XDocument = XDocument.Parse(ByteArrayToStr(TypeV.Value))
                                             sLineHandlefromSymbol = oDDoc.Descendants("SymbolID")(0).Value
                                             Exit For
@@ -256,7 +255,7 @@ Partial Public Class CInsertSymbol
                                                     ' Clears HyDrawConText before
                                                     ' AddConXdataToDisplayText writes it again against
                                                     ' the new connector.
-                                                    oDisp.XData = New ResultBuffer(New TypedValue(1001, "HyDrawConText"))
+                                                    oDisp.XData = New ResultBuffer(New TypedValue(DxfCode.ExtendedDataRegAppName, "HyDrawConText"))
                                                     MTextBuff.Dispose()
                                                     oConProperty.AddConXdataToDisplayText(tr, oDisp, CType(oConnectorEnt, Polyline))
                                                     oDisp.DowngradeOpen()

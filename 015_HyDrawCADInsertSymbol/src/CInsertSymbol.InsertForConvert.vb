@@ -56,7 +56,7 @@ Partial Public Class CInsertSymbol
             ' The 1040 values have no tags, so they are told apart only by their order. Swapping
             ' the write order below would mix up horizontal, vertical and rotation.
             For Each dataVal As TypedValue In oResultBuffer
-                If dataVal.TypeCode = 1040 Then
+                If dataVal.TypeCode = DxfCode.ExtendedDataReal Then
                     If intF_HorzPrevious = 0 Then
                         bHrozData = dataVal.Value
                     ElseIf intF_HorzPrevious = 1 Then
@@ -66,7 +66,7 @@ Partial Public Class CInsertSymbol
                     End If
                     intF_HorzPrevious += 1
                 End If
-                If dataVal.TypeCode = 1070 Then
+                If dataVal.TypeCode = DxfCode.ExtendedDataInteger16 Then
                     intRotData = dataVal.Value
                 End If
             Next
@@ -74,64 +74,64 @@ Partial Public Class CInsertSymbol
                 intRotData = 0
             End If
             oResultBuffer = New ResultBuffer
-            oResultBuffer.Add((New TypedValue(1001, "FlipAndRotate")))
+            oResultBuffer.Add((New TypedValue(DxfCode.ExtendedDataRegAppName, "FlipAndRotate")))
             ' Toggle rule: a flag that was False becomes True. A flag that was True stays True
             ' only while another flag is also True, and otherwise goes back to False.
             If IsFHorizontal = True Then
                 If bHrozData = True Then
                     If bVertData = True Or bRotData = True Then
-                        oResultBuffer.Add((New TypedValue(1040, True)))
+                        oResultBuffer.Add((New TypedValue(DxfCode.ExtendedDataReal, True)))
                     Else
-                        oResultBuffer.Add((New TypedValue(1040, False)))
+                        oResultBuffer.Add((New TypedValue(DxfCode.ExtendedDataReal, False)))
                     End If
                 Else
-                    oResultBuffer.Add((New TypedValue(1040, True)))
+                    oResultBuffer.Add((New TypedValue(DxfCode.ExtendedDataReal, True)))
                 End If
-                oResultBuffer.Add((New TypedValue(1040, bVertData)))
-                oResultBuffer.Add((New TypedValue(1040, bRotData)))
-                oResultBuffer.Add((New TypedValue(1070, intRotData)))
+                oResultBuffer.Add((New TypedValue(DxfCode.ExtendedDataReal, bVertData)))
+                oResultBuffer.Add((New TypedValue(DxfCode.ExtendedDataReal, bRotData)))
+                oResultBuffer.Add((New TypedValue(DxfCode.ExtendedDataInteger16, intRotData)))
             End If
             If IsFvertical = True Then
-                oResultBuffer.Add((New TypedValue(1040, bHrozData)))
+                oResultBuffer.Add((New TypedValue(DxfCode.ExtendedDataReal, bHrozData)))
                 If bVertData = True Then
                     If bHrozData = True Or bRotData = True Then
-                        oResultBuffer.Add((New TypedValue(1040, True)))
+                        oResultBuffer.Add((New TypedValue(DxfCode.ExtendedDataReal, True)))
                     Else
-                        oResultBuffer.Add((New TypedValue(1040, False)))
+                        oResultBuffer.Add((New TypedValue(DxfCode.ExtendedDataReal, False)))
                     End If
                 Else
-                    oResultBuffer.Add((New TypedValue(1040, True)))
+                    oResultBuffer.Add((New TypedValue(DxfCode.ExtendedDataReal, True)))
                 End If
-                oResultBuffer.Add((New TypedValue(1040, bRotData)))
-                oResultBuffer.Add((New TypedValue(1070, intRotData)))
+                oResultBuffer.Add((New TypedValue(DxfCode.ExtendedDataReal, bRotData)))
+                oResultBuffer.Add((New TypedValue(DxfCode.ExtendedDataInteger16, intRotData)))
             End If
             ' Every rotation adds one to the count. For example, a stored 2 with "StacKData"
             ' present becomes 3.
             If IsRotation = True Then
-                oResultBuffer.Add((New TypedValue(1040, bHrozData)))
-                oResultBuffer.Add((New TypedValue(1040, bVertData)))
+                oResultBuffer.Add((New TypedValue(DxfCode.ExtendedDataReal, bHrozData)))
+                oResultBuffer.Add((New TypedValue(DxfCode.ExtendedDataReal, bVertData)))
                 '1040 bRotData
                 If bRotData = True Then
                     If bHrozData = True Or bVertData = True Then
-                        oResultBuffer.Add((New TypedValue(1040, True)))
-                        oResultBuffer.Add((New TypedValue(1070, intRotData + 1)))
+                        oResultBuffer.Add((New TypedValue(DxfCode.ExtendedDataReal, True)))
+                        oResultBuffer.Add((New TypedValue(DxfCode.ExtendedDataInteger16, intRotData + 1)))
                     Else
-                        oResultBuffer.Add((New TypedValue(1040, False)))
-                        oResultBuffer.Add((New TypedValue(1070, intRotData + 1)))
+                        oResultBuffer.Add((New TypedValue(DxfCode.ExtendedDataReal, False)))
+                        oResultBuffer.Add((New TypedValue(DxfCode.ExtendedDataInteger16, intRotData + 1)))
                     End If
                 Else
-                    oResultBuffer.Add((New TypedValue(1040, True)))
-                    oResultBuffer.Add((New TypedValue(1070, intRotData + 1)))
+                    oResultBuffer.Add((New TypedValue(DxfCode.ExtendedDataReal, True)))
+                    oResultBuffer.Add((New TypedValue(DxfCode.ExtendedDataInteger16, intRotData + 1)))
                 End If
             End If
         Else
             ' With no earlier xdata, the arguments are written as they are. The count is 1 only
             ' for a rotation on a symbol that also has "StacKData".
             oResultBuffer = New ResultBuffer
-            oResultBuffer.Add((New TypedValue(1001, "FlipAndRotate")))
-            oResultBuffer.Add((New TypedValue(1040, IsFHorizontal)))
-            oResultBuffer.Add((New TypedValue(1040, IsFvertical)))
-            oResultBuffer.Add((New TypedValue(1040, IsRotation)))
+            oResultBuffer.Add((New TypedValue(DxfCode.ExtendedDataRegAppName, "FlipAndRotate")))
+            oResultBuffer.Add((New TypedValue(DxfCode.ExtendedDataReal, IsFHorizontal)))
+            oResultBuffer.Add((New TypedValue(DxfCode.ExtendedDataReal, IsFvertical)))
+            oResultBuffer.Add((New TypedValue(DxfCode.ExtendedDataReal, IsRotation)))
             If IsRotation = True Then
                 intRotData = 1
             Else
@@ -140,7 +140,7 @@ Partial Public Class CInsertSymbol
             If bIsFXdataExist = False Then
                 intRotData = 0
             End If
-            oResultBuffer.Add((New TypedValue(1070, intRotData)))
+            oResultBuffer.Add((New TypedValue(DxfCode.ExtendedDataInteger16, intRotData)))
         End If
         Dim oDBObjectId As ObjectId = oDocument.Database.RegAppTableId
         regAppTable = oDBObjectId.GetObject(OpenMode.ForWrite)

@@ -152,7 +152,7 @@ Partial Public Class CInsertSymbol
                         Try
                             ' Xdata code 1004 carries binary data, which here holds an XML text
                             ' with SymbolID and Tag.
-                            If item.TypeCode = 1004 Then
+                            If item.TypeCode = DxfCode.ExtendedDataBinaryChunk Then
                                 Dim input As String = ByteArrayToStr(item.Value)
                                 Dim xdoc As XDocument = XDocument.Parse(input)
                                 ' A missing element makes Value throw, and the catch then skips
@@ -176,9 +176,8 @@ Partial Public Class CInsertSymbol
 
                 For Each item As TypedValue In oResult
                     Try
-                        If item.TypeCode = 1004 Then
-                            Dim input As String = ByteArrayToStr(item.Value)
-                            Dim xdoc As XDocument = XDocument.Parse(input)
+                        If item.TypeCode = DxfCode.ExtendedDataBinaryChunk Then
+                            Dim xdoc As XDocument = XDocument.Parse(ByteArrayToStr(item.Value))
                             SymbolID = xdoc.Descendants("SymbolID").ElementAtOrDefault(0).Value
                             TagString = xdoc.Descendants("Tag").ElementAtOrDefault(0).Value
 

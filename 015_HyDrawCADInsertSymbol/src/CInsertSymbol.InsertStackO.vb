@@ -250,13 +250,13 @@ Partial Public Class CInsertSymbol
             If (Not outBuffer Is Nothing) Then
                 Dim buff As TypedValue
                 For Each buff In outBuffer
-                    If (buff.TypeCode = 1000) Then
+                    If (buff.TypeCode = DxfCode.ExtendedDataAsciiString) Then
                         EnvelopeId = buff.Value.ToString
                     End If
-                    If (buff.TypeCode = 1040) Then
+                    If (buff.TypeCode = DxfCode.ExtendedDataReal) Then
                         EnvelopePosition = buff.Value
                     End If
-                    If (buff.TypeCode = 1041) Then
+                    If (buff.TypeCode = DxfCode.ExtendedDataDist) Then
                         PortAlignment = buff.Value
                     End If
                 Next
@@ -282,10 +282,10 @@ Partial Public Class CInsertSymbol
             tmpResBuff = New ResultBuffer()
             ' The layout is 1001 app name, 1000 envelope handle, 1040 position, 1041 alignment,
             ' and UpdatePortInformation reads back the same codes.
-            tmpResBuff.Add(New TypedValue(1001, "EnvelopeData"))
-            tmpResBuff.Add(New TypedValue(1000, oEnvelopeID.Handle.Value.ToString))
-            tmpResBuff.Add(New TypedValue(1040, Convert.ToDouble(Positon)))
-            tmpResBuff.Add(New TypedValue(1041, PortAlignment))
+            tmpResBuff.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "EnvelopeData"))
+            tmpResBuff.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, oEnvelopeID.Handle.Value.ToString))
+            tmpResBuff.Add(New TypedValue(DxfCode.ExtendedDataReal, Convert.ToDouble(Positon)))
+            tmpResBuff.Add(New TypedValue(DxfCode.ExtendedDataDist, PortAlignment))
             regTable = mDB.RegAppTableId.GetObject(OpenMode.ForWrite)
             ' The application name must be registered in the RegApp table before xdata under it
             ' can be assigned.

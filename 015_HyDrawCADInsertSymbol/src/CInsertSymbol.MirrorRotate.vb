@@ -136,8 +136,7 @@ Partial Public Class CInsertSymbol
                                         ' Extents from before and after the transform are both
                                         ' passed so the alignment point can be reset from the
                                         ' change.
-                                        Dim ptNew As Point3d = GetLocationAfterReset(HyAttf.AlignmentPoint, pctextent, HyAttf.GeometricExtents)
-                                        HyAttf.AlignmentPoint = ptNew
+                                        HyAttf.AlignmentPoint = GetLocationAfterReset(HyAttf.AlignmentPoint, pctextent, HyAttf.GeometricExtents)
                                     Catch ex As Exception
 
                                     End Try
@@ -187,8 +186,7 @@ Partial Public Class CInsertSymbol
                     ' Only a displacement is applied, so the text moves without reversing.
                     ' Example: insertion (10,0) with a horizontal flip mirrors the center (13,5)
                     ' to (7,5), a move of (-6,0).
-                    Dim M3d_move As Matrix3d = Matrix3d.Displacement(blockCurrentEncPos_Item.GetVectorTo(ptdumy))
-                    refItem1.TransformBy(M3d_move)
+                    refItem1.TransformBy(Matrix3d.Displacement(blockCurrentEncPos_Item.GetVectorTo(ptdumy)))
                     If IsSubSystem Then
 
                         Dim HyExtents = refItem1.GeometricExtents

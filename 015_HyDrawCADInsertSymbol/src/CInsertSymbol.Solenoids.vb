@@ -101,8 +101,7 @@ Partial Public Class CInsertSymbol
                         ' BlockTransform when it builds the reference.
                         AttributeDefinition.Position = oPosition
                         AttributeDefinition.Tag = AttributeTag
-                        Dim objId As ObjectId = GetLayer(oDocument, oTrans, "ISO_TEX_DES")
-                        AttributeDefinition.LayerId = objId
+                        AttributeDefinition.LayerId = GetLayer(oDocument, oTrans, "ISO_TEX_DES")
                         oBlkTblRecord.AppendEntity(AttributeDefinition)
                         oTrans.AddNewlyCreatedDBObject(AttributeDefinition, True)
                         Dim AttributeReferanace As AttributeReference = New AttributeReference()
@@ -115,8 +114,8 @@ Partial Public Class CInsertSymbol
                         ' Code 1001 is the registered application name, and IsSolenoidTextEntity
                         ' and AddSolenoidInformation look for this name. Code 1000 holds the value
                         ' as a string.
-                        rb.Add(New TypedValue(1001, TagName))
-                        rb.Add(New TypedValue(1000, AttributeValue))
+                        rb.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, TagName))
+                        rb.Add(New TypedValue(DxfCode.ExtendedDataAsciiString, AttributeValue))
                         SymbolProperty.AddXDataToEntity(oDocument, oTrans, AttributeReferanace, rb, TagName)
                         oTrans.AddNewlyCreatedDBObject(AttributeReferanace, True)
                     End If
@@ -161,7 +160,7 @@ Partial Public Class CInsertSymbol
                     If Not oEntity.XData Is Nothing Then
                         Dim sd As ResultBuffer = oEntity.XData
                         For Each oTV As TypedValue In sd
-                            If oTV.TypeCode = 1001 Then
+                            If oTV.TypeCode = DxfCode.ExtendedDataRegAppName Then
                                 Dim sAppName As String = CType(oTV.Value, String)
                                 ' "ID" is tested before "Function" and the match is
                                 ' case-sensitive, so a name containing both takes the ID branch.
@@ -179,10 +178,10 @@ Partial Public Class CInsertSymbol
                                     pXData = sd.GetEnumerator()
                                     While (pXData.MoveNext())
                                         oTVData = pXData.Current
-                                        If oTVData.TypeCode = 1071 Then
+                                        If oTVData.TypeCode = DxfCode.ExtendedDataInteger32 Then
                                             IncludeME = CBool(oTVData.Value)
                                         End If
-                                        If oTVData.TypeCode = 1000 Then
+                                        If oTVData.TypeCode = DxfCode.ExtendedDataAsciiString Then
                                             If Counter = 0 Then
                                                 BoxType = CStr(oTVData.Value)
                                                 Counter += 1

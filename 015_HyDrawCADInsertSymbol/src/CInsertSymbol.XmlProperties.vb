@@ -45,7 +45,7 @@ Partial Public Class CInsertSymbol
 
             ' The application name "VESTHyDraw" goes in first, ahead of the 1004 chunks that
             ' follow it.
-            oResBuf.Add(New TypedValue(1001, "VESTHyDraw"))
+            oResBuf.Add(New TypedValue(DxfCode.ExtendedDataRegAppName, "VESTHyDraw"))
 
             oEncoding = New System.Text.UTF8Encoding()
             ReDim chunk(126)
@@ -62,7 +62,7 @@ Partial Public Class CInsertSymbol
                 ' nothing. For 300 bytes the pieces are 127, 127 and 46.
                 If iPos < bytes.Length - 127 Then
                     Array.Copy(bytes, iPos, chunk, 0, 127)
-                    oResBuf.Add(New TypedValue(1004, chunk))
+                    oResBuf.Add(New TypedValue(DxfCode.ExtendedDataBinaryChunk, chunk))
                     iPos = iPos + 127
                 ElseIf iPos < bytes.Length Then
                     iRemain = bytes.Length - iPos
@@ -70,7 +70,7 @@ Partial Public Class CInsertSymbol
                     ' from the previous chunk are stored.
                     ReDim chunk(iRemain - 1)
                     Array.Copy(bytes, iPos, chunk, 0, iRemain)
-                    oResBuf.Add(New TypedValue(1004, chunk))
+                    oResBuf.Add(New TypedValue(DxfCode.ExtendedDataBinaryChunk, chunk))
                     iPos = iPos + 127
                 End If
             Next

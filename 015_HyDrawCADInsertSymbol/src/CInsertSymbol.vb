@@ -411,8 +411,7 @@ Partial Public Class CInsertSymbol
             If oSettings.DrawingUnit = Settings.EnumUnitType.kImperial Then
                 ' This is 1/25.4, the millimetre-to-inch ratio, rounded to 0.03937. A 100 mm
                 ' symbol becomes 3.937 drawing units.
-                Dim inche As Double = 0.03937007874015748
-                ScaleFactor = CDbl(Math.Round(inche, 6))
+                ScaleFactor = Math.Round(0.03937007874015748, 6)
             End If
         End If
 
@@ -454,13 +453,11 @@ Partial Public Class CInsertSymbol
                 If IsSubSystem Then
                     If oSettings.DrawingUnit = Settings.EnumUnitType.kImperial Then
                         If SymbolDrawingUnits = Settings.EnumUnitType.kMetric Then
-                            Dim inche As Double = 0.03937007874015748
-                            ScaleFactor = CDbl(Math.Round(inche, 6))
+                            ScaleFactor = Math.Round(0.03937007874015748, 6)
                         End If
                     Else
                         If SymbolDrawingUnits = Settings.EnumUnitType.kImperial Then
-                            Dim mm As Double = 25.4
-                            ScaleFactor = mm
+                            ScaleFactor = 25.4
                         End If
                     End If
                 End If
@@ -679,8 +676,7 @@ Partial Public Class CInsertSymbol
                         ' A port gets item-id text only when an ItemID was supplied. An empty
                         ' ItemID leaves the text unchanged.
                         If Not mvrItemID = String.Empty Then
-                            Dim itemidtextsize As Double = oSettings.ItemIDTextSize
-                            oSymbolProperty.ChangeItemIDTextHeight(oBlockRef.ObjectId, itemidtextsize)
+                            oSymbolProperty.ChangeItemIDTextHeight(oBlockRef.ObjectId, oSettings.ItemIDTextSize)
                             oSymbolProperty.UpadateItemID(oBlockRef, mvrItemID)
                         End If
                     Else

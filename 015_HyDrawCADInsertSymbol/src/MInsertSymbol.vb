@@ -169,7 +169,7 @@ Public Module MInsertSymbol
         Dim mystring As String = String.Empty
         For Each myTv In myResBuffer
             Try
-                If myTv.TypeCode = 1004 Then
+                If myTv.TypeCode = DxfCode.ExtendedDataBinaryChunk Then
                     myStrToArray = myTv.Value
                     ' The first chunk starts at 0, and each later chunk starts at the current
                     ' array length.
@@ -197,8 +197,7 @@ Public Module MInsertSymbol
     End Function
     Public Function ByteArrayToStr(ByVal dBytes() As Byte) As String
         Dim UE As UTF8Encoding = New UTF8Encoding()
-        Dim Str As String = UE.GetString(dBytes)
-        Return Str
+        Return UE.GetString(dBytes)
     End Function
 #End Region
 

@@ -140,8 +140,7 @@ Public Class SymbolPreview
     End Function
     Public Function GetStringFromUser() As String
         Dim ed As Editor = acApp.DocumentManager.MdiActiveDocument.Editor
-        Dim angleOptions As PromptDoubleOptions = New PromptDoubleOptions("" + vbLf + "Enter Angle: ")
-        Dim resultAngle As PromptDoubleResult = ed.GetDouble(angleOptions)
+        Dim resultAngle As PromptDoubleResult = ed.GetDouble(New PromptDoubleOptions("" + vbLf + "Enter Angle: "))
         If resultAngle.Status <> PromptStatus.OK Then Return String.Empty
 
         ' CStr formats with the current culture, so the decimal separator follows the regional
@@ -201,7 +200,7 @@ Public Class SymbolPreview
                         ' This converts degrees to radians. Left gives π/2 ≈ 1.5708
                         ' (counterclockwise about +Z) and Right gives −π/2. If neither keyword
                         ' matched, Angle is still 0 and any earlier angle is reset to 0.
-                        RotationAngle = (CDbl(Math.PI) / CDbl(180)) * Angle
+                        RotationAngle = (Math.PI / CDbl(180)) * Angle
                     End If
                     If pointRes.StringResult.ToUpperInvariant = oResManager.GetString("Flip").ToUpperInvariant Then
                         Dim ed As Editor = acApp.DocumentManager.MdiActiveDocument.Editor
@@ -262,8 +261,7 @@ Public Class SymbolPreview
                 Dim BaseLocationPoint = blkRef.Position
                 ' The rotation is about the reference's Position, which is the cursor point,
                 ' so the symbol turns in place under the cursor.
-                Dim rotationMatrix = Matrix3d.Rotation(RotationAngle, New Vector3d(0, 0, 1), BaseLocationPoint)
-                blkRef.TransformBy(rotationMatrix)
+                blkRef.TransformBy(Matrix3d.Rotation(RotationAngle, New Vector3d(0, 0, 1), BaseLocationPoint))
                 ' Subsystems get only the whole-reference rotation. Other symbols also get
                 ' their nested port labels turned back level.
                 If IsSubSys = True Then
@@ -365,7 +363,7 @@ Public Class SymbolPreview
 
                     If rbuf IsNot Nothing Then
                         For Each tv As TypedValue In rbuf
-                            If tv.TypeCode = 1001 Then
+                            If tv.TypeCode = DxfCode.ExtendedDataRegAppName Then
                                 ' XData group code 1001 holds a registered application name.
                                 ' VB's And binds tighter than Or, so this reads (SOLENOID and
                                 ' ID) or FUNCTION. "SOLENOID1ID" matches, and any name
