@@ -337,10 +337,9 @@ Partial Public Class ManifoldInterface
                     Dim acTypVal As TypedValue = acResultBufEnum.Current
 
                     If acTypVal.TypeCode = DxfCode.ExtendedDataAsciiString Then
-                        Dim strBlkRefHandle As String = acTypVal.Value.ToString
 
                         ' CLng parses the stored handle as a decimal number.
-                        Dim objBlkRefID As ObjectId = acDoc.Database.GetObjectId(False, New Handle(CLng(strBlkRefHandle)), 0)
+                        Dim objBlkRefID As ObjectId = acDoc.Database.GetObjectId(False, New Handle(CLng(acTypVal.Value.ToString)), 0)
 
                         Dim acBlkRef As BlockReference = acTrans.GetObject(objBlkRefID, OpenMode.ForRead)
                         Dim veccompt As New HyDrawSystem.Component

@@ -142,8 +142,7 @@ Partial Public Class ManifoldInterface
     Private Function GetEntityFromHandle(ByVal EntityHandleValue As String, ByVal acTrans As Transaction) As BlockReference
         Dim db As Database = acDoc.Database
         ' CLng reads the handle string as a decimal number.
-        Dim handle As Handle = New Handle(CLng(EntityHandleValue))
-        Dim objID As ObjectId = db.GetObjectId(False, handle, 0)
+        Dim objID As ObjectId = db.GetObjectId(False, New Handle(CLng(EntityHandleValue)), 0)
         Dim oBR As BlockReference
         Try
             oBR = acTrans.GetObject(objID, OpenMode.ForRead)
@@ -165,8 +164,7 @@ Partial Public Class ManifoldInterface
         Dim intCount As Integer
         acTrans = acDoc.TransactionManager.StartTransaction()
         Try
-            Dim strHandle As String = oNode.Attributes.GetNamedItem("ID").InnerText
-            acBlkRef = GetEntityFromHandle(strHandle, acTrans)
+            acBlkRef = GetEntityFromHandle(oNode.Attributes.GetNamedItem("ID").InnerText, acTrans)
             If Not acBlkRef Is Nothing Then
                 Dim strBlkName As String = acBlkRef.Name
                 If acBlkRef.IsDynamicBlock Then

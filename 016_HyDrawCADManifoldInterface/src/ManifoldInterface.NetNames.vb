@@ -270,9 +270,8 @@ Partial Public Class ManifoldInterface
             Try
                 ' Each 1004 chunk is parsed on its own, and the last chunk that parses sets the
                 ' result. With no buffer, or no PortHandle, the result is empty.
-                If acRbItem.TypeCode = 1004 Then
-                    Dim sData As String = ByteArrayToStr(acRbItem.Value)
-                    Dim neDoc As XDocument = XDocument.Parse(sData)
+                If acRbItem.TypeCode = DxfCode.ExtendedDataBinaryChunk Then
+                    Dim neDoc As XDocument = XDocument.Parse(ByteArrayToStr(acRbItem.Value))
                     PORTESTR = neDoc.Descendants("PortHandle").ElementAtOrDefault(0).Value
                 End If
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
@@ -340,12 +339,9 @@ Partial Public Class ManifoldInterface
                                         ' depends on attribute order.
                                         If xnodes.Attributes.GetNamedItem("InternalName").InnerText = "InternalName" Then
 
-                                            Dim internalLinename As String = xnodes.Attributes.Item(2).Value
-
-                                            Dim conectionType As String = GetConnectionType(internalLinename)
                                             ' The first touching line that has an InternalName
                                             ' property decides the type.
-                                            Return conectionType
+                                            Return GetConnectionType(xnodes.Attributes.Item(2).Value)
                                         End If
                                     Next
                                 End If
@@ -411,7 +407,7 @@ Partial Public Class ManifoldInterface
             Try
                 ' Only binary chunks (DXF group code 1004) are joined, in buffer order, into one
                 ' byte array.
-                If acRbItem.TypeCode = 1004 Then
+                If acRbItem.TypeCode = DxfCode.ExtendedDataBinaryChunk Then
                     tempArray = acRbItem.Value
                     If cntr = 1 Then
                         indx = 0
@@ -495,9 +491,7 @@ Partial Public Class ManifoldInterface
                                 ' The symbol's BlockTransform moves it to world coordinates. For
                                 ' example, a port at (2,0) in a symbol inserted at (100,50) with
                                 ' no rotation or scale lands at (102,50).
-                                Dim newPlace As Point3d = PortPos.TransformBy(oEntity.BlockTransform)
-
-                                Return newPlace
+                                Return PortPos.TransformBy(oEntity.BlockTransform)
                             End If
                         End If
 

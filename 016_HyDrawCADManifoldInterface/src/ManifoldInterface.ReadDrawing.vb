@@ -443,7 +443,7 @@ Partial Public Class ManifoldInterface
             For Each tv As TypedValue In rb
                 ' Group code 1004 is binary data, limited to 127 bytes per chunk. The XML is split
                 ' across chunks and must be joined in stored order before parsing.
-                If tv.TypeCode = 1004 Then
+                If tv.TypeCode = DxfCode.ExtendedDataBinaryChunk Then
                     NetSt = NetSt & ByteArrayToStr(CType(tv.Value, Byte()))
                 End If
             Next

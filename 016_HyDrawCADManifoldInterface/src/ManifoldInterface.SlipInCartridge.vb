@@ -42,8 +42,7 @@ Partial Public Class ManifoldInterface
                         For Each AttID As ObjectId In acAttColl
                             Dim acAttRef As AttributeReference = CType(acTrans.GetObject(AttID, OpenMode.ForRead), AttributeReference)
                             If acAttRef.Tag.ToUpperInvariant = SymbolPortNameTag Then
-                                Dim portNameValue As String = acAttRef.TextString
-                                Dim portName As String = GetPortInternalName(Comp.InternalProperties, portNameValue)
+                                Dim portName As String = GetPortInternalName(Comp.InternalProperties, acAttRef.TextString)
                                 Dim designFlow As String = String.Empty
                                 ' The component's DesignFlow or RatedFlow is used only when the
                                 ' attribute has no PortOpParams XData at all. If XData exists but
@@ -52,7 +51,7 @@ Partial Public Class ManifoldInterface
                                 If pResBuffer IsNot Nothing Then
                                     Dim nX As Integer = 0
                                     For Each pTypedValue As TypedValue In pResBuffer
-                                        If pTypedValue.TypeCode = 1000 Then
+                                        If pTypedValue.TypeCode = DxfCode.ExtendedDataAsciiString Then
                                             If nX = 0 Then
                                                 designFlow = CType(pTypedValue.Value(), String)
                                                 Exit For
