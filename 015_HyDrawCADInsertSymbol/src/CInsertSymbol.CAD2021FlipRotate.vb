@@ -28,8 +28,7 @@ Partial Public Class CInsertSymbol
         ' that, 3.125, is taken off the Y value.
         Dim labelDistance = textHeight * 1.5 * SolIndex + textHeight
         Try
-            Dim IsSolenoidLabelOID As String = "Solenoid" & SolIndex & "ID"
-            Dim attrb As String = IsSolenoidLabelOID
+            Dim attrb As String = "Solenoid" & SolIndex & "ID"
             GetTextLocationForSol(oInsertedBlkRef, SolIndex, TextAlignmentPosition, xpt, ypt1)
             ypt1 -= labelDistance / 2
 
