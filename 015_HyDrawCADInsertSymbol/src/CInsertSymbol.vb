@@ -406,7 +406,7 @@ Partial Public Class CInsertSymbol
         'chg default to 1
         ScaleFactor = 1
         ' Non-subsystem symbols are assumed to be metric, so only an imperial drawing changes
-        ' their scale. Subsystems are decided at 444, once the symbol's own unit is known.
+        ' their scale. Subsystems are decided further down, once the symbol's own unit is known.
         If Not IsSubSystem Then
             If oSettings.DrawingUnit = Settings.EnumUnitType.kImperial Then
                 ' This is 1/25.4, the millimetre-to-inch ratio, rounded to 0.03937. A 100 mm
