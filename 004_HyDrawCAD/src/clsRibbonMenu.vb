@@ -312,8 +312,7 @@ Public Class clsRibbonMenu
                                 ribTab.IsActive = True
                             End If
 
-                            Dim ribpanel As RibbonPanel = ribTab.Panels(0)
-                            RefreshConnectionIcons(ribpanel)
+                            RefreshConnectionIcons(ribTab.Panels(0))
                         End If
                     End If
                 Next
@@ -1373,7 +1372,7 @@ Public Class clsRibbonMenu
                 ' index 7, so the buffer needs at least eight entries. A value of "1" or "3"
                 ' selects the symbol editor tabs; any other value selects the block editor
                 ' tabs.
-                If CBool(Not oResultBuf Is Nothing) AndAlso CBool(oResultBuf.AsArray()(7).Value = "1" Or oResultBuf.AsArray()(7).Value = "3") Then
+                If Not oResultBuf Is Nothing AndAlso CBool(oResultBuf.AsArray()(7).Value = "1" Or oResultBuf.AsArray()(7).Value = "3") Then
                     'Selecte tab depends on Editor
                     'Disable Save new for existing symbol
 
@@ -1523,8 +1522,7 @@ Public Class clsRibbonMenu
         Try
             ' Each ID is looked up with FindTab and hidden as a contextual tab.
             For Each TabId As String In HideTabID
-                Dim ribtab As RibbonTab = ribCntrl.FindTab(TabId)
-                ribCntrl.HideContextualTab(ribtab)
+                ribCntrl.HideContextualTab(ribCntrl.FindTab(TabId))
             Next
         Catch ex As System.Exception
         End Try
@@ -2486,8 +2484,7 @@ Public Class clsRibbonMenu
     Protected Shared Function GetEmbeddedResourceStream(ByVal ImageName As String) As Stream
         Dim names As String() = _
             Assembly.GetExecutingAssembly().GetManifestResourceNames()
-        Dim stream As System.IO.Stream = Assembly.GetExecutingAssembly().GetManifestResourceStream(names(0) + "." + ImageName)
-        Return stream
+        Return Assembly.GetExecutingAssembly().GetManifestResourceStream(names(0) + "." + ImageName)
     End Function
 
     ''' <summary>
