@@ -146,7 +146,6 @@ Public Class clsRefreshProperties
                 Dim IncludeSystemAccessories As Boolean = False
                 If gsetting.UseCommandLine Then
 
-                    ' Arguments bind by position.
                     Dim bCmdAnswerExist As Boolean = GetItemsIncluded(doc, IncludeComponents, IncludeExternalPorts, IncludeConnections, IncludeComponentAccessories, IncludeSystemAccessories, IncludeSubItems)
                     If bCmdAnswerExist Then
                         If IncludeComponents Or IncludeComponentAccessories Or IncludeSystemAccessories Or IncludeExternalPorts Or IncludeConnections Or IncludeSubItems Then
