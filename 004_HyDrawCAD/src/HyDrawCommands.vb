@@ -105,42 +105,42 @@ Public Class HyDrawCommands
                 ' 0. If the list is Nothing or empty, the exception is caught, the transaction is
                 ' aborted, Symbol stays Nothing and nothing is edited.
                 Symbol = TryCast(trans.GetObject(VariablesNFunctions.ImpliedSelectedObjIDs(0), OpenMode.ForWrite), Entity)
+                If Not (Symbol Is Nothing) Then
+                    Dim JumpingReferance As New HyDrawCAD_JumpingReferance.ClsJumpingReferance
+                    Dim JumpingRefPort As Boolean = JumpingReferance.CheckValidJumpingReference(Symbol.ObjectId)
+
+                    ' The design note test comes first, so a block whose name contains
+                    ' "HyDrawDesignNotes" always opens the note editor, even if it also passes the
+                    ' jumping reference check.
+                    If Symbol.Name.Contains("HyDrawDesignNotes") Then
+                        Dim DesignNote As New ValnoNex.DesignNote
+                        DesignNote.OpenAndEditDesignNote(Symbol)
+                        DesignNote = Nothing
+                    ElseIf JumpingRefPort = True Then
+                        JumpingReferance.ClsEditJumpingReferance(Symbol.ObjectId)
+                    Else
+                        ' Any other block falls back to AutoCAD's attribute editor. The block is made
+                        ' the implied selection so EATTEDIT picks it up without prompting.
+                        Dim AttEdit(0) As ObjectId
+                        AttEdit(0) = VariablesNFunctions.ImpliedSelectedObjIDs(0)
+                        Application.DocumentManager.MdiActiveDocument.Editor.SetImpliedSelection(AttEdit)
+                        ' The string is queued and runs after this command ends. The underscore asks
+                        ' for the English command name in any language version, and the trailing space
+                        ' acts as Enter.
+                        Application.DocumentManager.MdiActiveDocument.SendStringToExecute("_EATTEDIT ", True, False, False)
+                    End If
+                    Symbol.Dispose()
+                    ' Cleared so a later command does not reuse this double-click target.
+                    VariablesNFunctions.ImpliedSelectedObjIDs = Nothing
+                End If
                 trans.Commit()
-            Catch
+            Catch When Symbol Is Nothing
                 trans.Abort()
 
             Finally
                 trans.Dispose()
                 trans = Nothing
             End Try
-            If Not (Symbol Is Nothing) Then
-                Dim JumpingReferance As New HyDrawCAD_JumpingReferance.ClsJumpingReferance
-                Dim JumpingRefPort As Boolean = JumpingReferance.CheckValidJumpingReference(Symbol.ObjectId)
-
-                ' The design note test comes first, so a block whose name contains
-                ' "HyDrawDesignNotes" always opens the note editor, even if it also passes the
-                ' jumping reference check.
-                If Symbol.Name.Contains("HyDrawDesignNotes") Then
-                    Dim DesignNote As New ValnoNex.DesignNote
-                    DesignNote.OpenAndEditDesignNote(Symbol)
-                    DesignNote = Nothing
-                ElseIf JumpingRefPort = True Then
-                    JumpingReferance.ClsEditJumpingReferance(Symbol.ObjectId)
-                Else
-                    ' Any other block falls back to AutoCAD's attribute editor. The block is made
-                    ' the implied selection so EATTEDIT picks it up without prompting.
-                    Dim AttEdit(0) As ObjectId
-                    AttEdit(0) = VariablesNFunctions.ImpliedSelectedObjIDs(0)
-                    Application.DocumentManager.MdiActiveDocument.Editor.SetImpliedSelection(AttEdit)
-                    ' The string is queued and runs after this command ends. The underscore asks
-                    ' for the English command name in any language version, and the trailing space
-                    ' acts as Enter.
-                    Application.DocumentManager.MdiActiveDocument.SendStringToExecute("_EATTEDIT ", True, False, False)
-                End If
-                Symbol.Dispose()
-                ' Cleared so a later command does not reuse this double-click target.
-                VariablesNFunctions.ImpliedSelectedObjIDs = Nothing
-            End If
         End Using
     End Sub
 
