@@ -263,10 +263,15 @@ Public Class P007_HyDrawCADCommonFunction
         config.EnvelopeLineColor = &H80000009
         HyDrawCAD2021_Utility.CUtility.SaveData(config, doc)
         Run("Env", "0,0", "10,5")
+        Dim Envelope As ObjectId
         Using tr As Transaction = doc.TransactionManager.StartTransaction()
             Dim ms As BlockTableRecord = tr.GetObject(CType(tr.GetObject(doc.Database.BlockTableId, OpenMode.ForRead), BlockTable)(BlockTableRecord.ModelSpace), OpenMode.ForRead)
-            Assert.Single(ms.Cast(Of ObjectId).Select(Function(id) tr.GetObject(id, OpenMode.ForRead)).OfType(Of Polyline).Where(Function(p) p.GetXDataForApplication("VESTHyDrawEnv") IsNot Nothing))
+            Envelope = Assert.Single(ms.Cast(Of ObjectId).Select(Function(id) tr.GetObject(id, OpenMode.ForRead)).OfType(Of Polyline).Where(Function(p) p.GetXDataForApplication("VESTHyDrawEnv") IsNot Nothing)).ObjectId
         End Using
+        ' The drawing's symbols hold the envelope and a connection line once each, a plain rectangle not at all.
+        Dim Line As ObjectId = AddConnectionLine(doc, New Point3d(20, 0, 0), New Point3d(30, 0, 0))
+        Run("RECTANG", "40,0", "50,5")
+        Assert.Equal({Envelope, Line}, CCommand.SelectAllSymbols(doc).Cast(Of ObjectId).ToArray())
     End Sub
 
     <Fact>

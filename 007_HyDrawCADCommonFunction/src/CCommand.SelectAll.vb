@@ -555,7 +555,7 @@ Partial Public Class CCommand
                             End If
                         End If
 
-                        If IncludeEnvelope Then
+                        If IncludeEnvelope AndAlso HyDrawSymbol.IsEnvelope(acObj) Then
                             SymbolList.Add(acObj.ObjectId)
                         End If
 
