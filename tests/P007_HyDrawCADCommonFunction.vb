@@ -67,6 +67,8 @@ Public Class P007_HyDrawCADCommonFunction
         LoadPlugIn()
         Dim doc As Document = NewDrawing()
         Dim sym As ObjectId = AddSymbol(doc, 0, 0)
+        ' A connection line a drawing unit (an inch) above where the ports land runs past them: the symbol is not put on it.
+        AddConnectionLine(doc, New Point3d(-20, 9, 0), New Point3d(40, 9, 0))
         Run("HyDrawMove", sym.Handle.ToString(), "2,2", "7,5")
         Using tr As Transaction = doc.TransactionManager.StartTransaction()
             AssertNear(New Point3d(5, 3, 0), CType(tr.GetObject(sym, OpenMode.ForRead), BlockReference).Position)

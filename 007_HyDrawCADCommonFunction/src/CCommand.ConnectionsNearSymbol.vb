@@ -314,7 +314,7 @@ Partial Public Class CCommand
     End Function
     Public Shared Sub UpdateConnectionNearSymbol(ByVal acDoc As Document, ByVal SymbolID As ObjectId, ByVal Connections As ObjectId(), FreeCollinearPorts As ObjectIdCollection)
 
-        ' These defaults are replaced only when the drawing unit is Mm.
+        ' These defaults, in millimetres, are replaced only when the drawing unit is inches.
         Dim NearestDistance As Double = 2.54
 
         Dim divDistance As Double
@@ -327,7 +327,7 @@ Partial Public Class CCommand
         Dim DisplayTextHeight As Double = 0.0
 
         Dim drawingSettings As Settings = CUtility.ReadData(acDoc)
-        If drawingSettings.DrawingUnit = Settings.EnumUnitType.kMetric Then
+        If drawingSettings.DrawingUnit = Settings.EnumUnitType.kImperial Then
             divDistance = 0.0788
             NearestDistance = 0.1
         End If
