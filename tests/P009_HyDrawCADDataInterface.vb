@@ -42,7 +42,8 @@ Public Class P009_HyDrawCADDataInterface
             Dim id As Integer = data.getModelCodeIDbyModelCode("CYL-50-30-200")
             Assert.Equal(4, id)
             Dim changes As New Properties()
-            changes.AddProperty(New PropertySpec("Stroke", "Stroke", "250"))
+            ' A length typed in a metric drawing is already in the library's unit (millimetres).
+            changes.AddProperty(New PropertySpec("Stroke", "Stroke", "250") With {.Datatype = PropertySpec.EnumDataType.Numerical, .UnitCategory = 1})
             Dim message As String = ""
             Assert.True(data.UpdateComponentData(changes, id, message, UnitType.Metric), message)
             Dim stroke As PropertySpec = data.GetModelProperties("CYL-50-30-200", UnitType.Metric).GetPropertyByInternalName("Stroke")

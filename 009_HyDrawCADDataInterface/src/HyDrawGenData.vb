@@ -345,6 +345,7 @@ Public Class HyDrawGenData
             If Not FromUnitid = dbUnitid Then
                 Return GetConvertedValue(oValue, FromUnitid, dbUnitid)
             Else
+                Return oValue
             End If
         Else
         End If
