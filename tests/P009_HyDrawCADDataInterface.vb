@@ -109,6 +109,10 @@ Public Class P009_HyDrawCADDataInterface
             Dim found As DataTable = subsystems.SearchSubSystems("Power Units", "Contoso Fluid Power", "PU-TEST", 0, UnitType.Metric, "", "", "", "", "", "", "", "", "")
             Assert.Equal(1, found.Rows.Count)
             Assert.Equal("PowerUnit07.dwg", found.Rows(0)("DrawingName"))
+            ' A category is used when a subsystem is in it; a failed call shows a message, closed here.
+            Dim used As Boolean
+            Answer(Sub() used = subsystems.IsCategoryUsed("Power Units") AndAlso Not subsystems.IsCategoryUsed("Valves"), Sub(f) f.Close())
+            Assert.True(used)
             Dim id As Integer = subsystems.GetSubsystemID("PU-TEST-07")
             Assert.True(subsystems.DeleteSubSystem(id))
             Assert.Equal(0, subsystems.GetSubsystemID("PU-TEST-07"))

@@ -728,7 +728,7 @@ Public Class Subsystems
     Public Function IsCategoryUsed(ByVal CategoryName As String) As Boolean
         If UseWCFService() Then
             Try
-                Return returnClientHyDraw32BitDataService.IsCategoryExist(CategoryName)
+                Return returnClientHyDraw32BitDataService.GetSubSystems(CategoryName, "", "", 0, HyDrawSystem.Utilities.EnumUnitType.Metric).Rows.Count > 0
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") & ex.Message)
                 Return False
