@@ -200,12 +200,20 @@ Public Class P015_HyDrawCADInsertSymbol
 
     <Fact>
     Public Sub AnInsertCancelledAtThePointPromptLeavesTheDrawingUnchanged()
-        NewDrawing()
+        Dim doc As Document = NewDrawing()
         Dim SymbolID As ObjectId
         Dim Before As String = Run("LIST")
-        Assert.True(InsertValve(SymbolID, "", "*Cancel*"))
+        Assert.False(InsertValve(SymbolID, "", "*Cancel*"))
         Assert.True(SymbolID.IsNull)
         Assert.Equal(Before, Run("LIST"))
+        ' A symbol converted to a definition already read in, cancelled alike.
+        Dim Definition As ObjectId
+        Using Library As New Database(False, True)
+            Library.ReadDwgFile(New HyDrawCAD2021_Utility.CUtility().SymbolLibraryPath & "\Hydraulic Symbols\Symbols\Valves\Valvesdwg\VALVE_43.dwg", IO.FileShare.Read, True, Nothing)
+            Definition = doc.Database.Insert(String.Empty, Library, True)
+        End Using
+        HostIO.In = New IO.StringReader("*Cancel*" & vbLf)
+        Assert.False(New CInsertSymbol().InsertSymbol(SymbolID, "", Definition))
     End Sub
 
     ''' <summary>

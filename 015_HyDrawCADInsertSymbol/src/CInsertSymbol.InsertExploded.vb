@@ -22,9 +22,9 @@ Partial Public Class CInsertSymbol
     '27.06.2021_15: OPEN FUNCTION: WHEN EXPLODE THE SYMBOL/SUBSYSTEM ITEM# XATTRIBUTE IN SOLENOID FUNCTION TEXT 
     'MUST NOT BE COPIED TO DRAWING, ONLY TRUE SOLENOID NAME MUST COPIED
     Private Function InsertExplodedSymbolIntoDrawing(ByRef SymbolID As ObjectId, ByRef strMsg As String, ByVal IsSymbol As Boolean) As Boolean
-        ' Returns True once the symbol file is found and processed, including when the user
-        ' cancels the point pick. Returns False with strMsg set when a name, the folder or the
-        ' file is missing.
+        ' Returns True once the symbol file is found and processed. Returns False with
+        ' IsInsertCancelled set when the user cancels the point pick, and with strMsg set when a
+        ' name, the folder or the file is missing.
         Dim ed As EditorInput.Editor = MInsertSymbol.oDocument.Editor
         Dim oSymbolDocFullPath As String
         Dim ExplodedCompObjidCol As ObjectIdCollection
@@ -164,6 +164,7 @@ Partial Public Class CInsertSymbol
                             ' Z is always 0 for coordinates typed into the UI.
                             tempPoint = New Autodesk.AutoCAD.Geometry.Point3d(InsertPointX, InsertPointY, 0)
                         End If
+                        IsInsertCancelled = bUserCancel
 
 
                         ' The document database is written below, so the document must be
@@ -224,7 +225,7 @@ Partial Public Class CInsertSymbol
                     End Using
                 End Using
 
-                InsertExplodedSymbolIntoDrawing = True
+                InsertExplodedSymbolIntoDrawing = Not IsInsertCancelled
             End If
         End If
 

@@ -211,8 +211,9 @@ Partial Public Class CInsertSymbol
                 blockTblRec = oTrans.GetObject(blkTbl(BlockTableRecord.ModelSpace), OpenMode.ForWrite, True, True)
                 Dim boolEsc As Boolean = False
                 Dim ptOri As New Point3d
-                ' If the point pick is cancelled, nothing is added. The transaction still commits
-                ' and the function still returns True, with SymbolID left as passed in.
+                ' If the point pick is cancelled, nothing is added. The transaction is aborted
+                ' and the function returns False with IsInsertCancelled set, with SymbolID left
+                ' as passed in.
                 If AskInsertionPoint = True Then
                     Dim SPreview As New SymbolPreview(mvarInsertedBlockName, ScaleFactor, False, False, False, IsInsertAfterBuildSymbol)
                     If Not SPreview.DoGetPoint(objId) Then boolEsc = True
@@ -380,8 +381,13 @@ Partial Public Class CInsertSymbol
                     End If
                 End If
 
-                oTrans.Commit()
-                Return True
+                If boolEsc Then
+                    oTrans.Abort()
+                Else
+                    oTrans.Commit()
+                End If
+                IsInsertCancelled = boolEsc
+                Return Not boolEsc
             End Using
         End Using
 

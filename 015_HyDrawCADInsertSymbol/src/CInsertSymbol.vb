@@ -485,7 +485,8 @@ Partial Public Class CInsertSymbol
                     End If
                     ' DoGetPoint returns False when the user cancels. Everything up to the commit
                     ' is then skipped, the block definition added at 440 is dropped with the
-                    ' aborted transaction, True is still returned and SymbolID is left unchanged.
+                    ' aborted transaction, False is returned with IsInsertCancelled set and
+                    ' SymbolID is left unchanged.
                     IsCancelled = Not sp.DoGetPoint(NewSymbolID)
                     If IsCancelled = True Then
                         IsSelectEntity = True
@@ -755,7 +756,8 @@ Partial Public Class CInsertSymbol
                 Else
                     acTrans.Commit()
                 End If
-                InsertSymbolIntoDrawing = True
+                IsInsertCancelled = IsSelectEntity
+                InsertSymbolIntoDrawing = Not IsSelectEntity
 
             End Using
         End Using
