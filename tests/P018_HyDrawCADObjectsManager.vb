@@ -231,6 +231,10 @@ Public Class P018_HyDrawCADObjectsManager
             Assert.Equal(red, t.Cells(2, 2).ContentColor)
             Assert.NotEqual(red, t.Cells(0, 0).ContentColor)
         End Using
+        ' A batch update that holds an erased symbol still reads the symbols after it.
+        Dim fresh As ObjectId = AddSymbol(doc, "FlowValve", "FV-30", "3", 60)
+        HyDrawObjectsManager.UpdateActiveHyDrawSystem(New ObjectIdCollection({doc.Database.GetObjectId(False, ids(2).Handle, 0), fresh}), False)
+        Assert.NotNull(HyDrawObjectsManager.ActiveHydrawSystem.GetItembyID(fresh.Handle.Value.ToString))
     End Sub
 
     <Fact>

@@ -141,9 +141,9 @@ Partial Public Class HyDrawObjectsManager
     End Sub
 
     ''' <summary>
-    ''' All IDs share one transaction. A runtime exception on one ID skips every ID after it, but
-    ''' entries already removed or added in memory stay as they are, and the event below is still
-    ''' raised.
+    ''' All IDs share one transaction. An erased ID only drops out of the model. A runtime exception
+    ''' on one ID skips every ID after it, but entries already removed or added in memory stay as
+    ''' they are, and the event below is still raised.
     ''' </summary>
     Public Shared Sub UpdateActiveHyDrawSystem(ByVal SymbolIDCollection As ObjectIdCollection, IsSystemAccessoriesUpdated As Boolean)
         ActiveDWGDocument = Core.Application.DocumentManager.MdiActiveDocument
@@ -174,6 +174,7 @@ Partial Public Class HyDrawObjectsManager
                 If Not ActiveHydrawSystem.GetItembyID(SymbolID.Handle.Value) Is Nothing Then
                     ActiveHydrawSystem.RemoveItembyID(SymbolID.Handle.Value)
                 End If
+                If SymbolID.IsErased Then Continue For
                 Dim oSymbol As Entity = oTr.GetObject(SymbolID, OpenMode.ForRead)
                 If (oSymbol.BlockName.ToUpperInvariant = "*Model_Space".ToUpperInvariant And oSharedSymProp.IsRefEditMode(ActiveDWGDocument) = False) Or oSharedSymProp.IsRefEditMode(ActiveDWGDocument) = True Then
                     If oSharedSymProp.IsValidSymbol(oSymbol) = True Then
@@ -261,6 +262,7 @@ Partial Public Class HyDrawObjectsManager
                 If Not ActiveHydrawSystem.GetItembyID(SymbolID.Handle.Value) Is Nothing Then
                     ActiveHydrawSystem.RemoveItembyID(SymbolID.Handle.Value)
                 End If
+                If SymbolID.IsErased Then Continue For
                 Dim oSymbol As Entity = oTr.GetObject(SymbolID, OpenMode.ForRead)
                 If (oSymbol.BlockName.ToUpperInvariant = "*Model_Space".ToUpperInvariant And oSharedSymProp.IsRefEditMode(ActiveDWGDocument) = False) Or oSharedSymProp.IsRefEditMode(ActiveDWGDocument) = True Then
                     If oSharedSymProp.IsValidSymbol(oSymbol) = True Then
