@@ -90,6 +90,14 @@ Public Class P019_TelvoVel
             Assert.Equal({"Item", "1"}, {table.Cells(0, 0).TextString, table.Cells(1, 0).TextString})
             Assert.Equal("FV-43-24DC", table.Cells(1, 2).TextString)
             Assert.NotNull(table.GetXDataForApplication("VESTHyDrawPartsList"))
+            ' A second table takes the style that the first one made.
+            list = TelvoVel.FPartsList.GetInstance(New ObjectIdCollection(ids))
+            Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(list)
+            Find(Of Button)(list, "ButtNext").PerformClick()
+            HostIO.In = New StringReader("100,150" & vbLf & "300,100" & vbLf)
+            Find(Of Button)(list, "ButtInsert").PerformClick()
+            Assert.Equal({"HyDraw Parts List", "HyDraw Parts List"}, CType(doc.Database.CurrentSpaceId.GetObject(OpenMode.ForRead), BlockTableRecord).Cast(Of ObjectId).
+                Select(Function(id) TryCast(id.GetObject(OpenMode.ForRead), DatabaseServices.Table)).Where(Function(t) t IsNot Nothing).Select(Function(t) t.TableStyleName))
         Finally
             list.Close()
         End Try

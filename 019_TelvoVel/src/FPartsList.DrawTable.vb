@@ -93,7 +93,7 @@ Partial Public Class FPartsList
                 ' The dictionary was opened for read and must be upgraded before SetAt.
                 oDBDict.UpgradeOpen()
                 Dim oTableStyle As Autodesk.AutoCAD.DatabaseServices.TableStyle = New Autodesk.AutoCAD.DatabaseServices.TableStyle
-                oDBDictID = oDBDict.SetAt("HyDrawPartsList", oTableStyle)
+                oDBDictID = oDBDict.SetAt("HyDraw Parts List", oTableStyle)
                 SetTableStyleProperties(oTableStyle)
                 SetTableTextStyle(acDoc, myT, oTableStyle)
                 ' Registering the new style with the transaction lets Abort undo it along with the
