@@ -49,8 +49,8 @@ Partial Public Class FPartsList
         partsListTable = oDetailsDialogTable
         AlignmentHashTable = New Hashtable
         Col = Nothing
-        ' Widths are stored by each column's Index, which must lie between 0 and the column count
-        ' less one. Columns with a blank InternalName get no table column and keep a width of 0.
+        ' Widths are stored by table column, as DrawPartsList reads them. Columns with a blank
+        ' InternalName get no table column and no width.
         ReDim oArrayofWidth(selectedColumns.Length - 1)
         For Each Item In selectedColumns
             If Item.InternalName <> String.Empty Then
@@ -66,11 +66,11 @@ Partial Public Class FPartsList
                 ' Alignments are keyed as "Key" plus the column name upper-cased in the English
                 ' culture, for example "KeyQUANTITY".
                 AlignmentHashTable.Add("Key" & Col.ColumnName.ToUpper(resManager.GetEnCurrentCulture), Item.IntColAlignment)
-                oArrayofWidth(Item.Index) = Item.GetWidthinCurrentUnit(oSettings.DrawingUnit)
+                oArrayofWidth(Col.Ordinal) = Item.GetWidthinCurrentUnit(oSettings.DrawingUnit)
                 ' When the form's DrawingUnit is FEETINCHES, the converted width is replaced by
                 ' the stored Width divided by 8, so a Width of 16 gives 2.
                 If DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumDrawingLengthUnit.FEETINCHES Then
-                    oArrayofWidth(Item.Index) = Item.Width / 8
+                    oArrayofWidth(Col.Ordinal) = Item.Width / 8
                 End If
             End If
             Col = Nothing

@@ -225,9 +225,8 @@ namespace HyDrawCAD_PortList
             oDataColumn = null;
             this.AlignmentHashTable = new System.Collections.Hashtable();
             int j;
-            // oArrayofWidth is indexed by position in selectedColumns, including skipped entries.
-            // Table columns are numbered without the skipped entries. DrawPortsList reads widths
-            // by table column index.
+            // oArrayofWidth is indexed by table column, as DrawPortsList reads it, so skipped
+            // entries take no place in it.
             this.oArrayofWidth = new double[Information.UBound(selectedColumns) + 1];
             int loopTo1 = Information.UBound(this.selectedColumns);
             for (j = 0; j <= loopTo1; j++)
@@ -242,10 +241,10 @@ namespace HyDrawCAD_PortList
                     // DrawPortsList and SetAllignmentForCell build the same key with the resource
                     // culture's ToUpper.
                     this.AlignmentHashTable.Add("Key" + oDataColumn.ColumnName.ToUpperInvariant(), this.selectedColumns[j].IntColAlignment);
-                    this.oArrayofWidth[j] = this.selectedColumns[j].GetWidthinCurrentUnit(oSettings.DrawingUnit);
+                    this.oArrayofWidth[oDataColumn.Ordinal] = this.selectedColumns[j].GetWidthinCurrentUnit(oSettings.DrawingUnit);
                     if (this.DrawingUnit == Settings.EnumDrawingLengthUnit.kMm)
                     {
-                        this.oArrayofWidth[j] = this.oArrayofWidth[j];
+                        this.oArrayofWidth[oDataColumn.Ordinal] = this.oArrayofWidth[oDataColumn.Ordinal];
                     }
                 }
 
