@@ -156,7 +156,7 @@ Partial Public Class PropertyManager
                                         StrLastNumber = LastCode.Substring(KeyValue.Length, 2)
                                     ElseIf LastCode.Contains(strOriginalCode) Then
                                         If ltDrawingSetting.NamingStyle = Settings.EnumNamingStyle.kISOStyle Then
-                                            StrLastNumber = LastCode.Substring(LastCode.LastIndexOf(strOriginalCode))
+                                            StrLastNumber = LastCode.Substring(LastCode.LastIndexOf(strOriginalCode) + 1)
                                         Else
                                             StrLastNumber = LastCode.Substring(LastCode.IndexOf(strOriginalCode) + 1, 2)
                                         End If
