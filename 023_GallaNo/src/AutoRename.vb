@@ -171,7 +171,7 @@ Public Class AutoRename
                                 BalloonStyle = Settings.EnumBalloonType.kOval
                             ElseIf oResult.StringResult = oResManager.GetString("PromptoptionREctangle") Then
                                 BalloonStyle = Settings.EnumBalloonType.kRectangle
-                            ElseIf oResult.StringResult = oResManager.GetString("PromptoptionROunded") Then
+                            ElseIf oResult.StringResult = oResManager.GetString("PromptoptionROundedRectangle") Then
                                 BalloonStyle = Settings.EnumBalloonType.kRoundedRectangle
                             ElseIf oResult.StringResult = oResManager.GetString("PromptoptionHexagon") Then
                                 BalloonStyle = Settings.EnumBalloonType.kHexagon
@@ -207,7 +207,7 @@ Public Class AutoRename
                                                 SubSystemBalloonStyle = Settings.EnumBalloonType.kOval
                                             ElseIf oResult.StringResult = oResManager.GetString("PromptoptionREctangle") Then
                                                 SubSystemBalloonStyle = Settings.EnumBalloonType.kRectangle
-                                            ElseIf oResult.StringResult = oResManager.GetString("PromptoptionROunded") Then
+                                            ElseIf oResult.StringResult = oResManager.GetString("PromptoptionROundedRectangle") Then
                                                 SubSystemBalloonStyle = Settings.EnumBalloonType.kRoundedRectangle
                                             ElseIf oResult.StringResult = oResManager.GetString("PromptoptionHexagon") Then
                                                 SubSystemBalloonStyle = Settings.EnumBalloonType.kHexagon
@@ -265,7 +265,7 @@ Public Class AutoRename
                                 AccessoryBalloonStyle = Settings.EnumBalloonType.kOval
                             ElseIf oResult.StringResult = oResManager.GetString("PromptoptionREctangle") Then
                                 AccessoryBalloonStyle = Settings.EnumBalloonType.kRectangle
-                            ElseIf oResult.StringResult = oResManager.GetString("PromptoptionROunded") Then
+                            ElseIf oResult.StringResult = oResManager.GetString("PromptoptionROundedRectangle") Then
                                 AccessoryBalloonStyle = Settings.EnumBalloonType.kRoundedRectangle
                             ElseIf oResult.StringResult = oResManager.GetString("PromptoptionHexagon") Then
                                 AccessoryBalloonStyle = Settings.EnumBalloonType.kHexagon
@@ -300,7 +300,7 @@ Public Class AutoRename
                                         HoseBalloonStyle = Settings.EnumBalloonType.kOval
                                     ElseIf oResult.StringResult = oResManager.GetString("PromptoptionREctangle") Then
                                         HoseBalloonStyle = Settings.EnumBalloonType.kRectangle
-                                    ElseIf oResult.StringResult = oResManager.GetString("PromptoptionROunded") Then
+                                    ElseIf oResult.StringResult = oResManager.GetString("PromptoptionROundedRectangle") Then
                                         HoseBalloonStyle = Settings.EnumBalloonType.kRoundedRectangle
                                     ElseIf oResult.StringResult = oResManager.GetString("PromptoptionHexagon") Then
                                         HoseBalloonStyle = Settings.EnumBalloonType.kHexagon
