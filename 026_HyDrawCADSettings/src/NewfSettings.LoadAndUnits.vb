@@ -222,8 +222,8 @@ Partial Public Class NewfSettings
             xmlDoc = XElement.Load(CommonFunc.oUtility.LocalSettingsPath & "\Units.xml")
 
             ' Column 3 holds the unit internal name and column 2 its precision. Rows without an
-            ' internal name are skipped, and only the first Units element with that InternalName
-            ' is changed.
+            ' internal name are skipped, and only the Precision of the first Units element with that
+            ' InternalName is changed.
             For iUnit As Integer = 0 To dtAllUnits.Rows.Count - 1
                 If Not IsDBNull(dtAllUnits.Rows(iUnit).Item(3)) Then
                     Dim strInternalName As String
@@ -231,7 +231,7 @@ Partial Public Class NewfSettings
                     Dim dPrecision As Double = CType(dtAllUnits.Rows(iUnit).Item(2), Double)
                     Dim UnitNode As XElement = (From XE In xmlDoc.Elements("Units") Where XE.Element("InternalName").Value = strInternalName Select XE).FirstOrDefault()
                     If (UnitNode IsNot Nothing) Then
-                        UnitNode.SetValue(dPrecision)
+                        UnitNode.SetElementValue("Precision", dPrecision)
                     End If
                 End If
             Next
