@@ -315,11 +315,11 @@ Partial Public Class ConnectionLineData
             End If
 
         ElseIf System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator = "."c And RatedPressure.Contains(",") Then
-            ' Unlike the comma branch there is no empty check, so an empty or non-numeric
-            ' pressure makes CDbl throw before any SQL runs.
-            sqlSpec = "Insert into PipesNTubes(LineTypeID,MaterialID,RatedPressure,NominalSize) values (" & LineTypeID & "," & MaterialID & "," & CDbl(RatedPressure) & "," & MiscFunctions.AddQuotes(NominalSize) & ")"
+            ' A comma-holding pressure goes in as quoted text, as the existence check and the
+            ' LineID lookup compare it, leaving the conversion to the database.
+            sqlSpec = "Insert into PipesNTubes(LineTypeID,MaterialID,RatedPressure,NominalSize) values (" & LineTypeID & "," & MaterialID & ",'" & Replace(RatedPressure, "'", "''") & "'," & MiscFunctions.AddQuotes(NominalSize) & ")"
         Else
-            ' CDbl throws here too on an empty or non-numeric pressure.
+            ' CDbl throws here on an empty or non-numeric pressure.
             sqlSpec = "Insert into PipesNTubes(LineTypeID,MaterialID,RatedPressure,NominalSize) values (" & LineTypeID & "," & MaterialID & "," & CDbl(RatedPressure) & "," & MiscFunctions.AddQuotes(NominalSize) & ")"
         End If
 
