@@ -1378,10 +1378,10 @@ Public Class frmCheckDesign4Schematic
     End Sub
 
     Private Sub btnSave_Click(sender As Object, e As EventArgs) Handles btnSave.Click
-        Dim strExcelFileDir As String = Nothing
+        Dim strExcelFileDir As String = Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Name
         Try
             Dim chrLen As Integer = strExcelFileDir.Length()
-            If UCase(Strings.Right(strExcelFileDir, 4)) = UCase(".ipt") Then
+            If UCase(Strings.Right(strExcelFileDir, 4)) = UCase(".dwg") Then
                 chrLen = chrLen - 4
             End If
             strExcelFileDir = strExcelFileDir.Substring(0, chrLen)
