@@ -42,7 +42,8 @@ Public Class P009_HyDrawCADDataInterface
             Dim id As Integer = data.getModelCodeIDbyModelCode("CYL-50-30-200")
             Assert.Equal(4, id)
             Dim changes As New Properties()
-            changes.AddProperty(New PropertySpec("Stroke", "Stroke", "250"))
+            ' A length typed in a metric drawing is already in the library's unit (millimetres).
+            changes.AddProperty(New PropertySpec("Stroke", "Stroke", "250") With {.Datatype = PropertySpec.EnumDataType.Numerical, .UnitCategory = 1})
             Dim message As String = ""
             Assert.True(data.UpdateComponentData(changes, id, message, UnitType.Metric), message)
             Dim stroke As PropertySpec = data.GetModelProperties("CYL-50-30-200", UnitType.Metric).GetPropertyByInternalName("Stroke")
@@ -108,6 +109,10 @@ Public Class P009_HyDrawCADDataInterface
             Dim found As DataTable = subsystems.SearchSubSystems("Power Units", "Contoso Fluid Power", "PU-TEST", 0, UnitType.Metric, "", "", "", "", "", "", "", "", "")
             Assert.Equal(1, found.Rows.Count)
             Assert.Equal("PowerUnit07.dwg", found.Rows(0)("DrawingName"))
+            ' A category is used when a subsystem is in it; a failed call shows a message, closed here.
+            Dim used As Boolean
+            Answer(Sub() used = subsystems.IsCategoryUsed("Power Units") AndAlso Not subsystems.IsCategoryUsed("Valves"), Sub(f) f.Close())
+            Assert.True(used)
             Dim id As Integer = subsystems.GetSubsystemID("PU-TEST-07")
             Assert.True(subsystems.DeleteSubSystem(id))
             Assert.Equal(0, subsystems.GetSubsystemID("PU-TEST-07"))
