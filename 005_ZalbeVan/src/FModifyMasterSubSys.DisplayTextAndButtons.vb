@@ -301,8 +301,8 @@ Partial Class FModifyMasterSubSys
     End Sub
 
     ''' <summary>
-    ''' Erases every DBText whose BlockName equals either name. It walks the enumerator directly and
-    ''' commits once at the end.
+    ''' Erases every model-space DBText carrying XData registered under either name. It walks the
+    ''' enumerator directly and commits once at the end.
     ''' </summary>
     Private Sub DeleteSolenoidNameAndFunction(SolNameU As String, FuncNameU As String)
         Dim AcadTrans As Transaction = acDoc.Database.TransactionManager.StartTransaction
@@ -319,7 +319,7 @@ Partial Class FModifyMasterSubSys
                 If TypeOf acObj Is DBText Then
                     Dim acTagObj As DBText = CType(acObj, DBText)
 
-                    If acTagObj.BlockName = SolNameU Or acTagObj.BlockName = FuncNameU Then
+                    If acTagObj.GetXDataForApplication(SolNameU) IsNot Nothing Or acTagObj.GetXDataForApplication(FuncNameU) IsNot Nothing Then
                         acTagObj.UpgradeOpen()
                         acTagObj.Erase()
                     End If
