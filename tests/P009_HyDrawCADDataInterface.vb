@@ -89,6 +89,7 @@ Public Class P009_HyDrawCADDataInterface
     Public Sub GenDataConvertsBetweenUnitsAndFindsLibraries()
         Using data As New HyDrawGenData()
             Assert.Equal("212", data.GetConvertedValue("100", "°C", "°F"))
+            Assert.Equal("80", data.GetConvertedValue("80", "°C", "°C"))
             Assert.Equal("50.8", data.GetConvertedValue("2", "in", "mm"))
             Assert.Equal("", data.GetConvertedValue("", "in", "mm"))
             Assert.Equal("Hydraulic Symbols", data.GetLibraryDetail(data.GetLibraryID("Hydraulic Symbols")).Rows(0)("SymbolLibraryPath"))

@@ -262,6 +262,8 @@ Public Class HyDrawGenData
                     Dim UnitInternalName, UnitToInternalName As String
                     UnitInternalName = GetUnitInternalName(FromPropId)
                     UnitToInternalName = GetUnitInternalName(ToPropID)
+                    ' A value whose unit none of the formulas below change keeps its value.
+                    result = CDbl(oValue)
                     If UnitInternalName = "degreecelsius" Then
                         If UnitToInternalName = "degreefahrenheit" Then
                             result = CDbl(oValue) * 1.8 + 32
