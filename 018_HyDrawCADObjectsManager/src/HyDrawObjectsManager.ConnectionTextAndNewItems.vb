@@ -293,7 +293,8 @@ Partial Public Class HyDrawObjectsManager
 
         ' The item is keyed by the decimal handle value, so adding an entity that is already
         ' registered replaces it instead of duplicating it.
-        If ActiveHydrawSystem.GetItembyID(CStr(SymbolID.Handle.Value)) IsNot Nothing Then
+        Dim ReplacedItem As Object = ActiveHydrawSystem.GetItembyID(CStr(SymbolID.Handle.Value))
+        If ReplacedItem IsNot Nothing Then
             ActiveHydrawSystem.RemoveItembyID(CStr(SymbolID.Handle.Value))
         End If
 
@@ -304,7 +305,7 @@ Partial Public Class HyDrawObjectsManager
 
 
         ' Runs in its own transaction, which is committed only if every step succeeds. Any
-        ' exception aborts it.
+        ' exception aborts it, puts back the item it replaced and is shown on the command line.
         Dim acTrans As Transaction = ActiveDWGDocument.Database.TransactionManager.StartTransaction
 
         Try
@@ -526,8 +527,18 @@ Partial Public Class HyDrawObjectsManager
 
             acTrans.Commit()
 
-        Catch
+        Catch ex As System.Exception
             acTrans.Abort()
+            If TypeOf ReplacedItem Is Port Then
+                ActiveHydrawSystem.Ports.Add(ReplacedItem)
+            ElseIf TypeOf ReplacedItem Is Envelope Then
+                ActiveHydrawSystem.Envelopes.Add(ReplacedItem)
+            ElseIf TypeOf ReplacedItem Is HyDrawSystem.Connection Then
+                ActiveHydrawSystem.Connections.Add(ReplacedItem)
+            ElseIf ReplacedItem IsNot Nothing Then
+                ActiveHydrawSystem.Components.Add(ReplacedItem)
+            End If
+            ActiveDWGDocument.Editor.WriteMessage(vbLf & ex.Message)
         Finally
             acTrans.Dispose()
         End Try
