@@ -20,7 +20,7 @@ Public Class P018_HyDrawCADObjectsManager
     ''' Inserts a symbol the way the insert command writes one: a block reference with the full
     ''' component XML in its Xrecord, the short XML in its "VESTHyDraw" XData and an ITEM# attribute.
     ''' </summary>
-    Private Shared Function AddSymbol(ByVal doc As Document, ByVal ComponentType As String, ByVal ModelCode As String,
+    Friend Shared Function AddSymbol(ByVal doc As Document, ByVal ComponentType As String, ByVal ModelCode As String,
                                       ByVal ItemID As String, ByVal X As Double, Optional ByVal Group As String = "Valves") As ObjectId
         Using tr As Transaction = doc.TransactionManager.StartTransaction()
             Dim bt As BlockTable = tr.GetObject(doc.Database.BlockTableId, OpenMode.ForWrite)
@@ -174,6 +174,39 @@ Public Class P018_HyDrawCADObjectsManager
         Dim sp As New SymbolProperty(doc)
         Assert.Equal("1.2", sp.GetItemID(twin))
         Assert.Equal("1.1", sp.GetItemID(doc.Database.GetObjectId(False, first.Handle, 0)))
+    End Sub
+
+    ''' <summary>
+    ''' In the custom style, accessories counted as per their component with numbers and no separator
+    ''' take the component's number followed by their position.
+    ''' </summary>
+    <Fact>
+    Public Sub AccessoriesCountedAsPerTheirComponentWithNoSeparator()
+        LoadPlugIn()
+        Dim doc As Document = NewDrawing()
+        Dim Valve As ObjectId = AddSymbol(doc, "CheckValve", "CV-10", "", 0)
+        Dim settings As Settings = CUtility.ReadData(doc)
+        settings.NamingStyle = Settings.EnumNamingStyle.kCustomStyle
+        settings.DisplayAccessoryItemIDAsPerComponent = True
+        settings.AccessoryItemIDCount = Settings.EnumItemIDCount.kNumeric
+        settings.ItemIDSeparator = Settings.EnumItemIDSeparator.kNone
+        CUtility.SaveData(settings, doc)
+        Dim sp As New SymbolProperty(doc)
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Dim oAccessories As New HyDrawSystem.Accessories
+            oAccessories.Add(New HyDrawSystem.Accessory With {.NameID = "AccessoryID0", .ComponentType = "Filter"})
+            oAccessories.Add(New HyDrawSystem.Accessory With {.NameID = "AccessoryID1", .ComponentType = "Filter"})
+            sp.SaveAccessories(tr.GetObject(Valve, OpenMode.ForWrite), oAccessories)
+            tr.Commit()
+        End Using
+        HyDrawObjectsManager.UpdateActiveHyDrawSystem(Valve)
+        HyDrawObjectsManager.AssignItemID(Valve)
+        Dim Parent As String = sp.GetItemID(Valve)
+        Assert.NotEmpty(Parent)
+        Using tr As Transaction = doc.TransactionManager.StartTransaction()
+            Assert.Equal({Parent & "1", Parent & "2"}, sp.ReadAccessory(tr.GetObject(Valve, OpenMode.ForRead)).Cast(Of HyDrawSystem.Accessory).Select(Function(a) a.ItemID.Value))
+        End Using
+        ShippedSettings()
     End Sub
 
     ''' <summary>

@@ -393,9 +393,9 @@ Friend Class ItemIDUtility
                     ParentItemID = newSymbolProp.GetItemID(SymbolID)
                 End If
                 ' Per-component IDs are the parent ID plus the accessory's position. Numeric
-                ' counts give "12-1" and "12-2", letters give "12-A" or "12A", and Same gives "12"
-                ' to every accessory. Every accessory is renumbered here, whatever
-                ' ItemWithQMarkOnly is.
+                ' counts give "12-1" and "12-2", or "121" with no separator, letters give "12-A"
+                ' or "12A", and Same gives "12" to every accessory. Every accessory is renumbered
+                ' here, whatever ItemWithQMarkOnly is.
                 For i As Integer = 0 To HydAccessories.Count - 1
                     Dim AccryID As String = String.Empty
                     If DRGSetting.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kNumeric Then
@@ -403,6 +403,8 @@ Friend Class ItemIDUtility
                             AccryID = ParentItemID + "-" + (i + 1).ToString
                         ElseIf DRGSetting.ItemIDSeparator = HyDrawCAD2021_Utility.Settings.EnumItemIDSeparator.kDot Then
                             AccryID = ParentItemID + "." + (i + 1).ToString
+                        Else
+                            AccryID = ParentItemID + (i + 1).ToString
                         End If
                     Else
                         If DRGSetting.AccessoryItemIDCount = HyDrawCAD2021_Utility.Settings.EnumItemIDCount.kAlphabetic Then
