@@ -180,6 +180,37 @@ Public Class P021_GartaLix
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Fetch on a motor-pump adaptor between a pump and a motor opens the adaptor dialog with the pump mount
+    ''' and frame size read from them; a shaft length typed as text that is no number counts as 0.
+    ''' </summary>
+    <Fact>
+    Public Sub FetchOnAnAdaptorReadsThePumpAndMotorShaftLengths()
+        Dim doc As Document = NewDrawing()
+        Dim Adaptor As ObjectId = P018_HyDrawCADObjectsManager.AddSymbol(doc, "Adaptor", "AD-1", "1", 0, "MotorPumpAdapter")
+        For Each Made As String() In {({"Pump", "8", "PumpMount", "SAE-A", "abc"}), ({"Motor", "-8", "FrameSize", "100", ""})}
+            Dim Symbol As ObjectId = P018_HyDrawCADObjectsManager.AddSymbol(doc, Made(0), Made(0) & "-1", "", CDbl(Made(1)), Made(0) & "s")
+            Using tr As Transaction = doc.TransactionManager.StartTransaction()
+                Dim Values As Properties = New SymbolProperty(doc).ReadModelProperties(tr.GetObject(Symbol, OpenMode.ForRead))
+                Values.AddProperty(New PropertySpec(Made(2), Made(2), Made(3)))
+                Values.AddProperty(New PropertySpec("ShaftLength", "ShaftLength", Made(4)))
+                Call New SymbolProperty(doc).SaveModelProperties(tr.GetObject(Symbol, OpenMode.ForWrite), Values)
+                tr.Commit()
+            End Using
+        Next
+        Run("PROPERTYMANAGER")
+        HyDrawCAD_ObjectsManager.HyDrawObjectsManager.UpdateActiveHyDrawSystem(Adaptor)
+        HyDrawPropertyManager.ShowSymbolProperty(Adaptor)
+        Dim Shown As String = ""
+        P009_HyDrawCADDataInterface.Answer(Sub() P003_HyDrawAddNewDisplayFormat.Find(Of Button)(SelectedItemGrid(), "ModelFetch").PerformClick(),
+               Sub(f)
+                   If f.Name <> "PumpMotorAdaptor" Then f.Close() : Return
+                   Shown = String.Join("|", {"TxtPumpMount", "TxtFrameSize", "TxtPumpShaftLength", "TxtMotorShaftLength"}.Select(Function(n) P003_HyDrawAddNewDisplayFormat.Find(Of TextBox)(f, n).Text))
+                   P003_HyDrawAddNewDisplayFormat.Find(Of Button)(f, "Cancel_Button").PerformClick()
+               End Sub)
+        Assert.Equal("SAE-A|100|0|0", Shown)
+    End Sub
+
     ''' <summary>The model selection answered as a user does: the first local model found by its code, OK.</summary>
     Private Shared Sub PickLocalModel(ByVal f As Form, ByVal ModelCode As String)
         P003_HyDrawAddNewDisplayFormat.Find(Of RadioButton)(f, "rbLocalComponentData").PerformClick()

@@ -150,13 +150,13 @@ Partial Public Class PropertyManager
         Dim oPumpShaftLengthValue As String = oSymbolProperty.GetPropertyValueFromInternalName(oPump, "ShaftLength", "ModelData")
         Dim oMotorShaftLengthValue As String = oSymbolProperty.GetPropertyValueFromInternalName(oMotor, "ShaftLength", "ModelData")
 
-        ' A blank shaft length leaves the caller's value unchanged. Non-numeric text makes CDbl
-        ' throw, and it is parsed with the current culture.
+        ' A blank shaft length leaves the caller's value unchanged. Other text is read in the
+        ' current culture, as the adaptor dialog reads its boxes, and text that is no number gives 0.
         If Not oPumpShaftLengthValue.Trim = String.Empty Then
-            oPumpShaftLength = CDbl(oPumpShaftLengthValue)
+            Double.TryParse(oPumpShaftLengthValue, oPumpShaftLength)
         End If
         If Not oMotorShaftLengthValue.Trim = String.Empty Then
-            oMotorShaftLength = CDbl(oMotorShaftLengthValue)
+            Double.TryParse(oMotorShaftLengthValue, oMotorShaftLength)
         End If
 
         Return True
