@@ -103,14 +103,14 @@ Partial Public Class PropertyManager
                 ElseIf DrgSetting.ItemIDSeparator = Settings.EnumItemIDSeparator.kDot Then
                     strOriginalCode = "."
                 End If
-                ' A key such as "12-1" is shortened by two characters to "12", and the accessories
-                ' are shifted to start at 2, so the first one becomes "12-2". A key of two
-                ' characters or fewer gets the separator and "A" appended, and the numbering is
-                ' not shifted.
+                ' A key such as "12-1", or "121" with no separator, is shortened by its separator
+                ' and 1 to "12", and the accessories are shifted to start at 2, so the first one
+                ' becomes "12-2". A key of two characters or fewer gets the separator and "A"
+                ' appended, and the numbering is not shifted.
                 If DrgSetting.DisplayItemIDAsNo1 Then
                     If KeyValue.EndsWith(strOriginalCode & "1") Then
                         If KeyValue.Length > 2 Then
-                            KeyValue = KeyValue.Remove(KeyValue.Length - 2)
+                            KeyValue = KeyValue.Remove(KeyValue.Length - strOriginalCode.Length - 1)
                             blnItemIDExit = True
                         Else
                             KeyValue = KeyValue & strOriginalCode & "A"
