@@ -2381,7 +2381,7 @@ Public Class ComponentData
     Public Function GetDesignPropertyInternalName(ByVal PropID As Integer) As String
         If UseWCFService() Then
             Try
-                Return returnClientHyDraw32BitDataService().GetDesignPropertyInternalName_displayName(PropID)
+                Return returnClientHyDraw32BitDataService().GetDesignPropertyInternalName_PropID(PropID)
             Catch ex As Exception
                 MsgBox(oResManager.GetString("Error") + ex.Message)
                 Return Nothing
