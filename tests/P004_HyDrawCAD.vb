@@ -386,4 +386,26 @@ Public Class P004_HyDrawCAD
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The manifold data purge, answered OK, clears the symbols' data in a drawing whose extension dictionary
+    ''' holds the add-in's settings and no manifold data.
+    ''' </summary>
+    <Fact>
+    Public Sub ManifoldDataIsPurgedFromTheSymbolsWhenTheDrawingKeepsNoneOfItsOwn()
+        For Each Command As String In {"eFASTPurgeData", "QMPurgeData"}
+            Dim doc As Document = NewDrawing()
+            HyDrawCAD2021_Utility.CUtility.ReadData(doc)
+            Dim valve As ObjectId = Symbol(doc, 0, 0)
+            Using tr As Transaction = doc.TransactionManager.StartTransaction()
+                Dim app As New RegAppTableRecord With {.Name = "QMProperties"}
+                CType(tr.GetObject(doc.Database.RegAppTableId, OpenMode.ForWrite), RegAppTable).Add(app)
+                tr.AddNewlyCreatedDBObject(app, True)
+                CType(tr.GetObject(valve, OpenMode.ForWrite), Entity).XData = New ResultBuffer(New TypedValue(1001, "QMProperties"), New TypedValue(1000, "Price=120"))
+                tr.Commit()
+            End Using
+            P009_HyDrawCADDataInterface.Answer(Sub() Run(Command), Sub(box) box.Controls.OfType(Of System.Windows.Forms.Button).First(Function(b) b.Text = "OK").PerformClick())
+            Assert.Empty(XData(doc, valve, "QMProperties"))
+        Next
+    End Sub
+
 End Class

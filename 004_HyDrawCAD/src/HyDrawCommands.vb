@@ -380,14 +380,12 @@ Public Class HyDrawCommands
                         Dim UsedDictionary As DBObject
                         UsedDictionary = acdoc.Database.NamedObjectsDictionaryId.GetObject(OpenMode.ForWrite)
                         Dim XrecId As ObjectId = UsedDictionary.ExtensionDictionary
-                        ' The named objects dictionary may have no extension dictionary. In that
-                        ' case only the symbol XData is cleared.
-                        If XrecId.IsNull = False Then
+                        ' The named objects dictionary may have no extension dictionary, or one
+                        ' without the key. In that case only the symbol XData is cleared.
+                        If XrecId.IsNull = False AndAlso CType(XrecId.GetObject(OpenMode.ForRead), DBDictionary).Contains(sAppName) Then
                             Dim oDictionary As DBDictionary
                             oDictionary = UsedDictionary.ExtensionDictionary.GetObject(OpenMode.ForWrite)
                             Dim objid As ObjectId
-                            ' GetAt throws when the key is absent. The catch below then aborts the
-                            ' transaction, so the symbols are not cleared either.
                             objid = oDictionary.GetAt(sAppName)
                             Dim xrec As Xrecord = objid.GetObject(OpenMode.ForWrite)
                             Dim buff As ResultBuffer = xrec.Data
@@ -1351,7 +1349,7 @@ Public Class HyDrawCommands
                         Dim UsedDictionary As DBObject
                         UsedDictionary = acdoc.Database.NamedObjectsDictionaryId.GetObject(OpenMode.ForWrite)
                         Dim XrecId As ObjectId = UsedDictionary.ExtensionDictionary
-                        If XrecId.IsNull = False Then
+                        If XrecId.IsNull = False AndAlso CType(XrecId.GetObject(OpenMode.ForRead), DBDictionary).Contains(sAppName) Then
                             Dim oDictionary As DBDictionary
                             oDictionary = UsedDictionary.ExtensionDictionary.GetObject(OpenMode.ForWrite)
                             Dim objid As ObjectId
