@@ -431,6 +431,8 @@ Public Class HyDrawCommands
                         oTransaction.Commit()
                     Catch ex As Autodesk.AutoCAD.Runtime.Exception
                         oTransaction.Abort()
+                        MsgBox(ex.Message, MsgBoxStyle.Critical, HyDrawMsgCaption)
+                        Exit Sub
                     End Try
                 End Using
                 MsgBox(MyResManager.GetString("EfastmanifoldsDataDeletedSuccessfully"), MsgBoxStyle.Information, HyDrawMsgCaption)
@@ -1389,6 +1391,8 @@ Public Class HyDrawCommands
                         oTransaction.Commit()
                     Catch ex As Autodesk.AutoCAD.Runtime.Exception
                         oTransaction.Abort()
+                        MsgBox(ex.Message, MsgBoxStyle.Critical, HyDrawMsgCaption)
+                        Exit Sub
                     End Try
                 End Using
                 MsgBox(MyResManager.GetString("QMDataPurgeSuccessfully"), MsgBoxStyle.Information, HyDrawMsgCaption)
