@@ -262,6 +262,7 @@ Public Class LayerSettings
                 acTrans.Commit()
             Catch ex As Exception
                 acTrans.Abort()
+                Throw
             End Try
 
         End Using
