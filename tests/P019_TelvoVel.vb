@@ -90,6 +90,15 @@ Public Class P019_TelvoVel
             Assert.Equal({"Item", "1"}, {table.Cells(0, 0).TextString, table.Cells(1, 0).TextString})
             Assert.Equal("FV-43-24DC", table.Cells(1, 2).TextString)
             Assert.NotNull(table.GetXDataForApplication("VESTHyDrawPartsList"))
+            ' The style made for this inch drawing keeps 0.04 in around each cell's text, as does its refresh below.
+            Dim Margins = Function() As String()
+                              Dim dwg As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".dwg")
+                              Run("SAVE " & dwg)
+                              Dim Saved As XDocument = XDocument.Load(dwg)
+                              File.Delete(dwg)
+                              Return Saved.Descendants("f").Where(Function(f) f.Attribute("n").Value.Contains("|Margin")).Select(Function(f) f.Value).Distinct().ToArray()
+                          End Function
+            Assert.Equal({"0.04"}, Margins())
             ' A second table takes the style that the first one made.
             list = TelvoVel.FPartsList.GetInstance(New ObjectIdCollection(ids))
             Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(list)
@@ -98,6 +107,7 @@ Public Class P019_TelvoVel
             Find(Of Button)(list, "ButtInsert").PerformClick()
             Assert.Equal({"HyDraw Parts List", "HyDraw Parts List"}, CType(doc.Database.CurrentSpaceId.GetObject(OpenMode.ForRead), BlockTableRecord).Cast(Of ObjectId).
                 Select(Function(id) TryCast(id.GetObject(OpenMode.ForRead), DatabaseServices.Table)).Where(Function(t) t IsNot Nothing).Select(Function(t) t.TableStyleName))
+            Assert.Equal({"0.04"}, Margins())
         Finally
             list.Close()
         End Try

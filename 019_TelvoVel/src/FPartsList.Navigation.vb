@@ -84,10 +84,10 @@ Partial Public Class FPartsList
         acTableStyle.SetTextHeight(textHeight, RowType.DataRow)
         acTableStyle.SetTextHeight(textHeight, RowType.TitleRow)
         acTableStyle.SetTextHeight(textHeight, RowType.HeaderRow)
-        ' The margin is 1 drawing unit for non-metric drawings and 0.04 for metric. The same gap
-        ' goes on all sides of the data, title and header styles.
+        ' The margin is 1 drawing unit (mm) for metric drawings and 0.04 (in) for inch drawings. The
+        ' same gap goes on all sides of the data, title and header styles.
         Dim Gap As Double = 1
-        If DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumDrawingLengthUnit.kMm Then
+        If DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumDrawingLengthUnit.kInch Then
             Gap = 0.04
         End If
         acTableStyle.SetMargin(CellMargins.Top, Gap, "_DATA")
@@ -122,7 +122,7 @@ Partial Public Class FPartsList
         ' This matches UpdateTableStyleProperties; the two must agree or a refreshed style will
         ' differ from a new one.
         Dim Gap As Double = 1
-        If DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumDrawingLengthUnit.kMm Then
+        If DrawingUnit = HyDrawCAD2021_Utility.Settings.EnumDrawingLengthUnit.kInch Then
             Gap = 0.04
         End If
 
