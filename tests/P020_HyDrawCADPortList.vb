@@ -90,6 +90,31 @@ Public Class P020_HyDrawCADPortList
         Assert.Equal({"P2|BSPP|3/8|10", "P4|BSPP|3/8|", "P5|BSPP|3/8|", "P10, P3|SAE|1/2|20"}, listed)
     End Sub
 
+    ''' <summary>
+    ''' A second format of the user's, in capitals, picked after going back from the list made in the default
+    ''' one: the list takes its headings from the format picked.
+    ''' </summary>
+    <Fact>
+    Public Sub TheFormatPickedGivesTheHeadings()
+        Dim Lists As String = New HyDrawCAD2021_Utility.CUtility().ListsSettingsFile
+        Dim Saved As String = File.ReadAllText(Lists)
+        Dim Standard As String = Text.RegularExpressions.Regex.Match(Saved, "<List ListName=""PortsList"".*?(<Format .*?</Format>)", Text.RegularExpressions.RegexOptions.Singleline).Groups(1).Value
+        File.WriteAllText(Lists, Saved.Replace(Standard, Standard & Standard.Replace("Name=""Standard""", "Name=""Capitals"" UpperCase=""true""")))
+        Try
+            Dim list As HyDrawCAD_PortList.FPortList = OpenList(NewDrawing(), False, {"P1", "SAE", "1/2", "20"})
+            Dim grid As DataGridView = P014_HyDrawCADHoseList.Find(Of DataGridView)(list, "DataGridPortList")
+            Assert.Equal("Port Type", grid.Columns(1).HeaderText)
+            P014_HyDrawCADHoseList.Find(Of Button)(list, "ButtBack").PerformClick()
+            P014_HyDrawCADHoseList.Find(Of ComboBox)(list, "cmbFormats").SelectedItem = "Capitals"
+            P014_HyDrawCADHoseList.Find(Of Button)(list, "ButtNext").PerformClick()
+            Dim Headings() As String = grid.Columns.Cast(Of DataGridViewColumn).Take(4).Select(Function(c) c.HeaderText).ToArray()
+            list.Close()
+            Assert.Equal({"ITEM", "PORT TYPE", "SIZE", "FLOW(GPM)"}, Headings)
+        Finally
+            File.WriteAllText(Lists, Saved)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub ListIsInsertedAsATableAtThePickedCorner()
         Dim doc As Document = NewDrawing()

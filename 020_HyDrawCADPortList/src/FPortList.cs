@@ -208,6 +208,7 @@ namespace HyDrawCAD_PortList
                 {
                     {
                         this.selectedColumns = formats[i].Columns;
+                        this.CurrentFormat = formats[i];
                     }
 
                     break;
@@ -309,9 +310,9 @@ namespace HyDrawCAD_PortList
                 if (Operators.CompareString(formats[i].Name.Trim(), defaultFormat.Trim(), false) == 0)
                 {
                     formatIndex = i;
-                    // CurrentFormat is set only here, from the default format. It drives headings,
-                    // units, case, sorting and text size later. The combo text only selects the
-                    // columns.
+                    // CurrentFormat starts as the default format. ReadPortListSettings sets it to the
+                    // format picked in the combo, which then drives headings, units, case, sorting
+                    // and text size.
                     CurrentFormat = formats[i];
                 }
             }
