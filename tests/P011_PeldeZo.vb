@@ -84,6 +84,16 @@ Public Class P011_PeldeZo
         File.Delete(xlsx)
     End Sub
 
+    ''' <summary>Up clicked as the list opens, before a row is picked, moves nothing.</summary>
+    <Fact>
+    Public Sub UpBeforeARowIsPickedMovesNothing()
+        Dim list As PeldeZo.FDesignNoteList = OpenList(NewDrawing())
+        Dim grid As DataGridView = Find(Of DataGridView)(list, "DesinNoteDataGridView")
+        Find(Of Button)(list, "ButtUp").PerformClick()
+        Assert.Equal({"V2", "V10"}, {grid.Rows(0).Cells(0).Value, grid.Rows(1).Cells(0).Value})
+        list.Close()
+    End Sub
+
     <Fact>
     Public Sub InsertPlacesTheListAsATableAtThePickedCorner()
         Dim doc As Document = NewDrawing()

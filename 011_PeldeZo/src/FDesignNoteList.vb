@@ -1134,6 +1134,7 @@ Public Class FDesignNoteList
 #Region "Up Click DataGridView"
     Private Sub ButtUp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtUp.Click
         If Me.DesinNoteDataGridView.SelectedRows.Count = 0 Then
+            If Me.DesinNoteDataGridView.CurrentRow Is Nothing Then Exit Sub
             Me.DesinNoteDataGridView.CurrentRow.Selected = True
         End If
         Dim index As Integer = Me.DesinNoteDataGridView.SelectedRows(0).Index()
