@@ -84,6 +84,37 @@ Public Class P011_PeldeZo
         File.Delete(xlsx)
     End Sub
 
+    ''' <summary>
+    ''' A format of the user's with a column that no note fills: a note is moved down and the list exported,
+    ''' that column left empty.
+    ''' </summary>
+    <Fact>
+    Public Sub AColumnThatNoNoteFillsIsMovedAndExportedEmpty()
+        Dim Lists As String = New HyDrawCAD2021_Utility.CUtility().ListsSettingsFile
+        Dim Saved As String = File.ReadAllText(Lists)
+        File.WriteAllText(Lists, Text.RegularExpressions.Regex.Replace(Saved, "<Column [^>]*InternalName=""DesignNote""[^>]*/>", "$0<Column Name=""Model"" InternalName=""ModelCode"" ColAlignment=""Left"" ColWidthIN=""1"" ColWidthMM=""25"" />"))
+        Dim messages As New List(Of String)
+        Dim closer As Timer = P017_SelsaRen.CloseMessages(messages)
+        Dim xlsx As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xlsx")
+        Dim list As PeldeZo.FDesignNoteList = OpenList(NewDrawing())
+        Try
+            Find(Of DataGridView)(list, "DesinNoteDataGridView").Rows(0).Selected = True
+            Find(Of Button)(list, "ButtDown").PerformClick()
+            AnswerSaveDialog(xlsx)
+            Find(Of Button)(list, "cmdExport").PerformClick()
+        Finally
+            list.Close()
+            closer.Stop()
+            File.WriteAllText(Lists, Saved)
+        End Try
+        Assert.Empty(messages)
+        Using p As New ExcelPackage(New FileInfo(xlsx))
+            Dim sheet As ExcelWorksheet = p.Workbook.Worksheets(1)
+            Assert.Equal({"Model", "V10", "Check pressure", ""}, {sheet.Cells(1, 3).Text, sheet.Cells(2, 1).Text, sheet.Cells(2, 2).Text, sheet.Cells(2, 3).Text})
+        End Using
+        File.Delete(xlsx)
+    End Sub
+
     ''' <summary>Up clicked as the list opens, before a row is picked, moves nothing.</summary>
     <Fact>
     Public Sub UpBeforeARowIsPickedMovesNothing()

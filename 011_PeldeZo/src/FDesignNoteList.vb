@@ -160,7 +160,7 @@ Public Class FDesignNoteList
 
         For i = 0 To Me.DesinNoteDataGridView.Rows.Count - 1
             For intLeft = 0 To Me.DesinNoteDataGridView.Columns.Count - 1
-                ExcelRange(X + i, intLeft + 1) = DesinNoteDataGridView.Rows(i).Cells(intLeft).Value.ToString()
+                ExcelRange(X + i, intLeft + 1) = Convert.ToString(DesinNoteDataGridView.Rows(i).Cells(intLeft).Value)
             Next
         Next
 
@@ -1141,7 +1141,7 @@ Public Class FDesignNoteList
         If index > 0 Then
             For x As Integer = 0 To Me.DesinNoteDataGridView.Columns.Count - 1
                 ' Values are swapped as strings, so after a move both cells hold String values.
-                Dim val As String = DesinNoteDataGridView.Rows(index).Cells(x).Value.ToString
+                Dim val As String = Convert.ToString(DesinNoteDataGridView.Rows(index).Cells(x).Value)
                 Me.DesinNoteDataGridView.Rows(index).Cells(x).Value = Me.DesinNoteDataGridView.Rows(index - 1).Cells(x).Value
                 Me.DesinNoteDataGridView.Rows(index - 1).Cells(x).Value = val
             Next
@@ -1161,7 +1161,7 @@ Public Class FDesignNoteList
         Dim index As Integer = Me.DesinNoteDataGridView.SelectedRows(0).Index()
         If index < Me.DesinNoteDataGridView.Rows.Count - 1 Then
             For x As Integer = 0 To Me.DesinNoteDataGridView.Columns.Count - 1
-                Dim val As String = Me.DesinNoteDataGridView.Rows(index).Cells(x).Value.ToString
+                Dim val As String = Convert.ToString(Me.DesinNoteDataGridView.Rows(index).Cells(x).Value)
                 Me.DesinNoteDataGridView.Rows(index).Cells(x).Value = Me.DesinNoteDataGridView.Rows(index + 1).Cells(x).Value
                 Me.DesinNoteDataGridView.Rows(index + 1).Cells(x).Value = val
             Next
