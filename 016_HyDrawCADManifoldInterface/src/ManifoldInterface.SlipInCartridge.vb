@@ -94,7 +94,7 @@ Partial Public Class ManifoldInterface
 
     ''' <summary>
     ''' Merges slip-in cartridge footprints in the manifold model into combined "CV" cavities. Any
-    ''' exception ends the merge silently and keeps the changes made up to that point.
+    ''' exception ends the merge and goes on to the caller, which then does not use the model.
     ''' </summary>
     Private Sub ProcessForSlipInCartridge()
         Try
@@ -345,6 +345,7 @@ Partial Public Class ManifoldInterface
                 Next
             End If
         Catch
+            Throw
         End Try
     End Sub
 End Class
