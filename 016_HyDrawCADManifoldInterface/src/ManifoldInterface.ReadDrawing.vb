@@ -399,7 +399,8 @@ Partial Public Class ManifoldInterface
             ' AttributeReference derives from DBText, so the displayed text is read directly.
             Dim TagID As String = CType(oattref, DBText).TextString
             Dim OldID As String
-            oattref.UpgradeOpen()
+            ' Opened for write even on a locked layer, so a locked port label is still read.
+            oTrans.GetObject(oattref.ObjectId, OpenMode.ForWrite, False, True)
             Dim rbOldPageIdText As ResultBuffer = oattref.GetXDataForApplication("DualPortName")
 
             If rbOldPageIdText IsNot Nothing Then
