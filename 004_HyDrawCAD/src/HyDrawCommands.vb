@@ -380,14 +380,12 @@ Public Class HyDrawCommands
                         Dim UsedDictionary As DBObject
                         UsedDictionary = acdoc.Database.NamedObjectsDictionaryId.GetObject(OpenMode.ForWrite)
                         Dim XrecId As ObjectId = UsedDictionary.ExtensionDictionary
-                        ' The named objects dictionary may have no extension dictionary. In that
-                        ' case only the symbol XData is cleared.
-                        If XrecId.IsNull = False Then
+                        ' The named objects dictionary may have no extension dictionary, or one
+                        ' without the key. In that case only the symbol XData is cleared.
+                        If XrecId.IsNull = False AndAlso CType(XrecId.GetObject(OpenMode.ForRead), DBDictionary).Contains(sAppName) Then
                             Dim oDictionary As DBDictionary
                             oDictionary = UsedDictionary.ExtensionDictionary.GetObject(OpenMode.ForWrite)
                             Dim objid As ObjectId
-                            ' GetAt throws when the key is absent. The catch below then aborts the
-                            ' transaction, so the symbols are not cleared either.
                             objid = oDictionary.GetAt(sAppName)
                             Dim xrec As Xrecord = objid.GetObject(OpenMode.ForWrite)
                             Dim buff As ResultBuffer = xrec.Data
@@ -433,6 +431,8 @@ Public Class HyDrawCommands
                         oTransaction.Commit()
                     Catch ex As Autodesk.AutoCAD.Runtime.Exception
                         oTransaction.Abort()
+                        MsgBox(ex.Message, MsgBoxStyle.Critical, HyDrawMsgCaption)
+                        Exit Sub
                     End Try
                 End Using
                 MsgBox(MyResManager.GetString("EfastmanifoldsDataDeletedSuccessfully"), MsgBoxStyle.Information, HyDrawMsgCaption)
@@ -1351,7 +1351,7 @@ Public Class HyDrawCommands
                         Dim UsedDictionary As DBObject
                         UsedDictionary = acdoc.Database.NamedObjectsDictionaryId.GetObject(OpenMode.ForWrite)
                         Dim XrecId As ObjectId = UsedDictionary.ExtensionDictionary
-                        If XrecId.IsNull = False Then
+                        If XrecId.IsNull = False AndAlso CType(XrecId.GetObject(OpenMode.ForRead), DBDictionary).Contains(sAppName) Then
                             Dim oDictionary As DBDictionary
                             oDictionary = UsedDictionary.ExtensionDictionary.GetObject(OpenMode.ForWrite)
                             Dim objid As ObjectId
@@ -1391,6 +1391,8 @@ Public Class HyDrawCommands
                         oTransaction.Commit()
                     Catch ex As Autodesk.AutoCAD.Runtime.Exception
                         oTransaction.Abort()
+                        MsgBox(ex.Message, MsgBoxStyle.Critical, HyDrawMsgCaption)
+                        Exit Sub
                     End Try
                 End Using
                 MsgBox(MyResManager.GetString("QMDataPurgeSuccessfully"), MsgBoxStyle.Information, HyDrawMsgCaption)
