@@ -294,11 +294,14 @@ Partial Class FModifyMasterSubSys
             Dim FuncNameU As String = "Solenoid" & CStr(SelectedIndex + 1) & "Function"
             DeleteSolenoidNameAndFunction(SolNameU, FuncNameU)
 
-            DataGridViewSolenoid.Rows.RemoveAt(SelectedIndex)
-            ' The rows below move up one place, so their texts take the number of their new place.
-            For Number As Integer = SelectedIndex + 2 To DataGridViewSolenoid.Rows.Count + 1
-                RenumberSolenoidTexts(Number)
+            ' The rows below move up one place: their texts are erased too, and UpdateSolenoid
+            ' writes them again under the numbers of their new places.
+            For Number As Integer = SelectedIndex + 2 To DataGridViewSolenoid.Rows.Count
+                DeleteSolenoidNameAndFunction("Solenoid" & Number & "ID", "Solenoid" & Number & "Function")
             Next
+
+            DataGridViewSolenoid.Rows.RemoveAt(SelectedIndex)
+            UpdateSolenoid()
 
         End If
 
@@ -335,38 +338,6 @@ Partial Class FModifyMasterSubSys
             AcadTrans.Abort()
         Finally
             acDoc.Editor.UpdateScreen()
-            DLock.Dispose()
-            AcadTrans.Dispose()
-        End Try
-    End Sub
-
-    ''' <summary>
-    ''' Moves the texts of solenoid Number to Number - 1: their XData is registered under the lower
-    ''' number, and a function text shows its new name.
-    ''' </summary>
-    Private Sub RenumberSolenoidTexts(Number As Integer)
-        Dim AcadTrans As Transaction = acDoc.Database.TransactionManager.StartTransaction
-        Dim DLock As DocumentLock = acDoc.LockDocument(DocumentLockMode.ProtectedAutoWrite, Nothing, Nothing, False)
-        Try
-            Dim AcadBlkTable As BlockTable = CType(AcadTrans.GetObject(acDoc.Database.BlockTableId, OpenMode.ForRead), BlockTable)
-            For Each TextId As ObjectId In CType(AcadTrans.GetObject(AcadBlkTable(BlockTableRecord.ModelSpace), OpenMode.ForRead), BlockTableRecord)
-                Dim acTagObj As DBText = TryCast(AcadTrans.GetObject(TextId, OpenMode.ForRead), DBText)
-                For Each Kind As String In {"ID", "Function"}
-                    Dim OldName As String = "Solenoid" & Number & Kind
-                    Dim NewName As String = "Solenoid" & (Number - 1) & Kind
-                    If acTagObj Is Nothing OrElse acTagObj.GetXDataForApplication(OldName) Is Nothing Then Continue For
-                    Dim Values() As TypedValue = acTagObj.GetXDataForApplication(OldName).AsArray
-                    Values(0) = New TypedValue(DxfCode.ExtendedDataRegAppName, NewName)
-                    acTagObj.UpgradeOpen()
-                    acTagObj.XData = New ResultBuffer(New TypedValue(DxfCode.ExtendedDataRegAppName, OldName))
-                    acTagObj.XData = New ResultBuffer(Values)
-                    If acTagObj.TextString = "<" & OldName & ">" Then acTagObj.TextString = "<" & NewName & ">"
-                Next
-            Next
-            AcadTrans.Commit()
-        Catch e As Autodesk.AutoCAD.Runtime.Exception
-            AcadTrans.Abort()
-        Finally
             DLock.Dispose()
             AcadTrans.Dispose()
         End Try
