@@ -173,4 +173,31 @@ Public Class P014_HyDrawCADHoseList
         File.Delete(xlsx)
     End Sub
 
+    ''' <summary>
+    ''' The list lets go of the lists settings file once its formats are read; opened while another program
+    ''' holds the file, it shows its message and offers no format.
+    ''' </summary>
+    <Fact>
+    Public Sub TheSettingsFileIsReleasedAndOneHeldElsewhereIsTold()
+        Dim Lists As String = New HyDrawCAD2021_Utility.CUtility().ListsSettingsFile
+        Dim Formats As New List(Of Integer)
+        Dim messages As New List(Of String)
+        Dim closer As Timer = P017_SelsaRen.CloseMessages(messages)
+        HyDrawCAD_HoseList.FHoseList.SetResourceManager(New RenneRo.ResManager)
+        Try
+            For Each Held As Boolean In {False, True}
+                Using Holder As FileStream = If(Held, New FileStream(Lists, FileMode.Open, FileAccess.ReadWrite, FileShare.None), Nothing)
+                    Dim list As HyDrawCAD_HoseList.FHoseList = HyDrawCAD_HoseList.FHoseList.GetInstance(New ObjectIdCollection())
+                    Autodesk.AutoCAD.ApplicationServices.Application.ShowModelessDialog(list)
+                    Formats.Add(Find(Of ComboBox)(list, "cmbFormats").Items.Count)
+                    list.Close()
+                End Using
+            Next
+        Finally
+            closer.Stop()
+        End Try
+        Assert.Equal(0, Formats(1))
+        Assert.Single(messages)
+    End Sub
+
 End Class

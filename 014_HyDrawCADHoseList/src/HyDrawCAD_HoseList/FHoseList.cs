@@ -398,10 +398,10 @@ namespace HyDrawCAD_HoseList
 			Formats[] Formats;
 			var serializer = new System.Xml.Serialization.XmlSerializer(typeof(ListSettings));
 			string ListsSettingsFile = oUtility.ListsSettingsFile;
-			var reader = new System.IO.StreamReader(ListsSettingsFile);
 			try
 			{
-				oHoseList = (ListSettings) serializer.Deserialize(reader);
+				using (var reader = new System.IO.StreamReader(ListsSettingsFile))
+					oHoseList = (ListSettings) serializer.Deserialize(reader);
 			}
 			catch (Exception ex)
 			{
