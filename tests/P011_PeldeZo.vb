@@ -139,4 +139,21 @@ Public Class P011_PeldeZo
         Assert.Equal("Bleed air", tables(0).Cells(1, 1).TextString)
     End Sub
 
+    ''' <summary>A lists settings file with no design note list: the list shows its message and stops there.</summary>
+    <Fact>
+    Public Sub ASettingsFileWithNoDesignNoteListIsTold()
+        Dim Lists As String = New HyDrawCAD2021_Utility.CUtility().ListsSettingsFile
+        Dim Saved As String = File.ReadAllText(Lists)
+        File.WriteAllText(Lists, Text.RegularExpressions.Regex.Replace(Saved, "<List ListName=""DesignNote"".*?</List>", "", Text.RegularExpressions.RegexOptions.Singleline))
+        Dim messages As New List(Of String)
+        Dim closer As Timer = P017_SelsaRen.CloseMessages(messages)
+        Try
+            OpenList(NewDrawing()).Dispose()
+        Finally
+            closer.Stop()
+            File.WriteAllText(Lists, Saved)
+        End Try
+        Assert.Single(messages)
+    End Sub
+
 End Class

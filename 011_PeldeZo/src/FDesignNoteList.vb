@@ -683,8 +683,9 @@ Public Class FDesignNoteList
             End If
         End Try
 
-        If oDesignNoteListSetting.Lists.Formats Is Nothing Then
+        If oDesignNoteListSetting.Lists("DesignNote") Is Nothing Then
             MsgBox(resManager.GetString("NoDesignNoteFormatExistsCreateADesignNoteFormatAndTryAgain"))
+            oDesignNoteListSetting = Nothing
         Else
             Dim iDefaultIndex As Integer = 0
             Dim strDefaultformatforDesignNote As String = oDesignNoteListSetting.Lists("DesignNote").DefaultFormat
