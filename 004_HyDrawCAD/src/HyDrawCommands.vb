@@ -1661,6 +1661,9 @@ Public Class HyDrawCommands
             oTransaction.Commit()
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             oTransaction.Abort()
+        Finally
+            oTransaction.Dispose()
+            tx.Dispose()
         End Try
 
     End Sub
@@ -1682,6 +1685,9 @@ Public Class HyDrawCommands
             oTransaction.Commit()
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             oTransaction.Abort()
+        Finally
+            oTransaction.Dispose()
+            tx.Dispose()
         End Try
     End Sub
 
@@ -1695,6 +1701,9 @@ Public Class HyDrawCommands
             oTransaction.Commit()
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             oTransaction.Abort()
+        Finally
+            oTransaction.Dispose()
+            acdoclock.Dispose()
         End Try
     End Sub
 
@@ -1709,6 +1718,9 @@ Public Class HyDrawCommands
             oTransaction.Commit()
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             oTransaction.Abort()
+        Finally
+            oTransaction.Dispose()
+            acdoclock.Dispose()
         End Try
     End Sub
 
