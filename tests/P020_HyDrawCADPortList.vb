@@ -99,7 +99,7 @@ Public Class P020_HyDrawCADPortList
         Dim Lists As String = New HyDrawCAD2021_Utility.CUtility().ListsSettingsFile
         Dim Saved As String = File.ReadAllText(Lists)
         Dim Standard As String = Text.RegularExpressions.Regex.Match(Saved, "<List ListName=""PortsList"".*?(<Format .*?</Format>)", Text.RegularExpressions.RegexOptions.Singleline).Groups(1).Value
-        File.WriteAllText(Lists, Saved.Replace(Standard, Standard & Standard.Replace("Name=""Standard""", "Name=""Capitals"" UpperCase=""true""")))
+        File.WriteAllText(Lists, Saved.Replace(Standard, Standard & Text.RegularExpressions.Regex.Replace(Standard, " UpperCase=""\w+""", "").Replace("Name=""Standard""", "Name=""Capitals"" UpperCase=""true""")))
         Try
             Dim list As HyDrawCAD_PortList.FPortList = OpenList(NewDrawing(), False, {"P1", "SAE", "1/2", "20"})
             Dim grid As DataGridView = P014_HyDrawCADHoseList.Find(Of DataGridView)(list, "DataGridPortList")
